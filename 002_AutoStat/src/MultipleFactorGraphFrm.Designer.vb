@@ -1,0 +1,301 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class MultipleFactorGraphFrm
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim TitleDockable1 As ChartFX.WinForms.TitleDockable = New ChartFX.WinForms.TitleDockable
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(MultipleFactorGraphFrm))
+        Me.MainMenu = New System.Windows.Forms.MenuStrip
+        Me.RowsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.CloseToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.CloseAllToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.ResponsesToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.NewResponseToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.HelpToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.HelpToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem
+        Me.cboConfidenceLevel = New System.Windows.Forms.ComboBox
+        Me.Label2 = New System.Windows.Forms.Label
+        Me.lstViewResponses = New System.Windows.Forms.ListView
+        Me.ColumnHeader3 = CType(New System.Windows.Forms.ColumnHeader, System.Windows.Forms.ColumnHeader)
+        Me.Label3 = New System.Windows.Forms.Label
+        Me.cboFactors = New System.Windows.Forms.ComboBox
+        Me.SplitContainer1 = New System.Windows.Forms.SplitContainer
+        Me.SplitContainer2 = New System.Windows.Forms.SplitContainer
+        Me.lstFactorValues = New System.Windows.Forms.ListView
+        Me.ColumnHeader1 = CType(New System.Windows.Forms.ColumnHeader, System.Windows.Forms.ColumnHeader)
+        Me.Chart1 = New ChartFX.WinForms.Chart
+        Me.ToolStripMenuItem1 = New System.Windows.Forms.ToolStripSeparator
+        Me.CreateNewToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.MainMenu.SuspendLayout()
+        Me.SplitContainer1.Panel1.SuspendLayout()
+        Me.SplitContainer1.Panel2.SuspendLayout()
+        Me.SplitContainer1.SuspendLayout()
+        Me.SplitContainer2.Panel1.SuspendLayout()
+        Me.SplitContainer2.Panel2.SuspendLayout()
+        Me.SplitContainer2.SuspendLayout()
+        CType(Me.Chart1, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'MainMenu
+        '
+        Me.MainMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.RowsToolStripMenuItem, Me.ResponsesToolStripMenuItem, Me.HelpToolStripMenuItem})
+        Me.MainMenu.Location = New System.Drawing.Point(0, 0)
+        Me.MainMenu.Name = "MainMenu"
+        Me.MainMenu.Size = New System.Drawing.Size(865, 24)
+        Me.MainMenu.TabIndex = 0
+        Me.MainMenu.Text = "MenuStrip1"
+        '
+        'RowsToolStripMenuItem
+        '
+        Me.RowsToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CloseToolStripMenuItem, Me.CloseAllToolStripMenuItem, Me.ToolStripMenuItem1, Me.CreateNewToolStripMenuItem})
+        Me.RowsToolStripMenuItem.Name = "RowsToolStripMenuItem"
+        Me.RowsToolStripMenuItem.Size = New System.Drawing.Size(37, 20)
+        Me.RowsToolStripMenuItem.Text = "File"
+        '
+        'CloseToolStripMenuItem
+        '
+        Me.CloseToolStripMenuItem.Name = "CloseToolStripMenuItem"
+        Me.CloseToolStripMenuItem.Size = New System.Drawing.Size(152, 22)
+        Me.CloseToolStripMenuItem.Text = "Close"
+        '
+        'CloseAllToolStripMenuItem
+        '
+        Me.CloseAllToolStripMenuItem.Name = "CloseAllToolStripMenuItem"
+        Me.CloseAllToolStripMenuItem.Size = New System.Drawing.Size(152, 22)
+        Me.CloseAllToolStripMenuItem.Text = "Close All"
+        '
+        'ResponsesToolStripMenuItem
+        '
+        Me.ResponsesToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NewResponseToolStripMenuItem})
+        Me.ResponsesToolStripMenuItem.Name = "ResponsesToolStripMenuItem"
+        Me.ResponsesToolStripMenuItem.Size = New System.Drawing.Size(74, 20)
+        Me.ResponsesToolStripMenuItem.Text = "Responses"
+        '
+        'NewResponseToolStripMenuItem
+        '
+        Me.NewResponseToolStripMenuItem.Name = "NewResponseToolStripMenuItem"
+        Me.NewResponseToolStripMenuItem.Size = New System.Drawing.Size(151, 22)
+        Me.NewResponseToolStripMenuItem.Text = "New Response"
+        '
+        'HelpToolStripMenuItem
+        '
+        Me.HelpToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.HelpToolStripMenuItem1})
+        Me.HelpToolStripMenuItem.Name = "HelpToolStripMenuItem"
+        Me.HelpToolStripMenuItem.Size = New System.Drawing.Size(44, 20)
+        Me.HelpToolStripMenuItem.Text = "Help"
+        '
+        'HelpToolStripMenuItem1
+        '
+        Me.HelpToolStripMenuItem1.Name = "HelpToolStripMenuItem1"
+        Me.HelpToolStripMenuItem1.Size = New System.Drawing.Size(152, 22)
+        Me.HelpToolStripMenuItem1.Text = "Help"
+        '
+        'cboConfidenceLevel
+        '
+        Me.cboConfidenceLevel.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+                    Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cboConfidenceLevel.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboConfidenceLevel.FormattingEnabled = True
+        Me.cboConfidenceLevel.Location = New System.Drawing.Point(6, 16)
+        Me.cboConfidenceLevel.Name = "cboConfidenceLevel"
+        Me.cboConfidenceLevel.Size = New System.Drawing.Size(194, 21)
+        Me.cboConfidenceLevel.TabIndex = 1
+        '
+        'Label2
+        '
+        Me.Label2.AutoSize = True
+        Me.Label2.Location = New System.Drawing.Point(3, 0)
+        Me.Label2.Name = "Label2"
+        Me.Label2.Size = New System.Drawing.Size(89, 13)
+        Me.Label2.TabIndex = 17
+        Me.Label2.Text = "Confidence Level"
+        '
+        'lstViewResponses
+        '
+        Me.lstViewResponses.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+                    Or System.Windows.Forms.AnchorStyles.Left) _
+                    Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.lstViewResponses.CheckBoxes = True
+        Me.lstViewResponses.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnHeader3})
+        Me.lstViewResponses.FullRowSelect = True
+        Me.lstViewResponses.Location = New System.Drawing.Point(6, 43)
+        Me.lstViewResponses.MultiSelect = False
+        Me.lstViewResponses.Name = "lstViewResponses"
+        Me.lstViewResponses.Size = New System.Drawing.Size(194, 149)
+        Me.lstViewResponses.TabIndex = 2
+        Me.lstViewResponses.UseCompatibleStateImageBehavior = False
+        Me.lstViewResponses.View = System.Windows.Forms.View.Details
+        '
+        'ColumnHeader3
+        '
+        Me.ColumnHeader3.Text = "Responses"
+        '
+        'Label3
+        '
+        Me.Label3.AutoSize = True
+        Me.Label3.Location = New System.Drawing.Point(3, 0)
+        Me.Label3.Name = "Label3"
+        Me.Label3.Size = New System.Drawing.Size(71, 13)
+        Me.Label3.TabIndex = 19
+        Me.Label3.Text = "Graph Versus"
+        '
+        'cboFactors
+        '
+        Me.cboFactors.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+                    Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cboFactors.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
+        Me.cboFactors.FormattingEnabled = True
+        Me.cboFactors.Location = New System.Drawing.Point(6, 16)
+        Me.cboFactors.Name = "cboFactors"
+        Me.cboFactors.Size = New System.Drawing.Size(194, 21)
+        Me.cboFactors.TabIndex = 3
+        '
+        'SplitContainer1
+        '
+        Me.SplitContainer1.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.SplitContainer1.Location = New System.Drawing.Point(0, 24)
+        Me.SplitContainer1.Name = "SplitContainer1"
+        '
+        'SplitContainer1.Panel1
+        '
+        Me.SplitContainer1.Panel1.Controls.Add(Me.SplitContainer2)
+        '
+        'SplitContainer1.Panel2
+        '
+        Me.SplitContainer1.Panel2.Controls.Add(Me.Chart1)
+        Me.SplitContainer1.Size = New System.Drawing.Size(865, 421)
+        Me.SplitContainer1.SplitterDistance = 205
+        Me.SplitContainer1.TabIndex = 20
+        '
+        'SplitContainer2
+        '
+        Me.SplitContainer2.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.SplitContainer2.Location = New System.Drawing.Point(0, 0)
+        Me.SplitContainer2.Name = "SplitContainer2"
+        Me.SplitContainer2.Orientation = System.Windows.Forms.Orientation.Horizontal
+        '
+        'SplitContainer2.Panel1
+        '
+        Me.SplitContainer2.Panel1.Controls.Add(Me.lstViewResponses)
+        Me.SplitContainer2.Panel1.Controls.Add(Me.Label2)
+        Me.SplitContainer2.Panel1.Controls.Add(Me.cboConfidenceLevel)
+        '
+        'SplitContainer2.Panel2
+        '
+        Me.SplitContainer2.Panel2.Controls.Add(Me.lstFactorValues)
+        Me.SplitContainer2.Panel2.Controls.Add(Me.Label3)
+        Me.SplitContainer2.Panel2.Controls.Add(Me.cboFactors)
+        Me.SplitContainer2.Size = New System.Drawing.Size(205, 421)
+        Me.SplitContainer2.SplitterDistance = 195
+        Me.SplitContainer2.TabIndex = 0
+        '
+        'lstFactorValues
+        '
+        Me.lstFactorValues.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+                    Or System.Windows.Forms.AnchorStyles.Left) _
+                    Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.lstFactorValues.CheckBoxes = True
+        Me.lstFactorValues.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.ColumnHeader1})
+        Me.lstFactorValues.FullRowSelect = True
+        Me.lstFactorValues.HeaderStyle = System.Windows.Forms.ColumnHeaderStyle.Nonclickable
+        Me.lstFactorValues.HideSelection = False
+        Me.lstFactorValues.Location = New System.Drawing.Point(6, 43)
+        Me.lstFactorValues.Name = "lstFactorValues"
+        Me.lstFactorValues.Size = New System.Drawing.Size(194, 176)
+        Me.lstFactorValues.TabIndex = 20
+        Me.lstFactorValues.UseCompatibleStateImageBehavior = False
+        Me.lstFactorValues.View = System.Windows.Forms.View.Details
+        '
+        'ColumnHeader1
+        '
+        Me.ColumnHeader1.Text = "Factor Values"
+        Me.ColumnHeader1.Width = 85
+        '
+        'Chart1
+        '
+        Me.Chart1.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.Chart1.LegendBox.Dock = ChartFX.WinForms.DockArea.Right
+        Me.Chart1.Location = New System.Drawing.Point(0, 0)
+        Me.Chart1.Name = "Chart1"
+        Me.Chart1.Size = New System.Drawing.Size(656, 421)
+        Me.Chart1.TabIndex = 22
+        TitleDockable1.Text = ""
+        Me.Chart1.Titles.AddRange(New ChartFX.WinForms.TitleDockable() {TitleDockable1})
+        '
+        'ToolStripMenuItem1
+        '
+        Me.ToolStripMenuItem1.Name = "ToolStripMenuItem1"
+        Me.ToolStripMenuItem1.Size = New System.Drawing.Size(149, 6)
+        '
+        'CreateNewToolStripMenuItem
+        '
+        Me.CreateNewToolStripMenuItem.Name = "CreateNewToolStripMenuItem"
+        Me.CreateNewToolStripMenuItem.Size = New System.Drawing.Size(152, 22)
+        Me.CreateNewToolStripMenuItem.Text = "Create New"
+        '
+        'MultipleFactorGraphFrm
+        '
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
+        Me.ClientSize = New System.Drawing.Size(865, 445)
+        Me.Controls.Add(Me.SplitContainer1)
+        Me.Controls.Add(Me.MainMenu)
+        Me.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.MainMenuStrip = Me.MainMenu
+        Me.MinimumSize = New System.Drawing.Size(200, 120)
+        Me.Name = "MultipleFactorGraphFrm"
+        Me.Text = "Graph for {0}"
+        Me.MainMenu.ResumeLayout(False)
+        Me.MainMenu.PerformLayout()
+        Me.SplitContainer1.Panel1.ResumeLayout(False)
+        Me.SplitContainer1.Panel2.ResumeLayout(False)
+        Me.SplitContainer1.Panel2.PerformLayout()
+        Me.SplitContainer1.ResumeLayout(False)
+        Me.SplitContainer2.Panel1.ResumeLayout(False)
+        Me.SplitContainer2.Panel1.PerformLayout()
+        Me.SplitContainer2.Panel2.ResumeLayout(False)
+        Me.SplitContainer2.Panel2.PerformLayout()
+        Me.SplitContainer2.ResumeLayout(False)
+        CType(Me.Chart1, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+    Friend WithEvents MainMenu As System.Windows.Forms.MenuStrip
+    Friend WithEvents RowsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CloseToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ResponsesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NewResponseToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents cboConfidenceLevel As System.Windows.Forms.ComboBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents lstViewResponses As System.Windows.Forms.ListView
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents cboFactors As System.Windows.Forms.ComboBox
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents lstFactorValues As System.Windows.Forms.ListView
+    Private WithEvents Chart1 As ChartFX.WinForms.Chart
+    Friend WithEvents ColumnHeader3 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents SplitContainer2 As System.Windows.Forms.SplitContainer
+    Friend WithEvents CloseAllToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CreateNewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+End Class

@@ -1,0 +1,55 @@
+Partial Public Class APGanttMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents cmdRemove As System.Windows.Forms.Button
+    Friend WithEvents cmdRemoveAll As System.Windows.Forms.Button
+    Friend WithEvents cmdUp As System.Windows.Forms.Button
+    Friend WithEvents cmdDown As System.Windows.Forms.Button
+    Friend WithEvents cmdAddAll As System.Windows.Forms.Button
+    Friend WithEvents chkQuickSelect As System.Windows.Forms.CheckBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents cboColorScheme As System.Windows.Forms.ComboBox
+    Friend WithEvents cboMode As System.Windows.Forms.ComboBox
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents mnuCloseGantt As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuCloseColor As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuOpenGantt As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuOpenColor As System.Windows.Forms.MenuItem
+    Friend WithEvents munEdit As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuEditColorScheme As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuEditHiLo As System.Windows.Forms.MenuItem
+    Friend WithEvents lblFileName As System.Windows.Forms.Label
+    Friend WithEvents txtFileName As System.Windows.Forms.TextBox
+    Friend WithEvents grpEntities As System.Windows.Forms.GroupBox
+    Friend WithEvents mnuCreateDefCS As System.Windows.Forms.MenuItem
+    Friend WithEvents cmdOpenCS As System.Windows.Forms.ToolBarButton
+    Friend WithEvents ToolBarButton1 As System.Windows.Forms.ToolBarButton
+    Friend WithEvents mnuSchedMgr As System.Windows.Forms.MenuItem
+    Friend WithEvents tabMenu As System.Windows.Forms.ContextMenu
+    Friend WithEvents tabMenuSort As System.Windows.Forms.MenuItem
+    Friend WithEvents tabMenuDefOrder As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuGV1 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuGV2 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuGV3 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuGV4 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuGV5 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuGV6 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuGV7 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuGV8 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuGV9 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuWindows As System.Windows.Forms.MenuItem
+    Friend WithEvents SBPanel1 As System.Windows.Forms.StatusBarPanel
+    Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
+    Friend WithEvents MenuItem2 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuTrimCS As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuTrimAllCS As System.Windows.Forms.MenuItem
+    Friend WithEvents lstSelMnuSort As System.Windows.Forms.MenuItem
+    Friend WithEvents lstSelected As System.Windows.Forms.ListView
+    Friend WithEvents lblInvalidDates As System.Windows.Forms.Label
+    Friend WithEvents cmdResetStart As System.Windows.Forms.Button
+    Friend WithEvents btnFindAll As System.Windows.Forms.Button
+    Friend WithEvents btnPrev As System.Windows.Forms.Button
+    Friend WithEvents mnuSaveGanttDetails As System.Windows.Forms.MenuItem
+    Friend WithEvents cmdResetEnd As System.Windows.Forms.Button
+End Class

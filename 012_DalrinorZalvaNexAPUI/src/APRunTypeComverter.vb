@@ -1,0 +1,40 @@
+#Region " Imports "
+
+Option Strict Off
+Option Explicit On 
+
+Imports Dalrinor.ZalvaNexAP.Common
+
+#End Region
+
+Friend Module APRunTypeComverter
+    ''' <summary>
+    ''' LineEquipmentUnprocessed gives 1, Network 2, and every other run type 0.
+    ''' </summary>
+    Public Function ConvertAPRunTypeToIndex(ByVal theRunType As APRuntype) As Integer
+
+        Select Case theRunType
+            Case APRuntype.LineEquipmentUnprocessed
+                Return 1
+            Case APRuntype.Network
+                Return 2
+        End Select
+        Return 0
+    End Function
+
+    ''' <summary>
+    ''' Every index but 1 or 2 gives Analysis, so Analysis goes to 0 and back.
+    ''' </summary>
+    Public Function ConvertIndexToAPRunType(ByVal theIndex As Integer) As APRuntype
+
+        Select Case theIndex
+            Case 1
+                Return APRuntype.LineEquipmentUnprocessed
+            Case 2
+                Return APRuntype.Network
+            Case Else
+                Return APRuntype.Analysis
+        End Select
+
+    End Function
+End Module

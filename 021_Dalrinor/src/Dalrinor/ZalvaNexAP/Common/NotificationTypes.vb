@@ -1,0 +1,123 @@
+Namespace Dalrinor.ZalvaNexAP.Common
+''' <summary>
+''' Values are implicit positions from 0. Inserting, removing or reordering members, including the
+''' out-of-order NT_SE_OFF_HOLDSTEP, renumbers every later member.
+''' </summary>
+Public Enum NotificationType
+    NT_APPLICATION_FINISHED
+    NT_APPLICATION_INITIALIZED
+    NT_BEFORE_STATE_CHANGE
+    NT_DELAYED
+    NT_ENTER_SET
+    NT_ENTER_SUBSET
+    NT_ENTER_SUPERSET
+    NT_ENTITY_CREATED
+    NT_ENTITY_OFF_WORKLIST
+    NT_ENTITY_ON_WORKLIST
+    NT_EXEC_ACTION
+    NT_FACTORY_BEFORE_FINISHED_SNAP_REPORTS
+    NT_FACTORY_DAILY_REPORT
+    NT_FACTORY_FINISHED_ALL_FILES
+    NT_FACTORY_FINISHED_CURRENT_EVENTS
+    NT_FACTORY_FINISHED_FINAL_REPORTS
+    NT_FACTORY_FINISHED_SNAP_REPORTS
+    NT_FACTORY_PERIOD_BEGIN
+    NT_FACTORY_PERIOD_END
+    NT_FACTORY_PRE_STANDARD_FILES
+    NT_FACTORY_READ_FILE
+    NT_FACTORY_SNAP_BEGIN
+    NT_FACTORY_SNAP_BOUNDARY
+    NT_FACTORY_SNAP_END
+    NT_FACTORY_WEEKLY_REPORT
+    NT_LEAVE_SET
+    NT_LEAVE_SUBSET
+    NT_LEAVE_SUPERSET
+    NT_LOT_CHANGE_PIECES
+    NT_LOT_CHANGE_VALUE
+    NT_LOT_CLAIMS_INTCAP
+    NT_LOT_CLAIMS_STORAGE
+    NT_LOT_COMBINE
+    NT_LOT_CONSUMED
+    NT_LOT_ENDS_TRIP
+    NT_LOT_ENTERS_STORAGE
+    NT_LOT_ENTERS_STORGRP
+    NT_LOT_ENTERS_SYSTEM
+    NT_LOT_FINISHED
+    NT_LOT_LEAVES_STORAGE
+    NT_LOT_LEAVES_STORGRP
+    NT_LOT_LEAVES_SYSTEM
+    NT_LOT_NEXT_REPEAT
+    NT_LOT_PIECES_CONSUMED
+    NT_LOT_RELEASES_INTCAP
+    NT_LOT_RELEASES_STORAGE
+    NT_LOT_SPLIT
+    NT_LOT_STARTED
+    NT_LOT_STARTS_TRIP
+    NT_LOT_STEP_FINISHED
+    NT_LOT_WANTS_TO_LEAVE_STORAGE
+    NT_PART_LOT_RETAINED
+    NT_PM_NEXT_REPEAT
+    NT_RES_ALTERNATE_CHOSEN
+    NT_RES_DOWN
+    NT_RES_LOOKING_FOR_WORK
+    NT_RES_NEXT_SCHEDULED_UNAVAIL
+    NT_RES_PRECONDITION_FAILED
+    NT_RES_PRIMARY_CHOSEN
+    NT_RES_RELEASED
+    NT_RES_SELECT
+    NT_RES_UP
+    NT_SCHED_ENT_PREEMPTED
+    NT_SE_OFF_CONDITIONAL_DELAY
+    NT_SE_OFF_HOLD
+    NT_SE_REWORK_PIECES_ATTEMPTED
+    NT_SE_REWORK_PIECES_REWORKED
+    NT_SE_SCRAP_PIECES_ATTEMPTED
+    NT_SE_SCRAP_PIECES_SCRAPPED
+    NT_SE_OFF_HOLDSTEP
+    NT_SE_WAIT_KNOWN_DELAY
+    NT_STATE_CHANGE
+    NT_STOR_FALLS_BELOW_CAP
+    NT_STOR_FALLS_BELOW_HIWATERMARK
+    NT_STOR_REACHES_CAP
+    NT_STOR_REACHES_HIWATERMARK
+    NT_STORGRP_FALLS_BELOW_CAP
+    NT_STORGRP_REACHES_CAP
+    NT_USER1
+    NT_USER2
+    NT_USER3
+    NT_USER4
+    NT_USER5
+    NT_WAKE_RESFAM_FUTURE
+End Enum
+
+''' <summary>
+''' Members run from oldest to newest, so ordered comparisons hold. Add a new version before
+''' FutureUnsupported, which must stay last.
+''' </summary>
+Public Enum XL
+    v2000 'Excel 2000
+    vXP 'Excel XP
+    v2003 'Excel 2003
+    v2007 'Excel 2007
+    v2010 'Excel 2010
+    v2013 'Excel 2013
+    FutureUnsupported 'Future version of this program may need to be updated for new version of Excel
+End Enum
+
+Public Enum NameType
+    Abbreviated
+    LongName
+End Enum
+
+End Namespace
+
+Namespace Dalrinor.ZalvaNexAP.Common
+''' <summary>
+''' AsDefined is 0 and so is the default value.
+''' </summary>
+Public Enum RuntimeGraphs
+    AsDefined
+    AllSelected
+    None
+End Enum
+End Namespace

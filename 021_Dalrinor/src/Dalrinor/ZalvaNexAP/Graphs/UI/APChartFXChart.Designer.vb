@@ -1,0 +1,32 @@
+Namespace Dalrinor.ZalvaNexAP.Graphs.UI
+
+    Partial Class APChartFXChart
+
+#Region " Component Designer Generated Code "
+
+        'Required by the Component Designer
+        Private components As System.ComponentModel.IContainer
+
+        'NOTE: The following procedure is required by the Component Designer
+        'It can be modified using the Component Designer. Do not modify it
+        'using the code editor.
+        Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+            If disposing Then
+                If Not components Is Nothing Then
+                    components.Dispose()
+                End If
+            End If
+            MyBase.Dispose(disposing)
+        End Sub
+
+        'Required by the Component Designer
+        <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+            components = New System.ComponentModel.Container
+
+        End Sub
+
+#End Region
+
+    End Class
+
+End Namespace

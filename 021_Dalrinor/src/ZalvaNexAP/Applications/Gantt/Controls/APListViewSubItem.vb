@@ -1,0 +1,62 @@
+Namespace ZalvaNexAP.Applications.Gantt.Controls
+    Public Class APListViewSubItem
+        Inherits System.Windows.Forms.ListViewItem.ListViewSubItem
+        Implements IComparable
+
+        ''' <summary>
+        ''' Kept as text, built from the Long passed in.
+        ''' </summary>
+        Private mySeconds As String
+        Private myDateTime As String
+
+#Region " Component Designer generated code "
+        'Required by the Component Designer
+        Private components As System.ComponentModel.IContainer
+        'NOTE: The following procedure is required by the Component Designer
+        'It can be modified using the Component Designer.  
+        'Do not modify it using the code editor.
+        <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+            components = New System.ComponentModel.Container()
+            Me.Text = "APListViewSubItem"
+        End Sub
+#End Region
+
+        Public Sub New(ByVal theSeconds As Long, ByVal theDateTime As String)
+            MyBase.New()
+            InitializeComponent()
+            mySeconds = theSeconds.ToString()
+            myDateTime = theDateTime
+        End Sub
+
+        Public ReadOnly Property Seconds() As String
+            Get
+                Return mySeconds
+            End Get
+        End Property
+
+        Public ReadOnly Property DateTime() As String
+            Get
+                Return myDateTime
+            End Get
+        End Property
+
+        Public Overrides Function ToString() As String
+            Return myDateTime
+        End Function
+
+        ''' <summary>
+        ''' Orders by the date-time text, not by Seconds, so the order is by string. For example
+        ''' "10:00" sorts before "9:00". obj must be an APListViewSubItem.
+        ''' </summary>
+        Public Function CompareTo(ByVal obj As Object) As Integer Implements System.IComparable.CompareTo
+            If Me.ToString() = CType(obj, APListViewSubItem).ToString() Then
+                Return 0
+            End If
+            If Me.ToString() < CType(obj, APListViewSubItem).ToString() Then
+                Return -1
+            End If
+            Return 1
+        End Function
+    End Class
+
+End Namespace
