@@ -1,0 +1,27 @@
+#!/usr/bin/env bash
+# Builds every part of the suite (Suite.sln) and runs every test project under Mono.
+# Prints the runner's totals as "N passed, N failed" and exits non-zero when a test fails.
+set -uo pipefail
+cd "$(dirname "$0")"
+export ASI="$PWD/build/ASI" MONO_IOMAP=all
+dotnet build Suite.sln -nologo -clp:ErrorsOnly -m:4 || { echo "build failed"; exit 1; }
+runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
+mkdir -p build/results
+passed=0; failed=0; rc=0
+for dll in build/tests/*/*.Tests.dll; do
+  name=$(basename "$dll" .dll)
+  xvfb-run -a mono "$runner" "$dll" -noappdomain -parallel none -xml "build/results/$name.xml" || rc=1
+  if [ -f "build/results/$name.xml" ]; then
+    read -r p f < <(python3 - "build/results/$name.xml" <<'PY'
+import sys, xml.etree.ElementTree as ET
+a = ET.parse(sys.argv[1]).getroot().find('assembly')
+print(int(a.get('passed', 0)), int(a.get('failed', 0)) + int(a.get('errors', 0)))
+PY
+)
+    passed=$((passed + p)); failed=$((failed + f))
+  else
+    failed=$((failed + 1)); echo "$name: no results"
+  fi
+done
+echo "$passed passed, $failed failed"
+[ "$failed" -eq 0 ] && [ "$rc" -eq 0 ]
