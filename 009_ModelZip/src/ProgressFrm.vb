@@ -6,7 +6,7 @@ Public Class ProgressFrm
 
     Private WithEvents m_workingthread As WorkerThread = Nothing
 
-    Private Sub ProgressFrm_OnWorkStarted(ByVal max As Integer, ByVal msg As String) Handles m_workingthread.OnWorkStarted
+    Private Sub ProgressFrm_OnWorkStarted(ByVal max As Integer, ByVal msg As String)
         ' Worker events arrive on the background thread. BeginInvoke reposts this same call to the
         ' UI thread without blocking the worker, and the Return keeps controls from being touched
         ' off that thread.
@@ -21,7 +21,7 @@ Public Class ProgressFrm
         Me.Label1.Text = msg
     End Sub
 
-    Private Sub ProgressFrm_OnWorkingStatusUpdated(ByVal currentStatus As Integer, ByVal msg As String) Handles m_workingthread.OnWorkingStatusUpdated
+    Private Sub ProgressFrm_OnWorkingStatusUpdated(ByVal currentStatus As Integer, ByVal msg As String)
         If Me.InvokeRequired Then
             Static del As New OnWorkingStatusUpdated(AddressOf ProgressFrm_OnWorkingStatusUpdated)
             Me.BeginInvoke(del, New Object() {currentStatus, msg})
@@ -33,7 +33,7 @@ Public Class ProgressFrm
         Me.Label1.Text = msg
     End Sub
 
-    Private Sub ProgressFrm_OnWorkCompleted(ByVal workStatus As Boolean) Handles m_workingthread.OnWorkCompleted
+    Private Sub ProgressFrm_OnWorkCompleted(ByVal workStatus As Boolean)
         If Me.InvokeRequired Then
             Static del As New OnWorkCompleted(AddressOf ProgressFrm_OnWorkCompleted)
             Me.BeginInvoke(del, New Object() {workStatus})
