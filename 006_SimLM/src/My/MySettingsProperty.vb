@@ -1,0 +1,16 @@
+Namespace My
+
+    ' The My.Settings module that MySettings.Designer.vb leaves out.
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute(), _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()> _
+    Friend Module MySettingsProperty
+
+        <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")> _
+        Friend ReadOnly Property Settings() As Global.SimLM.My.MySettings
+            Get
+                Return Global.SimLM.My.MySettings.Default
+            End Get
+        End Property
+    End Module
+End Namespace
