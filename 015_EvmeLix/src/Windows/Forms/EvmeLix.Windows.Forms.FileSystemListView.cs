@@ -383,6 +383,7 @@ namespace EvmeLix.Windows.Forms {
 		#region Component Designer generated code
 		private void InitializeComponent() {
 			this.components = new System.ComponentModel.Container();
+			this.ParentChanged += new System.EventHandler(this.FileSystemListView_ParentChanged);
 		}
 		#endregion
 
