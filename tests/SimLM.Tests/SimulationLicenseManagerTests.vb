@@ -114,8 +114,7 @@ Public Class SimulationLicenseManagerTests
 
     <Fact>
     Public Sub ServerArgumentForAutoModReadsNewestPrefixedFile()
-        Start("AutoMod.license", {"key" & vbTab & "10" & vbTab & "120" & vbTab & "7" & vbTab & "A" & vbTab & "B" & vbTab})
-        m_Form.Dispose()
+        File.WriteAllLines(Path.Combine(LibDir, "AutoMod.license"), {"key" & vbTab & "10" & vbTab & "120" & vbTab & "7" & vbTab & "A" & vbTab & "B" & vbTab})
         File.SetLastWriteTime(Path.Combine(LibDir, "AutoMod.license"), Now.AddDays(1))
         Start("SiteAutoMod.license", {"key" & vbTab & "30" & vbTab & "115" & vbTab & "5" & vbTab & "A" & vbTab & "B" & vbTab, _
                                       "key" & vbTab & "99" & vbTab & "120" & vbTab & "6" & vbTab & "A" & vbTab & "B" & vbTab, _
