@@ -45,15 +45,19 @@ namespace ChartingStandIn
         public bool Legend = true, LegendRight = true, ThreeD, ShowPointLabels, Smooth;
         public double YMin = double.NaN, YMax = double.NaN, YStep = double.NaN;
         public int Decimals = -1, LabelAngle, FirstLabel, RightGap;
+        /// <summary>The X distance between axis labels when the points have X values (0: one label per point), and custom label steps.</summary>
+        public double LabelValue;
+        public ICollection CustomSteps;
         readonly List<KeyValuePair<GraphicsPath, Point>> hits = new List<KeyValuePair<GraphicsPath, Point>>();
 
         public int SeriesCount { get { return Values.Count; } }
 
+        /// <summary>The points: as many as the longest series, or as the labels when the points are categories.</summary>
         public int PointCount
         {
             get
             {
-                int n = PointLabels.Count;
+                int n = XValues.Count > 0 ? 0 : PointLabels.Count;
                 foreach (var s in Values) n = Math.Max(n, s.Count);
                 return n;
             }
@@ -97,8 +101,8 @@ namespace ChartingStandIn
 
         public string PointLabel(int point)
         {
+            if (point < XValues.Count) return XValues[point].ToString("R", CultureInfo.InvariantCulture);
             if (point < PointLabels.Count && PointLabels[point] != null) return PointLabels[point].ToString();
-            if (point < XValues.Count) return XValues[point].ToString(CultureInfo.InvariantCulture);
             return (point + 1).ToString(CultureInfo.InvariantCulture);
         }
 
@@ -409,21 +413,36 @@ namespace ChartingStandIn
             // X positions: X values scaled, or category slots.
             bool useX = XValues.Count >= n && n > 0;
             double xlo = 0, xhi = 1;
-            if (useX) { xlo = double.MaxValue; xhi = double.MinValue; for (int p = 0; p < n; p++) { xlo = Math.Min(xlo, XValues[p]); xhi = Math.Max(xhi, XValues[p]); } if (xhi <= xlo) xhi = xlo + 1; }
+            if (useX)
+            {
+                xlo = LabelValue > 0 ? 0 : double.MaxValue;
+                xhi = double.MinValue;
+                for (int p = 0; p < n; p++) { xlo = Math.Min(xlo, XValues[p]); xhi = Math.Max(xhi, XValues[p]); }
+                if (xhi <= xlo) xhi = xlo + 1;
+            }
             float slot = n > 0 ? (float)plot.Width / n : plot.Width;
             Func<int, float> xOf = p => useX ? (float)(plot.Left + slot / 2 + (XValues[p] - xlo) / (xhi - xlo) * (plot.Width - slot)) : plot.Left + slot * (p + 0.5f);
 
-            // X labels, thinned so they do not overlap.
-            int every = 1;
-            float widest = 0;
-            for (int p = 0; p < n; p++) widest = Math.Max(widest, g.MeasureString(PointLabel(p), font).Width);
-            if (LabelAngle == 0 && slot > 0) every = Math.Max(1, (int)Math.Ceiling((widest + 4) / slot));
-            else if (slot > 0) every = Math.Max(1, (int)Math.Ceiling((font.Height + 2) / slot));
-            for (int p = Math.Max(0, FirstLabel) % every; p < n; p += every)
+            // X labels: with X values and a LabelValue, label i stands at i * LabelValue (or at the sum of
+            // the first i + 1 custom steps); otherwise label i names point i. Labels before FirstLabel
+            // are skipped, and a label that would overlap the previous one is left out.
+            bool byValue = useX && LabelValue > 0;
+            var steps = byValue && CustomSteps != null ? new List<double>() : null;
+            if (steps != null) foreach (var v in CustomSteps) steps.Add(ToDouble(v));
+            int labelCount = byValue ? PointLabels.Count : n;
+            float lastRight = float.MinValue;
+            double position = 0;
+            for (int i = 0; i < labelCount; i++)
             {
-                var text = PointLabel(p);
-                float x = xOf(p);
-                if (LabelAngle == 0) g.DrawString(text, font, Brushes.Black, x - g.MeasureString(text, font).Width / 2, plot.Bottom + 2);
+                if (byValue) position = steps != null && i < steps.Count ? position + steps[i] : i * LabelValue;
+                if (i < FirstLabel) continue;
+                string text = byValue ? Convert.ToString(PointLabels[i], CultureInfo.CurrentCulture) : PointLabel(i);
+                float x = byValue ? (float)(plot.Left + slot / 2 + (position - xlo) / (xhi - xlo) * (plot.Width - slot)) : xOf(i);
+                if (x < plot.Left - 1 || x > plot.Right + 1) continue;
+                float width = LabelAngle == 0 ? g.MeasureString(text, font).Width : font.Height;
+                if (x - width / 2 < lastRight + 4) continue;
+                lastRight = x + width / 2;
+                if (LabelAngle == 0) g.DrawString(text, font, Brushes.Black, x - width / 2, plot.Bottom + 2);
                 else
                 {
                     var state = g.Save();

@@ -76,7 +76,15 @@ namespace SysaVo.ChartFX
         internal readonly List<TitleDockable> Items = new List<TitleDockable>();
         internal Action Changed;
 
-        public TitleDockable this[int index] { get { return Items[index]; } }
+        /// <summary>The title at index; titles up to it are created empty when the chart has fewer.</summary>
+        public TitleDockable this[int index]
+        {
+            get
+            {
+                while (Items.Count <= index) Add(new TitleDockable());
+                return Items[index];
+            }
+        }
 
         public int Count { get { return Items.Count; } }
 
@@ -111,8 +119,8 @@ namespace SysaVo.ChartFX
 
         public Title Title { get; private set; }
         public IList Label { get { return isX ? engine.PointLabels : yLabels; } }
-        public ICollection CustomSteps { get; set; }
-        public double LabelValue { get; set; }
+        public ICollection CustomSteps { get { return isX ? engine.CustomSteps : null; } set { if (isX) engine.CustomSteps = value; } }
+        public double LabelValue { get { return isX ? engine.LabelValue : 0; } set { if (isX) engine.LabelValue = value; } }
         public double Min { get { return isX ? double.NaN : engine.YMin; } set { if (!isX) engine.YMin = value; } }
         public double Max { get { return isX ? double.NaN : engine.YMax; } set { if (!isX) engine.YMax = value; } }
         public double Step { get { return isX ? stepX : engine.YStep; } set { if (isX) stepX = value; else engine.YStep = value; } }
