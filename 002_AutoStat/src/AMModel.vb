@@ -227,7 +227,7 @@ Public Class AMModel
 
        ' User response files are appended only when the list does not already hold the same name,
        ' compared case-sensitively.
-       For Each theResFile As String In Me.ResponseContainer.UserResponseFileNames
+       For Each theResFile As String In ResponseContainer.UserResponseFileNames
          If Not theAllFiles.Contains(theResFile) Then theAllFiles.Add(theResFile)
        Next
 			Return theAllFiles.ToArray

@@ -1252,7 +1252,7 @@ Public MustInherit Class Analysis
 
                 For Each tempF As Factor In cftemp.Factors
                     For Each ed As EditorData In cfed.GetEditorDataList(tempF)
-                        Dim av As ASValue = tempF.DataType.GetASValue(ed, tempF)
+                        Dim av As ASValue = tempF.DataType.EditorDataToASValue(ed, tempF)
                         If Not IsNothing(av) Then
                             avTemp.Add(av)
                         Else
@@ -1268,7 +1268,7 @@ Public MustInherit Class Analysis
             Else
                 Dim fed As FactorEditorData = CType(fdata, FactorEditorData)
 
-                Dim theValue As ASValue = fed.Factor.DataType.GetASValue(fed.GetEditorData(fed.Factor), fed.Factor)
+                Dim theValue As ASValue = fed.Factor.DataType.EditorDataToASValue(fed.GetEditorData(fed.Factor), fed.Factor)
                 If Not IsNothing(theValue) Then
                     Me.m_ConstFactorValuePairs.AddFactorValuePair(New FactorValuePair(fed.Factor, theValue))
                 Else
@@ -1303,7 +1303,7 @@ Public MustInherit Class Analysis
                 For Each tempF As Factor In cftemp.Factors
                     Dim avTemp As New List(Of ASValue)
                     For Each ed As EditorData In cfed.GetEditorDataList(tempF)
-                        Dim av As ASValue = tempF.DataType.GetASValue(ed, tempF)
+                        Dim av As ASValue = tempF.DataType.EditorDataToASValue(ed, tempF)
                         If Not IsNothing(av) Then
                             avTemp.Add(av)
                         Else
@@ -1418,7 +1418,7 @@ Public MustInherit Class Analysis
                 Dim fvr As FactorValueRange = Nothing
 
                 For Each ed As EditorData In fed.GetEditorDataList(fed.Factor)
-                    Dim av As ASValue = fed.Factor.DataType.GetASValue(ed, fed.Factor)
+                    Dim av As ASValue = fed.Factor.DataType.EditorDataToASValue(ed, fed.Factor)
                     If Not IsNothing(av) Then
                         avTemp.Add(av)
                     Else

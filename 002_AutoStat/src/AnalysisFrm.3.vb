@@ -5,6 +5,8 @@ Option Explicit On
 Imports System.Windows.Forms.ListView
 Imports ActiveSResultsSpace
 Imports AutoStat.AnalysisContainer
+Imports AutoStat.ASEnvironment
+Imports AutoStat.ASModel
 
 Partial Public Class AnalysisFrm
     Inherits System.Windows.Forms.Form

@@ -53,7 +53,7 @@ Public Class AutoModParallelExecutionSetupFrm
     End Sub
 
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
-        AutoStatHelp.DisplayHelp(AutoStatHelp.FormName.ParallelExecutionSetup)
+        AutoStatHelp.DisplayHelp(AutoStatHelp.HelpIDs.ParallelExecutionSetup)
     End Sub
 
     Private Sub CopyToClipboardToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopyToClipboardToolStripMenuItem.Click

@@ -1,4 +1,5 @@
 Imports System.Xml
+Imports AutoStat.ASEnvironment
 
 ''' <summary>
 ''' Keeps up to Maximum solutions in ascending Score order, so index 0 holds the lowest score, which

@@ -161,7 +161,7 @@ Public Class CombinationFactorFrm
         Me.Close()
     End Sub
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
-        AutoStatHelp.DisplayHelp(HelpFileMap.Create_Factor_Combination)
+        AutoStatHelp.DisplayHelp(AutoStatHelp.HelpIDs.Create_Factor_Combination)
     End Sub
     Private Sub txtName_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtName.TextChanged
         ' The name follows the checked factors only while it is empty or still equals the

@@ -288,7 +288,7 @@ Public Class CombinationResponseFrm
     End Sub
 
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
-        AutoStatHelp.DisplayHelp(HelpId.CombinationResponse)
+        AutoStatHelp.DisplayHelp(AutoStatHelp.HelpIDs.CombinationResponse)
     End Sub
 
 

@@ -201,7 +201,7 @@ Public Class CompareAllToOneFrm
     End Sub
 
     Private Sub HelpToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HelpToolStripMenuItem1.Click
-        AutoStatHelp.DisplayHelp(HelpURL.AlltoOne)
+        AutoStatHelp.DisplayHelp(AutoStatHelp.HelpIDs.AlltoOne)
     End Sub
 
     Private Sub cboConfidenceLevel_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboConfidenceLevel.SelectedIndexChanged

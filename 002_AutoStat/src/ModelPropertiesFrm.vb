@@ -147,7 +147,7 @@ Public Class ModelPropertiesFrm
 
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
 
-        AutoStatHelp.DisplayHelp(ASConst.HelpFileLocation.ModelControls)
+        AutoStatHelp.DisplayHelp(AutoStatHelp.HelpIDs.ModelControls)
 
     End Sub
 

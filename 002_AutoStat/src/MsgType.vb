@@ -4,6 +4,7 @@ Option Explicit On
 ''' Command words for the process server. They are Shared fields, not constants, so any code can
 ''' reassign them at run time.
 ''' </summary>
+Namespace ProcessServer
 Public Class MsgType
   Public Shared PS_QUIT As String = "quit"
   Public Shared PS_GET_BASE_DIR As String = "getbasedir"
@@ -19,3 +20,4 @@ Public Class MsgType
   Public Shared PS_MKDIR As String = "mkdir"
   Public Shared PS_KILL As String = "kill"
 End Class
+End Namespace

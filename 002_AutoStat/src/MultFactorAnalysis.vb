@@ -13,12 +13,12 @@ Public Class MultFactorAnalysis
     ''' The parameterless constructor skips the base name and replication defaults.
     ''' </summary>
     Public Sub New()
-        m_OutputTypes = OutputTypes.ALLBASIC
+        m_OutputTypes = ASConst.OutputTypes.ALLBASIC
     End Sub
 
     Public Sub New(ByVal name As String)
         MyBase.New(name, ASConst.Defaults.AnalysisReplications(AnalysisContainer.AnalysisType.undefined))
-        m_OutputTypes = OutputTypes.ALLBASIC
+        m_OutputTypes = ASConst.OutputTypes.ALLBASIC
     End Sub
 
     ' Deallocate everything.

@@ -228,7 +228,7 @@ Public Class OutliersGraphFrm
     End Sub
 
     Private Sub btnHelp_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHelp.Click
-        AutoStatHelp.DisplayHelp(AutoStatHelp.HelpPage.OutlierGraph_frm)
+        AutoStatHelp.DisplayHelp(AutoStatHelp.HelpIDs.OutlierGraph_frm)
     End Sub
 
     Private Sub cboResponse_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboResponse.SelectedIndexChanged

@@ -101,7 +101,7 @@ Public Class ProgressGraphFrm
     Private Sub HelpToolStripMenuItem1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles HelpToolStripMenuItem1.Click
 
         'Display the ProgressGraphFrm help
-        DisplayHelp(HelpIDs.Responses_OptimizationProgress)
+        AutoStatHelp.DisplayHelp(AutoStatHelp.HelpIDs.Responses_OptimizationProgress)
 
     End Sub
 

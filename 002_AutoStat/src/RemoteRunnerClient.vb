@@ -185,7 +185,7 @@ Public Class RemoteRunnerClient
 
         ' Send a message to remote runner to start the command
         Try
-            DataOut.WriteUTF8(MsgType.PS_EXEC & " " & command)
+            DataOut.WriteUTF8(ProcessServer.MsgType.PS_EXEC & " " & command)
             DataOut.Flush()
         Catch sioex As IOException
             ErrorString = "IOException sending execute command: " + sioex.Message
@@ -251,9 +251,9 @@ Public Class RemoteRunnerClient
             ' also selects the plain file message. The run-directory form is used only when both
             ' the run dir and the server version are known.
             If theRunDir <> String.Empty AndAlso ProcServVersion <> String.Empty Then
-                DataOut.WriteUTF8(MsgType.PS_RECEIVE_RUN_FILE & " " & theRunDir)
+                DataOut.WriteUTF8(ProcessServer.MsgType.PS_RECEIVE_RUN_FILE & " " & theRunDir)
             Else
-                DataOut.WriteUTF8(MsgType.PS_RECEIVE_FILE)
+                DataOut.WriteUTF8(ProcessServer.MsgType.PS_RECEIVE_FILE)
             End If
         Catch sockex As SocketException
             ' SendFile is the only caller of GotSocketException, so only it sets ConnectionLost.
@@ -282,9 +282,9 @@ Public Class RemoteRunnerClient
 
         Try
             If theRunDir <> String.Empty AndAlso ProcServVersion <> String.Empty Then
-                DataOut.WriteUTF8(MsgType.PS_SEND_RUN_FILE & " " & theRunDir & " " & theFile)
+                DataOut.WriteUTF8(ProcessServer.MsgType.PS_SEND_RUN_FILE & " " & theRunDir & " " & theFile)
             Else
-                DataOut.WriteUTF8(MsgType.PS_SEND_FILE & theFile)
+                DataOut.WriteUTF8(ProcessServer.MsgType.PS_SEND_FILE & theFile)
                 DataOut.Flush()
             End If
         Catch sioex As IOException
@@ -314,7 +314,7 @@ Public Class RemoteRunnerClient
 
         ' Otherwise, ask the server
         Try
-            DataOut.WriteUTF8(MsgType.PS_GET_BASE_DIR)
+            DataOut.WriteUTF8(ProcessServer.MsgType.PS_GET_BASE_DIR)
         Catch sioex As IOException
             ErrorString = "IOException sending remote base directory command: " + sioex.Message
             Return Nothing
@@ -346,7 +346,7 @@ Public Class RemoteRunnerClient
         End If
 
         Try
-            DataOut.WriteUTF8(MsgType.PS_SET_ENV & " " & var & " " & value)
+            DataOut.WriteUTF8(ProcessServer.MsgType.PS_SET_ENV & " " & var & " " & value)
         Catch sioex As IOException
             ErrorString = "IOException sending setenv command: " & sioex.Message
             Return False
@@ -363,7 +363,7 @@ Public Class RemoteRunnerClient
         End If
 
         Try
-            DataOut.WriteUTF8(MsgType.PS_PREPEND_ENV & " " & var & " " & prependValue)
+            DataOut.WriteUTF8(ProcessServer.MsgType.PS_PREPEND_ENV & " " & var & " " & prependValue)
         Catch sioex As IOException
             ErrorString = "IOException sending setenv command: " & sioex.Message
             Return False
@@ -380,7 +380,7 @@ Public Class RemoteRunnerClient
 
         Try
             '' Make Directory command
-            DataOut.WriteUTF8(MsgType.PS_MKDIR & " " & dir)
+            DataOut.WriteUTF8(ProcessServer.MsgType.PS_MKDIR & " " & dir)
         Catch sioex As IOException
             ErrorString = "IOException sending mkdir command: " & sioex.Message
             Return False
@@ -400,7 +400,7 @@ Public Class RemoteRunnerClient
 
         ' Otherwise, send the command
         Try
-            DataOut.WriteUTF8(MsgType.PS_GET_VERSION)
+            DataOut.WriteUTF8(ProcessServer.MsgType.PS_GET_VERSION)
         Catch sioex As IOException
             ErrorString = "IOException sending remove version command: " + sioex.Message
             Return Nothing
@@ -426,7 +426,7 @@ Public Class RemoteRunnerClient
         ' Asks the remote program to kill the currently running process.
         ' We have no way of knowing when it actually does.
         Try
-            DataOut.WriteUTF8(MsgType.PS_KILL)
+            DataOut.WriteUTF8(ProcessServer.MsgType.PS_KILL)
         Catch sioex As IOException
             ErrorString = "IOException sending stop execution command: " + sioex.Message
             Return False

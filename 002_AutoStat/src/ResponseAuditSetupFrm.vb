@@ -154,7 +154,7 @@ Public Class ResponseAuditSetupFrm
         Me.Close()
     End Sub
     Private Sub btnHelp_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnHelp.Click
-        AutoStatHelp.DisplayHelp(AutoStatHelp.DisplayID.RESPONSE_AUDITS_SETUP_AUDITS)
+        AutoStatHelp.DisplayHelp(AutoStatHelp.HelpIDs.RESPONSE_AUDITS_SETUP_AUDITS)
     End Sub
     Private Sub dgvResponseAudits_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvResponseAudits.CellValueChanged
         Static theFireCount As Integer = 0

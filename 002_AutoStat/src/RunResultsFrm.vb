@@ -1,3 +1,5 @@
+Imports AutoStat.ASEnvironment
+
 Public Class RunResultsFrm
 
     ''' <summary>

@@ -28,13 +28,13 @@ Public Class SingleFactorAnalysis
   ''' </summary>
   ''' <remarks></remarks>
   Public Sub New()
-    m_OutputTypes = AnalysisOutputTypes.Output_AllOutputs
+    m_OutputTypes = ASConst.OutputTypes.Output_AllOutputs
   End Sub
 
   Public Sub New(ByVal name As String)
     MyBase.New(name, ASConst.Defaults.AnalysisReplications(AnalysisContainer.AnalysisType.UNDEFINED))
 
-    m_OutputTypes = AnalysisOutputTypes.Output_AllOutputs
+    m_OutputTypes = ASConst.OutputTypes.Output_AllOutputs
   End Sub
 
   Public Overrides Sub ClearAllRefs()

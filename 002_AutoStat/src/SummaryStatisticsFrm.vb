@@ -333,7 +333,7 @@ Public Class SummaryStatisticsFrm
     End Sub
 
     Private Sub HelpToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HelpToolStripMenuItem1.Click
-        AutoStatHelp.DisplayHelp(AutoStatHelp.HelpTopic.SummaryStatistics)
+        AutoStatHelp.DisplayHelp(AutoStatHelp.HelpIDs.SummaryStatistics)
     End Sub
 #End Region
 

@@ -191,7 +191,7 @@ Public Partial Class UserResponseFrm
     End Sub
 
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
-        AutoStatHelp.DisplayHelp(AutoStatHelp.TopicID.PresentUserResponseDef)
+        AutoStatHelp.DisplayHelp(AutoStatHelp.HelpIDs.PresentUserResponseDef)
     End Sub
 
     Private Sub lstUserReports_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstUserReports.SelectedValueChanged

@@ -1,0 +1,176 @@
+Option Strict Off
+
+''' <summary>
+''' Starts and stops the runs: puts an analysis's needed runs into the model's setup runs, shows
+''' the run execution window and counts passed and failed runs.
+''' </summary>
+Public NotInheritable Class ASRunExecutionManager
+
+  Private Shared m_Running As Boolean = False
+  Private Shared m_WaitingForAuthorization As Boolean = False
+  Private Shared m_Threads As New List(Of ASThreadedRunProcess)
+
+  Private Sub New()
+  End Sub
+
+  Public Shared ReadOnly Property Running As Boolean
+    Get
+      Return m_Running
+    End Get
+  End Property
+
+  Public Shared ReadOnly Property WaitingForAuthorization As Boolean
+    Get
+      Return m_WaitingForAuthorization
+    End Get
+  End Property
+
+  ''' <summary>Passed and failed runs of the current execution.</summary>
+  Public NotInheritable Class RunCounter
+    Private Shared m_Passed As Integer, m_Failed As Integer
+    Public Shared ReadOnly Property PassedCnt As Integer
+      Get
+        Return m_Passed
+      End Get
+    End Property
+    Public Shared ReadOnly Property FailedCnt As Integer
+      Get
+        Return m_Failed
+      End Get
+    End Property
+    Public Shared Sub IncrementPassedCnt(ByVal n As Integer)
+      Threading.Interlocked.Add(m_Passed, n)
+    End Sub
+    Public Shared Sub IncrementFailedCnt(ByVal n As Integer)
+      Threading.Interlocked.Add(m_Failed, n)
+    End Sub
+    Public Shared Sub Reset()
+      m_Passed = 0
+      m_Failed = 0
+    End Sub
+  End Class
+
+  ''' <summary>Makes the runs the analysis still needs; False when the user cancels.</summary>
+  Public Shared Function DoRunsForAnalysis(ByVal theAnalysis As Analysis) As Boolean
+    Dim needed As New RunList
+    theAnalysis.GetNeededRuns(needed)
+    If needed.Count = 0 Then Return True
+    ASModel.Model.SetupRuns = needed
+    Return StartExecution(False)
+  End Function
+
+  ''' <summary>Repeats one run with the model's animation.</summary>
+  Public Shared Sub DoRunWithAnimation(ByVal theRun As Run)
+    Dim runs As New RunList
+    runs.Add(ASModel.Model.CreateRun(theRun.FVals, theRun.RunControl, theRun.RngId))
+    ASModel.Model.SetupRuns = runs
+    StartExecution(True)
+  End Sub
+
+  Private Shared Function StartExecution(ByVal WithAnimation As Boolean) As Boolean
+    If Not SimApp.SimulationApplication.AuthorizeAutoStat(ASModel.Model.PathInfo) Then Return False
+    RunCounter.Reset()
+    m_Running = True
+    Try
+      Dim frm As New RunExecutionFrm(Date.MaxValue, WithAnimation)
+      frm.ShowDialog()
+    Finally
+      m_Running = False
+    End Try
+    Return True
+  End Function
+
+  Public Shared Sub StartRunProcessThread(ByVal theExecutor As RunExecutor, ByVal theRun As Run, ByVal theTimeLimit As Double)
+    Dim trp As New ASThreadedRunProcess(theExecutor, theRun, theTimeLimit)
+    SyncLock m_Threads
+      m_Threads.Add(trp)
+    End SyncLock
+    trp.Start()
+  End Sub
+
+  Public Shared Sub FailedToStartRun(ByVal theExecutor As RunExecutor, ByVal theRun As Run)
+    theRun.SetErrorReasons(theExecutor.LastError)
+    RunCounter.IncrementFailedCnt(1)
+    RunContainer.AddErrorRun(theRun)
+  End Sub
+
+  Public Shared Sub StopExecution(ByVal UserStopped As Boolean)
+    SyncLock m_Threads
+      For Each trp As ASThreadedRunProcess In m_Threads
+        trp.Executor.StopExecution()
+      Next
+      m_Threads.Clear()
+    End SyncLock
+    m_Running = False
+  End Sub
+
+  Public Shared Sub AuthorizationRenewedResumeRuns()
+    m_WaitingForAuthorization = False
+  End Sub
+End Class
+
+''' <summary>Waits on a thread for one run's executor, stopping it past the run time limit.</summary>
+Public Class ASThreadedRunProcess
+  Private m_Executor As RunExecutor
+  Private m_Run As Run
+  Private m_TimeLimit As Double
+
+  Public Sub New(ByVal theExecutor As RunExecutor, ByVal theRun As Run, ByVal theTimeLimit As Double)
+    m_Executor = theExecutor
+    m_Run = theRun
+    m_TimeLimit = theTimeLimit
+  End Sub
+  Public ReadOnly Property Executor As RunExecutor
+    Get
+      Return m_Executor
+    End Get
+  End Property
+  Public ReadOnly Property Run As Run
+    Get
+      Return m_Run
+    End Get
+  End Property
+  Public Sub Start()
+    Dim t As New Threading.Thread(AddressOf Watch)
+    t.IsBackground = True
+    t.Start()
+  End Sub
+  Private Sub Watch()
+    Dim started As DateTime = DateTime.UtcNow
+    Do While m_Executor.CurrentlyRunning()
+      If m_TimeLimit > 0 AndAlso (DateTime.UtcNow - started).TotalSeconds > m_TimeLimit Then
+        m_Executor.UserRunTimeExpired = True
+        m_Executor.StopExecution()
+        Exit Do
+      End If
+      Threading.Thread.Sleep(200)
+    Loop
+    RunContainer.RaiseAfterLegacyCoreExecuteRunEvent(Me, True, m_Run)
+  End Sub
+End Class
+
+''' <summary>Batch runs from the command line: logging instead of dialogs.</summary>
+Public NotInheritable Class ScriptManager
+  Private Shared m_Instance As ScriptManager = Nothing
+  Private m_ModelArg As String = String.Empty
+  Private m_LogFile As String = String.Empty
+
+  Public Shared ReadOnly Property ScriptingActive As Boolean
+    Get
+      Return Not IsNothing(m_Instance)
+    End Get
+  End Property
+  Public Shared ReadOnly Property Instance As ScriptManager
+    Get
+      Return m_Instance
+    End Get
+  End Property
+  Public ReadOnly Property ModelArg As String
+    Get
+      Return m_ModelArg
+    End Get
+  End Property
+  Public Sub LogIt(ByVal theMessage As String)
+    If m_LogFile <> String.Empty Then IO.File.AppendAllText(m_LogFile, theMessage & Environment.NewLine)
+  End Sub
+End Class
