@@ -51,21 +51,21 @@ Namespace Dalrinor.ZalvaNexAP.Collections
     '***************************************************
     Protected Overrides Sub OnInsertComplete(ByVal index As Integer, ByVal value As Object)
       Dim snapDef As APSnapDef = CType(value, APSnapDef)
-      itsTotalRunLength += snapDef.MoveDistance
+      itsTotalRunLength += snapDef.TotalLength
       MyBase.OnInsertComplete(index, value)
     End Sub
 
     Protected Overrides Sub OnRemoveComplete(ByVal index As Integer, ByVal value As Object)
       Dim snapDef As APSnapDef = CType(value, APSnapDef)
-      itsTotalRunLength -= snapDef.MoveDistance
+      itsTotalRunLength -= snapDef.TotalLength
       MyBase.OnRemoveComplete(index, value)
     End Sub
 
     Protected Overrides Sub OnSetComplete(ByVal index As Integer, ByVal oldValue As Object, ByVal newValue As Object)
       Dim cur As APSnapDef = CType(oldValue, APSnapDef)
       Dim newSnapDef As APSnapDef = CType(newValue, APSnapDef)
-      itsTotalRunLength -= cur.MoveDistance
-      itsTotalRunLength += newSnapDef.MoveDistance
+      itsTotalRunLength -= cur.TotalLength
+      itsTotalRunLength += newSnapDef.TotalLength
       MyBase.OnSetComplete(index, oldValue, newValue)
     End Sub
 

@@ -152,10 +152,10 @@ Public Class APStartFile
         Public Overrides Function ValidMoveNext() As Boolean
 
             ' If the lot name is empty, or the start cannot be created...
-            Dim partName As String = CStr(Me.Item(Fields.PART))
-            Dim startNum As String = CStr(Me.Item(Fields.PERIOD))
+            Dim partName As String = CStr(Me.CellValue(Fields.PART))
+            Dim startNum As String = CStr(Me.CellValue(Fields.PERIOD))
 
-            Dim startName As String = CStr(Me.Item(Fields.STARTNAME))
+            Dim startName As String = CStr(Me.CellValue(Fields.STARTNAME))
             If IsNothing(startName) OrElse startName.Length <= 0 Then
                 If IsNothing(partName) OrElse partName.Length <= 0 OrElse IsNothing(startNum) OrElse startNum.Length <= 0 Then Return False
             End If
@@ -172,11 +172,11 @@ Public Class APStartFile
             ' Start with an empty string.
             Dim startName As String = String.Empty
 
-            Dim partName As String = CStr(Me.Item(Fields.PART))
-            Dim startNum As String = CStr(Me.Item(Fields.PERIOD))
+            Dim partName As String = CStr(Me.CellValue(Fields.PART))
+            Dim startNum As String = CStr(Me.CellValue(Fields.PERIOD))
 
             ' If we were given a start name explicitly
-            Dim startNameFromInput As String = CStr(Me.Item(Fields.STARTNAME))
+            Dim startNameFromInput As String = CStr(Me.CellValue(Fields.STARTNAME))
             ' A non-empty STARTNAME always wins. Otherwise the name is L_{PART}_{PERIOD}; for
             ' example, part "P1" with period "3" gives "L_P1_3".
             If Not IsNothing(startNameFromInput) AndAlso startNameFromInput.Length > 0 Then

@@ -5,5 +5,7 @@ Namespace Dalrinor.ZalvaNexAP.Common
 Public Enum NotificationInterval
     Constant
     Random
+    ''' <summary>At the events themselves, sampled at the typical interval.</summary>
+    Discrete
 End Enum
 End Namespace

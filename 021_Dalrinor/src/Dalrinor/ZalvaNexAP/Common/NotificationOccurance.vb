@@ -6,5 +6,9 @@ Public Enum NotificationOccurance
     Beginning
     Middle
     [End]
+    ''' <summary>Published at intervals, not at one point of the run.</summary>
+    [Default]
+    ''' <summary>Once the run has finished: sampled like End.</summary>
+    Afterwards = [End]
 End Enum
 End Namespace

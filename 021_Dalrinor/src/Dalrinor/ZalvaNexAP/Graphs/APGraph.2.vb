@@ -317,7 +317,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
             ''' </summary>
             Private Function IContains(ByVal value As Object) As Boolean Implements System.Collections.IList.Contains
                 OnValidate(value)
-                Return Me.Contains(CType(value, InternalGraphData))
+                Return Me.IndexOf(CType(value, InternalGraphData)) >= 0
             End Function
 
             ''' <summary>
@@ -333,7 +333,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
             ''' </summary>
             Private Sub IInsert(ByVal index As Integer, ByVal value As Object) Implements System.Collections.IList.Insert
                 OnValidate(value)
-                Me.Insert(index, CType(value, InternalGraphData))
+                Me.InsertAt(CType(value, InternalGraphData), index)
             End Sub
 
 

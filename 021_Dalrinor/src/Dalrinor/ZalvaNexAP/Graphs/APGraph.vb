@@ -1709,6 +1709,8 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
         Private itsBackup As IO.MemoryStream
         Private itsSampleView As DataView
         Private itsSampleTimes As SampleTimesCollection
+        Private itsEntityStats As EntityStatisticCollection
+        Private itsSamples As SampleCollection
         Private itsAutoFlushFlag As Boolean = True
         Private itsHasUpdateFlag As Boolean = False
         Private itsSuppressUpdateFlag As Boolean = False
@@ -2179,7 +2181,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
                         itsGraph.Chart.EndUpdate()
                     Else
                         Dim method As EventHandler = AddressOf OnGraphCategoricalChanged
-                        itsGraph.Details.ChartData.Invoke(method, sender, e)
+                        itsGraph.Details.ChartData.Invoke(method, New Object() {sender, e})
                     End If
                 End If
             End Sub

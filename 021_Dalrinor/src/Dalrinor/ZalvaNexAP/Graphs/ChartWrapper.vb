@@ -111,7 +111,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
             End Set
         End Property
 
-        Public ReadOnly Property SupportXValues() As Boolean
+        Public ReadOnly Property SupportXValues() As Boolean Implements IChart.SupportXValues
             Get
                 Dim result As Boolean = False
                 If HasChart Then
@@ -358,6 +358,14 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
                 result = itsChart.Invoke(method, args)
             End If
             Return result
+        End Function
+
+        ''' <summary>
+        ''' An event handler given no arguments gets this chart and empty event data, as a control
+        ''' hands them on.
+        ''' </summary>
+        Public Function Invoke(ByVal method As [Delegate]) As Object
+            Return Invoke(method, If(TypeOf method Is EventHandler, New Object() {Me, EventArgs.Empty}, New Object() {}))
         End Function
 
         Public Function EndInvoke(ByVal result As System.IAsyncResult) As Object Implements ISynchronizeInvoke.EndInvoke

@@ -31,6 +31,8 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
 #Region " Properties "
         ReadOnly Property HasAxis() As Boolean
 
+        ReadOnly Property SupportXValues() As Boolean
+
         Property Dirty() As Boolean
 
         Property Start() As Date

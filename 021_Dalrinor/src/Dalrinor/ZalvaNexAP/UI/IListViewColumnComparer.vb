@@ -21,6 +21,11 @@ Namespace Dalrinor.ZalvaNexAP.UI
         ''' </summary>
         Property ColumnIndex() As Integer
 
+        ''' <summary>
+        ''' Compares the two cell values.
+        ''' </summary>
+        Function OnCompare(ByVal x As Object, ByVal y As Object) As Integer
+
     End Interface
 
 End Namespace

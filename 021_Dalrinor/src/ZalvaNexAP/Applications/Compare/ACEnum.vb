@@ -14,6 +14,10 @@ Namespace ZalvaNexAP.Applications.Compare
         L
         R
         Both
+        Left = L
+        Right = R
+        File1 = L
+        File2 = R
     End Enum
 
     Public Enum ACDrawing
@@ -34,6 +38,15 @@ Namespace ZalvaNexAP.Applications.Compare
     Public Enum NumericRangeType
         Normal
         Amplified
+        ''' <summary>Differences against the column's whole spread.</summary>
+        ColumnMinMax = Normal
+        Standard = Normal
+        NormalThresholds = Normal
+        UnamplifiedNumericRangeType = Normal
+        ''' <summary>Differences against the largest single left/right gap, which amplifies them.</summary>
+        PerCell = Amplified
+        MaxCellRange = Amplified
+        AmplifiedNumericRangeType = Amplified
     End Enum
 
 #End Region

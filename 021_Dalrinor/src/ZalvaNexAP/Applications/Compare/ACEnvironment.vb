@@ -542,6 +542,35 @@ Partial Public Class ACEnvironment
         g.DrawString(Value, DEFAULT_FONT, Brushes.Black, CSng(_X - W / 2), _Y)
 
     End Sub
+
+    ''' <summary>
+    ''' Marks a threshold at _X: a line from _Y1 down to _Y2 and, below it, a 9 pixel arrow head
+    ''' pointing up at the line.
+    ''' </summary>
+    Public Shared Sub DrawThesholdArrows(ByVal g As Graphics, ByVal _X As Integer, ByVal _Y1 As Integer, ByVal _Y2 As Integer, ByVal thePen As Pen, ByVal theBrush As Brush)
+        g.DrawLine(thePen, _X, _Y1, _X, _Y2)
+        g.FillPolygon(theBrush, New Point() {New Point(_X, _Y2), New Point(_X - 4, _Y2 + 9), New Point(_X + 4, _Y2 + 9)})
+    End Sub
+
+    ''' <summary>
+    ''' Fills the bitmap with the back colour and draws a 7 by 4 pixel arrow head at theOrigin,
+    ''' pointing down or up, and a second one 4 pixels further on when doubled.
+    ''' </summary>
+    Public Shared Sub DrawArrow(ByVal theBitmap As Bitmap, ByVal theOrigin As Point, ByVal theBackColor As Color, ByVal theForeColor As Color, ByVal pointsDown As Boolean, ByVal doubled As Boolean)
+        Dim g As Graphics = Graphics.FromImage(theBitmap)
+        g.Clear(theBackColor)
+        Dim brush As New SolidBrush(theForeColor)
+        For i As Integer = 0 To CInt(IIf(doubled, 1, 0))
+            Dim y As Integer = theOrigin.Y + i * 4
+            If pointsDown Then
+                g.FillPolygon(brush, New Point() {New Point(theOrigin.X, y), New Point(theOrigin.X + 7, y), New Point(theOrigin.X + 3, y + 4)})
+            Else
+                g.FillPolygon(brush, New Point() {New Point(theOrigin.X + 3, y - 4), New Point(theOrigin.X - 1, y), New Point(theOrigin.X + 7, y)})
+            End If
+        Next
+        brush.Dispose()
+        g.Dispose()
+    End Sub
     Public Shared Sub ReplaceImage(ByRef Canvas As PictureBox, ByRef NewImage As Bitmap)
         Dim OldImage As Bitmap = CType(Canvas.BackgroundImage, Bitmap)
 

@@ -80,7 +80,7 @@ Public Class ACTable
 
 #Region "Numeric Differencing"
     ' Tables numeric diference type, can be different from global option default
-    Dim MyNumericRangeType As NumericRangeType = GlobalOptions.DefaultNumericRangeType
+    Dim MyNumericRangeType As NumericRangeType = ACEnvironment.GlobalOptions.DefaultNumericRangeType
     Public Property NumericRangeType() As NumericRangeType
         Get
             Return MyNumericRangeType
@@ -265,7 +265,7 @@ Public Class ACTable
 
         If MyFileType = "OPTIONSDEF_FILETYPE" Then
             ' SPECIAL COMPARE FOR OPTIONS FILES
-            AddRowsForOptions(GetOptionsFile(MyFileNames(0)), GetOptionsFile(MyFileNames(1)))
+            AddRowsForOptions(ACEnvironment.GetOptionsFile(MyFileNames(0)), ACEnvironment.GetOptionsFile(MyFileNames(1)))
             MeasureDataTable()
         Else
             ' Load files if building from file names
@@ -710,7 +710,7 @@ Public Class ACTable
         Dim Row As Integer
         ' Number of key columns locked at the left of the display
         Dim LockedKeys As Integer = 0
-        If GlobalOptions.LockedKeyColumn Then
+        If ACEnvironment.GlobalOptions.LockedKeyColumn Then
             If NormalizedCompare Then LockedKeys = FileSchema.AllKeys.Count Else LockedKeys = 1
         End If
         If Columns.Count < 1 Then Return

@@ -12,6 +12,17 @@ Namespace ZalvaNexAP.Applications.Compare
         Private MyColHeight As Integer
 #End Region
 
+        ''' <summary>
+        ''' Both headers start as the column's name; a side stays out of the file (-1) until its
+        ''' field index is set.
+        ''' </summary>
+        Public Sub New(ByVal theName As String)
+            MyBase.New(theName, theName, Nothing)
+            MyColWidth = New Integer() {0, 0}
+            MyTextWidth = New Integer() {0, 0}
+            MyFileColIndex = New Integer() {-1, -1}
+        End Sub
+
 #Region "Properties"
         ''' <summary>
         ''' Header texts share the inherited myData slots, so Text(Side) returns them as well.

@@ -257,7 +257,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs.UI
 		''' Gets whether the X values are used to specify data points.
 		''' Default value determined by derived chart controls.
 		''' Event: SupportXValuesChanged
-		Public Overloads ReadOnly Property SupportXValues() As Boolean
+		Public Overloads ReadOnly Property SupportXValues() As Boolean Implements IChart.SupportXValues
 			Get
 				Return itsChart.SupportXValues
 			End Get

@@ -283,7 +283,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs.UI
             End Set
         End Property
 
-        Public ReadOnly Property SupportXValues() As Boolean
+        Public ReadOnly Property SupportXValues() As Boolean Implements IChart.SupportXValues
             Get
                 Return SupportXValues(Gallery)
             End Get

@@ -1448,7 +1448,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs.UI
 		End Sub
 
 		' Ensures the collection is loaded
-		Private Sub LoadGraphs(ByVal graphCollection As APGraphDirectoryCollection)
+		Private Overloads Sub LoadGraphs(ByVal graphCollection As APGraphDirectoryCollection)
 			If Not (graphCollection.HasLoadedGraphs) Then
 				If Not (graphCollection.IsLoading) Then
 					graphCollection.Load()

@@ -511,7 +511,7 @@ Partial Class APGraphProperties
       Me.cbxStepUnit.Location = New System.Drawing.Point(64, 48)
       Me.cbxStepUnit.Name = "cbxStepUnit"
       Me.cbxStepUnit.Plural = True
-      Me.cbxStepUnit.SelectedUnit = Dalrinor.ZalvaNexAP.Graphs.UI.LabelStepUnit.Sample
+      Me.cbxStepUnit.SelectedUnit = Dalrinor.ZalvaNexAP.Graphs.LabelStepUnit.Sample
       Me.cbxStepUnit.Size = New System.Drawing.Size(80, 21)
       Me.cbxStepUnit.TabIndex = 3
       '
@@ -621,7 +621,7 @@ Partial Class APGraphProperties
       Me.radTimeLblModelSeconds.Name = "radTimeLblModelSeconds"
       Me.radTimeLblModelSeconds.Size = New System.Drawing.Size(100, 16)
       Me.radTimeLblModelSeconds.TabIndex = 3
-      Me.radTimeLblModelSeconds.Tag = Dalrinor.ZalvaNexAP.Graphs.UI.TimeLabelFormat.ModelSeconds
+      Me.radTimeLblModelSeconds.Tag = Dalrinor.ZalvaNexAP.Graphs.TimeLabelFormat.ModelSeconds
       Me.radTimeLblModelSeconds.Text = "Model Seconds"
       '
       'radTimeLblDate
@@ -632,7 +632,7 @@ Partial Class APGraphProperties
       Me.radTimeLblDate.Size = New System.Drawing.Size(88, 16)
       Me.radTimeLblDate.TabIndex = 0
       Me.radTimeLblDate.TabStop = True
-      Me.radTimeLblDate.Tag = Dalrinor.ZalvaNexAP.Graphs.UI.TimeLabelFormat.DateTime
+      Me.radTimeLblDate.Tag = Dalrinor.ZalvaNexAP.Graphs.TimeLabelFormat.DateTime
       Me.radTimeLblDate.Text = "Date / Time"
       '
       'radTimeLblDuration
@@ -644,7 +644,7 @@ Partial Class APGraphProperties
       Me.radTimeLblDuration.Size = New System.Drawing.Size(96, 16)
       Me.radTimeLblDuration.TabIndex = 9
       Me.radTimeLblDuration.TabStop = True
-      Me.radTimeLblDuration.Tag = Dalrinor.ZalvaNexAP.Graphs.UI.TimeLabelFormat.Duration
+      Me.radTimeLblDuration.Tag = Dalrinor.ZalvaNexAP.Graphs.TimeLabelFormat.Duration
       Me.radTimeLblDuration.Text = "Duration"
       '
       'radTimeLblCounter
@@ -654,7 +654,7 @@ Partial Class APGraphProperties
       Me.radTimeLblCounter.Name = "radTimeLblCounter"
       Me.radTimeLblCounter.Size = New System.Drawing.Size(64, 16)
       Me.radTimeLblCounter.TabIndex = 6
-      Me.radTimeLblCounter.Tag = Dalrinor.ZalvaNexAP.Graphs.UI.TimeLabelFormat.Counter
+      Me.radTimeLblCounter.Tag = Dalrinor.ZalvaNexAP.Graphs.TimeLabelFormat.Counter
       Me.radTimeLblCounter.Text = "Counter"
       '
       'cbxTimeLblCounterUnit

@@ -560,7 +560,7 @@ Partial Public Class APGraphProperties
       If HasCRGraphDef() Then
          If CType(sender, RadioButton).Checked Then
             Cursor = Cursors.WaitCursor
-            GetCRGraphDef().Sampling = New EventSampling(CType(lbxSamplingEventNotification.SelectedItem, INotifyType))
+            GetCRGraphDef().Sampling = New EventSampling(CType(lbxSamplingEventNotification.SelectedItem, APNotificationType))
             Cursor = Cursors.Default
          End If
       End If
@@ -571,7 +571,7 @@ Partial Public Class APGraphProperties
          Dim notificationsListBox As NotificationTypeListBox = CType(sender, NotificationTypeListBox)
          If TypeOf GetCRGraphDef().Sampling Is EventSampling Then
             Cursor = Cursors.WaitCursor
-            CType(GetCRGraphDef().Sampling, EventSampling).Notification = CType(notificationsListBox.SelectedItem, INotifyType)
+            CType(GetCRGraphDef().Sampling, EventSampling).Notification = CType(notificationsListBox.SelectedItem, APNotificationType)
             RefreshSamplingDetails()
             Cursor = Cursors.Default
          End If

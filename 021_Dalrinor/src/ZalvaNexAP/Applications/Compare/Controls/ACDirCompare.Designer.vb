@@ -96,7 +96,7 @@ Partial Class ACDirCompare
         'pathRDir
         '
         Me.pathRDir.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.pathRDir.HistoryType = ZalvaNexAP.Applications.ACEnvironment.HistoryList.RightDir
+        Me.pathRDir.HistoryType = ACEnvironment.HistoryList.RightDir
         Me.pathRDir.Location = New System.Drawing.Point(224, 0)
         Me.pathRDir.Name = "pathRDir"
         Me.pathRDir.PreviewOnly = False
@@ -106,7 +106,7 @@ Partial Class ACDirCompare
         'pathLDir
         '
         Me.pathLDir.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.pathLDir.HistoryType = ZalvaNexAP.Applications.ACEnvironment.HistoryList.LeftDir
+        Me.pathLDir.HistoryType = ACEnvironment.HistoryList.LeftDir
         Me.pathLDir.Location = New System.Drawing.Point(8, 0)
         Me.pathLDir.Name = "pathLDir"
         Me.pathLDir.PreviewOnly = False

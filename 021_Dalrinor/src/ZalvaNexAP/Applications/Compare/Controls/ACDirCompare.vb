@@ -528,6 +528,13 @@ Public Class ACDirCompare
         Me.DrawDirectoryCompare()
     End Sub
 
+    ''' <summary>
+    ''' Keeps the point pressed, which MouseUp turns into the row to compare.
+    ''' </summary>
+    Private Sub pnlFileNames_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        MyMouseDownPoint = e.Location
+    End Sub
+
     Private Sub pnlFileNames_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles picLFileNames.MouseUp, picRFileNames.MouseUp
         If MyPreviewOnlyFlag OrElse MyFileInfos(0).Count = 0 OrElse MyMaxHeight = 0 OrElse IsNothing(MyMouseDownPoint) Then Exit Sub
         ' Finds the row from the mouse-down point, not the release point. Example: Y 37, row

@@ -44,10 +44,10 @@ Namespace ZalvaNexAP.Applications.Compare.Controls
         Friend WithEvents SxSLCanvas As System.Windows.Forms.PictureBox
         Friend WithEvents SxSPanel As System.Windows.Forms.Panel
         Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
-        Friend WithEvents pathLFileC As ZalvaNexAP.ACPathBox
-        Friend WithEvents pathRFileC As ZalvaNexAP.ACPathBox
-        Friend WithEvents pathRFileS As ZalvaNexAP.ACPathBox
-        Friend WithEvents pathLFileS As ZalvaNexAP.ACPathBox
+        Friend WithEvents pathLFileC As ACPathBox
+        Friend WithEvents pathRFileC As ACPathBox
+        Friend WithEvents pathRFileS As ACPathBox
+        Friend WithEvents pathLFileS As ACPathBox
         Friend WithEvents picViewC As System.Windows.Forms.PictureBox
         Friend WithEvents picViewSR As System.Windows.Forms.PictureBox
         Friend WithEvents picViewSL As System.Windows.Forms.PictureBox
@@ -82,10 +82,10 @@ Namespace ZalvaNexAP.Applications.Compare.Controls
             Me.cmdPrevLS = New System.Windows.Forms.Button()
             Me.cmdNextLS = New System.Windows.Forms.Button()
             Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
-            Me.pathRFileS = New ZalvaNexAP.ACPathBox()
-            Me.pathLFileS = New ZalvaNexAP.ACPathBox()
-            Me.pathRFileC = New ZalvaNexAP.ACPathBox()
-            Me.pathLFileC = New ZalvaNexAP.ACPathBox()
+            Me.pathRFileS = New ACPathBox()
+            Me.pathLFileS = New ACPathBox()
+            Me.pathRFileC = New ACPathBox()
+            Me.pathLFileC = New ACPathBox()
             Me.CombinedPanel.SuspendLayout()
             CType(Me.picViewC, System.ComponentModel.ISupportInitialize).BeginInit()
             CType(Me.DiffPreviewC, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -418,7 +418,7 @@ Namespace ZalvaNexAP.Applications.Compare.Controls
             Me.pathRFileS.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
                         Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
             Me.pathRFileS.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-            Me.pathRFileS.HistoryType = ZalvaNexAP.ACEnvironment.HistoryList.RightFile
+            Me.pathRFileS.HistoryType = ACEnvironment.HistoryList.RightFile
             Me.pathRFileS.Location = New System.Drawing.Point(0, 0)
             Me.pathRFileS.Name = "pathRFileS"
             Me.pathRFileS.PreviewOnly = False
@@ -430,7 +430,7 @@ Namespace ZalvaNexAP.Applications.Compare.Controls
             Me.pathLFileS.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
                         Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
             Me.pathLFileS.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-            Me.pathLFileS.HistoryType = ZalvaNexAP.ACEnvironment.HistoryList.LeftFile
+            Me.pathLFileS.HistoryType = ACEnvironment.HistoryList.LeftFile
             Me.pathLFileS.Location = New System.Drawing.Point(0, 0)
             Me.pathLFileS.Name = "pathLFileS"
             Me.pathLFileS.PreviewOnly = False
@@ -440,7 +440,7 @@ Namespace ZalvaNexAP.Applications.Compare.Controls
             'pathRFileC
             '
             Me.pathRFileC.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-            Me.pathRFileC.HistoryType = ZalvaNexAP.ACEnvironment.HistoryList.RightFile
+            Me.pathRFileC.HistoryType = ACEnvironment.HistoryList.RightFile
             Me.pathRFileC.Location = New System.Drawing.Point(112, 0)
             Me.pathRFileC.Name = "pathRFileC"
             Me.pathRFileC.PreviewOnly = False
@@ -450,7 +450,7 @@ Namespace ZalvaNexAP.Applications.Compare.Controls
             'pathLFileC
             '
             Me.pathLFileC.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-            Me.pathLFileC.HistoryType = ZalvaNexAP.ACEnvironment.HistoryList.LeftFile
+            Me.pathLFileC.HistoryType = ACEnvironment.HistoryList.LeftFile
             Me.pathLFileC.Location = New System.Drawing.Point(0, 0)
             Me.pathLFileC.Name = "pathLFileC"
             Me.pathLFileC.PreviewOnly = False

@@ -1397,7 +1397,7 @@ Namespace ZalvaNexAP.Applications.Compare.Controls
             ScrollWheelOK = False
         End Sub
 
-        Private Sub ACFileCompare_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+        Private Sub ACFileCompare_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
             '-------------------------------------------------------
             ' Sun 01/18/2004
             '   - handle page up and page down key events
@@ -1431,7 +1431,7 @@ Namespace ZalvaNexAP.Applications.Compare.Controls
             End If
         End Sub
 
-        Private Sub ACDirCompare_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+        Private Sub ACDirCompare_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseWheel
             '-------------------------------------------------------
             ' Sun 01/18/2004 - scroll by one line
             '-------------------------------------------------------
