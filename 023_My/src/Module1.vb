@@ -551,11 +551,11 @@ Module Module1
 
         If mysave.ShowDialog = Windows.Forms.DialogResult.OK Then
             casted.m_template.changed = False
-            ' The folder is everything before the last backslash, and the name drops that
-            ' backslash and the 4-character extension. For C:\a\b.gtx, of length 10 with the
+            ' The folder is everything before the last path separator, and the name drops that
+            ' separator and the 4-character extension. For C:\a\b.gtx, of length 10 with the
             ' backslash at 4, the folder is C:\a and the name is b.
             m_size = mysave.FileName.Length.ToString
-            tmp = mysave.FileName.LastIndexOf("\").ToString
+            tmp = mysave.FileName.LastIndexOf(IO.Path.DirectorySeparatorChar).ToString
             My.Settings.dtrSaveDirectory = (mysave.FileName.Remove(CInt(tmp), CInt(m_size - tmp)))
             casted.m_template.url = My.Settings.dtrSaveDirectory
             casted.m_template.name = mysave.FileName.Substring(CInt(tmp + 1), CInt(m_size - tmp - 5))
@@ -660,7 +660,7 @@ Module Module1
         tmp_typesearch = ""
         tmp_transform = ""
         Dim mystrlen As String = _file.Length()
-        Dim mystrpos As String = _file.LastIndexOf("\")
+        Dim mystrpos As String = _file.LastIndexOf(IO.Path.DirectorySeparatorChar)
         casted.m_template.url = _file.Remove(CInt(mystrpos), CInt(mystrlen - mystrpos))
 
         ' The first attribute is taken as the name, whatever it is called. write_gtx always writes

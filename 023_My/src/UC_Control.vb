@@ -817,7 +817,7 @@ Public Class UC_Control
                 End If
 
                 ' Size rows have minimum 0. Offset, move and floor rows allow down to -1000.
-                nupdown(3, "OffsetW", True, casted.m_template.bbox(i).m_offsetl, True, -1000)
+                nupdown(3, "OffsetW", True, casted.m_template.bbox(i).m_offsetw, True, -1000)
                 nupdown(4, "MoveW", True, casted.m_template.bbox(i).m_movew, True, -1000)
                 nupdown(5, "Floor", False, casted.m_template.bbox(i).m_floor_z_value, True, -1000)
                 nupdown(6, "", False, 0, False, 0)
@@ -845,7 +845,7 @@ Public Class UC_Control
                     labelfont(1, "Width")
                 End If
                 nupdown(2, "CurbingW", True, casted.m_template.bbox(i).m_w_leg_curb, True, 0)
-                nupdown(3, "OffsetW", True, casted.m_template.bbox(i).m_offsetl, True, -1000)
+                nupdown(3, "OffsetW", True, casted.m_template.bbox(i).m_offsetw, True, -1000)
                 nupdown(4, "MoveW", True, casted.m_template.bbox(i).m_movew, True, -1000)
                 nupdown(5, "Floor", False, casted.m_template.bbox(i).m_floor_z_value, True, -1000)
                 nupdown(6, "", False, 0, False, 0)
@@ -916,7 +916,7 @@ Public Class UC_Control
 
                 nupdown(2, "RollerL", True, casted.m_template.bbox(i).m_l_leg_roller, True, 0)
                 nupdown(3, "Interval", False, casted.m_template.bbox(i).m_interval, True, 0)
-                nupdown(4, "OffsetW", True, casted.m_template.bbox(i).m_offsetl, True, -1000)
+                nupdown(4, "OffsetW", True, casted.m_template.bbox(i).m_offsetw, True, -1000)
                 nupdown(5, "MoveW", True, casted.m_template.bbox(i).m_movew, True, -1000)
                 nupdown(6, "Floor", False, casted.m_template.bbox(i).m_floor_z_value, True, -1000)
                 nupdown(7, "", False, 0, False, 0)
@@ -951,7 +951,7 @@ Public Class UC_Control
 
                 nupdown(3, "LegW", True, casted.m_template.bbox(i).m_w_leg_curb, True, 0)
                 nupdown(4, "Interval", False, casted.m_template.bbox(i).m_interval, True, 0)
-                nupdown(5, "OffsetW", True, casted.m_template.bbox(i).m_offsetl, True, -1000)
+                nupdown(5, "OffsetW", True, casted.m_template.bbox(i).m_offsetw, True, -1000)
                 nupdown(6, "MoveW", True, casted.m_template.bbox(i).m_movew, True, -1000)
                 nupdown(7, "Floor", False, casted.m_template.bbox(i).m_floor_z_value, True, -1000)
 

@@ -11,7 +11,7 @@ Public Class UC_numericupdown
         N3.Value = sender.value
 
 
-        casted.m_path.a(0).w = Val(sender.text)
+        casted.m_path.a(0).w = d
 
 
         If Not casted.m_template Is Nothing Then

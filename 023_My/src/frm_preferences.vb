@@ -655,5 +655,54 @@ Public Class frm_preferences
 
     End Sub
 
+    ''' <summary>
+    ''' Reads a defaults file in the form save_defs writes. One that can't be read gives the built-in
+    ''' defaults, with the message Load gives.
+    ''' </summary>
+    Friend Shared Function read_defs(ByVal _file As String) As Defaults
+        Dim fs As New FileStream(_file, FileMode.Open)
+        Dim b As New BinaryFormatter
+        Try
+            Return CType(b.Deserialize(fs), Defaults)
+        Catch ex As Exception When TypeOf ex Is ArgumentException Or TypeOf ex Is SerializationException
+            MsgBox("Couldn't read '" + _file + "' file!", MsgBoxStyle.Exclamation)
+            Return New Defaults()
+        Finally
+            fs.Close()
+        End Try
+    End Function
+
+    Private Sub save_defs(ByVal _file As String)
+        Dim fs As New FileStream(_file, FileMode.Create)
+        Dim b As New BinaryFormatter
+        b.Serialize(fs, defs)
+        fs.Close()
+    End Sub
+
+    ''' <summary>
+    ''' "Ok, Save" keeps the preferences for the next start in dtrace.def, beside the one Load reads.
+    ''' </summary>
+    Private Sub btn_oksave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btn_oksave.Click
+        save_defs("dtrace.def")
+    End Sub
+
+    Private Sub Open_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem2.Click
+        Dim myopen As New OpenFileDialog
+        myopen.Filter = "Defaults(*.def)|*.def"
+        If myopen.ShowDialog = DialogResult.OK Then
+            defs = read_defs(myopen.FileName)
+            fill_values(m_index)
+        End If
+    End Sub
+
+    Private Sub SaveAs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem3.Click
+        Dim mysave As New SaveFileDialog
+        mysave.Filter = "Defaults(*.def)|*.def"
+        If mysave.ShowDialog = DialogResult.OK Then save_defs(mysave.FileName)
+    End Sub
+
+    Private Sub Exit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
+        Me.Close()
+    End Sub
 
 End Class
