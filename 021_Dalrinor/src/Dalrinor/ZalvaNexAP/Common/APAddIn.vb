@@ -267,6 +267,10 @@ Namespace Dalrinor.ZalvaNexAP.Common
       ModelEditor
       ReportViewer
       SingleReportViewer
+      ''' <summary>The model editor add-in, as the model editor launcher names it.</summary>
+      ModelEdit = ModelEditor
+      ''' <summary>The main report add-in, whose macros also build run folders.</summary>
+      ASIMain = ReportViewer
     End Enum
 
     ''' <summary>
@@ -694,7 +698,11 @@ Namespace Dalrinor.ZalvaNexAP.Common
           "!AP_OLE_SetAddInManager",
           "!AP_OLE_SetAddInManager",
           "!AP_OLE_SetAPVersion",
-          "!OLE_OpenAutoModReports"}
+          "!OLE_OpenAutoModReports",
+          "!AP_OLE_NewModel",
+          "!AP_OLE_ExportModel",
+          "!AP_OLE_ValidateEnvironment",
+          "!AP_OLE_MakeCfdFromAllNRDs"}
 
     Public Enum OLEAction
       Edit
@@ -710,6 +718,20 @@ Namespace Dalrinor.ZalvaNexAP.Common
       SetReportAddInManager
       SetAPVersion
       OpenAutoModReports
+      ''' <summary>A new model in a folder that is created first.</summary>
+      CreateNewModelDir
+      ExportModel
+      ValidateEnvironment
+      MakeCfdFromAllNRDs
+      ' The names the main program and the model editor launcher use.
+      OpenModelDefFile = Edit
+      LoadFile = Edit
+      ImportModel = Import
+      CreateNewModel = NewModel
+      CloseModel = CloseEditor
+      OpenReport = OpenSingleReport
+      SetCallingInterface = SetEditAddInManager
+      SetReportCallingInterface = SetReportAddInManager
     End Enum
 
     Public Const STANDARD_OPTION As String = ";false"

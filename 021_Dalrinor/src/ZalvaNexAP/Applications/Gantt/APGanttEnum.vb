@@ -50,6 +50,24 @@ Namespace ZalvaNexAP.Applications.Gantt
             MODES
             REL_ENTITIES
             USER_MSG
+            ''' <summary>Node records, after the header.</summary>
+            NODES
+            ' The names the readers use: the .gnt/.sch header sections, the fields of a node record.
+            ReadHeader = BEGIN
+            Null = NOTYPE
+            Stns = [STATION]
+            ReadStation = [STATION]
+            ReadStn = [STATION]
+            Opers = [OPERATOR]
+            ReadOperation = [OPERATOR]
+            ReadOper = [OPERATOR]
+            ReadGenericResource = GENRES
+            ReadGenRes = GENRES
+            ReadMode = MODES
+            ReadRel = REL_ENTITIES
+            ReadUserMessage = USER_MSG
+            ReadGLE = NODES
+            ReadNodes = NODES
         End Enum
 #End Region
 
