@@ -55,9 +55,9 @@ namespace PathEditor
         private string scale;
         private string namerotate;
         private string visible;
-        public int Id;
+        public int mId;
 
-        public GraphicsPath Jig = new GraphicsPath();
+        public GraphicsPath mJig = new GraphicsPath();
         public System.Windows.Forms.ListViewItem mLvitem = new System.Windows.Forms.ListViewItem();
         public GraphicsPath mShape = new GraphicsPath();
         /// <summary>
@@ -182,14 +182,14 @@ namespace PathEditor
         /// </summary>
         private void set_jig()
         {
-           Jig.Reset();
-           Jig.AddLine(new Point(-100, -100), new Point(100, 100));
-           Jig.CloseFigure();
-           Jig.AddLine(new Point(-100, 100), new Point(100, -100));
+           mJig.Reset();
+           mJig.AddLine(new Point(-100, -100), new Point(100, 100));
+           mJig.CloseFigure();
+           mJig.AddLine(new Point(-100, 100), new Point(100, -100));
         }
 
         /// <summary>
-        /// Draws mShape, not Jig, transformed by the given matrix on a copy so the stored shape
+        /// Draws mShape, not mJig, transformed by the given matrix on a copy so the stored shape
         /// stays untransformed.
         /// </summary>
         public void draw_controlpoint(ref Graphics _gfx, ref Matrix _mat, Color _color)
@@ -208,7 +208,7 @@ namespace PathEditor
         /// </summary>
         private void common_init(String [] _name)
         {
-            this.Id = Support.UtilLibrary.NewId();
+            this.mId = Support.UtilLibrary.NewId();
             this.mLvitem.Text = _name[0];
             this.mLvitem.SubItems.Add(_name[1]);
             this.mLvitem.SubItems.Add(_name[2]);
@@ -222,8 +222,8 @@ namespace PathEditor
             toReturn += _name;
             if (this.type != null)
                 toReturn += String.Format(" type {0}", type);
-            // int.Parse throws if cap holds non-numeric text, such as "Infinite".
-            if(capacity != null&&int.Parse(capacity) != 0)
+            // Only a numeric zero is left out; text such as "Infinite" is written as it is.
+            if(capacity != null&&!(int.TryParse(capacity, out int cap) && cap == 0))
                 toReturn += String.Format(" cap {0}", capacity);
             if (releaseRule != null)
             {
