@@ -141,6 +141,7 @@ Namespace ZalvaNexAP.Applications.Compare
             File
             Directory
             Numeric
+            Number = Numeric
         End Enum
 
 #End Region
@@ -248,6 +249,99 @@ Namespace ZalvaNexAP.Applications.Compare
             DirectoryFileReadErrorBackColor
             DirectoryFileReadErrorForeColor
             COLORCOUNT
+            ' The names the editor, the configuration file, the legend and the overview use.
+            SingleHeaderBack = SingleHeaderBackColor
+            SingleHeaderFore = SingleHeaderForeColor
+            Header1Back = LeftHeaderBackColor
+            Header1Fore = LeftHeaderForeColor
+            Header2Back = RightHeaderBackColor
+            Header2Fore = RightHeaderForeColor
+            Header1OnlyBack = LeftOnlyHeaderBackColor
+            Header1OnlyFore = LeftOnlyHeaderForeColor
+            Header2OnlyBack = RightOnlyHeaderBackColor
+            Header2OnlyFore = RightOnlyHeaderForeColor
+            Stn1UnchangedBack = LeftSameBackColor
+            Stn1UnchangedFore = LeftSameForeColor
+            Stn2UnchangedBack = RightSameBackColor
+            Stn2UnchangedFore = RightSameForeColor
+            Stn1ChangedBack = LeftDifferentBackColor
+            Stn1ChangedFore = LeftDifferentForeColor
+            Stn2ChangedBack = RightDifferentBackColor
+            Stn2ChangedFore = RightDifferentForeColor
+            Stn1NotExistBack = LeftNotExistsBackColor
+            Stn2NotExistBack = RightNotExistsBackColor
+            FileCanvasBack = PanelBackColor
+            DirectoryCanvasBack = DirectoryBackColor
+            Stn1DiffBack = LeftDirectoryDifferentBackColor
+            Stn1DiffFore = LeftDirectoryDifferentForeColor
+            Stn2DiffBack = RightDirectoryDifferentBackColor
+            Stn2DiffFore = RightDirectoryDifferentForeColor
+            FilesSameBack = DirectoryFileSameBackColor
+            FilesSameFore = DirectoryFileSameForeColor
+            CantCompareBack = DirectoryCantCompareBackColor
+            CantCompareFore = DirectoryCantCompareForeColor
+            ADFileNotExistBack = DirectoryFileNotExistsBackColor
+            ADFileNotExistFore = DirectoryFileNotExistsForeColor
+            FileReadErrorBack = DirectoryFileReadErrorBackColor
+            FileReadErrorFore = DirectoryFileReadErrorForeColor
+            CanvasBackColor = PanelBackColor
+            SameBackColorLeft = LeftSameBackColor
+            SameBackColorRight = RightSameBackColor
+            SameForeColorLeft = LeftSameForeColor
+            SameForeColorRight = RightSameForeColor
+            NotExistsBackColorLeft = LeftNotExistsBackColor
+            NotExistsBackColorRight = RightNotExistsBackColor
+            DifferentBackColorLeft = LeftDifferentBackColor
+            DifferentBackColorRight = RightDifferentBackColor
+            DifferentForeColorLeft = LeftDifferentForeColor
+            DifferentForeColorRight = RightDifferentForeColor
+            HeaderBackColorLeft = LeftHeaderBackColor
+            HeaderBackColorRight = RightHeaderBackColor
+            HeaderBackColorOnlyLeft = LeftOnlyHeaderBackColor
+            HeaderBackColorOnlyRight = RightOnlyHeaderBackColor
+            HeaderForeColorLeft = LeftHeaderForeColor
+            HeaderForeColorRight = RightHeaderForeColor
+            HeaderForeColorOnlyLeft = LeftOnlyHeaderForeColor
+            HeaderForeColorOnlyRight = RightOnlyHeaderForeColor
+            HeaderMergedBackColor = SingleHeaderBackColor
+            HeaderMergedForeColor = SingleHeaderForeColor
+            DirCanvasBackColor = DirectoryBackColor
+            DirDifferentBackColorLeft = LeftDirectoryDifferentBackColor
+            DirDifferentBackColorRight = RightDirectoryDifferentBackColor
+            DirDifferentForeColorLeft = LeftDirectoryDifferentForeColor
+            DirDifferentForeColorRight = RightDirectoryDifferentForeColor
+            SameBackColor = DirectoryFileSameBackColor
+            SameForeColor = DirectoryFileSameForeColor
+            CantCompareBackColor = DirectoryCantCompareBackColor
+            CantCompareForeColor = DirectoryCantCompareForeColor
+            NotExistsBackColor = DirectoryFileNotExistsBackColor
+            NotExistsForeColor = DirectoryFileNotExistsForeColor
+            ReadErrorBackColor = DirectoryFileReadErrorBackColor
+            ReadErrorForeColor = DirectoryFileReadErrorForeColor
+            LeftUnchangedBrush = LeftSameBackColor
+            LeftUnchangedTextBrush = LeftSameForeColor
+            RightUnchangedBrush = RightSameBackColor
+            RightUnchangedTextBrush = RightSameForeColor
+            LeftChangedBrush = LeftDifferentBackColor
+            LeftChangedTextBrush = LeftDifferentForeColor
+            RightChangedBrush = RightDifferentBackColor
+            RightChangedTextBrush = RightDifferentForeColor
+            LeftMissingBrush = LeftNotExistsBackColor
+            RightMissingBrush = RightNotExistsBackColor
+            LeftDirDifferentBrush = LeftDirectoryDifferentBackColor
+            LeftDirDifferentTextBrush = LeftDirectoryDifferentForeColor
+            RightDirDifferentBrush = RightDirectoryDifferentBackColor
+            RightDirDifferentTextBrush = RightDirectoryDifferentForeColor
+            LeftUnProcessedBrush = DirectoryCantCompareBackColor
+            LeftUnProcessedTextBrush = DirectoryCantCompareForeColor
+            RightUnProcessedBrush = DirectoryFileNotExistsBackColor
+            RightUnProcessedTextBrush = DirectoryFileNotExistsForeColor
+            LeftDirIdenticalBrush = DirectoryFileSameBackColor
+            LeftDirIdenticalTextBrush = DirectoryFileSameForeColor
+            RightNoComparisonBrush = DirectoryFileReadErrorBackColor
+            RightNoComparisonTextBrush = DirectoryFileReadErrorForeColor
+            DummyBlankLine = LeftSameBackColor
+            BlankLine = RightSameBackColor
         End Enum
         ''' <summary>
         ''' COLORCOUNT must stay last. Every pen change counts as a file color change.
@@ -256,6 +350,10 @@ Namespace ZalvaNexAP.Applications.Compare
             CellGridLine
             DifferencePreview
             COLORCOUNT
+            CellLines = CellGridLine
+            CellGridLineColor = CellGridLine
+            DifferencePreviewColor = DifferencePreview
+            LineSelectedView = DifferencePreview
         End Enum
 
         'The default (and backup for all other) Brush Colors of these items

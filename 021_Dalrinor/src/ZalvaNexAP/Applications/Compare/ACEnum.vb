@@ -7,6 +7,8 @@ Namespace ZalvaNexAP.Applications.Compare
     Public Enum CompareType
         Model
         Report
+        ''' <summary>A heading that groups compares.</summary>
+        Section
         UnDefined
     End Enum
 

@@ -11,17 +11,18 @@ Namespace ZalvaNexAP.Applications.Compare
 Partial Public Class ACEnvironment
 #Region "Members"
 
-	Private Shared MyGlobalOptions As ACGlobalOptions
+	Private Shared MyGlobalOptions As New ACGlobalOptions
 	Private Shared MySavedGlobalOptions As ACGlobalOptions
-    Private Shared MyAPFileSchemas As Hashtable
-    Private Shared MyAllColorSchemes As Hashtable
-	Private Shared MyOptionFiles As Hashtable
+    Private Shared MyAPFileSchemas As New Hashtable
+    Private Shared MyAllColorSchemes As New Hashtable
+	Private Shared MyOptionFiles As New Hashtable
 	Private Shared MyNormalizedImage As Bitmap
 	Private Shared MyNonNormalizedImage As Bitmap
-	Private Shared MyHistoryLists() As ArrayList
+	' One list for each HistoryList but Undefined.
+	Private Shared MyHistoryLists() As ArrayList = Array.ConvertAll(New Object(HistoryList.Undefined - 1) {}, Function(o) New ArrayList)
 	Private Shared MyMainWinSize As System.Drawing.Size
 	Private Shared MyWindowMaximizedFlag As Boolean
-	Private Shared MyUnzippedFiles As Collection
+	Private Shared MyUnzippedFiles As New Collection
 #End Region
 
 	Private Sub New()

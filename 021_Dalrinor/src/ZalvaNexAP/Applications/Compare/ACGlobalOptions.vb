@@ -7,6 +7,10 @@ Partial Public Class ACEnvironment
         LeftDir
         RightFile
         RightDir
+        CompareHistory
+        ErrorLogHistory
+        SourceDirectories
+        DestinationDirectories
         Undefined
     End Enum
 End Class

@@ -167,6 +167,11 @@ Namespace ZalvaNexAP.Applications.Compare
             Delete
             CancelRestore
             Undefined
+            ' The names the colour scheme editor logs under.
+            Changed = Change
+            Added = Add
+            Removed = Delete
+            Restored = CancelRestore
         End Enum
 
         Private MyAction As UndoAction = UndoAction.Undefined

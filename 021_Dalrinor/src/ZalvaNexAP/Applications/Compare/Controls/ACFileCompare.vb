@@ -30,6 +30,36 @@ Namespace ZalvaNexAP.Applications.Compare.Controls
         Private MyOverviewChangedFlag As Boolean
         Private MyColorScheme As ACColorScheme
 
+        ''' <summary>
+        ''' A file compare on a tab page, showing the given table (Nothing for a new compare) in
+        ''' the combined view. The path boxes take the table's file names without starting a
+        ''' compare of their own.
+        ''' </summary>
+        Public Sub New(ByVal theCS As ACColorScheme, ByVal theTable As ACTable, ByVal theTabPage As ACTabPage, ByVal thePreviewOnlyFlag As Boolean)
+            MyColorScheme = theCS
+            MyCompareTable = theTable
+            MyTabPage = theTabPage
+            MyDirtyFlags = New Boolean() {True, True, True, True}
+            MyFileTypes = New String() {String.Empty, String.Empty}
+            MyUserSetFileTypeFlag = New Boolean() {False, False}
+            MyCombinedActiveFlag = True
+            SxSLPanelPercent = 0.5
+            InitializeComponent()
+            SetUpDownArrowsForPrevNextButtons()
+            MyPreviewOnlyFlag = True
+            If Not IsNothing(theTable) Then
+                pathLFileC.Text = theTable.LeftFileName
+                pathRFileC.Text = theTable.RightFileName
+                pathLFileS.Text = theTable.LeftFileName
+                pathRFileS.Text = theTable.RightFileName
+            End If
+            MyPreviewOnlyFlag = thePreviewOnlyFlag
+            AddHandler ACEnvironment.GlobalOptions.APOptionsChanged, AddressOf GlobalOptionsChanged_Handler
+            AddHandler ACColorScheme.ColorSchemeChanged, AddressOf ColorSchemeChanged_Handler
+            AddHandler ACColorScheme.ColorSchemeClosing, AddressOf ColorSchemeClosing_Handler
+            Initialized = True
+        End Sub
+
         Private Shared MyDownDoubleArrow As System.Drawing.Bitmap = Nothing
         Private Shared MyUpDoubleArrow As System.Drawing.Bitmap = Nothing
         Private Sub SetUpDownArrowsForPrevNextButtons()

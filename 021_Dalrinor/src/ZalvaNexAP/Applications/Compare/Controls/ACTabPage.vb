@@ -28,6 +28,7 @@ Namespace ZalvaNexAP.Applications.Compare.Controls
         Public Enum TabType
             FileCompare
             DirCompare
+            DirectoryCompare = DirCompare
         End Enum
 
         Public Sub New(ByVal theTabName As String, ByVal theType As TabType, ByVal theOwner As Form, ByVal theCS As ACColorScheme)
