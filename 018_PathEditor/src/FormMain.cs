@@ -1,7 +1,6 @@
 using System;
 using System.Collections;
 using System.ComponentModel;
-using System.Globalization;
 using System.IO;
 using System.Windows.Forms;
 
@@ -382,6 +381,7 @@ namespace PathEditor
             {
                 // The points are numbered from 0 again, so the ones from an earlier spec go.
                 RemoveAddedPoints(pth);
+                // PathSetup has moved the path's ends to canvas units, so the canvas gives the length.
                 mMvt.placeAddedPoints(pth.GuidePath, us, pth.LengthGet() / 100);
                 pth.SizeControlPoints();
             }
