@@ -162,7 +162,7 @@ namespace SysaVo.ChartFX
         internal Printer(Chart chart)
         {
             this.chart = chart;
-            document.PrintPage += (s, e) => { chart.Sync(); chart.Engine.Draw(e.Graphics, e.MarginBounds); e.HasMorePages = false; };
+            document.PrintPage += (s, e) => { chart.DrawChart(e.Graphics, e.MarginBounds); e.HasMorePages = false; };
         }
 
         public void Print() { document.Print(); }
@@ -185,7 +185,7 @@ namespace SysaVo.ChartFX
     }
 
     [ToolboxItem(true)]
-    public class Chart : Control, ISupportInitialize
+    public partial class Chart : Control, ISupportInitialize
     {
         internal readonly ChartEngine Engine = new ChartEngine();
         readonly CommandBar commands = new CommandBar();
@@ -240,6 +240,8 @@ namespace SysaVo.ChartFX
             foreach (Gallery kind in Enum.GetValues(typeof(Gallery))) g.SubCommandID.Items.Add((int)CommandID.Lines + (int)kind);
             commands[(int)CommandID.Options].SubCommandID.Items.AddRange(new[] { (int)CommandID.Chart3D, (int)CommandID.Cluster, (int)CommandID.PointLabels, (int)CommandID.Stacked, (int)CommandID.Smooth });
             commands[(int)CommandID.Edit].SubCommandID.Items.AddRange(new[] { (int)CommandID.Copy, (int)CommandID.CopyBitmap, (int)CommandID.CopyData, (int)CommandID.Properties });
+            commands.AddCommand(SystemMenuCommand).Text = "Chart";
+            commands[SystemMenuCommand].SubCommandID.Items.AddRange(new[] { (int)CommandID.Gallery, (int)CommandID.Options, (int)CommandID.Edit, 0, (int)CommandID.ToolBar, (int)CommandID.SerLegBox });
             commands[(int)CommandID.File].SubCommandID.Items.AddRange(new[] { (int)CommandID.Import, (int)CommandID.Export, 0, (int)CommandID.PageSetup, (int)CommandID.PrintPreview, (int)CommandID.Print, 0, (int)CommandID.CopyData });
             foreach (var id in new[] { CommandID.Chart3D, CommandID.Cluster, CommandID.PointLabels, CommandID.Smooth, CommandID.SerLegBox, CommandID.LegendBox, CommandID.ToolBar, CommandID.MenuBar, CommandID.Stacked })
                 commands[(int)id].Style = CommandStyle.ToggleButton | CommandStyle.ShowText;
@@ -380,14 +382,14 @@ namespace SysaVo.ChartFX
                 w.Flush();
             }
             else
-                using (var bmp = Engine.Render(ChartSize)) bmp.Save(stream, ImageFormat.Png);
+                using (var bmp = RenderChart(ChartSize)) bmp.Save(stream, ImageFormat.Png);
         }
 
         public void Export(FileFormat format, string fileName)
         {
             if (format == FileFormat.Text) using (var fs = File.Create(fileName)) Export(format, fs);
             else
-                using (var bmp = Engine.Render(ChartSize))
+                using (var bmp = RenderChart(ChartSize))
                     bmp.Save(fileName, Path.GetExtension(fileName).ToLowerInvariant() == ".png" ? ImageFormat.Png : ImageFormat.Bmp);
         }
 
@@ -400,7 +402,7 @@ namespace SysaVo.ChartFX
                 Engine.WriteText(w);
                 Clipboard.SetText(w.ToString());
             }
-            else using (var bmp = Engine.Render(ChartSize)) Clipboard.SetImage(bmp);
+            else using (var bmp = RenderChart(ChartSize)) Clipboard.SetImage(bmp);
         }
 
         /// <summary>Reads what Export(Text) writes: the data and any settings lines.</summary>
@@ -419,7 +421,7 @@ namespace SysaVo.ChartFX
             Engine.YTitle = AxisY.Title.Text;
         }
 
-        Size ChartSize { get { Sync();  return Width > 10 && Height > 10 ? ClientSize : new Size(640, 480); } }
+        Size ChartSize { get { return Width > 10 && Height > 10 ? ClientSize : new Size(640, 480); } }
 
         void WriteSettings(TextWriter w)
         {
@@ -475,6 +477,7 @@ namespace SysaVo.ChartFX
         {
             var cmd = commands[id];
             if (!cmd.Enabled) return;
+            commands.RaiseCommand(id, -1);
             bool builtIn = IsBuiltIn(id);
             if (!builtIn)
             {
@@ -529,46 +532,17 @@ namespace SysaVo.ChartFX
 
         // ---------------------------------------------------------------- bars, menus, painting
 
-        ToolStripItem MakeItem(int id, bool menu)
-        {
-            if (id == 0) return new ToolStripSeparator();
-            var cmd = commands[id];
-            var image = commands.GetPicture(cmd.Picture);
-            ToolStripItem item;
-            if (cmd.SubCommandID.Count > 0)
-            {
-                var drop = menu ? (ToolStripDropDownItem)new ToolStripMenuItem(cmd.Text) : new ToolStripDropDownButton(cmd.Text);
-                foreach (int sub in cmd.SubCommandID.Items) drop.DropDownItems.Add(MakeItem(sub, true));
-                item = drop;
-            }
-            else if (menu) item = new ToolStripMenuItem(cmd.Text) { Checked = cmd.Checked };
-            else item = new ToolStripButton(cmd.Text) { Checked = cmd.Checked, CheckOnClick = false };
-            item.Image = image;
-            item.Enabled = cmd.Enabled;
-            if (!menu && image != null && (cmd.Style & CommandStyle.ShowText) == 0) item.DisplayStyle = ToolStripItemDisplayStyle.Image;
-            if (cmd.SubCommandID.Count == 0) item.Click += delegate { RunCommand(id); };
-            return item;
-        }
-
         void RebuildBars()
         {
             barsDirty = false;
+            Action<int, int> run = (id, sub) => RunCommand(id);
             toolStrip.Items.Clear();
-            foreach (int id in toolBarObj.Items) toolStrip.Items.Add(MakeItem(id, false));
+            foreach (int id in toolBarObj.Items) toolStrip.Items.Add(CommandItems.Make(commands, id, false, run));
             toolStrip.Visible = toolBarObj.Visible;
             menuStrip.Items.Clear();
-            foreach (int id in menuBarObj.Items) menuStrip.Items.Add(MakeItem(id, true));
+            foreach (int id in menuBarObj.Items) menuStrip.Items.Add(CommandItems.Make(commands, id, true, run));
             menuStrip.Visible = menuBarObj.Visible;
-        }
-
-        internal Rectangle PlotBounds
-        {
-            get
-            {
-                var r = ClientRectangle;
-                int top = (toolStrip.Visible ? toolStrip.Height : 0) + (menuStrip.Visible ? menuStrip.Height : 0);
-                return Rectangle.FromLTRB(r.Left, r.Top + top, r.Right, r.Bottom);
-            }
+            RebuildExtensionBars();
         }
 
         protected override void OnPaint(PaintEventArgs e)
@@ -578,18 +552,19 @@ namespace SysaVo.ChartFX
             var wh = new WHEventArgs(e.Graphics);
             OnPrePaint(wh);
             if (wh.Handled) return;
-            Sync();
-            Engine.Draw(e.Graphics, PlotBounds);
+            DrawChart(e.Graphics, PlotBounds);
             base.OnPaint(e);
         }
 
+        /// <summary>A right click (not taken by an extension) opens the system menu as the context menu.</summary>
         protected override void OnMouseUp(MouseEventArgs e)
         {
+            if (MouseToExtensions(e, 1)) return;
             base.OnMouseUp(e);
             if (e.Button != MouseButtons.Right || !ContextMenus) return;
             var menu = new ContextMenuStrip();
-            foreach (int id in new[] { (int)CommandID.Gallery, (int)CommandID.Options, (int)CommandID.Edit, 0, (int)CommandID.ToolBar, (int)CommandID.SerLegBox })
-                menu.Items.Add(MakeItem(id, true));
+            foreach (int id in commands[SystemMenuCommand].SubCommandID.Items)
+                menu.Items.Add(CommandItems.Make(commands, id, true, (i, sub) => RunCommand(i)));
             menu.Show(this, e.Location);
         }
 

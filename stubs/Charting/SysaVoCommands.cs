@@ -14,6 +14,7 @@ namespace SysaVo.ChartFX
         None = 0,
         ToggleButton = 1,
         RadioButton = 2,
+        Checked = 4,
         ShowText = 8,
         ShowImage = 64,
         DropDown = 256,
@@ -62,7 +63,7 @@ namespace SysaVo.ChartFX
         void OnChanged() { if (Changed != null) Changed(this, EventArgs.Empty); }
     }
 
-    public class Command
+    public partial class Command
     {
         string text = "";
         bool enabled = true, isChecked;
@@ -113,7 +114,7 @@ namespace SysaVo.ChartFX
 namespace SysaVo.ChartFX.Base
 {
     /// <summary>The commands of a chart (or an extension), by ID, with their pictures.</summary>
-    public class CommandBar : IDisposable, IEnumerable
+    public partial class CommandBar : IDisposable, IEnumerable
     {
         internal readonly List<Command> Items = new List<Command>();
         internal readonly List<Image> Pictures = new List<Image>();
@@ -170,8 +171,8 @@ namespace SysaVo.ChartFX.Base
         internal void OnChanged() { if (Changed != null) Changed(this, EventArgs.Empty); }
     }
 
-    /// <summary>A bar (tool bar or menu bar): the ordered command IDs it shows, 0 for a separator.</summary>
-    public class ToolBar
+    /// <summary>A bar (tool bar or menu bar): the ordered command IDs it shows, 0 or -1 for a separator.</summary>
+    public partial class ToolBar
     {
         internal readonly List<int> Items = new List<int>();
         bool visible = true;
