@@ -7,46 +7,7 @@ Imports System.Threading
 Partial Public Class APGanttMain
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents mnuWindow As System.Windows.Forms.MenuItem
-    Friend WithEvents cboRuns As System.Windows.Forms.ComboBox
-    Friend WithEvents tabGanttMain As System.Windows.Forms.TabControl
-    Friend WithEvents dtpGanttEnd As System.Windows.Forms.DateTimePicker
-    Friend WithEvents dtpGanttStart As System.Windows.Forms.DateTimePicker
-    Friend WithEvents cmdAdd As System.Windows.Forms.Button
-    Friend WithEvents cmdRemove As System.Windows.Forms.Button
-    Friend WithEvents cmdRemoveAll As System.Windows.Forms.Button
-    Friend WithEvents cmdAddAll As System.Windows.Forms.Button
-    Friend WithEvents chkQuickSelect As System.Windows.Forms.CheckBox
-    Friend WithEvents cboColorScheme As System.Windows.Forms.ComboBox
-    Friend WithEvents cboMode As System.Windows.Forms.ComboBox
-    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
-    Friend WithEvents mnuEditHiLo As System.Windows.Forms.MenuItem
-    Friend WithEvents txtFileName As System.Windows.Forms.TextBox
-    Friend WithEvents mnuSchedMgr As System.Windows.Forms.MenuItem
-    Friend WithEvents mnuWindows As System.Windows.Forms.MenuItem
-    Friend WithEvents mnuTrimCS As System.Windows.Forms.MenuItem
-    Friend WithEvents mnuTrimAllCS As System.Windows.Forms.MenuItem
-    Friend WithEvents lstSelected As System.Windows.Forms.ListView
-    Friend WithEvents lblInvalidDates As System.Windows.Forms.Label
-    Friend WithEvents btnPrev As System.Windows.Forms.Button
-
-    Private myColorSchemesInProgress As Integer
-    Private myRunList As Hashtable
-    Private runIndex As Integer
-    Private m_AllColorSchemes As Hashtable 'of APColorScheme Keyed by ID
-    Private myOpenGanttViews As ArrayList
-    Private myColorSchemeEditor As APColorSchemeEditor
-    Private myGanttViewID As Integer
-
-    Private InitializingDateTimePickers As Boolean
-
-    'performance improvements
-    Private MySimStart As Date
-    Private MySimEnd As Date
-
 #Region " Events "
-    Public Event ColorSchemeClosed As ColorSchemeDelegate
-    Public Event ModeHiLoChanged As ModeHiLoChangedDelegate
 #End Region
 
 #Region " Methods "
@@ -67,6 +28,14 @@ Partial Public Class APGanttMain
         ' The thread pool gets new APColorScheme objects built from each scheme, not the live
         ' ones. DynamicChangeOccurred is cleared when the write is queued, not when it finishes.
         Threading.ThreadPool.QueueUserWorkItem(AddressOf APColorScheme.WriteColorSchemes, l_tempColorSchemeList)
+    End Sub
+
+    ''' <summary>
+    ''' Writes one scheme on a pool thread from a copy, so later edits do not change what is written.
+    ''' </summary>
+    Public Sub StartThread_SaveColorScheme(ByVal theColorScheme As APColorScheme)
+        theColorScheme.DynamicChangeOccurred = False
+        Threading.ThreadPool.QueueUserWorkItem(AddressOf APColorScheme.WriteColorSchemes, New ArrayList(New Object() {New APColorScheme(theColorScheme)}))
     End Sub
 
     ''' <summary>
