@@ -63,7 +63,7 @@ Public Class AMFactorImplementor
     ' The RNSet line is written only for the CMRG_GEN generator, so other generators get no seed
     ' line at all.
     If seeds IsNot Nothing AndAlso (ASModel.AutoModModel.RandomGeneratorType = RandNumGenType.CMRG_GEN) Then
-      outFile.WriteLine("RNSet " & seeds.Seed.ToString)
+      outFile.WriteLine("RNSet " & DirectCast(seeds, RandomSeed).Seed.ToString)
     End If
     Return True
   End Function

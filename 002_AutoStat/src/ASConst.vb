@@ -226,8 +226,8 @@ Public Module ASConst
     Public Shared Function NAME_EXISTS(ByVal theName As Object) As String
       Return String.Format("The name {0} already exists.", theName)
     End Function
-    Public Shared Function NoDataFile(ByVal theName As Object) As String
-      Return String.Format("{0}: no data file is defined.", theName)
+    Public Shared Function NoDataFile(ByVal theKind As Object, ByVal theName As Object, ByVal theFile As Object) As String
+      Return String.Format("{0} {1}: the data file {2} does not exist.", theKind, theName, theFile)
     End Function
     Public Shared Function NoModelExe(ByVal theModel As Object, ByVal theExe As Object) As String
       Return String.Format("Model {0} has no executable ({1}). Build the model first.", theModel, theExe)

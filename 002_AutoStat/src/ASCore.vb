@@ -251,6 +251,31 @@ Public Class FactorValuePairList
     m_List.Clear()
   End Sub
 
+  ''' <summary>The pair of a factor, or Nothing.</summary>
+  Public Function GetValue(ByVal theFactor As Factor) As FactorValuePair
+    For Each fvp As FactorValuePair In m_List
+      If fvp.Factor Is theFactor Then Return fvp
+    Next
+    Return Nothing
+  End Function
+
+  ''' <summary>Equal once the pairs holding a factor's default value are left out of both.</summary>
+  Public Function EqualsIgnoreDefault(ByVal theOther As FactorValuePairList) As Boolean
+    Dim a As FactorValuePairList = Clone(), b As FactorValuePairList = theOther.Clone()
+    a.RemoveDefaultValues()
+    b.RemoveDefaultValues()
+    Return a.Equals(b)
+  End Function
+
+  ''' <summary>The values, tab separated, in the list's order.</summary>
+  Public Function TabDelimitedValues() As String
+    Dim parts As New List(Of String)
+    For Each fvp As FactorValuePair In m_List
+      parts.Add(fvp.Value.ToString)
+    Next
+    Return String.Join(vbTab, parts.ToArray)
+  End Function
+
   Public Overrides Function Equals(ByVal obj As Object) As Boolean
     Dim o As FactorValuePairList = TryCast(obj, FactorValuePairList)
     If IsNothing(o) OrElse o.Count <> Count Then Return False

@@ -34,12 +34,8 @@ Public NotInheritable Class ASEnvironment
     End Get
   End Property
 
-  ''' <summary>A student installation has a student authorization file in the lib folder.</summary>
-  Public Shared ReadOnly Property IsStudent As Boolean
-    Get
-      Return SimApp.AutoModOK AndAlso SimApp.AutoMod.IsStudentAuthorizationDefined
-    End Get
-  End Property
+  ''' <summary>Set when the licence granted is a student licence; limits entities and runs.</summary>
+  Public Shared IsStudent As Boolean = False
 
   Public Shared ReadOnly Property Version As Version
     Get
@@ -100,13 +96,13 @@ Public NotInheritable Class ASEnvironment
   End Sub
 
   ''' <summary>Shows a message box, or logs the message when a script runs.</summary>
-  Public Shared Function Msg(ByVal theMessage As String, Optional ByVal theStyle As MsgBoxStyle = MsgBoxStyle.OkOnly, _
+  Public Shared Function Msg(ByVal theMessage As String, Optional ByVal theStyle As Integer = MsgBoxStyle.OkOnly, _
                       Optional ByVal theTitle As String = "AutoStat") As MsgBoxResult
     If ScriptManager.ScriptingActive Then
       ScriptManager.Instance.LogIt(theTitle & ": " & theMessage)
       Return MsgBoxResult.Ok
     End If
-    Return MsgBox(theMessage, theStyle, theTitle)
+    Return MsgBox(theMessage, CType(theStyle, MsgBoxStyle), theTitle)
   End Function
 
   Public Shared Function GetClassName(ByVal theObject As Object, Optional ByVal FullName As Boolean = True) As String

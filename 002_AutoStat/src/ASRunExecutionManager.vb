@@ -9,6 +9,8 @@ Public NotInheritable Class ASRunExecutionManager
   Private Shared m_Running As Boolean = False
   Private Shared m_WaitingForAuthorization As Boolean = False
   Private Shared m_Threads As New List(Of ASThreadedRunProcess)
+  Private Shared m_Executor As RunListExecutor = Nothing
+  Private Shared m_Form As RunExecutionFrm = Nothing
 
   Private Sub New()
   End Sub
@@ -67,18 +69,55 @@ Public NotInheritable Class ASRunExecutionManager
     StartExecution(True)
   End Sub
 
+  ''' <summary>
+  ''' Runs the model's setup runs with the executors the model type uses, on a worker thread,
+  ''' while the run execution window shows the progress. Starts behind the licence check.
+  ''' </summary>
   Private Shared Function StartExecution(ByVal WithAnimation As Boolean) As Boolean
     If Not SimApp.SimulationApplication.AuthorizeAutoStat(ASModel.Model.PathInfo) Then Return False
     RunCounter.Reset()
+    If ASModel.Type = ASModel.ModelType.AutoMod Then
+      m_Executor = New AMRunExecutor
+    Else
+      m_Executor = New APRunExecutor
+    End If
+    m_Executor.InitExecutorsBeforeRunning()
+    m_Form = New RunExecutionFrm(Date.MaxValue, WithAnimation)
+    AddHandler RunContainer.OnRunCompleted, AddressOf RunDone_Handler
+    AddHandler RunContainer.OnErrorRunAdded, AddressOf RunDone_Handler
     m_Running = True
+    Dim t As New Threading.Thread(AddressOf ExecuteSetupRuns)
+    t.IsBackground = True
+    t.Start()
     Try
-      Dim frm As New RunExecutionFrm(Date.MaxValue, WithAnimation)
-      frm.ShowDialog()
+      m_Form.ShowDialog()
     Finally
-      m_Running = False
+      StopExecution(False)
+      RemoveHandler RunContainer.OnRunCompleted, AddressOf RunDone_Handler
+      RemoveHandler RunContainer.OnErrorRunAdded, AddressOf RunDone_Handler
+      m_Form = Nothing
     End Try
     Return True
   End Function
+
+  Private Shared Sub ExecuteSetupRuns()
+    Try
+      m_Executor.ExecuteRuns(ASModel.Model.SetupRuns)
+      Do While m_Running AndAlso m_Executor.CheckRuns()
+        Threading.Thread.Sleep(250)
+      Loop
+    Catch ex As Exception
+      ASConst.Messages.RaiseOnError_Exception(ex, False, ASConst.MsgType.eERROR)
+    End Try
+    m_Running = False
+    Dim frm As RunExecutionFrm = m_Form
+    If Not IsNothing(frm) Then frm.NoMoreRuns()
+  End Sub
+
+  Private Shared Sub RunDone_Handler(ByVal theRun As Run)
+    Dim frm As RunExecutionFrm = m_Form
+    If Not IsNothing(frm) Then frm.IncrementCompletedRuns()
+  End Sub
 
   Public Shared Sub StartRunProcessThread(ByVal theExecutor As RunExecutor, ByVal theRun As Run, ByVal theTimeLimit As Double)
     Dim trp As New ASThreadedRunProcess(theExecutor, theRun, theTimeLimit)
@@ -101,6 +140,7 @@ Public NotInheritable Class ASRunExecutionManager
       Next
       m_Threads.Clear()
     End SyncLock
+    If m_Running AndAlso Not IsNothing(m_Executor) Then m_Executor.StopExecution()
     m_Running = False
   End Sub
 

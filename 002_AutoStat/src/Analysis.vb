@@ -364,7 +364,7 @@ Public MustInherit Class Analysis
     '<param name="theRun">the run to examine</param>
     '<returns><c>True</c> if the <see cref="Run">run</see> is used,
     '<c>False</c> otherwise</returns>
-    Public ReadOnly Property IsUsedRun(ByVal theRun As Run) As Boolean
+    Default Public ReadOnly Property IsUsedRun(ByVal theRun As Run) As Boolean
         Get
             SyncLock m_UsedRuns
                 Return m_UsedRuns.Contains(theRun)

@@ -28,7 +28,7 @@ Public Class AuthorizationFrm
 
         If theType = ASModel.ModelType.ZalvaNexAP Then
             Me.Text = AUTH_AP
-            Me.lblVersion.Text = ZalvaNex.VersionForAuthForm
+            Me.lblVersion.Text = SimApp.ZalvaNex.VersionForAuthForm
             Me.EmailSupport.Text = "ZalvaNexap_Support@vendor.example"
         Else
             Me.Text = AUTH_AS

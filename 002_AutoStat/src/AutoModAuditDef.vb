@@ -17,7 +17,7 @@ Public Class AutoModAuditDef
     Protected m_ValueType As String = String.Empty
     Protected m_Type As String = String.Empty
     Protected m_Entities As String = String.Empty
-    Private m_StatResp As Response = Nothing
+    Private m_StatResp As AutoModSchema.Response = Nothing
     Private m_EntList As New List(Of ASEntity)
     Private m_ReportFileName As String = String.Empty
     Private m_Initialized As Boolean = False
@@ -100,7 +100,7 @@ Public Class AutoModAuditDef
                 End If
             Next
 
-            Dim theResp As Response = Nothing
+            Dim theResp As AutoModSchema.Response = Nothing
             If Statistic <> String.Empty Then
                 theResp = ASModel.AutoModModel.Definition.Statistic(theEnt, New AMString(EntityType), New AMString(Statistic), Nothing)
                 If IsNothing(theResp) Then
@@ -199,7 +199,7 @@ Public Class AutoModAuditDef
     ''' state. Changing System, EntityType, Statistic, Type or Entities afterwards does not
     ''' affect them.
     ''' </summary>
-    Public Function StatResp() As Response
+    Public Function StatResp() As AutoModSchema.Response
         If Not m_Initialized Then
             Initialize()
         End If
@@ -280,8 +280,8 @@ Public Class AutoModAuditDef
         For Each entType As AMString In entTypes
             If entType.ToString = m_EntityType Then
                 Dim allEntities As List(Of ASEntity)
-                Dim stats As List(Of Response) = ASModel.AutoModModel.Definition.StatisticsForType(theSysEnt, entType, Nothing)
-                For Each resp As Response In stats
+                Dim stats As List(Of AutoModSchema.Response) = ASModel.AutoModModel.Definition.StatisticsForType(theSysEnt, entType, Nothing)
+                For Each resp As AutoModSchema.Response In stats
                     If CType(resp, ASEntity).ToString = m_Statistic Then
                         m_StatResp = resp
                         ' Example: system "S" with table "T" gives "S.T.rep".

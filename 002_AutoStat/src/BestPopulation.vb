@@ -262,7 +262,7 @@ Public Class BestPopulation
         End If
         If IsNothing(_Stats) Then
             _Stats = New SummaryStatistics()
-            _Stats.Samples = m_Samples(i).GetSamples(resp)
+            _Stats.Samples = m_Samples(i).Values(resp)
             NextPtsStats.Add(resp, _Stats)
         End If
         Return _Stats

@@ -223,7 +223,7 @@ Public Class DataFileType
             ' it, and a missing factor or a missing entry gives Nothing.
             Dim DFFact As DataFileFactor = TryCast(theFactor, DataFileFactor)
             If IsNothing(DFFact) = False Then
-                Dim DSFile As DataFile = DFFact.Item(theED.Value3)
+                Dim DSFile As DataFile = DFFact(theED.Value3)
                 If Not IsNothing(DSFile) Then
                     ' Unlike StringToValue, the new value shares this type instance.
                     Return (New DataFileValue(Me, DSFile))

@@ -316,7 +316,7 @@ Public Class ProgressGraphFrm
         Me.Text = String.Format("Optimization Progress for {0}", m_Analysis.Name)
         Call InitializeMenuItemText()
 
-        DisableChartCommands(Chart1)
+        ASEnvironment.DisableChartCommands(Chart1)
         Chart1.Titles(0).Text = String.Format("Optimization Progress for {0}", m_Analysis.Name)
 
     End Sub

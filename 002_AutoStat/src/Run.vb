@@ -34,10 +34,14 @@ Public Class Run
   End Sub
 
 #Region "Properties"
-  Public ReadOnly Property Id As Integer
+  ''' <summary>Set only when a run list renumbers its runs.</summary>
+  Public Property Id As Integer
     Get
       Return m_Id
     End Get
+    Set(ByVal value As Integer)
+      m_Id = value
+    End Set
   End Property
   Public ReadOnly Property RngId As Integer
     Get

@@ -586,7 +586,7 @@ Public Class SingleFactorAnalysis
       Next
 
       ' CRN adjustment runs once on the combined list after every cell has added its runs.
-      If (CRN = CRNType.Synchronized) Then
+      If (CRN = CrnType.USE_CRN) Then
         needed_runs.AdjustCRN()
       End If
 
@@ -635,7 +635,7 @@ Public Class SingleFactorAnalysis
       num_runs_needed += AGetNeededRuns(1, cur_fvp, ii, thisSampleMethod, needed_runs)
     Next ii
 
-    If (CRN = CRNType.Synchronized) Then
+    If (CRN = CrnType.USE_CRN) Then
       needed_runs.AdjustCRN()
     End If
 
@@ -920,7 +920,7 @@ Public Class SingleFactorAnalysis
           Dim CRNRunIDs As New List(Of Integer)
           Dim theseresults As New List(Of Double)
 
-          If (_Analysis.CRN = CRNType.Synchronized) Then
+          If (_Analysis.CRN = CrnType.USE_CRN) Then
             ' If we are using CRNs, then we need to only use the results that are
             ' in the runlist order list.
             For jj As Integer = 0 To _Analysis.RunListOrder.Count - 1
@@ -957,7 +957,7 @@ Public Class SingleFactorAnalysis
           End If
 
           ' Only save the Run IDs if we are using CRNs
-          If (_Analysis.CRN = CRNType.Synchronized) Then
+          If (_Analysis.CRN = CrnType.USE_CRN) Then
             Dim crnrng As New List(Of Integer)
             ' CRNRunIDs and theseresults are filled in pairs, so the two lists always have the
             ' same length here.

@@ -187,7 +187,7 @@ Public Class SingleScenarioAnalysis
 
             aList.Clear()
             For Each aRun As Run In m_Sample.FitRuns
-                If Not Me.Item(aRun) Then
+                If Not Me(aRun) Then
                     aList.Add(aRun)
                 End If
             Next
@@ -589,7 +589,7 @@ Public Class SingleScenarioAnalysis
 
             ' Precondition: m_Sample is not Nothing, since its Item is read directly.
             SyncLock _Analysis.SamplesMutex
-                aStat.Samples = _Analysis.m_Sample.Item(resp)
+                aStat.Samples = _Analysis.m_Sample.Values(resp)
                 _Stats.Add(resp, aStat)
             End SyncLock
             Return aStat

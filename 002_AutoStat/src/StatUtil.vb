@@ -65,6 +65,16 @@ Public NotInheritable Class StatUtil
     Return Math.Round(theValue * scale) / scale
   End Function
 
+  ''' <summary>Significant figures of a value as written with up to 15 digits: 12.50 has 3.</summary>
+  Public Shared Function GetNumSigFigs(ByVal theValue As Double) As Integer
+    If theValue = 0 OrElse Double.IsNaN(theValue) OrElse Double.IsInfinity(theValue) Then Return 1
+    Dim digits As String = Math.Abs(theValue).ToString("R", Globalization.CultureInfo.InvariantCulture)
+    Dim e As Integer = digits.IndexOfAny(New Char() {"E"c, "e"c})
+    If e >= 0 Then digits = digits.Substring(0, e)
+    digits = digits.Replace(".", "").TrimStart("0"c).TrimEnd("0"c)
+    Return Math.Max(1, digits.Length)
+  End Function
+
   ''' <summary>The p quantile of Student's t with df degrees of freedom (bisection on the CDF).</summary>
   Public Shared Function TQuantile(ByVal p As Double, ByVal df As Double) As Double
     Dim lo As Double = -1000, hi As Double = 1000
