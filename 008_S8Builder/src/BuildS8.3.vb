@@ -1,6 +1,6 @@
 Imports System.Xml
 Imports System.IO.StringWriter
-Imports AMOD = AMODSYSProcess.AMODSYSProcess
+Imports AMOD = S8Builder.AMODSYSProcess
 Partial Public Class BuildS8
 
     Public Sub CreateFromToArray()

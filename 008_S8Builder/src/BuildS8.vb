@@ -1,5 +1,4 @@
 Imports System.Xml
-Imports AMODCommonDotNet
 
 
 Partial Public Class BuildS8
