@@ -1,7 +1,14 @@
 Option Strict Off
 
+Imports System.IO
+Imports System.Globalization
+
 ''' <summary>
-''' Hands finished runs and new responses to their containers once the run's reports are read.
+''' Reads response values from a run's reports (one value per snap), keeps them in the run, and
+''' hands finished runs and new responses to their containers.
+''' A user response reads the cell at its column, its row offset below each snap separator line
+''' of its report. An AutoMod response reads, in its system's table report, the column named by
+''' its statistic on each row of its entity, one row per snap.
 ''' </summary>
 Public Class ASReportParser
   Private m_Run As Run
@@ -22,24 +29,133 @@ Public Class ASReportParser
     End Get
   End Property
 
+  ''' <summary>A finished run: its responses are read and its message file audited, then it is added.</summary>
   Public Shared Sub AddParsingRequest(ByVal theRun As Run)
+    If Not theRun.IsErrorRun Then
+      For Each r As Response In ResponseContainer.AllResponses
+        ParseResponse(theRun, r)
+      Next
+      AuditRun(theRun)
+    End If
     RunContainer.AddRun(New ASReportParser(theRun, Nothing))
   End Sub
+
+  ''' <summary>A new response: its values are read from every done run, then it is added.</summary>
   Public Shared Sub AddParsingRequest(ByVal theResponse As Response)
+    For Each r As Run In RunContainer.DoneRuns
+      ParseResponse(r, theResponse)
+    Next
     ResponseContainer.AddResponse(New ASReportParser(Nothing, theResponse))
   End Sub
-  ''' <summary>Audits changed: the done runs are checked again.</summary>
+
+  ''' <summary>The audits changed: the done runs are audited again.</summary>
   Public Shared Sub AddParsingRequest(ByVal IsResponseAudit As Boolean)
+    For Each r As Run In RunContainer.DoneRuns
+      AuditRun(r)
+    Next
+    AuditContainer.RaiseOnAuditResultsChangedEvent()
   End Sub
+
+  Private Shared Sub AuditRun(ByVal theRun As Run)
+    AuditContainer.Auditor.ExecuteMsgFileAudit(theRun)
+    theRun.AuditResults.UpdateResults(AuditResult.AuditType.Message, New List(Of String)(AuditContainer.Auditor.Results))
+  End Sub
+
+  Private Shared Sub ParseResponse(ByVal theRun As Run, ByVal theResponse As Response)
+    Try
+      Dim vals As List(Of Double) = ReadValues(theRun, theResponse)
+      If Not IsNothing(vals) Then theRun.SetResponseData(theResponse, vals)
+    Catch ex As Exception
+      ASConst.Messages.RaiseOnError(String.Format("{0}, response {1}: {2}", theRun, theResponse.Name, ex.Message), ASConst.MsgType.eWARNING)
+    End Try
+  End Sub
+
+  ''' <summary>The response's values in the run, one per snap, or Nothing when its report is missing.</summary>
+  Public Shared Function ReadValues(ByVal theRun As Run, ByVal theResponse As Response) As List(Of Double)
+    If TypeOf theResponse Is UserResponse Then
+      Dim ur As UserResponse = CType(theResponse, UserResponse)
+      Dim rows As List(Of String()) = ReadTable(Path.Combine(theRun.ReportPath, Path.GetFileName(ur.ReportFileName)))
+      If IsNothing(rows) Then Return Nothing
+      Dim separator As String = If(IsNothing(ur.DataFile), String.Empty, ur.DataFile.SnapSeparator)
+      Return UserValues(rows, separator, ur.Row, ur.Col)
+    ElseIf TypeOf theResponse Is AMResponse Then
+      Dim am As AMResponse = CType(theResponse, AMResponse)
+      If IsNothing(am.Entity) OrElse IsNothing(am.Statistic) Then Return Nothing
+      Dim rows As List(Of String()) = ReadTable(Path.Combine(theRun.ReportPath, am.ReportFileName))
+      If IsNothing(rows) Then Return Nothing
+      Return TableValues(rows, am.Entity.Name, am.Statistic.ColumnName)
+    End If
+    Return Nothing
+  End Function
+
+  Private Shared Function ReadTable(ByVal theFile As String) As List(Of String())
+    If Not File.Exists(theFile) Then Return Nothing
+    Dim rows As New List(Of String())
+    For Each line As String In File.ReadAllLines(theFile)
+      rows.Add(line.Split(ControlChars.Tab))
+    Next
+    Return rows
+  End Function
+
+  Private Shared Function ToValue(ByVal theCell As String) As Double
+    Dim d As Double
+    If Double.TryParse(theCell.Trim, NumberStyles.Float, CultureInfo.InvariantCulture, d) Then Return d
+    Return Response.VAL_UNDEFINED
+  End Function
+
+  ''' <summary>The cell theCol of the row theRow lines below each separator line (from the top when there is none).</summary>
+  Public Shared Function UserValues(ByVal theRows As List(Of String()), ByVal theSeparator As String, ByVal theRow As Integer, ByVal theCol As Integer) As List(Of Double)
+    Dim starts As New List(Of Integer)
+    If theSeparator <> String.Empty Then
+      For i As Integer = 0 To theRows.Count - 1
+        For Each c As String In theRows(i)
+          If c.ToLower.StartsWith(theSeparator.ToLower) Then
+            starts.Add(i)
+            Exit For
+          End If
+        Next
+      Next
+    End If
+    If starts.Count = 0 Then starts.Add(-1)
+    Dim vals As New List(Of Double)
+    For Each s As Integer In starts
+      Dim r As Integer = s + theRow
+      If r >= 0 AndAlso r < theRows.Count AndAlso theCol < theRows(r).Length Then vals.Add(ToValue(theRows(r)(theCol)))
+    Next
+    Return vals
+  End Function
+
+  ''' <summary>For each row whose first cell is the entity, the cell under the last header naming the column.</summary>
+  Public Shared Function TableValues(ByVal theRows As List(Of String()), ByVal theEntity As String, ByVal theColumn As String) As List(Of Double)
+    Dim vals As New List(Of Double)
+    Dim col As Integer = -1
+    For Each row As String() In theRows
+      Dim h As Integer = Array.FindIndex(row, Function(c As String) String.Compare(c.Trim, theColumn, True) = 0)
+      If h > 0 Then
+        col = h
+      ElseIf col > 0 AndAlso row.Length > col AndAlso (row(0).Trim = theEntity OrElse row(0).Trim = New AMString(theEntity).ToString) Then
+        vals.Add(ToValue(row(col)))
+      End If
+    Next
+    Return vals
+  End Function
 End Class
 
-''' <summary>Saves a run's reports into the run's own folder.</summary>
+''' <summary>Moves a run's reports from the model's folder into the run's own folder.</summary>
 Public Class AMRunReportResultSaver
   Inherits RunResultSaver
   Public Overrides Function SaveResults(ByVal thisRun As Run, ByVal theExec As RunExecutor) As Boolean
     Try
       m_DestPath = thisRun.ReportPath
-      IO.Directory.CreateDirectory(m_DestPath)
+      m_ReportSrcPath = ASModel.Model.PathInfo.BasePath
+      m_FactorSrcPath = ASModel.Model.PathInfo.BasePath
+      Directory.CreateDirectory(m_DestPath)
+      For Each f As String In ASModel.Model(thisRun)
+        If File.Exists(Path.Combine(m_ReportSrcPath, f)) Then CopyFile(f, False, True)
+      Next
+      For Each f As String In ASModel.Model.StdOutputFiles
+        If File.Exists(Path.Combine(m_ReportSrcPath, Path.GetFileName(f))) Then CopyFile(Path.GetFileName(f), True, True)
+      Next
     Catch ex As Exception
       m_ErrorMessage = ex.Message
       Return False
