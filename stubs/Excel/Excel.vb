@@ -209,6 +209,12 @@ Public Class Workbooks
         itsApplication.Refresh()
     End Sub
 
+    ''' <summary>Makes the book the active one, as if opened last.</summary>
+    Friend Sub Activate(ByVal book As Workbook)
+        itsBooks.Remove(book)
+        Add(book)
+    End Sub
+
     Friend Sub CloseAll()
         itsBooks.Clear()
     End Sub
@@ -307,6 +313,10 @@ Public Class Workbook
     ''' <summary>Records the workbook's auto macro as a run of "Name!Auto_Open" and the like.</summary>
     Public Sub RunAutoMacros(ByVal Which As XlRunAutoMacro)
         itsApplication.Run(Name & "!" & Which.ToString().Replace("xlAuto", "Auto_"))
+    End Sub
+
+    Public Sub Activate()
+        itsApplication.Workbooks.Activate(Me)
     End Sub
 
     Public Sub Close(Optional ByVal SaveChanges As Object = Nothing, Optional ByVal Filename As Object = Nothing, Optional ByVal RouteWorkbook As Object = Nothing)
