@@ -127,6 +127,9 @@ Public Class frm_main
         ComboBox2.SelectedIndex = If(casted.m_template.arcfine, 1, 0)
         SaveToolStripMenuItem.Enabled = casted.m_template.changed
         Me.Text = appname + " - '" + TabControl1.SelectedTab.Text.TrimEnd("*"c) + "'"
+        ' A tab shown again is fitted and drawn anew.
+        bFitnew = True
+        casted.Refresh()
     End Sub
 
     Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
@@ -250,6 +253,8 @@ Public Class frm_main
     Private Sub frm_main_KeyDown_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown, Me.KeyUp
         bKeyshift = e.Shift
         bKeycontrol = e.Control
+        ' While Shift is held, a left drag in the view pans it.
+        casted.Cursor = If(e.Shift, Cursors.SizeAll, Cursors.Default)
     End Sub
 #End Region
 

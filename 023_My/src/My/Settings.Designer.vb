@@ -40,6 +40,17 @@ Namespace My
             End Get
         End Property
 
+        ''' <summary>
+        ''' Mono's settings provider writes a setting that was read but never set as an empty value;
+        ''' setting each one to what it holds before the save keeps the defaults for the next start.
+        ''' </summary>
+        Public Overrides Sub Save()
+            For Each v As Global.System.Configuration.SettingsPropertyValue In Me.PropertyValues
+                Me(v.Name) = v.PropertyValue
+            Next
+            MyBase.Save()
+        End Sub
+
         <Global.System.Configuration.UserScopedSettingAttribute(), _
          Global.System.Configuration.DefaultSettingValueAttribute("")> _
         Public Property dtrSaveDirectory() As String
