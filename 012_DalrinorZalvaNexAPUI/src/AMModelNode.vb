@@ -363,7 +363,7 @@ Public Class AMModelNode
         Model.SetPreferredResultsNodeName() 'in case user changed options related to TimeStamp
         Dim theAction As AMEnvironment.AMAction = AMEnvironment.AMAction.Run
         ' A model that cannot run without a build is launched with ModifyAndRun instead.
-        If Not Model.CanRunWithoutBuild Then theAction = AMEnvironment.AMAction.ModifyAndRun
+        If Not Model.CanRunWithoutBuild Then theAction = AMEnvironment.AMAction.BuildAndRun
 
         If AMEnvironment.LaunchAutoMod(Model, theAction) Then
             If Model.RunWindowless OrElse Model.RunWithoutInteraction Then
@@ -472,9 +472,9 @@ Public Class AMModelNode
             CreateInProgress = True
         End SyncLock
         ZalvaNexAP.mainForm.EnableEditAndImport(Me)
-        If AMEnvironment.LaunchAutoMod(Model, AMEnvironment.AMAction.Create) Then
+        If AMEnvironment.LaunchAutoMod(Model, AMEnvironment.AMAction.NewModel) Then
 
-            Call ThreadPool.QueueUserWorkItem(AddressOf StartAutoModCreateThread, AMPath.GetCMDFileName(Model, AMEnvironment.AMAction.Create))
+            Call ThreadPool.QueueUserWorkItem(AddressOf StartAutoModCreateThread, AMPath.GetCMDFileName(Model, AMEnvironment.AMAction.NewModel))
         End If
     End Sub
 

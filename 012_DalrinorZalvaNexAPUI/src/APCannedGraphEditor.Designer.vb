@@ -31,11 +31,11 @@ Partial Public Class APCannedGraphEditor
         Me.itsGraphEditor.DateFormat = "G"
         Me.itsGraphEditor.DetailsViewHeight = 176
         Me.itsGraphEditor.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.itsGraphEditor.EntityStatisticNameType = Dalrinor.ZalvaNexAP.Common.NameType.NTName
+        Me.itsGraphEditor.EntityStatisticNameType = Dalrinor.ZalvaNexAP.Common.NameType.LongName
         Me.itsGraphEditor.Location = New System.Drawing.Point(0, 0)
         Me.itsGraphEditor.Model = Nothing
         Me.itsGraphEditor.Name = "itsGraphEditor"
-        Me.itsGraphEditor.NotificationNameType = Dalrinor.ZalvaNexAP.Common.NameType.NTName
+        Me.itsGraphEditor.NotificationNameType = Dalrinor.ZalvaNexAP.Common.NameType.LongName
         Me.itsGraphEditor.PromptOnNonGenericGlobalGraph = True
         Me.itsGraphEditor.ReadOnlyViewHeight = 240
         Me.itsGraphEditor.Size = New System.Drawing.Size(592, 453)

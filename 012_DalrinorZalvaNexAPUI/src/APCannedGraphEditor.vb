@@ -14,7 +14,7 @@ Public Class APCannedGraphEditor
         InitializeComponent()
 
         'Add any initialization after the InitializeComponent() call
-        Export(itsGraphEditor, True)
+        ZalvaNexAP.GraphEditorViewOptions.Export(itsGraphEditor, True)
         Me.WindowState = MDIChildWindowstate
     End Sub
 
@@ -28,7 +28,7 @@ Public Class APCannedGraphEditor
         ' state is never stored, so the next window never opens minimized.
         If Not IsNothing(Me.ParentForm) AndAlso Me.ParentForm Is mainForm AndAlso Me.ParentForm.ActiveMdiChild Is Me Then
             If Me.WindowState <> FormWindowState.Minimized Then MDIChildWindowstate = Me.WindowState
-            Import(itsGraphEditor, Me.WindowState = FormWindowState.Normal)
+            ZalvaNexAP.GraphEditorViewOptions.Import(itsGraphEditor, Me.WindowState = FormWindowState.Normal)
         End If
     End Sub
 

@@ -173,8 +173,8 @@ Partial Public Class APMainForm
         Me.mainProgressBar = New System.Windows.Forms.ProgressBar
         Me.StatusBarPanel1 = New System.Windows.Forms.StatusBarPanel
         Me.mainStatusBar = New System.Windows.Forms.StatusBar
-        Me.mnuImageProvider = New Dalrinor.UI.MenuImageProvider(Me.components)
-        Me.MainMenuListProvider = New Dalrinor.UI.MenuListProvider(Me.components)
+        Me.mnuImageProvider = New Dalrinor.ZalvaNexAP.UI.MenuImageProvider(Me.components)
+        Me.MainMenuListProvider = New Dalrinor.ZalvaNexAP.UI.MenuListProvider(Me.components)
         CType(Me.StatusBarPanel1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '

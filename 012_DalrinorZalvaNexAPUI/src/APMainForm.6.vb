@@ -99,7 +99,7 @@ Partial Public Class APMainForm
 
             ' The wording depends on where the path came from: an $ASI variable set by the user,
             ' or the default taken from the SimController's own location.
-            If APEnvironment.ASIVarType = APEnvironment.ASIType.Env_Var Then                                  'asiPath Is a bad system Environment variable $ASI
+            If APEnvironment.ASIVarType = APEnvironment.ASIType.ASIVar Then                                  'asiPath Is a bad system Environment variable $ASI
                 MsgBox("The '$ASI' environment variable is not set to a directory that contains a" & vbNewLine & _
                        "complete SimController Installation.  Using your computer's operating system," & vbNewLine & _
                        "set this environment variable to the directory where ZalvaNex AP or AutoMod" & vbNewLine & _
@@ -452,7 +452,7 @@ Partial Public Class APMainForm
             ElseIf TypeOf MainTreeView.SelectedNode Is AMModelNode Then
                 ' AutoMod models are handed to AutoMod's own statistics action. ZalvaNex AP
                 ' models go to AutoStat for ZalvaNex instead.
-                LaunchAutoMod(CType(MainTreeView.SelectedNode, AMModelNode).Model, AMAction.ModelStat, "")
+                LaunchAutoMod(CType(MainTreeView.SelectedNode, AMModelNode).Model, AMAction.AutoStat, "")
             End If
         End If
 
@@ -692,17 +692,17 @@ Partial Public Class APMainForm
 
     '=== mnuTxt2HTML_Click =======================================================
     Private Sub mnuTxt2HTML_Click(sender As System.Object, e As System.EventArgs) Handles mnuTxt2HTML.Click
-        LaunchAutoModUtility(AMUtilities.Txt2HTML)
+        LaunchAutoModUtility(AMUtilities.Text2HTML)
     End Sub
 
     '=== mnuPathEdit_Click =======================================================
     Private Sub mnuPathEdit_Click(sender As System.Object, e As System.EventArgs) Handles mnuPathEdit.Click
-        LaunchAutoModUtility(AMUtilities.PathEdit)
+        LaunchAutoModUtility(AMUtilities.PathEditor)
     End Sub
 
     '=== mnuGraphEdit_Click =======================================================
     Private Sub mnuGraphEdit_Click(sender As System.Object, e As System.EventArgs) Handles mnuGraphEdit.Click
-        LaunchAutoModUtility(AMUtilities.GRedit)
+        LaunchAutoModUtility(AMUtilities.GraphicsEditor)
     End Sub
 
 #End Region

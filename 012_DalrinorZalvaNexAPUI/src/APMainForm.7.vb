@@ -182,10 +182,10 @@ Partial Public Class APMainForm
             APModelNode.openOrCreateModel(True, CType(MainTreeView.SelectedNode, APTreeNode))
         ElseIf e.Button Is cmdEditModel Then
             '~~~ Open Model Editor
-            OpenModelEditor(CType(MainTreeView.SelectedNode, APTreeNode), Dalrinor.ZalvaNexAP.Common.APAddIn.OLEAction.Edit)
+            APExcel.OpenModelEditor(CType(MainTreeView.SelectedNode, APTreeNode), Dalrinor.ZalvaNexAP.Common.APAddIn.OLEAction.Edit)
         ElseIf e.Button Is cmdImportModel Then
             '~~~ Import Data
-            OpenModelEditor(CType(MainTreeView.SelectedNode, APTreeNode), Dalrinor.ZalvaNexAP.Common.APAddIn.OLEAction.Import)
+            APExcel.OpenModelEditor(CType(MainTreeView.SelectedNode, APTreeNode), Dalrinor.ZalvaNexAP.Common.APAddIn.OLEAction.Import)
         ElseIf e.Button Is cmdRunModel Then
             '~~~ Run Simulation
             If TypeOf MainTreeView.SelectedNode Is APModelNode Then
@@ -626,12 +626,12 @@ Partial Public Class APMainForm
                     IgnoreMDIChildResize = False
 
                     '   Set the RunsViewPane to the desired width
-                    .itsModelResultsView.View = ResultsViewOptions.View
-                    .itsModelResultTreeView.SelectedPath = ResultsViewOptions.ViewPath
-                    .itsRunsViewPanel.Width = ResultsViewOptions.RunViewWidth
+                    .itsModelResultsView.View = ZalvaNexAP.ResultsViewOptions.View
+                    .itsModelResultTreeView.SelectedPath = ZalvaNexAP.ResultsViewOptions.ViewPath
+                    .itsRunsViewPanel.Width = ZalvaNexAP.ResultsViewOptions.RunViewWidth
 
                     '   Keep the graph editor window size sticky as well
-                    GraphEditorViewOptions.Export(.itsGraphEditor, False)
+                    ZalvaNexAP.GraphEditorViewOptions.Export(.itsGraphEditor, False)
                 End With
             Else
                 '   Relink objects
@@ -697,12 +697,12 @@ Partial Public Class APMainForm
                     IgnoreMDIChildResize = False
 
                     '   Set the RunsViewPane to the desired width
-                    .itsModelResultsView.View = ResultsViewOptions.View
-                    .itsModelResultTreeView.SelectedPath = ResultsViewOptions.ViewPath
-                    .itsRunsViewPanel.Width = ResultsViewOptions.RunViewWidth
+                    .itsModelResultsView.View = ZalvaNexAP.ResultsViewOptions.View
+                    .itsModelResultTreeView.SelectedPath = ZalvaNexAP.ResultsViewOptions.ViewPath
+                    .itsRunsViewPanel.Width = ZalvaNexAP.ResultsViewOptions.RunViewWidth
 
                     '   Keep the graph editor window size sticky as well
-                    GraphEditorViewOptions.Export(.itsGraphEditor, False)
+                    ZalvaNexAP.GraphEditorViewOptions.Export(.itsGraphEditor, False)
                 End With
             Else
                 '   Populate an existing modelForm with data 

@@ -74,9 +74,9 @@ Partial Public Class APMainForm
                     ZalvaNexAP.IgnoreMDIChildResize = False
                     ' The results view settings are applied after Show and only to a newly created
                     ' form; a reused form keeps its own.
-                    .itsModelResultsView.View = ResultsViewOptions.View
-                    .itsModelResultTreeView.SelectedPath = ResultsViewOptions.ViewPath
-                    .pnlRuns.Width = ResultsViewOptions.RunViewWidth
+                    .itsModelResultsView.View = ZalvaNexAP.ResultsViewOptions.View
+                    .itsModelResultTreeView.SelectedPath = ZalvaNexAP.ResultsViewOptions.ViewPath
+                    .pnlRuns.Width = ZalvaNexAP.ResultsViewOptions.RunViewWidth
                 End With
             Else
                 ' 2. Model Form is Open, but the wrong model
@@ -122,9 +122,9 @@ Partial Public Class APMainForm
                     End If
                     .Show()
                     ZalvaNexAP.IgnoreMDIChildResize = False
-                    .itsModelResultsView.View = ResultsViewOptions.View
-                    .itsModelResultTreeView.SelectedPath = ResultsViewOptions.ViewPath
-                    .pnlRuns.Width = ResultsViewOptions.RunViewWidth
+                    .itsModelResultsView.View = ZalvaNexAP.ResultsViewOptions.View
+                    .itsModelResultTreeView.SelectedPath = ZalvaNexAP.ResultsViewOptions.ViewPath
+                    .pnlRuns.Width = ZalvaNexAP.ResultsViewOptions.RunViewWidth
                 End With
             Else
                 ' 4. Model Form is Open and we want to use the right one
@@ -626,7 +626,7 @@ Partial Public Class APMainForm
                                 "Do you want to cancel these runs?"
             End If
 
-            If MsgBox(warningMessage, MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question, _
+            If MsgBox(warningMessage, MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, _
             "Model Running") = MsgBoxResult.No Then
                 e.Cancel = True
                 Return

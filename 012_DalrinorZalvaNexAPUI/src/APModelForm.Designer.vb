@@ -558,7 +558,7 @@ Partial Class APModelForm
         Me.radioRuntimeGraphsAll.Name = "radioRuntimeGraphsAll"
         Me.radioRuntimeGraphsAll.Size = New System.Drawing.Size(136, 16)
         Me.radioRuntimeGraphsAll.TabIndex = 1
-        Me.radioRuntimeGraphsAll.Tag = Dalrinor.ZalvaNexAP.Common.RuntimeGraphs.All
+        Me.radioRuntimeGraphsAll.Tag = Dalrinor.ZalvaNexAP.Common.RuntimeGraphs.AllSelected
         Me.radioRuntimeGraphsAll.Text = "Display All at Runtime"
         '
         'radioRuntimeGraphsAsDefined

@@ -611,7 +611,7 @@ Public Class APModelForm
 
         Select Case theModel.RunType
 
-            Case APRuntype.StandardRun
+            Case APRuntype.Standard
                 Me.txtRunName.Text = ""
                 Me.txtNumberOfRuns.Text = ""
                 Me.txtSeedInc.Text = ""

@@ -646,7 +646,7 @@ Public Class APProjectNode
         Return APRuntype.confidenceRun
       Case Else
         ' Empty or unrecognised run-type text maps to oneTime.
-        Return APRuntype.oneTime
+        Return APRuntype.Standard
     End Select
   End Function
 

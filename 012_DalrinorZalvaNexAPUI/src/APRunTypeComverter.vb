@@ -14,9 +14,9 @@ Friend Module APRunTypeComverter
     Public Function ConvertAPRunTypeToIndex(ByVal theRunType As APRuntype) As Integer
 
         Select Case theRunType
-            Case APRuntype.LineEquipmentUnprocessed
+            Case APRuntype.NamedRun
                 Return 1
-            Case APRuntype.Network
+            Case APRuntype.ConfidenceRun
                 Return 2
         End Select
         Return 0
@@ -29,11 +29,11 @@ Friend Module APRunTypeComverter
 
         Select Case theIndex
             Case 1
-                Return APRuntype.LineEquipmentUnprocessed
+                Return APRuntype.NamedRun
             Case 2
-                Return APRuntype.Network
+                Return APRuntype.ConfidenceRun
             Case Else
-                Return APRuntype.Analysis
+                Return APRuntype.Standard
         End Select
 
     End Function

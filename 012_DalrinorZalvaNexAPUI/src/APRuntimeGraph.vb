@@ -52,7 +52,7 @@ Public Class APRuntimeGraph
         Next
     End Sub
 
-    Public Sub ApplyTemplate(ByVal graphs As APGraphCollection)
+    Public Overloads Sub ApplyTemplate(ByVal graphs As APGraphCollection)
         ApplyTemplate(CType(graphs(itsTemplate), APContinuousReportGraphDef))
     End Sub
 

@@ -604,7 +604,7 @@ Public Class APSimulation
 		Dim numRuns As Integer = 1
 		Dim run As Integer
 		Dim seed As Long
-		If model.RunType = APRuntype.MultiReplication Then
+		If model.RunType = APRuntype.ConfidenceRun Then
 			numRuns = model.numberOfRuns
 		End If
 
@@ -616,7 +616,7 @@ Public Class APSimulation
 			'  reset the connection
 			server = Nothing
 			runNumber = run
-			If model.RunType = APRuntype.MultiReplication Then
+			If model.RunType = APRuntype.ConfidenceRun Then
 				seed += model.seedIncrement
 				'  write out the seed and update the execution output.
 				Dim writer As New StreamWriter(model.PathName + "\autostat.def", False, EncodingFormat)
@@ -673,7 +673,7 @@ Public Class APSimulation
 		End If
 
 		' Move the 'replications' to their final resting place.
-		If model.RunType = APRuntype.MultiReplication AndAlso Not abort AndAlso Not halt Then
+		If model.RunType = APRuntype.ConfidenceRun AndAlso Not abort AndAlso Not halt Then
 			MakeMReps()
 		End If
 
@@ -840,13 +840,13 @@ Public Class APSimulation
 		End If
 
 		Select Case itsModel.RunType
-			Case APRuntype.Named
+			Case APRuntype.NamedRun
 				' Set the ouputDir to the namedRun path and set the outputDir to whatever
 				' by appending the namedRun path to the model path
 				outputDir = itsModel.namedRunPath()
 				argString = argString + " " + Chr(34) + "-o" + outputDir + Chr(34)
 
-			Case APRuntype.MultiReplication
+			Case APRuntype.ConfidenceRun
 				'  Add the control flag for multirep runs so AsiSim can generate
 				'  upadtes made to the autostat.def
 				'  set the output dir to the temp directory
@@ -855,8 +855,7 @@ Public Class APSimulation
 				argString = argString + " " + Chr(34) + "-o" + confidenceRunPath() + Chr(34)
 
 				' there may be other model types we want to do something with here
-			Case APRuntype.SingleRun
-			Case APRuntype.None
+			Case APRuntype.Standard
 		End Select
 
 		argString = argString + " " + Chr(34) + itsModel.pathWithoutASD + Chr(34)
@@ -1796,17 +1795,17 @@ Public Class APSimulation
 					resultsFolder = ""
 					Dim strQuestion As String = """ already exists." & vbCr & "Rerunning will overwrite the previous results." & vbCr & "Do you want to continue?"
 
-					If theModel.RunType = APRuntype.Named Then
+					If theModel.RunType = APRuntype.NamedRun Then
 						resultsFolder = theModel.namedRunPath
 						strQuestion = "The named run """ + resultsFolder + strQuestion
-					ElseIf theModel.RunType = APRuntype.MultiReplication Then
+					ElseIf theModel.RunType = APRuntype.ConfidenceRun Then
 						resultsFolder = theSim.confidenceRunPath(True)
 						strQuestion = "The confidence run """ + resultsFolder + strQuestion
 					End If
 
 					If resultsFolder <> "" Then
 						If Not Global.ZalvaNexAP.Applications.SimAppsSharedDefs.Common.EncodingFormats.IsASCII(resultsFolder) Then
-							issueMessage(IIf(theModel.RunType = APRuntype.Named, "The named run path is non-ASCII.", "The confidence run path is non-ASCII.") & ControlChars.CrLf & _
+							issueMessage(IIf(theModel.RunType = APRuntype.NamedRun, "The named run path is non-ASCII.", "The confidence run path is non-ASCII.") & ControlChars.CrLf & _
 										 "ZalvaNex AP does not support non-ASCII characters in path and file names.", MsgBoxStyle.Critical, "Unable to Run Model """ & theModel.Name & """", 1009)
 							Exit Sub
 						End If

@@ -159,7 +159,7 @@ Module MiscGlobalConstAndMethods
         End Try
     End Function
 
-    Public Function GetBooleanAttribute(ByVal theXmlNode As XmlNode, ByVal theAttName As String, ByVal theDefault As Boolean) As Boolean
+    Public Function GetBooleanAttribute(ByVal theXmlNode As XmlNode, ByVal theAttName As String, Optional ByVal theDefault As Boolean = False) As Boolean
         Try
             ' Accepts what Boolean.ToString writes, and numeric text as well. Any value CBool
             ' cannot convert gives the default.

@@ -217,8 +217,8 @@ Public Class ModelSearch
             Dim PreserveDir As Boolean = UseDirectoryStructure()
             Dim TheProject As APProjectNode = New APProjectNode(ProjName, New APProject(String.Empty, False))
             TheProject.Tag = "ModelSearch"
-            Dim TargetNode As Common.APTreeNode = TheProject
-            Dim Results As Common.APTreeNode = Nothing
+            Dim TargetNode As APTreeNode = TheProject
+            Dim Results As APTreeNode = Nothing
             Dim DirCount As Long = 0
 
             ' If the user has given us a model folder name, insert a new folder node here
@@ -292,7 +292,7 @@ Public Class ModelSearch
                 Dim theFolder As APFolderNode = New APFolderNode(theDir)
                 theFolder.changed = True
                 Dim FolderHasSubs As Boolean = False
-                Dim ResultNode As Common.APTreeNode = Nothing
+                Dim ResultNode As APTreeNode = Nothing
                 ' If listing fails, for example on a folder that cannot be read, the catch returns
                 ' Nothing and this whole folder and everything found below it are dropped. The
                 ' caller still tests this directory itself as a model.
@@ -391,8 +391,8 @@ Public Class ModelSearch
             Dim PreserveDir As Boolean = UseDirectoryStructure()
             Dim TheProject As APProjectNode = New APProjectNode(ProjName, New APProject(String.Empty, False))
             TheProject.Tag = "ModelSearch"
-            Dim TargetNode As Common.APTreeNode = TheProject
-            Dim Results As Common.APTreeNode = Nothing
+            Dim TargetNode As APTreeNode = TheProject
+            Dim Results As APTreeNode = Nothing
             Dim DirCount As Long = 0
 
             ' If the user has given us a model folder name, insert a new folder node here
@@ -469,7 +469,7 @@ Public Class ModelSearch
                 Dim theFolder As APFolderNode = New APFolderNode(theDir)
                 theFolder.changed = True
                 Dim FolderHasSubs As Boolean = False
-                Dim ResultNode As Common.APTreeNode = Nothing
+                Dim ResultNode As APTreeNode = Nothing
                 Dim dirs() As String : dirs = Directory.GetDirectories(thePath)
 
                 ' Update every 20 directories

@@ -419,7 +419,7 @@ Module TreeNodeRelatedMethods
 
     End Function
 
-    Public Sub removeTreeNode(ByRef theNode As APTreeNode, ByVal warn As Boolean)
+    Public Sub removeTreeNode(ByRef theNode As APTreeNode, Optional ByVal warn As Boolean = False)
         'Check for a valid treenode
         If IsNothing(theNode) Then Exit Sub
         Dim theString As String

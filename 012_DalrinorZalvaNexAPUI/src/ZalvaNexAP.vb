@@ -428,12 +428,12 @@ Public Class ZalvaNexAP
     Dim thePath As String = String.Empty
     Select Case True
       Case TypeOf (theTreeNode) Is APProjectNode
-        theControllerNode = New Global.ZalvaNexAP.Applications.Compare.RemoteLib.APControllerNode(theNodeText, thePath, Global.ZalvaNexAP.Applications.Compare.RemoteLib.APControllerNode.NodeType.projectNode)
+        theControllerNode = New Global.ZalvaNexAP.Applications.Compare.RemoteLib.APControllerNode(theNodeText, thePath, Global.ZalvaNexAP.Applications.Compare.RemoteLib.APControllerNode.NodeType.Project)
       Case TypeOf (theTreeNode) Is APModelNode
         thePath = CType(theTreeNode, APModelNode).model.PathName
-        theControllerNode = New Global.ZalvaNexAP.Applications.Compare.RemoteLib.APControllerNode(theNodeText, thePath, Global.ZalvaNexAP.Applications.Compare.RemoteLib.APControllerNode.NodeType.modelNode)
+        theControllerNode = New Global.ZalvaNexAP.Applications.Compare.RemoteLib.APControllerNode(theNodeText, thePath, Global.ZalvaNexAP.Applications.Compare.RemoteLib.APControllerNode.NodeType.Model)
       Case TypeOf (theTreeNode) Is APFolderNode
-        theControllerNode = New Global.ZalvaNexAP.Applications.Compare.RemoteLib.APControllerNode(theNodeText, thePath, Global.ZalvaNexAP.Applications.Compare.RemoteLib.APControllerNode.NodeType.folderNode)
+        theControllerNode = New Global.ZalvaNexAP.Applications.Compare.RemoteLib.APControllerNode(theNodeText, thePath, Global.ZalvaNexAP.Applications.Compare.RemoteLib.APControllerNode.NodeType.Folder)
       Case Else
         Return Nothing
     End Select

@@ -92,6 +92,17 @@ Public Class ZalvaNexAPAddInMgr
         itsAccessCode = APExcelMgr.getAddInMgrAccessCode()
     End Sub
 
+    ''' <summary>
+    ''' A manager for one model's add-in: it takes the model's path and type, and its access code
+    ''' is recorded in the model's entry so that the add-in's calls can be matched to it.
+    ''' </summary>
+    Public Sub New(ByVal theAPExcel As APExcelApps, ByVal theType As AddInType)
+        Me.New()
+        itsModelPath = theAPExcel.modelPath
+        itsType = theType
+        theAPExcel.accessCode(theType) = itsAccessCode
+    End Sub
+
     Private itsAccessCode As Integer
     ''' <summary>
     ''' Read-only, because the code is assigned once at construction.
