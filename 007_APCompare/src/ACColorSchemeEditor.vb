@@ -40,6 +40,43 @@ Public Class ACColorSchemeEditor
     Private Shared StnPreviewTable As New ACTable(True)
     Private Shared RepPreviewTable As New ACTable(False)
 
+    ' Slots of MyChangedFlags
+    Private Const AOFileColorOptionChanged As Integer = 0
+    Private Const AOViewOptionChanged As Integer = 1
+    Private Const AODirColorOptionChanged As Integer = 2
+
+    ''' <summary>
+    ''' Edits theCS with station, report and directory previews on the three tabs; theMainForm
+    ''' creates, opens, closes and renames the schemes.
+    ''' </summary>
+    Public Sub New(ByVal theMainForm As ACMainForm, ByVal theCS As ACColorScheme)
+        MyBase.New()
+        InitializeComponent()
+        MyMainForm = theMainForm
+        MyColorScheme = theCS
+        MyColorDialog = New ColorDialog
+        MyFontDialog = New FontDialog
+        MyChangedFlags = New Boolean() {False, False, False}
+        MyNumericThresholdChangeLog = New Stack
+        MyStnDisplay = CreatePreview(StnPreviewTable, pnlStnFilePreview)
+        MyRepDisplay = CreatePreview(RepPreviewTable, pnlRepFilePreview)
+        MyDirDisplay = New ACDirCompare(MyColorScheme)
+        MyDirDisplay.Dock = DockStyle.Fill
+        pnlDirPreview.Controls.Add(MyDirDisplay)
+        Me.Text = MyColorScheme.FileName
+        ReInitializeNumericThresholds()
+        InitializeView()
+        PopulateColorSchemeDropList(MyColorScheme)
+    End Sub
+
+    Private Function CreatePreview(ByVal theTable As ACTable, ByVal thePanel As Panel) As ACFileCompare
+        Dim aFC As New ACFileCompare(MyColorScheme, theTable, Nothing, True)
+        aFC.Owner = Me
+        aFC.Dock = DockStyle.Fill
+        thePanel.Controls.Add(aFC)
+        Return aFC
+    End Function
+
 #End Region
 
 #Region " Menu Handlers "
@@ -651,7 +688,7 @@ Public Class ACColorSchemeEditor
         cmdApply.Enabled = False
     End Sub
 
-    Private Sub ACOptionsDialog_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ACOptionsDialog_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         RefreshSampleDisplay()
     End Sub
 

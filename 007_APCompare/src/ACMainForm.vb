@@ -485,6 +485,67 @@ Public Class ACMainForm
 
 
     '--------------------------------------------------------------------------------
+    ' Selects the tab already comparing the two files, else opens a file compare tab: with a file
+    ' on either side the table is built on the tab's thread, otherwise an empty compare waits for
+    ' the file names.
+    Private Sub CreateOrActivateFileCompare_Handler(ByRef LFI As ACFileInfo, ByRef RFI As ACFileInfo)
+        Try
+            If Me.InvokeRequired Then
+                Static myCreateFileDelegate As New CreateOrActivateFileCompareDelegate_Handler(AddressOf CreateOrActivateFileCompare_Handler)
+                Me.BeginInvoke(myCreateFileDelegate, New Object() {LFI, RFI})
+            Else
+                Dim myTab As ACTabPage
+                Dim myTabAlias As String = LFI.FullFileName.ToLower & "_File_" & RFI.FullFileName.ToLower
+
+                For Each myTab In ACTabMain.TabPages
+                    If myTab.Alias = myTabAlias Then
+                        ACTabMain.SelectedTab = myTab
+                        Exit Sub
+                    End If
+                Next
+
+                Dim myFC As New ACTabPage("New File Compare", ACTabPage.TabType.FileCompare, CType(Me, Form), GetSelectedColorScheme())
+                AddHandler myFC.ACTabStatusChanged, AddressOf UpdateMainFormForTabPage_Handler
+                myFC.Font = APConstants.DEFAULT_FONT
+                myFC.Alias = myTabAlias
+                ACTabMain.TabPages.Add(myFC)
+                ACTabMain.SelectedTab = myFC
+                Call SetCloseTabControlsEnabled()
+
+                If LFI.FileExists OrElse RFI.FileExists Then
+                    myFC.FileInfo(LFI, Side.Left)
+                    myFC.FileInfo(RFI, Side.Right)
+                    myFC.RaiseACTabStatusChangedEvent(True)
+                    myFC.Thread = New Threading.Thread(AddressOf myFC.GenerateACTableForTabPage_Thread)
+                    myFC.Thread.IsBackground = True
+                    myFC.Thread.Start()
+                Else
+                    CreateACFileDisplay_Handler(Nothing, myFC)
+                End If
+            End If
+
+        Catch ex As Exception
+            MsgBox("An error occurred attempting to create the file compare." & ControlChars.NewLine & ex.Message, MsgBoxStyle.Critical, "Contoso SimCompare")
+        End Try
+    End Sub
+    '--------------------------------------------------------------------------------
+    ' Rebuilds the selected file compare normalized or line by line on the tab's thread.
+    Private Sub SetNormalizedView(ByVal theNormalizedFlag As Boolean)
+        If ACTabMain.TabPages.Count > 0 AndAlso ACTabMain.SelectedIndex > -1 Then
+            Dim myTab As ACTabPage = CType(ACTabMain.SelectedTab, ACTabPage)
+            If Not IsNothing(myTab.FileCompare) AndAlso IsNothing(myTab.Thread) AndAlso _
+                    myTab.OKToToggleNormalized AndAlso myTab.NormalizedCompare <> theNormalizedFlag Then
+                myTab.RaiseACTabStatusChangedEvent(True)
+                myTab.ShowProgressDisplayControl()
+                myTab.Thread = New Threading.Thread(AddressOf myTab.FileCompare.ToggleNormalizedViewThread)
+                myTab.Thread.IsBackground = True
+                myTab.Thread.Start()
+                Exit Sub
+            End If
+        End If
+        UpdateMainFormForTabPage_Handler()
+    End Sub
+    '--------------------------------------------------------------------------------
     Private Sub UpdateMainFormForTabPage_Handler()
         ' Marshalled through the status bar's handle. BeginInvoke does not wait, so a worker
         ' thread raising status changes is not blocked by the UI.

@@ -175,6 +175,15 @@ Public Class ACOverview
 
 #Region "Class constructors"
 
+    Public Sub New(ByVal theColorScheme As ACColorScheme)
+        InitializeComponent()
+        MyRatios = New Integer() {0, 0, 0, 0}
+        MyColorScheme = theColorScheme
+        AddHandler ACEnvironment.GlobalOptions.APOptionsChanged, AddressOf GlobalOptionsChanged_Handler
+        AddHandler ACColorScheme.ColorSchemeChanged, AddressOf ColorSchemeChanged_Handler
+        AddHandler ACColorScheme.ColorSchemeClosing, AddressOf ColorSchemeClosing_Handler
+    End Sub
+
 #End Region ' Class constructors
 
 #Region "Non-Shared methods and properties"
