@@ -227,25 +227,24 @@ Partial Public Class ACEnvironment
 	Public Shared Function GetPathCompareInformation(ByVal thePath As String, _
 		Optional ByRef ErrorMsg As String = Nothing) As ACPathCompareInfo
 		
-		' The info object gets the path as given. Paths found below are built from the lowercased
-		' copy.
+		' The info object gets the path as given, and so do the paths found below.
 		Dim theCompareInfo As New ACPathCompareInfo(thePath)
         If thePath = String.Empty Then
             theCompareInfo.ErrorMsg = "Selected Path is empty."
             Return theCompareInfo
         End If
 		
-		' Lowercasing makes the extension tests below ignore case.
-		thePath = thePath.ToLower
+		' The extension tests below ignore case; the file system is asked with the path as given.
+		Dim lowerPath As String = thePath.ToLower
 		
-		If thePath.EndsWith(".asd") Then
+		If lowerPath.EndsWith(".asd") Then
             If File.Exists(Path.Combine(thePath, "options.def")) = True Then
 				theCompareInfo.FileName = Path.Combine(thePath, "options.def")
 				theCompareInfo.Type = CompareType.Model
 			Else
 				theCompareInfo.ErrorMsg = "Can't find options.def in the model path."
 			End If
-		ElseIf thePath.EndsWith(".nrd") Then
+		ElseIf lowerPath.EndsWith(".nrd") Then
             If File.Exists(Path.Combine(thePath, "options.sav")) = True Then
                 theCompareInfo.FileName = Path.Combine(thePath, "options.sav")
                 theCompareInfo.Type = CompareType.Report
@@ -274,16 +273,16 @@ Partial Public Class ACEnvironment
                     theCompareInfo.ErrorMsg = "Can't find options.sav for the named run or options.def for the model."
                 End If
             End If
-		ElseIf thePath.EndsWith(".cfd") Then
+		ElseIf lowerPath.EndsWith(".cfd") Then
 			theCompareInfo.ErrorMsg = "Select a named run within the confidence run directory."
-		ElseIf thePath.EndsWith(".sta") OrElse thePath.EndsWith(".astat") Then
+		ElseIf lowerPath.EndsWith(".sta") OrElse lowerPath.EndsWith(".astat") Then
             theCompareInfo.ErrorMsg = "Select a run within the AutoStat run directory."
         Else	'Case current path is either ASD or some sub-directory in ASD		
 			Dim aPath As String = Path.GetDirectoryName(thePath)
 
 			' GetDirectoryName returns Nothing for a root path.
 			If Not IsNothing(aPath) AndAlso aPath <> String.Empty Then
-				If aPath.EndsWith(".sta") OrElse aPath.EndsWith(".astat") Then
+				If aPath.ToLower.EndsWith(".sta") OrElse aPath.ToLower.EndsWith(".astat") Then
                     aPath = Path.GetDirectoryName(aPath)
 					theCompareInfo.FileName = FindOptionsDefInASDSubDir(aPath)
 					If theCompareInfo.FileName <> String.Empty Then
