@@ -78,6 +78,7 @@ namespace SysaVo.ChartFX.Annotation {
       Move        = 0x0010,
       Select      = 0x0020,
       Size        = 0x0040,
+      Click       = 0x0080,
       SizeUp      = Size | 0x0100,
       SizeDown    = Size | 0x0200,
       SizeLeft    = Size | 0x0400,
@@ -88,7 +89,11 @@ namespace SysaVo.ChartFX.Annotation {
       Capture     = 0x8000,
 
       // all cursors to 0x000f, remainder are flags
-      Cursor      = 0x000f
+      Cursor      = 0x000f,
+      ResizeTopLeft     = 0x0001,
+      ResizeTopRight    = 0x0002,
+      ResizeBottomLeft  = 0x0003,
+      ResizeBottomRight = 0x0004
    }
 
 
@@ -148,7 +153,9 @@ namespace SysaVo.ChartFX.Annotation {
    internal enum SelectionFlags {
       None,
       Unlocked,
-      Editable
+      Editable,
+      Move = 4,
+      Resize = 8
    }
 
    internal enum AnnotationKind {
@@ -217,7 +224,8 @@ namespace SysaVo.ChartFX.Annotation {
       Target11,
       Target12,
       Target13,
-      Target14
+      Target14,
+      Edit
    }
 
    internal partial class AnnotationToolbarController {

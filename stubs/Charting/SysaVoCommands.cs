@@ -37,10 +37,16 @@ namespace SysaVo.ChartFX
         internal readonly List<int> Items = new List<int>();
         internal event EventHandler Changed;
 
+        /// <summary>The sub-command ID at index; setting index Count appends one.</summary>
         public int this[int index]
         {
             get { return Items[index]; }
-            set { Items[index] = value; OnChanged(); }
+            set
+            {
+                if (index == Items.Count) Items.Add(value);
+                else Items[index] = value;
+                OnChanged();
+            }
         }
 
         public int Count { get { return Items.Count; } }
@@ -94,11 +100,22 @@ namespace SysaVo.ChartFX
             set { enabled = value; OnChanged(); }
         }
 
+        /// <summary>Checking a command of a radio group (RadioGroup not 0) unchecks the others of its bar's group.</summary>
         public bool Checked
         {
             get { return isChecked; }
-            set { isChecked = value; OnChanged(); }
+            set
+            {
+                isChecked = value;
+                if (value && RadioGroup != 0 && Owner != null)
+                    foreach (var other in Owner.Items)
+                        if (other != this && other.RadioGroup == RadioGroup && other.isChecked) { other.isChecked = false; other.OnChanged(); }
+                OnChanged();
+            }
         }
+
+        internal int RadioGroup;
+        internal Base.CommandBar Owner;
 
         public void InsertSubCommands(int count, int index) { SubCommandID.InsertSubCommands(count, index); }
 
@@ -135,7 +152,7 @@ namespace SysaVo.ChartFX.Base
         public Command AddCommand(int id)
         {
             foreach (var c in Items) if (c.ID == id) return c;
-            var cmd = new Command(id);
+            var cmd = new Command(id) { Owner = this };
             cmd.Changed += delegate { OnChanged(); };
             Items.Add(cmd);
             OnChanged();

@@ -147,7 +147,7 @@ namespace SysaVo.ChartFX.Base
     public interface ICommandBar
     {
         bool IgnoreDirty { get; set; }
-        /// <summary>Creates the commands first..last from a resource set: "&lt;id&gt;" holds the text, "&lt;id&gt;.List" a list length, "&lt;id&gt;.SubCommands" a comma list of IDs.</summary>
+        /// <summary>Creates the commands first..last from a resource set: "&lt;id&gt;" holds the text, "&lt;id&gt;.List" a list length, "&lt;id&gt;.Group" a radio group, "&lt;id&gt;.SubCommands" a comma list of IDs.</summary>
         void Init(ResourceSet resources, int pictureSize, int first, int last, int reserved);
         bool DelayedInit(bool force);
         int GetNextReservedID();
@@ -189,6 +189,8 @@ namespace SysaVo.ChartFX.Base
                 cmd.Text = text;
                 string list = resources.GetString(id + ".List");
                 if (list != null) ((ICommand)cmd).List.Count = int.Parse(list);
+                string group = resources.GetString(id + ".Group");
+                if (group != null) cmd.RadioGroup = int.Parse(group);
                 string subs = resources.GetString(id + ".SubCommands");
                 if (subs != null) foreach (var s in subs.Split(',')) cmd.SubCommandID.Items.Add(int.Parse(s));
             }
