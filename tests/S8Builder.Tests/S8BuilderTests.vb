@@ -1,0 +1,158 @@
+Imports System.Xml
+Imports S8Builder
+
+''' <summary>
+''' Converts the hand-made model line.xml (work entry point, storage area, work center with a
+''' resource, breakdown and a named distribution, conveyor, work complete) as the program does:
+''' the form's conversion, its dialog and its command line.
+''' </summary>
+Public Class S8BuilderTests
+    Implements IDisposable
+
+    Private ReadOnly m_Dir As String = Path.Combine(Path.GetTempPath(), "S8Builder.Tests")
+    Private ReadOnly m_Model As String = Path.Combine(Path.GetDirectoryName(GetType(S8BuilderTests).Assembly.Location), "line.xml")
+    Private m_Form As frmS8
+
+    Public Sub New()
+        If Directory.Exists(m_Dir) Then Directory.Delete(m_Dir, True)
+        Directory.CreateDirectory(m_Dir)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If m_Form IsNot Nothing Then m_Form.Dispose()
+    End Sub
+
+    ' The program takes paths with backslashes; Mono maps them (MONO_IOMAP=all).
+    Private Function Win(ByVal unixPath As String) As String
+        Return unixPath.Replace("/", "\")
+    End Function
+
+    Private Function ShowForm() As frmS8
+        m_Form = New frmS8()
+        m_Form.Show()
+        Application.DoEvents()
+        Return m_Form
+    End Function
+
+    Private Function Ctl(Of T As Control)(ByVal name As String) As T
+        Return CType(m_Form.Controls.Find(name, True)(0), T)
+    End Function
+
+    ' A copy of line.xml with a Visual Logic element.
+    Private Function WithVisualLogic() As String
+        Dim doc As New XmlDocument()
+        doc.Load(m_Model)
+        doc.DocumentElement.AppendChild(doc.CreateElement("VL"))
+        Dim file As String = Path.Combine(m_Dir, "logic.xml")
+        doc.Save(file)
+        Return file
+    End Function
+
+    Private Function RunProgram(ByVal ParamArray args As String()) As Integer
+        Dim exe As String = GetType(frmS8).Assembly.Location
+        Dim info As New ProcessStartInfo("mono", """" & exe & """ """ & String.Join(""" """, args) & """")
+        info.UseShellExecute = False
+        Using p As Process = Process.Start(info)
+            p.WaitForExit(60000)
+            Return p.ExitCode
+        End Using
+    End Function
+
+    Private Shared Sub AssertModelFolder(ByVal folder As String)
+        Dim arc As String = Path.Combine(folder, "SIMUL8.arc")
+        Dim logic As String = File.ReadAllText(Path.Combine(arc, "model~.asy"))
+        Assert.Contains("COMPSYS name SIMUL8", File.ReadAllText(Path.Combine(folder, "model.amo")))
+        Assert.Contains("PROCSYS name model~", File.ReadAllText(Path.Combine(arc, "model.amo")))
+        Assert.Contains("struct Route", File.ReadAllText(Path.Combine(folder, "main~.asy")))
+        ' each object, its links and the distributions
+        For id As Integer = 1 To 5
+            Assert.Contains("begin PP" & id & " arriving", logic)
+        Next
+        Assert.Contains("insert AddRoute(1,2,2,100.0,1,0) into VrouteListOut(AiID)", logic)
+        Assert.Contains("insert AddRoute(1,2,2,100.0,1,0) into VrouteListIn(AiID)", logic)
+        Assert.Contains("insert AddRoute(1,4,5,100.0,1,0) into VrouteListOut(AiID)", logic)
+        Assert.Contains("insert AddTaskResource(6,0,1,1,0,0,0) into VtaskResourceList(AiID)", logic)
+        Assert.Contains("set VrMTBF(AiID,1,1) = EXPONENTIAL", logic)
+        Assert.Contains("set VrTimingDT(AiID,1) = 101", logic)
+        Assert.Contains("set VsUserDistName(1) = ""Cycle mix""", logic)
+        Assert.Contains("else if (theDistribType = 101 ) then begin", logic)
+        Assert.Contains("begin Fdistribution function", logic)
+        Assert.Contains("begin Stiming", logic)
+        Assert.DoesNotContain("REPLACEWITHDISTRIBCOUNT", logic)
+        Assert.Contains("CONVSTATION name staE4", File.ReadAllText(Path.Combine(arc, "conv.asy")))
+    End Sub
+
+    <Fact>
+    Public Sub ConvertWritesTheModelFolder()
+        Dim form As New frmS8()
+        m_Form = form
+        Assert.Equal(frmS8.Error.None, form.Convert2Amod(m_Model, Win(m_Dir), "line", "sdxarc"))
+        AssertModelFolder(Path.Combine(m_Dir, "line.sdxarc"))
+    End Sub
+
+    <Fact>
+    Public Sub DialogConvertsAndKeepsThePaths()
+        ShowForm()
+        Ctl(Of TextBox)("txtSimul8").Text = m_Model
+        Ctl(Of TextBox)("txtAutoMod").Text = Win(Path.Combine(m_Dir, "line.mod"))
+        Ctl(Of Button)("btnConvert").PerformClick()
+        Assert.Equal("Complete", Ctl(Of RichTextBox)("rtfMsg").Text)
+        AssertModelFolder(Path.Combine(m_Dir, "line.arc"))
+        Assert.False(File.Exists(Path.Combine(m_Dir, "SIMUL8.err")))
+
+        ' closing saves the paths, the next start shows them
+        m_Form.Close()
+        ShowForm()
+        Assert.Equal(m_Model, Ctl(Of TextBox)("txtSimul8").Text)
+        Assert.Equal(Win(Path.Combine(m_Dir, "line.mod")), Ctl(Of TextBox)("txtAutoMod").Text)
+    End Sub
+
+    <Fact>
+    Public Sub DialogReportsVisualLogicInSimul8Err()
+        ShowForm()
+        Ctl(Of TextBox)("txtSimul8").Text = WithVisualLogic()
+        Ctl(Of TextBox)("txtAutoMod").Text = Win(Path.Combine(m_Dir, "logic.mod"))
+        Ctl(Of Button)("btnConvert").PerformClick()
+        Assert.Equal(frmS8.Error.Converting, m_Form.ErrorCode)
+        Dim err As String = File.ReadAllText(Path.Combine(m_Dir, "SIMUL8.err"))
+        Assert.Contains("Visual Logic has been detected", err)
+        ' the model is written all the same
+        AssertModelFolder(Path.Combine(m_Dir, "logic.arc"))
+    End Sub
+
+    <Fact>
+    Public Sub CommandLineConvertsAndExitsZero()
+        Assert.Equal(0, RunProgram("-s", m_Model, "-d", Win(Path.Combine(m_Dir, "line.x"))))
+        AssertModelFolder(Path.Combine(m_Dir, "line.sdxarc"))
+    End Sub
+
+    <Fact>
+    Public Sub CommandLineExitCodesForBadSources()
+        Dim other As String = Path.Combine(m_Dir, "other.xml")
+        File.WriteAllText(other, "<Model><Name>x</Name></Model>")
+        Assert.Equal(1, RunProgram("-s", Path.Combine(m_Dir, "missing.xml"), "-d", Win(Path.Combine(m_Dir, "a.x"))))
+        Assert.Equal(3, RunProgram("-s", other, "-d", Win(Path.Combine(m_Dir, "b.x"))))
+        Assert.False(Directory.Exists(Path.Combine(m_Dir, "b.sdxarc")))
+    End Sub
+
+    <Fact>
+    Public Sub RoutingNamedAtBothEndsBecomesPassive()
+        ' the work entry point pushes to the work center, which also pulls from it
+        Dim doc As New XmlDocument()
+        doc.LoadXml("<SIMUL8XML><SimulationObjects>" &
+            "<SimulationObject ID='1' Name='In' Type='Work Entry Point'><Index>1</Index><Unlimited>0</Unlimited><Routemode>2</Routemode>" &
+            "<OutputList><Link><ObjectID>2</ObjectID></Link></OutputList></SimulationObject>" &
+            "<SimulationObject ID='2' Name='Mill' Type='Work Center'><Index>2</Index><InRoutemode>4</InRoutemode><Routemode>1</Routemode>" &
+            "<InputList><Link><ObjectID>1</ObjectID></Link></InputList></SimulationObject>" &
+            "<SimulationObject ID='3' Name='Saw' Type='Work Center'><Index>3</Index><InRoutemode>14</InRoutemode><Routemode>1</Routemode></SimulationObject>" &
+            "</SimulationObjects></SIMUL8XML>")
+        ShowForm()
+        Dim builder As New BuildS8(m_Form)
+        Assert.False(builder.ValidateRoutings(doc.GetElementsByTagName("SimulationObject")))
+        Dim messages As String = Ctl(Of RichTextBox)("rtfMsg").Text
+        Assert.Contains("Ambiguous routing " & vbTab & "Route In" & vbTab & "Mill" & vbTab & "IN_PRIORITY", messages)
+        Assert.Contains("Unsupported routing " & vbTab & "Route In" & vbTab & "Saw" & vbTab & "IN_LOCKED", messages)
+        Assert.Equal("7", doc.SelectSingleNode("//SimulationObject[@ID='2']/InRoutemode").InnerText)
+        Assert.Equal("7", doc.SelectSingleNode("//SimulationObject[@ID='3']/InRoutemode").InnerText)
+    End Sub
+End Class
