@@ -94,6 +94,15 @@ Namespace Dalrinor.ZalvaNexAP.Graphs.UI
         ' Class Initialization
         '----------------------------------------------------------------------------
 
+        Public Sub New()
+            MyBase.New()
+            InitializeComponent()
+            itsSettings = New Hashtable
+            InitializeChart()
+            ' A positive run length first, so that Start and ClockTime can be set.
+            SetDefaultDateRange()
+        End Sub
+
         Private Sub InitializeChart()
 
             '
