@@ -108,7 +108,7 @@ Public Class S8BuilderTests
     End Sub
 
     <Fact>
-    Public Sub DialogReportsVisualLogicInSimul8Err()
+    Public Sub DialogReportsVisualLogicInTheErrorFile()
         ShowForm()
         Ctl(Of TextBox)("txtSimul8").Text = WithVisualLogic()
         Ctl(Of TextBox)("txtAutoMod").Text = Win(Path.Combine(m_Dir, "logic.mod"))
