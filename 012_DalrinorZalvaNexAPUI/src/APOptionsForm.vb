@@ -266,7 +266,7 @@ Public Class APOptionsForm
     ''' <remarks></remarks>
     Private Sub TabControl1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
 
-        If TabControl1.TabPages.Item(TabControl1.SelectedIndex).Name = "tabServers" Then  ' set enter=add server
+        If TabControl1.SelectedTab IsNot Nothing AndAlso TabControl1.SelectedTab.Name = "tabServers" Then  ' set enter=add server
             txtServerPort_TextChanged(sender, e)
             txtServer.Focus()  'on server textbox
         Else
