@@ -45,6 +45,9 @@ Namespace ZalvaNexAP.Applications.Compare.Controls
             MyCombinedActiveFlag = True
             SxSLPanelPercent = 0.5
             InitializeComponent()
+            ' Both views fill the control; RefreshDisplay shows one of them.
+            CombinedPanel.Dock = DockStyle.Fill
+            SxSPanel.Dock = DockStyle.Fill
             SetUpDownArrowsForPrevNextButtons()
             MyPreviewOnlyFlag = True
             If Not IsNothing(theTable) Then
