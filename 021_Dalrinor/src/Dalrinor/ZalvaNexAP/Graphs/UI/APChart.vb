@@ -181,6 +181,9 @@ Namespace Dalrinor.ZalvaNexAP.Graphs.UI
 
 				If (Not IsNothing(itsGraph)) Then DisplayGraph(itsGraph)
 
+				' The chart starts with the dirty state of the graph it now shows.
+				If (Not IsNothing(itsGraph)) Then Dirty = itsGraph.Dirty
+
 			End Set
 		End Property
 
