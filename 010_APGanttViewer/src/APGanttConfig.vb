@@ -17,12 +17,12 @@ Public Class APGanttConfig
 
 
 #Region "Private Global Variables (Configurable Defaults)"
-    Private Shared myModeName As String
+    Private Shared myModeName As String = String.Empty
     Private Shared myColorSchemeName As String
-    Private Shared myMainWinSize As Size
-    Private Shared myDefaultGanttViewSize As Size
+    Private Shared myMainWinSize As Size = New Size(600, 480)
+    Private Shared myDefaultGanttViewSize As Size = New Size(850, 450)
     Private Shared myWindowMaximizedFlag As Boolean
-    Private Shared myGlobalGanttEnvironment As APGanttEnvironment
+    Private Shared myGlobalGanttEnvironment As New APGanttEnvironment
 #End Region
 
     ' Disallow any instances of this class
