@@ -183,7 +183,7 @@ Partial Class GraphView
 		'
 		'itsChart
 		'
-		Me.itsChart.ChartType = Dalrinor.ZalvaNexAP.Graphs.ChartType.Line
+		Me.itsChart.ChartType = Dalrinor.ZalvaNexAP.Graphs.ChartType.Lines
 		Me.itsChart.CleanOnlyDisplay = False
 		Me.itsChart.ClockTime = -1
 		Me.itsChart.Cluster = False

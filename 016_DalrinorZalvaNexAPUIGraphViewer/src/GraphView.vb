@@ -28,9 +28,9 @@ Public Class GraphView
 	Private Shared itsExtensionToFileFormatMappings As New Hashtable
 	Shared Sub New()
 		itsExtensionToFileFormatMappings(".apg") = FileFormat.Graph
-		itsExtensionToFileFormatMappings(".txt") = FileFormat.Data
+		itsExtensionToFileFormatMappings(".txt") = FileFormat.Text
 		itsExtensionToFileFormatMappings(".bmp") = FileFormat.Bitmap
-		itsExtensionToFileFormatMappings(".rep") = FileFormat.Report
+		itsExtensionToFileFormatMappings(".rep") = FileFormat.ContinuousReport
 	End Sub
 
 	Private itsFileName As String
@@ -102,19 +102,19 @@ Public Class GraphView
 	''' <summary>
 	''' For "plans\week.apg", File is "week.apg" and Path is "plans".
 	''' </summary>
-	Public ReadOnly Property File() As String
+	Public ReadOnly Property File() As String Implements IFileView.File
 		Get
 			Return System.IO.Path.GetFileName(Me.itsFileName)
 		End Get
 	End Property
 
-	Public ReadOnly Property Path() As String
+	Public ReadOnly Property Path() As String Implements IFileView.Path
 		Get
 			Return System.IO.Path.GetDirectoryName(Me.itsFileName)
 		End Get
 	End Property
 
-	Public ReadOnly Property Dirty() As Boolean
+	Public ReadOnly Property Dirty() As Boolean Implements IFileView.Dirty
 		Get
 			Return Me.itsChart.Dirty
 		End Get
@@ -164,7 +164,7 @@ Public Class GraphView
 	End Sub
 
 	Public Sub CopyData()
-		Me.itsChart.Export(FileFormat.Data)
+		Me.itsChart.Export(FileFormat.Text)
 	End Sub
 
 	''' <summary>
@@ -276,27 +276,27 @@ Public Class GraphView
 		End If
 	End Sub
 
-	Public Sub Print()
+	Public Sub Print() Implements IFileView.Print
 		Me.itsChart.Print()
 	End Sub
 
-	Public Sub PrintDialog()
+	Public Sub PrintDialog() Implements IFileView.PrintDialog
 		Me.itsChart.PrintDialog()
 	End Sub
 
-	Public Sub PrintPreview()
+	Public Sub PrintPreview() Implements IFileView.PrintPreview
 		Me.itsChart.PrintPreview()
 	End Sub
 
-	Public Sub PageSetup()
+	Public Sub PageSetup() Implements IFileView.PageSetup
 		Me.itsChart.PageSetup()
 	End Sub
 
-	Public Sub Save()
+	Public Sub Save() Implements IFileView.Save
 		Me.Save(Me.itsChart.Graph.File.FullName, False)
 	End Sub
 
-	Public Sub SaveAs(ByVal fileName As String)
+	Public Sub SaveAs(ByVal fileName As String) Implements IFileView.SaveAs
 		Save(fileName, True)
 	End Sub
 
@@ -304,7 +304,7 @@ Public Class GraphView
 	''' The old graph is detached before loading. If reportGraph.Open throws, the chart is left
 	''' with no graph.
 	''' </summary>
-	Public Sub Open(ByVal fileName As String)
+	Public Sub Open(ByVal fileName As String) Implements IFileView.Open
 		If Not Me.itsChart.Graph Is Nothing Then
 			Me.itsChart.Graph = Nothing
 		End If

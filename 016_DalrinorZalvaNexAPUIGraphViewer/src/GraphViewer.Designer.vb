@@ -94,8 +94,8 @@ Partial Class GraphViewer
         Me.itsHelpMenu = New System.Windows.Forms.MenuItem
         Me.itsHelpAboutMenu = New System.Windows.Forms.MenuItem
         Me.itsImageList = New System.Windows.Forms.ImageList(Me.components)
-        Me.itsMenuImageProvider = New Dalrinor.ZalvaNexAP.UI.GraphViewer.MenuImageProvider(Me.components)
-        Me.itsToolBar = New Dalrinor.ZalvaNexAP.UI.GraphViewer.FlatToolBar
+        Me.itsMenuImageProvider = New Dalrinor.ZalvaNexAP.UI.MenuImageProvider(Me.components)
+        Me.itsToolBar = New Dalrinor.ZalvaNexAP.UI.FlatToolBar
         Me.itsOpenToolBarButton = New System.Windows.Forms.ToolBarButton
         Me.itsSaveButton = New System.Windows.Forms.ToolBarButton
         Me.itsSaveAllToolBarButton = New System.Windows.Forms.ToolBarButton
@@ -106,10 +106,10 @@ Partial Class GraphViewer
         Me.itsCopyImageToolBarButton = New System.Windows.Forms.ToolBarButton
         Me.itsCopyDataToolBarButton = New System.Windows.Forms.ToolBarButton
         Me.itsStatusBar = New System.Windows.Forms.StatusBar
-        Me.itsMenuListProvider = New Dalrinor.ZalvaNexAP.UI.GraphViewer.MenuListProvider(Me.components)
+        Me.itsMenuListProvider = New Dalrinor.ZalvaNexAP.UI.MenuListProvider(Me.components)
         Me.itsOpenFileDialog = New System.Windows.Forms.OpenFileDialog
         Me.itsSaveFileDialog = New System.Windows.Forms.SaveFileDialog
-        Me.itsToolBarFunctionProvider = New Dalrinor.ZalvaNexAP.UI.GraphViewer.ToolBarFunctionProvider(Me.components)
+        Me.itsToolBarFunctionProvider = New Dalrinor.ZalvaNexAP.UI.ToolBarFunctionProvider(Me.components)
         Me.SuspendLayout()
         '
         'itsMainMenu
