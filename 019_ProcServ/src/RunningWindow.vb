@@ -5,7 +5,16 @@ Imports System.IO
 
 Public Class RunningWindow
     Dim _server As ASAPServer
-    
+
+    Private Sub RunningWindow_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        _server = New ASAPServer(New LogWriter(txtOutput))
+        Try
+            _server.StartServer()
+        Catch ex As Exception
+            MsgBox("The server could not listen on port " & ProcServConfig.Port.ToString() & "." & vbCrLf & ex.Message, MsgBoxStyle.Critical, "Process Server")
+        End Try
+    End Sub
+
     Private Sub btnQuit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnQuit.Click
         _server.StopServer()
         System.Threading.Thread.Sleep(200)  'Give server 200ms to exit peacefully
@@ -52,7 +61,7 @@ Public Class RunningWindow
         End If
     End Sub
 
-    Private Sub Form_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub Form_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' Closing goes through the quit path only while the server still reports it is running.
         If _server.ServerStatus Then
             btnQuit.PerformClick()
