@@ -31,9 +31,8 @@ Namespace ZalvaNexAP.Applications.Compare.Controls
         Private MyColorScheme As ACColorScheme
 
         ''' <summary>
-        ''' A file compare on a tab page, showing the given table (Nothing for a new compare) in
-        ''' the combined view. The path boxes take the table's file names without starting a
-        ''' compare of their own.
+        ''' A file compare on a tab page, showing the given table (Nothing for a new compare). The path
+        ''' boxes take the table's file names without starting a compare of their own.
         ''' </summary>
         Public Sub New(ByVal theCS As ACColorScheme, ByVal theTable As ACTable, ByVal theTabPage As ACTabPage, ByVal thePreviewOnlyFlag As Boolean)
             MyColorScheme = theCS
@@ -42,7 +41,9 @@ Namespace ZalvaNexAP.Applications.Compare.Controls
             MyDirtyFlags = New Boolean() {True, True, True, True}
             MyFileTypes = New String() {String.Empty, String.Empty}
             MyUserSetFileTypeFlag = New Boolean() {False, False}
-            MyCombinedActiveFlag = True
+            ' A new compare opens in the view the options name for new file compares.
+            MyCombinedActiveFlag = ACEnvironment.GlobalOptions.CombinedFiles
+            MySingleHeaderFlag = ACEnvironment.GlobalOptions.SingleHeader
             SxSLPanelPercent = 0.5
             InitializeComponent()
             ' Both views fill the control; RefreshDisplay shows one of them.
