@@ -258,6 +258,9 @@ Public Module ASConst
     Public Shared Function OK_TO_DO_RUNS(ByVal theRunsMessage As Object, ByVal IsOptimization As Boolean) As String
       Return String.Format("{0}{1}Make the runs now?", theRunsMessage, vbNewLine & vbNewLine)
     End Function
+    Public Shared Function OK_TO_DELETE_UNUSED_RUNS(ByVal theCount As Object) As String
+      Return String.Format("{0} run(s) are not used by any analysis.{1}Delete them?", theCount, vbNewLine & vbNewLine)
+    End Function
     Public Shared Function OPTRESP_NOT_FOUND(ByVal theName As Object) As String
       Return String.Format("The optimization response of {0} was not found.", theName)
     End Function
@@ -524,13 +527,38 @@ Public Module ASConst
         "Line Graph", "Run Results", "Scenario Results", "Optimization History", "Outliers Graph"}
     Public Const ALLBASIC As Integer = 2 + 8 + 16 + 32 + 64 + 128 + 512 + 1024 + 4096
     Public Const Output_AllOutputs As Integer = 8 + 16 + 32 + 64 + 128 + 256 + 512 + 1024 + 4096
-    Public Shared Function GetOutputTypes(ByVal theFlags As Integer) As List(Of String)
-      Dim l As New List(Of String)
+    Public Enum OutputType
+      OptimizationProgress = 1
+      MultipleFactorGraph = 2
+      WarmupGraph = 4
+      SummaryStatistics = 8
+      ConfidenceIntervals = 16
+      BarGraph = 32
+      CompareAllToOne = 64
+      CompareAllToAll = 128
+      LineGraph = 256
+      RunResults = 512
+      ScenarioResults = 1024
+      OptimizationHistory = 2048
+      OutliersGraph = 4096
+    End Enum
+    Public Shared Function GetOutputTypes(ByVal theFlags As Integer) As ArrayList
+      Dim l As New ArrayList
       For i As Integer = 0 To Names.Length - 1
         If (theFlags And (1 << i)) <> 0 Then l.Add(Names(i))
       Next
       Return l
     End Function
+    ''' <summary>The bit of a name in Names, as an OutputType.</summary>
+    Public Shared Function GetTypeAsEnum(ByVal theName As String) As OutputType
+      Return CType(1 << Array.IndexOf(Names, theName), OutputType)
+    End Function
+  End Class
+
+  ''' <summary>The analysis kinds offered when a new analysis is made.</summary>
+  Public NotInheritable Class AnalysisTypes
+    Public Shared ReadOnly AllAnalysisTypes As String() = {"Factorial DOE", "Optimization", "Sensitivity Analysis", _
+        "Single Scenario", "Vary Multiple Factors", "Vary One Factor", "Warmup"}
   End Class
 
 End Module

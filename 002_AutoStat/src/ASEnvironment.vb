@@ -344,6 +344,30 @@ Public NotInheritable Class ASEnvironment
     End Select
   End Sub
 
+  ''' <summary>Opens the edit dialog of an existing factor, by its kind.</summary>
+  Public Shared Sub ShowCreateNewFactorDialog(ByVal theFactor As Factor)
+    If TypeOf theFactor Is AMFactor Then
+      AutoModFactorFrm.Display(CType(theFactor, AMFactor))
+    ElseIf TypeOf theFactor Is CombinationFactor Then
+      CombinationFactorFrm.Display(CType(theFactor, CombinationFactor))
+    ElseIf TypeOf theFactor Is DataFileCellFactor Then
+      DataFileCellFactorFrm.Display(CType(theFactor, DataFileCellFactor))
+    ElseIf TypeOf theFactor Is DataFileFactor Then
+      EntireDataFileFactorFrm.Display(CType(theFactor, DataFileFactor))
+    End If
+  End Sub
+
+  ''' <summary>Opens the edit dialog of an existing response, by its kind.</summary>
+  Public Shared Sub ShowCreateNewResponseDialog(ByVal theResponse As Response)
+    If TypeOf theResponse Is AMResponse Then
+      AutoModResponseFrm.Display(CType(theResponse, AMResponse))
+    ElseIf TypeOf theResponse Is CombinationResponse Then
+      CombinationResponseFrm.Display(CType(theResponse, CombinationResponse))
+    ElseIf TypeOf theResponse Is UserResponse Then
+      UserResponseFrm.Display(CType(theResponse, UserResponse))
+    End If
+  End Sub
+
   ''' <summary>Opens the output named in ASConst.OutputTypes for an analysis.</summary>
   Public Shared Sub ShowOutputDialog(ByVal theOutput As String, ByVal theAnalysis As Analysis)
     Try
@@ -388,6 +412,16 @@ Public NotInheritable Class ASEnvironment
       Dim r1 As Run = TryCast(CType(x, ListViewItem).Tag, Run), r2 As Run = TryCast(CType(y, ListViewItem).Tag, Run)
       If IsNothing(r1) OrElse IsNothing(r2) Then Return String.Compare(CType(x, ListViewItem).Text, CType(y, ListViewItem).Text)
       Return r1.Id.CompareTo(r2.Id)
+    End Function
+  End Class
+
+  ''' <summary>Analyses (root nodes) by name; their output nodes keep their order.</summary>
+  Public Class ASAnalysisTreeNodeSorter
+    Implements IComparer
+    Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
+      Dim n1 As TreeNode = CType(x, TreeNode), n2 As TreeNode = CType(y, TreeNode)
+      If IsNothing(n1.Parent) Then Return String.Compare(n1.Text, n2.Text, StringComparison.CurrentCultureIgnoreCase)
+      Return n1.Index.CompareTo(n2.Index)
     End Function
   End Class
 

@@ -58,22 +58,49 @@ Public NotInheritable Class ASRunExecutionManager
     theAnalysis.GetNeededRuns(needed)
     If needed.Count = 0 Then Return True
     ASModel.Model.SetupRuns = needed
-    Return StartExecution(False)
+    Return StartExecution(False, Date.MaxValue)
   End Function
+
+  ''' <summary>Makes the runs that the analyses still need, beside the done runs, until a time.</summary>
+  Private Shared Function DoRunsForAnalyses(ByVal theAnalyses As IEnumerable(Of Analysis), ByVal theUntil As Date) As Boolean
+    Dim needed As New RunList
+    For Each anAnalysis As Analysis In theAnalyses
+      Dim part As New RunList
+      anAnalysis.GetNeededRuns(part, RunContainer.DoneRuns, needed)
+      needed.AddRange(part)
+    Next
+    If needed.Count = 0 Then Return True
+    ASModel.Model.SetupRuns = needed
+    Return StartExecution(False, theUntil)
+  End Function
+
+  Public Shared Sub DoAllRuns()
+    DoRunsForAnalyses(AnalysisContainer.AllAnalyses, Date.MaxValue)
+  End Sub
+
+  Public Shared Sub DoSomeRuns()
+    Dim frm As New DoSomeRunsFrm
+    If frm.ShowDialog() = DialogResult.OK Then DoRunsForAnalyses(frm.SelectedAnalyses(), Date.MaxValue)
+  End Sub
+
+  Public Shared Sub DoRunsUntil()
+    Dim frm As New DoRunsUntilFrm(Now.AddHours(1))
+    If frm.ShowDialog() = DialogResult.OK Then DoRunsForAnalyses(frm.DoAllRunsAnalyses(), frm.RunUntilTime)
+  End Sub
 
   ''' <summary>Repeats one run with the model's animation.</summary>
   Public Shared Sub DoRunWithAnimation(ByVal theRun As Run)
     Dim runs As New RunList
     runs.Add(ASModel.Model.CreateRun(theRun.FVals, theRun.RunControl, theRun.RngId))
     ASModel.Model.SetupRuns = runs
-    StartExecution(True)
+    StartExecution(True, Date.MaxValue)
   End Sub
 
   ''' <summary>
   ''' Runs the model's setup runs with the executors the model type uses, on a worker thread,
   ''' while the run execution window shows the progress. Starts behind the licence check.
   ''' </summary>
-  Private Shared Function StartExecution(ByVal WithAnimation As Boolean) As Boolean
+  Private Shared Function StartExecution(ByVal WithAnimation As Boolean, ByVal theUntil As Date) As Boolean
     If Not SimApp.SimulationApplication.AuthorizeAutoStat(ASModel.Model.PathInfo) Then Return False
     RunCounter.Reset()
     If ASModel.Type = ASModel.ModelType.AutoMod Then
@@ -82,7 +109,7 @@ Public NotInheritable Class ASRunExecutionManager
       m_Executor = New APRunExecutor
     End If
     m_Executor.InitExecutorsBeforeRunning()
-    m_Form = New RunExecutionFrm(Date.MaxValue, WithAnimation)
+    m_Form = New RunExecutionFrm(theUntil, WithAnimation)
     AddHandler RunContainer.OnRunCompleted, AddressOf RunDone_Handler
     AddHandler RunContainer.OnErrorRunAdded, AddressOf RunDone_Handler
     m_Running = True
