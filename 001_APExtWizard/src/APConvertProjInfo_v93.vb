@@ -39,11 +39,11 @@ Public Class APConvertProjInfo_v93
             sSpaces & "$(ASI)\lib\ap_stlport_vc8.5.0.lib for Release." & vbCrLf & _
             sSpaces & "$(ASI)\lib\ap_stlport_vc8d.5.0.lib for Debug." & vbCrLf & _
             sSpaces & "$(ASI)\lib\ap_stlport_vc8stld.5.0.lib for DebugChk." & vbCrLf & vbCrLf & _
-            "4) _CRT_SECURE_NO_DEPRECATE is added to the Preprocessor Definitions, and _STLP_DEBUG" & vbCrLf & _
-            sSpaces & "is kept only in the DebugChk configuration." & vbCrLf & vbCrLf & _
-            "5) Inline Function Expansion is set to Any Suitable (2) for Release." & vbCrLf & vbCrLf & _
-            "A Visual Studio 2003 project must then be opened in Visual Studio 2005 to complete" & vbCrLf & _
-            sSpaces & "the conversion using the Visual Studio Conversion Wizard."
+            "4) _CRT_SECURE_NO_DEPRECATE is added to the Preprocessor Definitions." & vbCrLf & vbCrLf & _
+            "5) _STLP_DEBUG is kept only in the DebugChk configuration." & vbCrLf & vbCrLf & _
+            "6) Inline Function Expansion is set to Any Suitable (2) for Release." & vbCrLf & vbCrLf & _
+            "A Visual Studio 2003 project must then be opened in Visual Studio 2005" & vbCrLf & _
+            "to complete the conversion using the Visual Studio Conversion Wizard."
     End Sub 'New
 
     ''' <summary>

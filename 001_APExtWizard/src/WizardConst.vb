@@ -185,10 +185,10 @@ End Class
 
 Public NotInheritable Class Directories
     ''' <summary>
-    ''' Read once when the class is first used. It is Nothing if windir is not set, and it is not
+    ''' Read once when the class is first used. It is C:\Windows if windir is not set, and it is not
     ''' ReadOnly, so it can be reassigned.
     ''' </summary>
-    Public Shared WINDOWS_DIR As String = System.Environment.GetEnvironmentVariable(EnvVars.WINDOWS)
+    Public Shared WINDOWS_DIR As String = If(System.Environment.GetEnvironmentVariable(EnvVars.WINDOWS), "C:\Windows")
 End Class
 
 Public NotInheritable Class EnvVars
