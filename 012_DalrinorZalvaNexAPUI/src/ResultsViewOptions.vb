@@ -59,6 +59,17 @@ End Class
 ''' </summary>
 Public Class GraphEditorViewOptions
 #Region " Constructors "
+  ''' <summary>
+  ''' Until saved settings are read, the editor keeps the layout its designer gives it.
+  ''' </summary>
+  Public Sub New()
+    itsViewWidth = 160
+    itsReadOnlyViewHeight = 240
+    itsDetailsViewHeight = 176
+    itsSize = New Size(592, 453)
+    itsGraphListOptions = New GraphListOptions
+    itsReadOnlyGraphListOptions = New GraphListOptions
+  End Sub
 #End Region '/////////////////////////////////////////////////////////////////////////////////////
 
 #Region " Private Members "
