@@ -12,8 +12,8 @@ Public NotInheritable Class ASEnvironment
 
   Public Shared ReadOnly Jan1970 As New DateTime(1970, 1, 1)
   Public Shared ReadOnly EnUSCI As New CultureInfo("en-US")
-  Public Shared ReadOnly MinXMLModelVersion As String = "1.0.0.0"
-  Public Shared ReadOnly MinXMLRunVersion As String = "1.0.0.0"
+  Public Shared ReadOnly MinXMLModelVersion As String = "0.0.0.0"
+  Public Shared ReadOnly MinXMLRunVersion As String = "0.0.0.0"
 
   ''' <summary>Stored in astat.model.xml (ASRepOpt): show reports of the selected run.</summary>
   Public Shared AMViewReport As Boolean = False
@@ -546,7 +546,13 @@ Public NotInheritable Class ASEnvironment
       Try
         OutFile.WriteStartElement(theObject.GetType.ToString)
         For Each p As PropertyInfo In Persisted(theObject)
-          Dim v As Object = p.GetValue(theObject, Nothing)
+          ' A value its getter can't give now (such as an engine's version before the engines
+          ' are set up) is left out, and reading keeps the property's own value.
+          Dim v As Object = Nothing
+          Try
+            v = p.GetValue(theObject, Nothing)
+          Catch ex As TargetInvocationException
+          End Try
           If Not IsNothing(v) Then OutFile.WriteAttributeString(p.Name, ToXMLString(v))
         Next
         If CloseElement Then OutFile.WriteEndElement()

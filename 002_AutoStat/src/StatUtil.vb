@@ -141,15 +141,19 @@ End Class
 Public NotInheritable Class LinearRegression
   Private Sub New()
   End Sub
-  ''' <summary>{a, b} from the first n points, or Nothing when x does not vary.</summary>
+  ''' <summary>
+  ''' {a, b} from the first n points: NaN with no points, a flat line through the mean when x
+  ''' does not vary; Nothing when fewer than n points are given.
+  ''' </summary>
   Public Shared Function Execute(ByVal x As Double(), ByVal y As Double(), ByVal n As Integer) As Double()
-    If n < 2 Then Return Nothing
+    If x.Length < n OrElse y.Length < n Then Return Nothing
+    If n = 0 Then Return New Double() {Double.NaN, Double.NaN}
     Dim sx As Double = 0, sy As Double = 0, sxx As Double = 0, sxy As Double = 0
     For i As Integer = 0 To n - 1
       sx += x(i) : sy += y(i) : sxx += x(i) * x(i) : sxy += x(i) * y(i)
     Next
     Dim den As Double = n * sxx - sx * sx
-    If den = 0 Then Return Nothing
+    If den = 0 Then Return New Double() {0, sy / n}
     Dim a As Double = (n * sxy - sx * sy) / den
     Return New Double() {a, (sy - a * sx) / n}
   End Function

@@ -1,0 +1,233 @@
+Imports AutoStat
+Imports Xunit
+
+''' <summary>
+''' The statistics the result tables rest on, the model and runs files, and the licence check,
+''' each through AutoStat's own classes. Tests start behind the licence check.
+''' </summary>
+Public Class AutoStatTests
+
+    ''' <summary>Scenario statistics as an analysis's summary output hands them to the tables.</summary>
+    Private Class ScenarioOutput
+        Implements SummaryStatsOutput
+        Private ReadOnly m_Samples As List(Of Double()), m_Ids As List(Of Integer())
+        Public Sub New(ByVal samples As List(Of Double()), ByVal ids As List(Of Integer()))
+            m_Samples = samples
+            m_Ids = ids
+        End Sub
+        Public Function GetNumStats() As Integer Implements SummaryStatsOutput.GetNumStats
+            Return m_Samples.Count
+        End Function
+        Public Function GetStats(ByVal i As Integer, ByVal resp As Response) As SummaryStatistics Implements SummaryStatsOutput.GetStats
+            Dim st As New SummaryStatistics
+            st.Samples = New List(Of Double)(m_Samples(i))
+            st.RunRngIDs = New List(Of Integer)(m_Ids(i))
+            Return st
+        End Function
+        Public Function GetAnalysis() As Analysis Implements SummaryStatsOutput.GetAnalysis
+            Return Nothing
+        End Function
+        Public Function GetNumDescCols() As Integer Implements SummaryStatsOutput.GetNumDescCols
+            Return 1
+        End Function
+        Public Function GetNumDescHeaderRows() As Integer Implements SummaryStatsOutput.GetNumDescHeaderRows
+            Return 1
+        End Function
+        Public Function GetDescription(ByVal statNum As Integer, ByVal col As Integer) As String Implements SummaryStatsOutput.GetDescription
+            Return "Scenario " & statNum.ToString
+        End Function
+        Public Function GetDescriptionHeader(ByVal row As Integer, ByVal col As Integer) As String Implements SummaryStatsOutput.GetDescriptionHeader
+            Return "Scenario"
+        End Function
+        Public Function GetLabel() As String Implements SummaryStatsOutput.GetLabel
+            Return "Scenarios"
+        End Function
+        Public Sub ClearAllRefs() Implements SummaryStatsOutput.ClearAllRefs
+        End Sub
+    End Class
+
+    ''' <summary>A single scenario analysis whose summary output holds the given scenarios.</summary>
+    Private Class ScenarioAnalysis
+        Inherits SingleScenarioAnalysis
+        Private ReadOnly m_Output As ScenarioOutput
+        Public Sub New(ByVal output As ScenarioOutput, ByVal crn As Integer)
+            MyBase.New("Compare")
+            m_Output = output
+            Me.CRN = crn
+        End Sub
+        Public Overrides Function GetOutput(ByVal theType As System.Type) As Object
+            Return m_Output
+        End Function
+    End Class
+
+    ''' <summary>Opens a ZalvaNex model made in a new folder, as the program has one open.</summary>
+    Private Shared Function OpenModel() As APModel
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "AutoStatTests_" & Guid.NewGuid.ToString("N"), "Plant.asd")
+        Directory.CreateDirectory(dir)
+        Dim optionsDef As String = Path.Combine(dir, "options.def")
+        File.WriteAllText(optionsDef, "REP_FILES FILE daily.rpt OUTFILE daily.rep" & vbNewLine)
+        Dim model As New APModel(New ModelPathInfo(optionsDef))
+        ASModel.Model = model
+        model.Properties = New ModelProperties
+        Return model
+    End Function
+
+    Private Shared Sub CloseModel(ByVal model As ASModel)
+        ASModel.RaiseOnModelClosedEvent()
+        ASModel.Model = Nothing
+        Directory.Delete(Path.GetDirectoryName(Path.GetDirectoryName(model.PathInfo.FullPath)), True)
+    End Sub
+
+    Private Shared ReadOnly A As Double() = {10, 12, 11, 13}
+    Private Shared ReadOnly B As Double() = {8, 10, 9, 11}
+
+    ''' <summary>A response that allows confidence intervals, added as a new response is.</summary>
+    Private Shared Function Throughput() As Response
+        Dim r As Response = ResponseContainer.Get("Throughput")
+        If IsNothing(r) Then
+            Dim ur As New UserResponse("Throughput")
+            ur.StatisticType = "Average"
+            r = ur
+            ASReportParser.AddParsingRequest(r)
+        End If
+        Return r
+    End Function
+
+    ''' <summary>The value in the table's column for the response row labelled theLabel.</summary>
+    Private Shared Function Cell(ByVal rows As Integer, ByVal valueAt As Func(Of Integer, Integer, Object), ByVal theLabel As String, ByVal col As Integer) As Double
+        Dim inResponse As Boolean = False
+        For row As Integer = 0 To rows - 1
+            If CStr(valueAt(row, 0)) = "Throughput" Then inResponse = True
+            If inResponse AndAlso CStr(valueAt(row, 1)) = theLabel Then Return CDbl(valueAt(row, col))
+        Next
+        Throw New InvalidOperationException(theLabel & " not found")
+    End Function
+
+    <Fact>
+    Public Sub SummaryStatisticsOfSamples()
+        Dim st As New SummaryStatistics
+        st.Samples = New List(Of Double)(New Double() {2, 4, 4, 4, 5, 5, 7, 9})
+        Assert.Equal(5.0, st.Average, 9)
+        Assert.Equal(Math.Sqrt(32.0 / 7.0), st.StdDev, 9)
+        Assert.Equal(4.5, st.Median, 9)
+        Assert.Equal(2.0, st.Minimum, 9)
+        Assert.Equal(9.0, st.Maximum, 9)
+        Assert.Equal(8.0, st.NumberOfSamples, 9)
+        ' t(0.975, 7) = 2.3646242516
+        Assert.Equal(2.3646242516 * Math.Sqrt(32.0 / 7.0) / Math.Sqrt(8), st.GetHalfWidth(0.95), 6)
+        st.Samples = New List(Of Double)(New Double() {3, 1, 2})
+        Assert.Equal(2.0, st.Median, 9)
+    End Sub
+
+    <Fact>
+    Public Sub ConfidenceIntervalTableShowsMeanPlusMinusHalfWidth()
+        Throughput()
+        Dim table As New ConfidenceIntervalTable(New ScenarioOutput(New List(Of Double()) From {A, B}, New List(Of Integer()) From {New Integer() {1, 2, 3, 4}, New Integer() {1, 2, 3, 4}}))
+        table.UpdateCI(0.95)
+        Dim hw As Double = 3.1824463053 * Math.Sqrt(5.0 / 3.0) / 2   ' t(0.975, 3) s / sqrt(n)
+        Assert.Equal(11.5 - hw, Cell(table.GetRowCount, AddressOf table.GetValueAt, "CI Low", 2), 6)
+        Assert.Equal(11.5 + hw, Cell(table.GetRowCount, AddressOf table.GetValueAt, "CI High", 2), 6)
+        Assert.Equal(4.0, Cell(table.GetRowCount, AddressOf table.GetValueAt, "# of Runs", 2), 6)
+    End Sub
+
+    <Fact>
+    Public Sub CompareAllToAllUsesWelchWithoutCommonRandomNumbers()
+        Dim model As APModel = OpenModel()
+        Try
+            Throughput()
+            Dim ids As New List(Of Integer()) From {New Integer() {1, 2, 3, 4}, New Integer() {1, 2, 3, 4}}
+            Dim table As New CompareAllToAllTable
+            table.Display(New ScenarioAnalysis(New ScenarioOutput(New List(Of Double()) From {A, B}, ids), 0))
+            table.ConfId = 0.95
+            ' Equal variances and sizes: Welch's degrees of freedom are 2(n-1) = 6; t(0.975, 6) = 2.4469118511
+            Dim hw As Double = 2.4469118511 * Math.Sqrt(2 * (5.0 / 3.0) / 4)
+            Dim valueAt As Func(Of Integer, Integer, Object) = AddressOf table.GetValueAt
+            Assert.Equal(2.0, Cell(table.GetRowCount, valueAt, "Ave. Diff.", 2), 6)
+            Assert.Equal(2.0 - hw, Cell(table.GetRowCount, valueAt, "CI Low", 2), 6)
+            Assert.Equal(2.0 + hw, Cell(table.GetRowCount, valueAt, "CI High", 2), 6)
+        Finally
+            CloseModel(model)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CompareAllToOnePairsRunsByRandomNumberSet()
+        Dim model As APModel = OpenModel()
+        Try
+            Throughput()
+            ' With common random numbers only runs of the same random number set are paired: sets
+            ' 2, 3 and 4 give differences 0, -3, 0 (mean -1, s = sqrt 3); t(0.975, 2) = 4.3026527297.
+            Dim ids As New List(Of Integer()) From {New Integer() {1, 2, 3, 4}, New Integer() {2, 3, 4, 5}}
+            Dim table As New CompareAllToOneTable
+            table.Display(New ScenarioAnalysis(New ScenarioOutput(New List(Of Double()) From {B, A}, ids), 2))
+            table.m_Confid = 0.95
+            table.OnColumnSelected(2)   ' compare to scenario 1
+            Dim valueAt As Func(Of Integer, Integer, Object) = Function(r, c) table.GetValueAt(r, c)
+            Dim hw As Double = 4.3026527297 * Math.Sqrt(3) / Math.Sqrt(3)
+            Assert.Equal(-1.0, Cell(table.GetRowCount, valueAt, "Ave. Diff.", 2), 6)
+            Assert.Equal(-1.0 - hw, Cell(table.GetRowCount, valueAt, "CI Low", 2), 6)
+            Assert.Equal(-1.0 + hw, Cell(table.GetRowCount, valueAt, "CI High", 2), 6)
+        Finally
+            CloseModel(model)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RunTimeEstimateFollowsRegressionOfPastRuns()
+        Dim machine As New RunMachine("local")
+        Assert.Equal(-1.0, machine.GetEstimate(New RunControl(1, New Time(1, "Hours"))))
+        For h As Integer = 1 To 3
+            Dim r As New Run(Nothing, New FactorValuePairList, New RunControl(1, New Time(h, "Hours")), h)
+            r.RunTime = 5 + 10 * h
+            machine.AddRun(r)
+        Next
+        machine.ReCalc()
+        Assert.Equal(45.0, machine.GetEstimate(New RunControl(2, New Time(2, "Hours"))), 6)
+    End Sub
+
+    <Fact>
+    Public Sub ModelAndRunsFilesRoundTrip()
+        RunContainer.Init()
+        Dim model As APModel = OpenModel()
+        Try
+            model.Properties.SeedIncrement = 7
+            Dim r As Run = model.CreateRun(New FactorValuePairList, New RunControl(2, New Time(8, "Hours")), 3)
+            r.RunTime = 42
+            r.SetResponseData(New UserResponse("Jobs Done"), New List(Of Double)(New Double() {10, 12.5}))
+            RunContainer.ParseReports(r)
+            Assert.True(ASModel.SaveModel(True))
+            Assert.True(File.Exists(model.PathInfo.AStatModelXMLFileName))
+            Assert.True(File.Exists(model.PathInfo.AStatRunsXMLFileName))
+
+            ' Closing empties the run list; the files are then read as opening the model reads them.
+            ASModel.RaiseOnModelClosedEvent()
+            Assert.Equal(0, RunContainer.DoneRunsCount)
+            Dim modelFile As New Xml.XmlDocument, runsFile As New Xml.XmlDocument
+            modelFile.Load(model.PathInfo.AStatModelXMLFileName)
+            runsFile.Load(model.PathInfo.AStatRunsXMLFileName)
+            Dim props As New ModelProperties
+            Assert.True(props.ReadXML(modelFile))
+            Assert.Equal(7, props.SeedIncrement)
+            Assert.True(RunContainer.ReadXML(runsFile))
+            Assert.Equal(1, RunContainer.DoneRunsCount)
+            Dim back As Run = RunContainer.DoneRuns(0)
+            Assert.Equal(r.Id, back.Id)
+            Assert.Equal(3, back.RngId)
+            Assert.Equal(42.0, back.RunTime)
+            Assert.Equal(2, back.RunControl.SnapCount)
+            Assert.Equal(8.0, back.RunControl.GetSnapLenOf(1).INUnits(Units.HOURS), 9)
+            Assert.Equal(New Double() {10, 12.5}, back.GetResponseData(New UserResponse("Jobs Done")))
+        Finally
+            CloseModel(model)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LicenceServiceRefuses()
+        Dim engine As New ZalvaNex(Path.Combine(Path.GetTempPath(), "no_such_bin", "asap.exe"))
+        Assert.False(engine.Authorized)
+        Assert.True(String.IsNullOrEmpty(engine.GetOneTimePassword(0, 3600, "10.0", Path.GetTempPath())))
+        Assert.Equal(LicenceService.AuthErrors.HYP_NO_KEY, LicenceService.LicenceClient.Authorize())
+        Assert.NotEqual(0, LicenceService.LicenceClient.Renew())
+    End Sub
+End Class
