@@ -54,21 +54,25 @@ Public NotInheritable Class ASRunExecutionManager
 
   ''' <summary>Makes the runs the analysis still needs; False when the user cancels.</summary>
   Public Shared Function DoRunsForAnalysis(ByVal theAnalysis As Analysis) As Boolean
-    Dim needed As New RunList
-    theAnalysis.GetNeededRuns(needed)
-    If needed.Count = 0 Then Return True
-    ASModel.Model.SetupRuns = needed
-    Return StartExecution(False, Date.MaxValue)
+    Return DoRunsForAnalyses(New Analysis() {theAnalysis}, Date.MaxValue)
   End Function
 
   ''' <summary>Makes the runs that the analyses still need, beside the done runs, until a time.</summary>
-  Private Shared Function DoRunsForAnalyses(ByVal theAnalyses As IEnumerable(Of Analysis), ByVal theUntil As Date) As Boolean
+  Private Shared Function DoRunsForAnalyses(ByVal theAnalyses As IEnumerable(Of Analysis), ByVal theUntil As Date, _
+                                            Optional ByVal theExtraAnalyses As IEnumerable(Of Analysis) = Nothing) As Boolean
     Dim needed As New RunList
     For Each anAnalysis As Analysis In theAnalyses
       Dim part As New RunList
       anAnalysis.GetNeededRuns(part, RunContainer.DoneRuns, needed)
       needed.AddRange(part)
     Next
+    If Not IsNothing(theExtraAnalyses) Then
+      For Each anAnalysis As Analysis In theExtraAnalyses
+        Dim part As New RunList
+        anAnalysis.GetExtraRuns(part)
+        needed.AddRange(part)
+      Next
+    End If
     If needed.Count = 0 Then Return True
     ASModel.Model.SetupRuns = needed
     Return StartExecution(False, theUntil)
@@ -85,7 +89,13 @@ Public NotInheritable Class ASRunExecutionManager
 
   Public Shared Sub DoRunsUntil()
     Dim frm As New DoRunsUntilFrm(Now.AddHours(1))
-    If frm.ShowDialog() = DialogResult.OK Then DoRunsForAnalyses(frm.DoAllRunsAnalyses(), frm.RunUntilTime)
+    If frm.ShowDialog() = DialogResult.OK Then
+      ' After the analyses' needed runs, the others (and further optimization generations) get
+      ' extra runs until the time set.
+      Dim extra As New List(Of Analysis)(frm.AdditionalOptAnalyses())
+      extra.AddRange(frm.ExtraRunsAnalyses())
+      DoRunsForAnalyses(frm.DoAllRunsAnalyses(), frm.RunUntilTime, extra)
+    End If
   End Sub
 
   ''' <summary>Repeats one run with the model's animation.</summary>
@@ -93,17 +103,24 @@ Public NotInheritable Class ASRunExecutionManager
     Dim runs As New RunList
     runs.Add(ASModel.Model.CreateRun(theRun.FVals, theRun.RunControl, theRun.RngId))
     ASModel.Model.SetupRuns = runs
-    StartExecution(True, Date.MaxValue)
+    If ASModel.Type = ASModel.ModelType.AutoMod Then
+      StartExecution(True, Date.MaxValue, New SingleRunExecutor(New AMNormalRunExecutor(True), True))
+    Else
+      StartExecution(True, Date.MaxValue, New SingleRunExecutor(ASModel.ZalvaNexModel.NormalExecutor, True))
+    End If
   End Sub
 
   ''' <summary>
   ''' Runs the model's setup runs with the executors the model type uses, on a worker thread,
   ''' while the run execution window shows the progress. Starts behind the licence check.
   ''' </summary>
-  Private Shared Function StartExecution(ByVal WithAnimation As Boolean, ByVal theUntil As Date) As Boolean
+  Private Shared Function StartExecution(ByVal WithAnimation As Boolean, ByVal theUntil As Date, _
+                                         Optional ByVal theExecutor As RunListExecutor = Nothing) As Boolean
     If Not SimApp.SimulationApplication.AuthorizeAutoStat(ASModel.Model.PathInfo) Then Return False
     RunCounter.Reset()
-    If ASModel.Type = ASModel.ModelType.AutoMod Then
+    If Not IsNothing(theExecutor) Then
+      m_Executor = theExecutor
+    ElseIf ASModel.Type = ASModel.ModelType.AutoMod Then
       m_Executor = New AMRunExecutor
     Else
       m_Executor = New APRunExecutor
