@@ -55,7 +55,7 @@ Public Class FactorsTabUserControl
             Me.cboFactorType.BeginInvoke(modeldel, theModelPath)
         Else
             Me.cboFactorType.BeginUpdate()
-            If ASModel.Type = ASModel.ModelType.ActionPlanning Then
+            If ASModel.Type = ASModel.ModelType.ZalvaNexAP Then
                 Me.cboFactorType.DataSource = ASConst.FactorTypes.AllAPFactorTypes
             Else
                 Me.cboFactorType.DataSource = ASConst.FactorTypes.AllAMFactorTypes

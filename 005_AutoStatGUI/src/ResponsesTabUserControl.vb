@@ -71,7 +71,7 @@ Public Class ResponsesTabUserControl
             Me.cboResponseType.BeginUpdate()
 
             'Populate the response types
-            If ASModel.Type = ASModel.ModelType.AnalyticalModelType Then
+            If ASModel.Type = ASModel.ModelType.ZalvaNexAP Then
                 ' The type of the opened model decides which set of response types is offered.
                 Me.cboResponseType.DataSource = ASConst.ResponseTypes.AllAPResponseTypes
             Else

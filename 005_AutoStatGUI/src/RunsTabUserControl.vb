@@ -145,9 +145,9 @@ Public Class RunsTabUserControl
             Me.BeginInvoke(theDelegate, New Object() {theModelPath})
         Else
             ' AutoMod models show the split report button, animation and ToolStripSeparator3.
-            ' AutoPlot models show TSBtnViewAPReports instead.
+            ' ZalvaNex AP models show TSBtnViewAPReports instead.
             TSBtnViewReports.Visible = (ASModel.Type = ASModel.ModelType.AutoMod)
-            TSBtnViewAPReports.Visible = (ASModel.Type = ASModel.ModelType.AutoPlot)
+            TSBtnViewAPReports.Visible = (ASModel.Type = ASModel.ModelType.ZalvaNexAP)
             TSBtnRunAnimation.Visible = (ASModel.Type = ASModel.ModelType.AutoMod)
             ' ToolStripSeparator1 is shown for every model type once a model is open.
             ToolStripSeparator1.Visible = True
