@@ -141,14 +141,24 @@ Public Class ASReportParser
   End Function
 End Class
 
-''' <summary>Moves a run's reports from the model's folder into the run's own folder.</summary>
+''' <summary>
+''' Moves a run's reports from where the engine wrote them into the run's own folder: an AutoMod
+''' model's .dir folder (the executor's copy of it for runs in a sub folder), a ZalvaNex model's
+''' base folder. The standard output files are copied.
+''' </summary>
 Public Class AMRunReportResultSaver
   Inherits RunResultSaver
   Public Overrides Function SaveResults(ByVal thisRun As Run, ByVal theExec As RunExecutor) As Boolean
     Try
       m_DestPath = thisRun.ReportPath
-      m_ReportSrcPath = ASModel.Model.PathInfo.BasePath
-      m_FactorSrcPath = ASModel.Model.PathInfo.BasePath
+      If TypeOf theExec Is AMSubDirRunExecutor Then
+        m_ReportSrcPath = Path.Combine(CType(theExec, AMSubDirRunExecutor).SubDir, ASModel.Model.Name & ".dir")
+      ElseIf ASModel.Type = ASModel.ModelType.AutoMod Then
+        m_ReportSrcPath = ASModel.Model.PathInfo.DirPath
+      Else
+        m_ReportSrcPath = ASModel.Model.PathInfo.BasePath
+      End If
+      m_FactorSrcPath = m_ReportSrcPath
       Directory.CreateDirectory(m_DestPath)
       For Each f As String In ASModel.Model(thisRun)
         If File.Exists(Path.Combine(m_ReportSrcPath, f)) Then CopyFile(f, False, True)

@@ -115,10 +115,10 @@ Public Class Run
       Return m_AuditResults
     End Get
   End Property
-  ''' <summary>The run's own folder under the model's .astat folder, where its reports are kept.</summary>
+  ''' <summary>The run's own folder in the model's .astat folder (Run1, Run2 ...), where its reports are kept.</summary>
   Public ReadOnly Property ReportPath As String
     Get
-      Return IO.Path.Combine(IO.Path.Combine(ASModel.Model.PathInfo.AStatPath, "runs"), "run" & m_Id.ToString)
+      Return IO.Path.Combine(ASModel.Model.PathInfo.AStatPath, "Run" & m_Id.ToString)
     End Get
   End Property
 #End Region
