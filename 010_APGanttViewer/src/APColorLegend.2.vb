@@ -82,6 +82,8 @@ Partial Public Class APColorLegend
         CmdRightDiscreteLocation = New Point(DiscreteStartLocation.X + 22, myBottom)
         LblViewingDiscreteLocation = New Point(myWidth - 128, myBottom)
         CreateRightAndLeftButtons(True)
+        cmdLeft.Visible = False
+        cmdRight.Visible = False
         SetLegendSize(New Size(myWidth, myBottom + AddButtonHeight))
     End Sub
 

@@ -160,9 +160,10 @@ Partial Public Class APGanttView
             myVisibleGridLines.Add(New APGridLine(New Point(myX, myTop), New Point(myX, myBottom), myDate, myMajor))
             Dim myLabel As String = myDate.ToString("d", APConstants.APDateFormat) & vbCrLf & myDate.ToString("t", APConstants.APDateFormat)
             Dim mySize As SizeF = g.MeasureString(myLabel, APConstants.DEFAULT_FONT)
-            If myX - mySize.Width / 2 > myLabelEnd Then
-                g.DrawString(myLabel, APConstants.DEFAULT_FONT, myTextBrush, myX - mySize.Width / 2, myBottom + 2)
-                myLabelEnd = myX + mySize.Width / 2
+            Dim myLabelX As Single = Math.Max(0, Math.Min(myX - mySize.Width / 2, picGantt.Width - mySize.Width))
+            If myLabelX > myLabelEnd Then
+                g.DrawString(myLabel, APConstants.DEFAULT_FONT, myTextBrush, myLabelX, myBottom + 2)
+                myLabelEnd = myLabelX + mySize.Width
             End If
             myIndex += 1
             myDate = myGanttEnvironment.GridStartDate.AddSeconds(myIndex * myStep)
