@@ -508,7 +508,9 @@ Public NotInheritable Class ASEnvironment
   ''' <summary>
   ''' Reads and writes the public read-write properties of the model classes as attributes of an
   ''' element named after the object's full type name. Properties marked SkipXMLReadWrite and
-  ''' properties of other than simple types are left to the classes themselves.
+  ''' properties of other than simple types are left to the classes themselves. Numbers are
+  ''' written in the current culture, as the model properties are; the files record it
+  ''' (ASCultureInfo) and CompareCultureInfo warns when it differs on reading.
   ''' </summary>
   Public NotInheritable Class XML
 
@@ -530,7 +532,7 @@ Public NotInheritable Class ASEnvironment
 
     Public Shared Function ToXMLString(ByVal theValue As Object) As String
       If IsNothing(theValue) Then Return String.Empty
-      If TypeOf theValue Is IFormattable Then Return CType(theValue, IFormattable).ToString(Nothing, CultureInfo.InvariantCulture)
+      If TypeOf theValue Is IFormattable Then Return CType(theValue, IFormattable).ToString(Nothing, CultureInfo.CurrentCulture)
       Return theValue.ToString
     End Function
 
@@ -538,7 +540,7 @@ Public NotInheritable Class ASEnvironment
       If theType Is GetType(String) Then Return theText
       If theType.IsEnum Then Return [Enum].Parse(theType, theText)
       If theType Is GetType(Boolean) Then Return Boolean.Parse(theText)
-      Return Convert.ChangeType(theText, theType, CultureInfo.InvariantCulture)
+      Return Convert.ChangeType(theText, theType, CultureInfo.CurrentCulture)
     End Function
 
     ''' <summary>Starts the object's element and writes its properties; ends it when asked.</summary>
@@ -591,7 +593,7 @@ Public NotInheritable Class ASEnvironment
       If Not IsNothing(theValues) Then
         Dim parts As New List(Of String)
         For Each d As Double In theValues
-          parts.Add(d.ToString("R", CultureInfo.InvariantCulture))
+          parts.Add(d.ToString("R", CultureInfo.CurrentCulture))
         Next
         OutFile.WriteAttributeString("Values", String.Join(" ", parts.ToArray))
       End If
@@ -605,7 +607,7 @@ Public NotInheritable Class ASEnvironment
       Dim parts As String() = a.Value.Split(" "c)
       Dim d(parts.Length - 1) As Double
       For i As Integer = 0 To parts.Length - 1
-        d(i) = Double.Parse(parts(i), CultureInfo.InvariantCulture)
+        d(i) = Double.Parse(parts(i), CultureInfo.CurrentCulture)
       Next
       Return d
     End Function

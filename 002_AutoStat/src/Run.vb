@@ -178,7 +178,7 @@ Public Class Run
     OutFile.WriteAttributeString("IsErrorRun", m_IsErrorRun.ToString)
     OutFile.WriteAttributeString("Machine", m_Machine)
     OutFile.WriteAttributeString("ServerInfo", m_ServerInfo)
-    OutFile.WriteAttributeString("RunTime", m_RunTime.ToString("R", CultureInfo.InvariantCulture))
+    OutFile.WriteAttributeString("RunTime", m_RunTime.ToString("R", CultureInfo.CurrentCulture))
     If Not IsNothing(m_FVals) Then m_FVals.WriteXML(OutFile)
     If Not IsNothing(m_RunControl) Then m_RunControl.WriteXML(OutFile)
     For Each s As String In m_ErrorReasons
