@@ -720,7 +720,7 @@ Partial Public Class APMainForm
     ''' change records the new state instead, so after restoring from maximized the first resize
     ''' only updates mainWindowState.
     ''' </summary>
-    Private Sub APMainForm_SizeChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub APMainForm_SizeChanged(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.SizeChanged
 
         If trackResize Then
             If (WindowState = FormWindowState.Normal) AndAlso _
@@ -736,7 +736,7 @@ Partial Public Class APMainForm
 
     End Sub
 
-    Private Sub APMainForm_Activated(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub APMainForm_Activated(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Activated
 
         ' In run-then-exit mode the window is hidden and the controls and model form are not
         ' refreshed.
@@ -775,7 +775,7 @@ Partial Public Class APMainForm
 
     End Sub
 
-    Private Sub APMainForm_MdiChildActivate(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub APMainForm_MdiChildActivate(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.MdiChildActivate
 
         RefreshModelFormIfNecessary()
 
