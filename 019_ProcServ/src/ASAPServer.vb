@@ -108,6 +108,8 @@ Public Class ASAPServer
                 theIO.WriteByte(CByte(If(theProcess Is Nothing, 1, 0)))
                 theIO.Flush()
             End If
+        Catch ex As EndOfStreamException
+            Log(0, "Connection from " & thePeer.ToString() & " closed")
         Catch ex As Exception
             Log(0, "Connection from " & thePeer.ToString() & " ended: " & ex.Message)
         Finally
@@ -160,6 +162,7 @@ Public Class ASAPServer
                     Case "recvfile"
                         Call New FileReceive(theIO, theBaseDir, m_Log).doIt()
                     Case "recvrunfile"
+                        Directory.CreateDirectory(Path.Combine(theBaseDir, theArgs))
                         Call New FileReceive(theIO, Path.Combine(theBaseDir, theArgs), m_Log).doIt()
                     Case "sendrunfile"
                         Dim theRunDir As String = theArgs.Split(" "c)(0)

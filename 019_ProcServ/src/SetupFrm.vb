@@ -250,9 +250,21 @@ Public Class SetupFrm
             Dim CanRead As Boolean = False
             Dim CanWrite As Boolean = False
             'Do the folder's access rules allow reading and writing?
-            Dim GAS As FileSystemSecurity = Directory.GetAccessControl(ExecPath)
+            Dim GAS As FileSystemSecurity = Nothing
+            Try
+                GAS = Directory.GetAccessControl(ExecPath)
+            Catch ex As PlatformNotSupportedException
+                ' Where the platform keeps no access rules (Mono), reading and writing are tried.
+                Try
+                    Directory.GetFiles(ExecPath) : CanRead = True
+                    Dim TestFile As String = Path.Combine(ExecPath, Path.GetRandomFileName())
+                    File.WriteAllText(TestFile, String.Empty) : File.Delete(TestFile) : CanWrite = True
+                Catch
+                End Try
+            End Try
             ' Both explicit and inherited rules are read, with accounts translated to NTAccount
             ' names.
+            If GAS IsNot Nothing Then
             For Each FSAR As FileSystemAccessRule In GAS.GetAccessRules(True, True, GetType(NTAccount))
                 ' A rule counts only when its rights equal FullControl, ReadData or Write exactly.
                 ' Both read and write must be found among the Allow rules.
@@ -267,6 +279,7 @@ Public Class SetupFrm
                     CanWrite = True
                 End If
             Next
+            End If
             If CanRead = False Then
                 MsgBox("You do not have permissions to read the folder " & ExecPath & ".", MsgBoxStyle.Critical, "Process Server")
                 Return False

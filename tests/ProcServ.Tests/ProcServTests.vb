@@ -1,0 +1,112 @@
+Imports System.Net
+Imports System.Net.Sockets
+Imports AutoStat
+Imports ProcServ
+
+''' <summary>
+''' The process server on loopback, driven by AutoStat's own remote client.
+''' </summary>
+Public Class ProcServTests
+    Implements IDisposable
+
+    Private ReadOnly m_ExecDir As String = Path.Combine(Path.GetTempPath(), "procserv-tests-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly m_LocalDir As String = Path.Combine(m_ExecDir & "-local")
+    Private ReadOnly m_Server As ASAPServer
+
+    Public Sub New()
+        Directory.CreateDirectory(m_ExecDir)
+        Directory.CreateDirectory(m_LocalDir)
+        Dim theProbe As New TcpListener(IPAddress.Loopback, 0)
+        theProbe.Start()
+        ProcServConfig.Port = CType(theProbe.LocalEndpoint, IPEndPoint).Port
+        theProbe.Stop()
+        ProcServConfig.ExecutionPath = m_ExecDir
+        ProcServConfig.SaveLog = False
+        ProcServConfig.ConnectFromAll = False
+        ProcServConfig.ClearAllMachines()
+        ProcServConfig.AddMachine("localhost")
+        m_Server = New ASAPServer(New LogWriter())
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_Server.StopServer()
+        Directory.Delete(m_ExecDir, True)
+        Directory.Delete(m_LocalDir, True)
+    End Sub
+
+    Private Function Connect() As RemoteRunnerClient
+        m_Server.StartServer()
+        Return New RemoteRunnerClient("127.0.0.1", ProcServConfig.Port, m_LocalDir, Nothing)
+    End Function
+
+    <Fact>
+    Public Sub FilesTravelToTheRunFolderAndBack()
+        File.WriteAllText(Path.Combine(m_LocalDir, "model.mff"), "speed 3" & vbLf & "ü")
+        Dim theClient As RemoteRunnerClient = Connect()
+        Assert.True(theClient.DoConnect(), theClient.GetError())
+        Assert.Equal(m_ExecDir, theClient.GetRemoteBaseDirectory())
+
+        Assert.True(theClient.SendFile("model.mff", "AMRR0"), theClient.GetError())
+        Assert.Equal("speed 3" & vbLf & "ü", File.ReadAllText(Path.Combine(m_ExecDir, "AMRR0", "model.mff")))
+
+        Dim theBack As String = Directory.CreateDirectory(Path.Combine(m_LocalDir, "back")).FullName
+        Assert.True(theClient.GetFile("model.mff", "AMRR0", theBack), theClient.GetError())
+        Assert.Equal("speed 3" & vbLf & "ü", File.ReadAllText(Path.Combine(theBack, "model.mff")))
+
+        Assert.False(theClient.GetFile("missing.rep", "AMRR0", theBack))
+        Assert.Contains("does not exist", theClient.GetError())
+        theClient.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub ARemoteCommandRunsInTheExecutionFolderAndReportsItsExitCode()
+        Dim theClient As RemoteRunnerClient = Connect()
+        Assert.True(theClient.DoConnect(), theClient.GetError())
+        Assert.True(theClient.SetEnvVariable("RUNNAME", "first"))
+        Assert.True(theClient.StartCommand("sh -c ""echo $RUNNAME > run.out; exit 3"""))
+        Assert.Equal(ASConst.RunStatus.Finished, theClient.CommandState())
+        Assert.Equal(3, theClient.GetExitCode())
+        Assert.True(theClient.GetFile("run.out", String.Empty, m_LocalDir), theClient.GetError())
+        Assert.Equal("first", File.ReadAllText(Path.Combine(m_LocalDir, "run.out")).Trim())
+
+        Assert.True(theClient.StartCommand("no-such-program-here"))
+        Assert.Equal(ASConst.RunStatus.StartFailed, theClient.CommandState())
+        theClient.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub AMachineThatIsNotAllowedIsRefused()
+        ProcServConfig.ClearAllMachines()
+        ProcServConfig.AddMachine("198.51.100.7")
+        Dim theClient As RemoteRunnerClient = Connect()
+        Assert.False(theClient.DoConnect())
+        Assert.StartsWith("Remote error: The machine 127.0.0.1 may not connect", theClient.GetError())
+    End Sub
+
+    <Fact>
+    Public Sub TheConfigurationIsReadBackAsSaved()
+        ProcServConfig.RetryCount = 7
+        ProcServConfig.SaveLog = True
+        ProcServConfig.LogFileName = Path.Combine(m_ExecDir, "server.log")
+        ProcServConfig.AddMachineHistory("buildhost")
+        Assert.True(ProcServConfig.WriteXML())
+        Dim thePort As Integer = ProcServConfig.Port
+
+        ProcServConfig.Port = 1001
+        ProcServConfig.RetryCount = 1
+        ProcServConfig.SaveLog = False
+        ProcServConfig.ExecutionPath = String.Empty
+        ProcServConfig.ClearAllMachines()
+        ProcServConfig.ReadXML()
+        File.Delete(ProcServConfig.ConfigFileName)
+
+        Assert.Equal(thePort, ProcServConfig.Port)
+        Assert.Equal(7, ProcServConfig.RetryCount)
+        Assert.True(ProcServConfig.SaveLog)
+        Assert.Equal(Path.Combine(m_ExecDir, "server.log"), ProcServConfig.LogFileName)
+        Assert.Equal(m_ExecDir, ProcServConfig.ExecutionPath)
+        Assert.Equal({"localhost"}, ProcServConfig.SelectedMachines.ToArray())
+        Assert.Equal({"buildhost"}, ProcServConfig.MachineHistory.ToArray())
+        ProcServConfig.SaveLog = False
+    End Sub
+End Class
