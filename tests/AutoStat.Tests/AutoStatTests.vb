@@ -60,6 +60,11 @@ Public Class AutoStatTests
         End Function
     End Class
 
+    ''' <summary>As the program starts: the run list empties when a model closes.</summary>
+    Shared Sub New()
+        RunContainer.Init()
+    End Sub
+
     ''' <summary>Opens a ZalvaNex model made in a new folder, as the program has one open.</summary>
     Private Shared Function OpenModel() As APModel
         Dim dir As String = Path.Combine(Path.GetTempPath(), "AutoStatTests_" & Guid.NewGuid.ToString("N"), "Plant.asd")
@@ -187,7 +192,6 @@ Public Class AutoStatTests
 
     <Fact>
     Public Sub ModelAndRunsFilesRoundTrip()
-        RunContainer.Init()
         Dim model As APModel = OpenModel()
         Try
             model.Properties.SeedIncrement = 7
@@ -217,6 +221,29 @@ Public Class AutoStatTests
             Assert.Equal(2, back.RunControl.SnapCount)
             Assert.Equal(8.0, back.RunControl.GetSnapLenOf(1).INUnits(Units.HOURS), 9)
             Assert.Equal(New Double() {10, 12.5}, back.GetResponseData(New UserResponse("Jobs Done")))
+        Finally
+            CloseModel(model)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub UserResponseReadsEachSnapOfTheRunReport()
+        Dim model As APModel = OpenModel()
+        Try
+            Dim report As New DataFile("daily.rep", DataFile.Type.AM_Report)
+            report.SnapSeparator = "~Snap"
+            Dim jobs As New UserResponse("Jobs", report, 1, 1, "Average")
+            Dim r As Run = model.CreateRun(New FactorValuePairList, New RunControl(2, New Time(8, "Hours")), 1)
+            Directory.CreateDirectory(r.ReportPath)
+            File.WriteAllLines(Path.Combine(r.ReportPath, "daily.rep"), New String() {"Daily report", _
+                "~Snap 1", "Jobs" & vbTab & "12", "Waiting" & vbTab & "3", "~snap 2", "Jobs" & vbTab & "15.5", "Waiting" & vbTab & "x"})
+            ASReportParser.AddParsingRequest(jobs)
+            RunContainer.ParseReports(r)
+            Assert.Equal(New Double() {12, 15.5}, r.GetResponseData(jobs))
+            Dim waiting As New UserResponse("Waiting", report, 2, 1, "Average")
+            ASReportParser.AddParsingRequest(waiting)
+            Assert.Equal(3.0, r.GetResponseData(waiting)(0))
+            Assert.True(Double.IsNaN(r.GetResponseData(waiting)(1)))
         Finally
             CloseModel(model)
         End Try
