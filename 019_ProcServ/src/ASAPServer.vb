@@ -31,7 +31,16 @@ Public Class ASAPServer
 
     Public Sub StartServer()
         m_Listener = New TcpListener(IPAddress.Loopback, ProcServConfig.Port)
-        m_Listener.Start()
+        ' A port still held by an earlier server is tried again, Retry Count times in all.
+        For theTry As Integer = 1 To ProcServConfig.RetryCount
+            Try
+                m_Listener.Start()
+                Exit For
+            Catch ex As SocketException When theTry < ProcServConfig.RetryCount
+                Log(0, "Port " & ProcServConfig.Port.ToString() & " is busy, trying again: " & ex.Message)
+                Thread.Sleep(1000)
+            End Try
+        Next
         m_Running = True
         Log(0, "Serving on " & m_Listener.LocalEndpoint.ToString() & ", execution folder " & ProcServConfig.ExecutionPath)
         Dim theThread As New Thread(AddressOf AcceptConnections)
