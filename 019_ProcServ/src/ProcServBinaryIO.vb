@@ -5,9 +5,9 @@ Imports System.Net
 Imports System.Text
 
 ''' <summary>
-''' The data stream of one client connection. Numbers travel big-endian. Strings travel as a
-''' two-byte big-endian byte count followed by the UTF-8 bytes; the clients read that count as
-''' one dropped byte and a one-byte length. A request header is a character count, its complement,
+''' The data stream of one client connection. Numbers travel big-endian. Strings come from the
+''' clients as a two-byte big-endian byte count and the UTF-8 bytes; the clients read them back
+''' as one dropped byte and a length-prefixed string. A request header is a character count, its complement,
 ''' and that many characters ending in a null.
 ''' </summary>
 Public Class ProcServBinaryIO
@@ -25,11 +25,13 @@ Public Class ProcServBinaryIO
         Return s_UTF8.GetString(ReadExactly(theLength))
     End Function
 
+    ''' <summary>
+    ''' A zero byte, then the byte count as the clients' ReadString takes it (seven bits a byte,
+    ''' so up to 127 bytes this is the same two-byte count that the clients send).
+    ''' </summary>
     Public Sub WriteUTF8(ByVal theData As String)
-        Dim theBytes() As Byte = s_UTF8.GetBytes(theData)
-        m_Writer.Write(CByte((theBytes.Length >> 8) And &HFF))
-        m_Writer.Write(CByte(theBytes.Length And &HFF))
-        m_Writer.Write(theBytes)
+        m_Writer.Write(CByte(0))
+        m_Writer.Write(theData)
     End Sub
 
     Public Function ReadInt() As Integer
