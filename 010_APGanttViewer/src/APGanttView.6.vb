@@ -132,6 +132,27 @@ Partial Public Class APGanttView
     End Sub
 
     ''' <summary>
+    ''' The entity name under the mouse is the one the entity menu deletes, locks or unlocks; the
+    ''' menu offers Unlock for a locked entity.
+    ''' </summary>
+    Private Sub picEntity_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) _
+            Handles picEntity.MouseDown
+        myEntityStartPoint = New PointF(e.X, e.Y)
+        myEntityStartPointRecf = RectangleF.Empty
+        For Each myRecF As RectangleF In myEntityNameRectangles.Keys
+            If myRecF.Contains(myEntityStartPoint) Then
+                myEntityStartPointRecf = myRecF
+                Exit For
+            End If
+        Next
+        Dim myLocked As Boolean = False
+        For Each myList As APGanttNodeList In myEntityLists.LockedEntityLists
+            If myList.Name = CStr(myEntityNameRectangles(myEntityStartPointRecf)) Then myLocked = True
+        Next
+        entMnuLockUnlock.Text = CStr(IIf(myLocked, "&Unlock", "&Lock"))
+    End Sub
+
+    ''' <summary>
     ''' Grid lines fall at the grid start plus whole steps of the grid spacing; the step is doubled
     ''' until no more than MaxGridLines fit in the view. Lines on midnight are major. Each line is
     ''' labelled with its date and time under the chart where the label fits.
@@ -160,7 +181,7 @@ Partial Public Class APGanttView
             myVisibleGridLines.Add(New APGridLine(New Point(myX, myTop), New Point(myX, myBottom), myDate, myMajor))
             Dim myLabel As String = myDate.ToString("d", APConstants.APDateFormat) & vbCrLf & myDate.ToString("t", APConstants.APDateFormat)
             Dim mySize As SizeF = g.MeasureString(myLabel, APConstants.DEFAULT_FONT)
-            Dim myLabelX As Single = Math.Max(0, Math.Min(myX - mySize.Width / 2, picGantt.Width - mySize.Width))
+            Dim myLabelX As Single = Math.Max(0, Math.Min(myX - mySize.Width / 2, picGantt.ClientSize.Width - mySize.Width))
             If myLabelX > myLabelEnd Then
                 g.DrawString(myLabel, APConstants.DEFAULT_FONT, myTextBrush, myLabelX, myBottom + 2)
                 myLabelEnd = myLabelX + mySize.Width
