@@ -75,6 +75,35 @@ Public Class ProcServTests
     End Sub
 
     <Fact>
+    Public Sub ARunRequestStartsTheEngineInTheExecutionFolderAndAnswersZero()
+        Dim theEngine As String = Path.Combine(m_ExecDir, "asap")
+        File.WriteAllText(theEngine, "#!/bin/sh" & vbLf & "echo ""$AsIAx711 $@"" > started.txt" & vbLf)
+        Process.Start("chmod", "+x " & theEngine).WaitForExit()
+        m_Server.StartServer()
+        Assert.Equal(0, SendRunRequest("AST_EX secret ./asap -s127.0.0.1:4000 -d10 ""/models/m1""" & vbNullChar))
+        Dim theStarted As String = Path.Combine(m_ExecDir, "started.txt")
+        For theWait As Integer = 1 To 50
+            If File.Exists(theStarted) AndAlso File.ReadAllText(theStarted).Length > 0 Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.Equal("secret -s127.0.0.1:4000 -d10 /models/m1", File.ReadAllText(theStarted).Trim())
+        Assert.Equal(1, SendRunRequest("./no-engine -s127.0.0.1:4000" & vbNullChar))
+    End Sub
+
+    ''' <summary>
+    ''' The request as the main window's and AutoStat's simulations frame it; the reply byte.
+    ''' </summary>
+    Private Function SendRunRequest(ByVal theCommand As String) As Integer
+        Using theSocket As New TcpClient("127.0.0.1", ProcServConfig.Port)
+            Dim theWriter As New BinaryWriter(theSocket.GetStream())
+            theWriter.Write(IPAddress.HostToNetworkOrder(theCommand.Length))
+            theWriter.Write(IPAddress.HostToNetworkOrder(Not theCommand.Length))
+            theWriter.Write(theCommand.ToCharArray())
+            Return theSocket.GetStream().ReadByte()
+        End Using
+    End Function
+
+    <Fact>
     Public Sub AMachineThatIsNotAllowedIsRefused()
         ProcServConfig.ClearAllMachines()
         ProcServConfig.AddMachine("198.51.100.7")
