@@ -159,6 +159,26 @@ Public Class GanttViewerTests
     End Sub
 
     <Fact>
+    Public Sub ChartViewShowsTheEntityUnderTheMouseAndClearsItOnLeave()
+        Dim gc As APGanttContainer = Read(OldFormatRun())
+        m_Main.OpenColorScheme(Path.Combine(m_Dir, "view.gvs"), False)
+        WaitFor(Function() m_Main.AllColorSchemes.Count = 1)
+        Dim cs As APColorScheme = m_Main.AllColorSchemes.Values.Cast(Of APColorScheme)().First()
+        Dim view As New APGanttView(m_Main, New ArrayList(CType(gc.EntityTypes("Stn"), ArrayList)), gc.SimStart, gc.SimEnd, "State", cs, Nothing)
+        view.Show()
+        Dim pic As PictureBox = CType(view.Controls.Find("picGantt", True)(0), PictureBox)
+        WaitFor(Function() pic.BackgroundImage IsNot Nothing)
+        Dim status As StatusBar = CType(view.Controls.Find("statusGanttView", True)(0), StatusBar)
+        Dim env As APGanttEnvironment = view.GanttEnvironment
+
+        CallPrivate(view, "picGantt_MouseMove", pic, New MouseEventArgs(MouseButtons.None, 0, env.GanttMargins(2) + 5, env.GanttMargins(0) + 3 + env.GanttRecordHeight \ 2, 0))
+        Assert.StartsWith("Stn1   Stn1: 01/05/26 08:00:00 AM", status.Panels(0).Text)
+        CallPrivate(view, "picGantt_MouseLeave", pic, EventArgs.Empty)
+        Assert.Equal("", status.Panels(0).Text)
+        view.Close()
+    End Sub
+
+    <Fact>
     Public Sub GanttDetailsOfTheCheckedTypesAreWrittenToText()
         Dim gc As APGanttContainer = Read(OldFormatRun())
         Dim writer As New APWriteGanttDetails(gc)
