@@ -188,6 +188,11 @@ Public Class GraphViewer
         itsFilePageSetupMenu.Enabled = state
         itsFilePrintMenu.Enabled = state
         itsFilePrintPreviewMenu.Enabled = state
+        ' Under Mono a merged menu keeps these items of the parent, not the child's.
+        itsEditUndoMenu.Enabled = state
+        itsEditCopyBitmap.Enabled = state
+        itsEditCopyMetafile.Enabled = state
+        itsEditCopyText.Enabled = state
         itsSaveButton.Enabled = state
         itsSaveAllToolBarButton.Enabled = state
         itsPrintPreviewToolBarButton.Enabled = state

@@ -402,7 +402,8 @@ namespace SysaVo.ChartFX
                 Engine.WriteText(w);
                 Clipboard.SetText(w.ToString());
             }
-            else using (var bmp = RenderChart(ChartSize)) Clipboard.SetImage(bmp);
+            // Not disposed: Mono's clipboard hands the picture out later, when it is asked for it.
+            else Clipboard.SetImage(RenderChart(ChartSize));
         }
 
         /// <summary>Reads what Export(Text) writes: the data and any settings lines.</summary>

@@ -1,0 +1,152 @@
+Imports Dalrinor.ZalvaNexAP.UI.GraphViewer
+
+''' <summary>
+''' Drives the graph viewer through its own windows on the hand-made graph files of the part's
+''' examples folder (copied beside the tests); each test works in a temp folder of its own.
+''' </summary>
+Public Class GraphViewerTests
+    Implements IDisposable
+
+    Private ReadOnly m_Dir As String = Path.Combine(Path.GetTempPath(), "GraphViewer.Tests", Guid.NewGuid.ToString("N"))
+    Private ReadOnly m_Forms As New List(Of Form)
+
+    Public Sub New()
+        Directory.CreateDirectory(m_Dir)
+        For Each name As String In New String() {"Utilization.apg", "Queues.apg"}
+            File.Copy(Path.Combine(Path.GetDirectoryName(GetType(GraphViewerTests).Assembly.Location), name), Path.Combine(m_Dir, name))
+        Next
+        Environment.CurrentDirectory = m_Dir
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each form As Form In m_Forms
+            form.Dispose()
+        Next
+        Environment.CurrentDirectory = Path.GetTempPath()
+        Directory.Delete(m_Dir, True)
+    End Sub
+
+    Private Function OpenView(ByVal name As String) As GraphView
+        Dim view As New GraphView
+        m_Forms.Add(view)
+        view.Open(Path.Combine(m_Dir, name))
+        view.Show()
+        Application.DoEvents()
+        Return view
+    End Function
+
+    Private Shared Function Samples(ByVal view As GraphView) As String
+        Dim text As New Text.StringBuilder
+        For i As Integer = 0 To view.Graph.Samples.Count - 1
+            text.AppendFormat("{0}={1};", view.Graph.Samples(i).ClockTime, view.Graph.Samples(i).Value)
+        Next
+        Return text.ToString()
+    End Function
+
+    <Fact>
+    Public Sub OpenFilesOnTheQueueShowsOneWindowEach()
+        Dim viewer As New GraphViewer
+        m_Forms.Add(viewer)
+        viewer.Show()
+        viewer.Open(Path.Combine(m_Dir, "Utilization.apg"))
+        viewer.Open(Path.Combine(m_Dir, "Queues.apg"))
+        Dim until As Date = Now.AddSeconds(20)
+        While viewer.MdiChildren.Length < 2 AndAlso Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+
+        Dim titles As New List(Of String)
+        For Each child As Form In viewer.MdiChildren
+            titles.Add(child.Text)
+        Next
+        titles.Sort()
+        Assert.Equal(New String() {"Queues.apg", "Utilization.apg"}, titles.ToArray())
+        Dim view As GraphView = CType(viewer.MdiChildren(0), GraphView)
+        Assert.False(view.Dirty)
+        Assert.Equal(2, view.Graph.Statistics.Count)
+    End Sub
+
+    <Fact>
+    Public Sub SaveAsWritesAFileThatReopensWithTheSameData()
+        Dim view As GraphView = OpenView("Utilization.apg")
+        view.Smooth = Not view.Smooth
+        Assert.Equal("Utilization.apg*", view.Text)
+        Dim copy As String = Path.Combine(m_Dir, "Copy.apg")
+
+        view.SaveAs(copy)
+
+        Assert.Equal("Copy.apg", view.Text)
+        Dim reopened As GraphView = OpenView("Copy.apg")
+        Assert.Equal(Samples(view), Samples(reopened))
+        Assert.Equal(view.Smooth, reopened.Smooth)
+    End Sub
+
+    <Fact>
+    Public Sub SaveWritesTheGraphFileNamedAfterTheGraph()
+        Dim view As GraphView = OpenView("Queues.apg")
+        view.Show3D = True
+        File.Delete(Path.Combine(m_Dir, "Queues.apg"))
+
+        view.Save()
+
+        Assert.False(view.Dirty)
+        Assert.True(OpenView("Queues.apg").Show3D)
+    End Sub
+
+    <Fact>
+    Public Sub SaveAsTextAndBitmapWriteCopiesAndKeepTheWindowsFile()
+        Dim view As GraphView = OpenView("Queues.apg")
+        view.Smooth = Not view.Smooth
+
+        view.SaveAs(Path.Combine(m_Dir, "Queues.txt"))
+        view.SaveAs(Path.Combine(m_Dir, "Queues.bmp"))
+
+        Assert.Contains("Dock:Queue", File.ReadAllText(Path.Combine(m_Dir, "Queues.txt")))
+        Using picture As New Drawing.Bitmap(Path.Combine(m_Dir, "Queues.bmp"))
+            Assert.True(picture.Width > 0)
+        End Using
+        Assert.Equal("Queues.apg*", view.Text)
+    End Sub
+
+    <Fact>
+    Public Sub CopyPutsTheDataAndThePictureOnTheClipboard()
+        Dim view As GraphView = OpenView("Utilization.apg")
+
+        view.CopyData()
+        Dim text As String = Clipboard.GetText()
+        view.CopyBitmap()
+
+        Assert.StartsWith("X" & vbTab & "Lathe:Util" & vbTab & "Press:Util", text)
+        Assert.Contains("0.9", text)
+        Assert.True(Clipboard.ContainsImage())
+    End Sub
+
+    <Fact>
+    Public Sub UndoGoesBackToTheOpenedChart()
+        Dim view As GraphView = OpenView("Utilization.apg")
+        Dim smooth As Boolean = view.Smooth
+
+        view.Smooth = Not smooth
+        view.Show3D = True
+        view.RestoreGraph()
+
+        Assert.Equal(smooth, view.Smooth)
+        Assert.False(view.Show3D)
+    End Sub
+
+    <Fact>
+    Public Sub AFileThatIsNotAGraphFailsWithTheOpenMessage()
+        Dim notes As String = Path.Combine(m_Dir, "notes.txt")
+        File.WriteAllText(notes, "not a graph")
+        Dim view As New GraphView
+        m_Forms.Add(view)
+
+        Dim e As Exception = Record.Exception(Sub() view.Open(notes))
+
+        Assert.IsType(Of InvalidOperationException)(e)
+        Dim messages As New Resources.ResourceManager("Messages", GetType(GraphViewer).Assembly)
+        Assert.Equal("Unable to open notes.txt: " & e.Message, String.Format(messages.GetString("Open.Failure"), "notes.txt", e.Message))
+    End Sub
+
+End Class
