@@ -470,10 +470,11 @@ Public Class APSchedMain
     End Sub
 
     Private Sub cmdGenerate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdGenerateAll.Click, cmdGenerate.Click
-        SetGenerateControlsEnabled(True)
+        ' The combined check box stays enabled: WriteScheduleFiles reads it.
+        cmdView.Enabled = False : cmdGenerate.Enabled = False : cmdGenerateAll.Enabled = False
 
         ' One handler serves both buttons. Generate All writes every defined entity, and Generate
-        ' writes the selected list. True disables the buttons during the write, and the call
+        ' writes the selected list. The buttons are disabled during the write, and the call
         ' without an argument restores them from the selection count.
         If WriteScheduleFiles(sender Is cmdGenerateAll) Then
             MsgBox(APMessages.ScheduleFilesGenerated, _
