@@ -314,7 +314,7 @@ Public Class APSimulation
 		itsAuthRetryCount = 0
 		itsRetry = False
 
-		Dim n As Integer = model.PathName.LastIndexOf("\")
+		Dim n As Integer = convertForwardToBackSlashes(model.PathName).LastIndexOf("\")
 		If n > 0 AndAlso n < model.PathName.Length Then
 			itsOutputDir = model.PathName.Substring(0, n)
 		Else
@@ -790,7 +790,7 @@ Public Class APSimulation
 		End If
 
 		If itsLocalRunFlag Then
-			processToRun = APEnvironment.ASIEnvVar + "\bin\" + processToRun
+			processToRun = (APEnvironment.ASIEnvVar + "\bin\" + processToRun + ".exe").Replace("\"c, Path.DirectorySeparatorChar)
 			argString = argString + " -l"
 		Else
 			processToRun = "./" + processToRun
@@ -1524,7 +1524,7 @@ Public Class APSimulation
 		cfdFilename = ""
 		Dim end1 As Integer
 		Dim path As String = model.PathName
-		end1 = path.LastIndexOf("\")
+		end1 = convertForwardToBackSlashes(path).LastIndexOf("\")
 		'make the file path for simcontroller to write to.
 
 		If end1 > 0 AndAlso end1 < path.Length Then
@@ -1644,7 +1644,7 @@ Public Class APSimulation
 		End SyncLock
 
 		If runModelThenExit Then
-			Application.Exit()
+			mainForm.BeginInvoke(New MethodInvoker(AddressOf Application.Exit))
 		Else
 			mainForm.RefreshModelFormIfNecessary(True)
 		End If

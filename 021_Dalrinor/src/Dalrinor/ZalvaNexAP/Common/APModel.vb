@@ -1029,11 +1029,11 @@ Public Class APModel
     Function namedRunPath() As String
         ' Returns the folder of PathName with its trailing backslash, plus namedRunName and
         ' ".nrd". E.g. "models\line1.asd" gives "models\Default.nrd". The result is empty when
-        ' PathName has no backslash or begins with one, and case is kept here.
+        ' PathName has no slash of either kind or begins with one, and case is kept here.
         Dim ndx As Integer
         Dim apath As String = ""
         Dim pth As String = Me.PathName
-        ndx = pth.LastIndexOf("\")
+        ndx = pth.Replace("/", "\").LastIndexOf("\")
         If (ndx > 0) AndAlso (ndx < pth.Length) Then
             apath = pth.Substring(0, ndx + 1)
             apath += Me.namedRunName
