@@ -66,6 +66,16 @@ Public Class Time
     Return New Time(m_Value, m_Unit)
   End Function
 
+  ''' <summary>Equal lengths are equal times, as sample methods and run controls compare them.</summary>
+  Public Overrides Function Equals(ByVal obj As Object) As Boolean
+    Return TypeOf obj Is Time AndAlso Compare(CType(obj, Time)) = 0
+  End Function
+
+  ''' <summary>Small enough for the sample method's hash, which scales it by 100.</summary>
+  Public Overrides Function GetHashCode() As Integer
+    Return CInt(Math.Round(INUnits(Units.SECONDS)) Mod 1000000)
+  End Function
+
   ''' <summary>"2.5 Hours"; FromString reads it back.</summary>
   Public Overrides Function ToString() As String
     Return m_Value.ToString(CultureInfo.InvariantCulture) & " " & Units.ToStr(m_Unit)

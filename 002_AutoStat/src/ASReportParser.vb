@@ -160,11 +160,12 @@ Public Class AMRunReportResultSaver
       End If
       m_FactorSrcPath = m_ReportSrcPath
       Directory.CreateDirectory(m_DestPath)
-      For Each f As String In ASModel.Model(thisRun)
-        If File.Exists(Path.Combine(m_ReportSrcPath, f)) Then CopyFile(f, False, True)
-      Next
+      ' The standard files first: the list of reports among them names the reports to move.
       For Each f As String In ASModel.Model.StdOutputFiles
         If File.Exists(Path.Combine(m_ReportSrcPath, Path.GetFileName(f))) Then CopyFile(Path.GetFileName(f), True, True)
+      Next
+      For Each f As String In ASModel.Model(thisRun)
+        If File.Exists(Path.Combine(m_ReportSrcPath, f)) Then CopyFile(f, False, True)
       Next
     Catch ex As Exception
       m_ErrorMessage = ex.Message

@@ -198,6 +198,7 @@ Public Class ASThreadedRunProcess
   Private m_Executor As RunExecutor
   Private m_Run As Run
   Private m_TimeLimit As Double
+  Private m_Process As Process = Nothing
 
   Public Sub New(ByVal theExecutor As RunExecutor, ByVal theRun As Run, ByVal theTimeLimit As Double)
     m_Executor = theExecutor
@@ -214,14 +215,42 @@ Public Class ASThreadedRunProcess
       Return m_Run
     End Get
   End Property
+  ''' <summary>
+  ''' A child process executor's command is started before Start returns, so that the executor is
+  ''' polled with its process: a command without a folder from the install's bin folder, a program
+  ''' named without its .exe as Windows starts it. A run that can't start finishes at once, and
+  ''' the executor, finding no process, fails it.
+  ''' </summary>
   Public Sub Start()
+    Dim child As ChildSRunExecutor = TryCast(m_Executor, ChildSRunExecutor)
+    If Not IsNothing(child) Then
+      child.SysProcFinished = False
+      Try
+        Dim cmd As String() = child.GetCommand(m_Run)
+        Dim exe As String = cmd(0)
+        If Not IO.Path.IsPathRooted(exe) Then exe = IO.Path.Combine(IO.Path.Combine(ASEnvironment.ASIEnvVar, "bin"), exe)
+        If Not IO.File.Exists(exe) AndAlso IO.File.Exists(exe & ".exe") Then exe = exe & ".exe"
+        Dim psi As New ProcessStartInfo(exe, cmd(1))
+        psi.UseShellExecute = False
+        psi.CreateNoWindow = True
+        psi.WorkingDirectory = IO.Path.GetDirectoryName(exe)
+        m_Executor.SetRunStartTime()
+        m_Process = Process.Start(psi)
+        child.ChildProcess = m_Process
+      Catch ex As Exception
+        ASConst.Messages.RaiseOnError("Couldn't start the run: " & ex.Message, ASConst.MsgType.eERROR)
+        child.SysProcFinished = True
+        RunContainer.RaiseAfterLegacyCoreExecuteRunEvent(Me, False, m_Run)
+        Return
+      End Try
+    End If
     Dim t As New Threading.Thread(AddressOf Watch)
     t.IsBackground = True
     t.Start()
   End Sub
   Private Sub Watch()
     Dim started As DateTime = DateTime.UtcNow
-    Do While m_Executor.CurrentlyRunning()
+    Do While If(IsNothing(m_Process), m_Executor.CurrentlyRunning(), Not m_Process.HasExited)
       If m_TimeLimit > 0 AndAlso (DateTime.UtcNow - started).TotalSeconds > m_TimeLimit Then
         m_Executor.UserRunTimeExpired = True
         m_Executor.StopExecution()
@@ -229,6 +258,7 @@ Public Class ASThreadedRunProcess
       End If
       Threading.Thread.Sleep(200)
     Loop
+    If TypeOf m_Executor Is ChildSRunExecutor Then CType(m_Executor, ChildSRunExecutor).SysProcFinished = True
     RunContainer.RaiseAfterLegacyCoreExecuteRunEvent(Me, True, m_Run)
   End Sub
 End Class

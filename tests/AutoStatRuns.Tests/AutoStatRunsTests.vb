@@ -1,0 +1,100 @@
+Imports AutoStat
+Imports Xunit
+
+''' <summary>
+''' Runs of hand-made models through AutoStat's own run machinery and the model stand-ins in
+''' $ASI/bin, and the tables, graphs and analyses built from them. Tests start behind the licence
+''' check: they hand the model's setup runs to the executors as the run manager does once the
+''' licence is granted.
+''' </summary>
+Public Class AutoStatRunsTests
+
+    ''' <summary>As the program starts: the engines in $ASI/bin, and the run list that empties when a model closes.</summary>
+    Shared Sub New()
+        SimApp.InitializeSimulationApplications()
+        RunContainer.Init()
+    End Sub
+
+    ''' <summary>Opens an AutoMod model made in a new folder, as opening it in the program does.</summary>
+    Private Shared Function OpenAutoModModel() As AMModel
+        Dim root As String = Path.Combine(Path.GetTempPath(), "AutoStatRuns_" & Guid.NewGuid.ToString("N"))
+        Dim dir As String = Path.Combine(root, "Plant.dir")
+        Directory.CreateDirectory(dir)
+        File.WriteAllText(Path.Combine(dir, "Plant.mod"), "Plant" & vbTab & "Resource" & vbTab & "R_Mill" & vbTab & "Default_Capacity" & vbTab & "2" & vbNewLine & _
+                                                         "Plant" & vbTab & "Queue" & vbTab & "Q_In" & vbTab & "Default_Capacity" & vbTab & "5" & vbNewLine)
+        File.Copy(Path.Combine(ASEnvironment.ASIEnvVar, "bin", "amrun.exe"), Path.Combine(root, "Plant.exe"))
+        Dim info As New ModelPathInfo(Path.Combine(dir, "Plant.mod"))
+        Assert.True(New AutoMod(Path.Combine(ASEnvironment.ASIEnvVar, "bin", "amrun.exe")).GenerateModelXML(info))
+        Dim model As New AMModel(info, False)
+        Assert.True(model.DoRead())
+        ASModel.Model = model
+        model.Properties = New ModelProperties
+        GetType(ASModel).GetMethod("InitAutoStatLegacyCoreObjects", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(model, Nothing)
+        Return model
+    End Function
+
+    Private Shared Sub CloseModel(ByVal model As ASModel)
+        ASModel.RaiseOnModelClosedEvent()
+        ASModel.Model = Nothing
+        Try
+            Directory.Delete(model.PathInfo.BasePath, True)
+        Catch ex As IOException
+        End Try
+    End Sub
+
+    Private Shared Function MillResponse(ByVal model As AMModel, ByVal theStatistic As String) As AMResponse
+        Dim sys As ASEntity = model.GetSystemByName("Plant")
+        Dim mill As ASEntity = model.GetEntityByName(sys, New AMString("Resource"), "R_Mill")
+        Dim r As New AMResponse("Mill " & theStatistic, sys, New AMString("Resource"), mill, _
+                                model.Definition.Statistic(sys, New AMString("Resource"), theStatistic, mill))
+        ASReportParser.AddParsingRequest(r)
+        Return r
+    End Function
+
+    ''' <summary>The run manager's loop: the executor runs the setup runs until none is left.</summary>
+    Private Shared Sub ExecuteSetupRuns(ByVal executor As RunListExecutor)
+        executor.InitExecutorsBeforeRunning()
+        executor.ExecuteRuns(ASModel.Model.SetupRuns)
+        Dim until As DateTime = DateTime.Now.AddMinutes(2)
+        Do While executor.CheckRuns() = False AndAlso DateTime.Now < until
+            Threading.Thread.Sleep(250)
+        Loop
+        executor.StopExecution()
+    End Sub
+
+    ''' <summary>The runs an analysis still needs become the model's setup runs.</summary>
+    Private Shared Function NeededRuns(ByVal theAnalysis As Analysis) As RunList
+        Dim needed As New RunList
+        theAnalysis.GetNeededRuns(needed, RunContainer.DoneRuns, New RunList)
+        ASModel.Model.SetupRuns = needed
+        Return needed
+    End Function
+
+    <Fact>
+    Public Sub AutoModRunsCompleteWithResponsesFromTheirReports()
+        Dim model As AMModel = OpenAutoModModel()
+        Try
+            Dim total As AMResponse = MillResponse(model, "Total")
+            Dim analysis As New SingleScenarioAnalysis("Base")
+            analysis.Replications = 3
+            analysis.ConvertGUIDataToLegacyDataTypes()
+            AnalysisContainer.Add(analysis)
+            Assert.Equal(3, NeededRuns(analysis).Count)
+            ExecuteSetupRuns(New AMRunExecutor)
+            Assert.Equal(3, RunContainer.DoneRunsCount)
+            For Each r As Run In RunContainer.DoneRuns
+                Dim vals As IList(Of Double) = r.GetResponseData(total)
+                Assert.Equal(r.RunControl.SnapCount, vals.Count)
+                ' Each snap: the two-unit mill serves 8 of the 10 arrivals an hour, less the 5-place
+                ' queue's blocking (8 * 5 / 6 an hour), with noise of at most 5%.
+                For i As Integer = 0 To vals.Count - 1
+                    Dim hours As Double = r.RunControl.GetSnapLenOf(i).INUnits(Units.HOURS)
+                    Assert.InRange(vals(i), Math.Floor(hours * 8 * 5 / 6 * 0.95), Math.Ceiling(hours * 8 * 5 / 6 * 1.05))
+                Next
+                Assert.True(File.Exists(Path.Combine(r.ReportPath, "Plant.Resource.rep")))
+            Next
+        Finally
+            CloseModel(model)
+        End Try
+    End Sub
+End Class
