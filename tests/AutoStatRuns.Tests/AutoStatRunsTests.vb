@@ -97,4 +97,62 @@ Public Class AutoStatRunsTests
             CloseModel(model)
         End Try
     End Sub
+    ''' <summary>Two local runs at once, as the AutoMod parallel setup sets them: each in its own copy of the model.</summary>
+    <Fact>
+    Public Sub ParallelRunsGoTwoAtATimeInTheirOwnFolders()
+        Dim model As AMModel = OpenAutoModModel()
+        ServerContainer.CreateAMServerList(New Windows.Forms.DataGridView, True, 2)
+        Try
+            MillResponse(model, "Total")
+            Dim runs As New RunList
+            For i As Integer = 1 To 4
+                runs.Add(model.CreateRun(New FactorValuePairList, New RunControl(1, New Time(8, "Hours")), i))
+            Next
+            ASModel.Model.SetupRuns = runs
+            Dim executor As New AMRunExecutor
+            executor.InitExecutorsBeforeRunning()
+            Assert.Equal(2, executor.ExecuteRuns(ASModel.Model.SetupRuns))
+            Assert.Equal(2, executor.NumCurrentlyRunning)
+            Dim until As DateTime = DateTime.Now.AddMinutes(2)
+            Do While executor.CheckRuns() = False AndAlso DateTime.Now < until
+                Threading.Thread.Sleep(250)
+            Loop
+            Assert.Equal(4, RunContainer.DoneRunsCount)
+            Assert.Equal(0, RunContainer.ErrorRuns.Count)
+            ' The seeds differ, so the runs do.
+            Dim firsts As New List(Of Double)
+            For Each r As Run In RunContainer.DoneRuns
+                firsts.Add(r.GetResponseData(ResponseContainer.Get("Mill Total"))(0))
+            Next
+            Assert.True(firsts.Distinct.Count > 1)
+            executor.CleanUp()
+        Finally
+            ServerContainer.CreateAMServerList(New Windows.Forms.DataGridView, True, 1)
+            CloseModel(model)
+        End Try
+    End Sub
+
+    ''' <summary>A factor value that the model refuses (a mill of no units) makes the model stop with an error: the run lands among the error runs.</summary>
+    <Fact>
+    Public Sub RunWhoseModelExitsWithAnErrorIsAnErrorRun()
+        Dim model As AMModel = OpenAutoModModel()
+        Try
+            Dim sys As ASEntity = model.GetSystemByName("Plant")
+            Dim units As New AMFactor("Mill units", sys, New AMString("Resource"), model.GetEntityByName(sys, New AMString("Resource"), "R_Mill"), New AMString("Default_Capacity"))
+            Dim vals As New FactorValuePairList
+            vals.AddFactorValuePair(New FactorValuePair(units, New IntegerValue(New IntegerType(), 0)))
+            Dim good As New FactorValuePairList
+            good.AddFactorValuePair(New FactorValuePair(units, New IntegerValue(New IntegerType(), 3)))
+            ASModel.Model.SetupRuns = New RunList From {model.CreateRun(vals, New RunControl(1, New Time(8, "Hours")), 1), _
+                                                        model.CreateRun(good, New RunControl(1, New Time(8, "Hours")), 1)}
+            ExecuteSetupRuns(New AMRunExecutor)
+            Assert.Equal(1, RunContainer.ErrorRuns.Count)
+            Assert.Contains("exit value was 1", String.Join(" ", RunContainer.ErrorRuns(0).ErrorReasons))
+            Assert.Equal(1, RunContainer.DoneRunsCount)
+            ' The three-unit mill passes 10 an hour less the queue's blocking: 8 hours give about 67.
+            Assert.InRange(RunContainer.DoneRuns(0).GetResponseData(MillResponse(model, "Total"))(0), 63, 70)
+        Finally
+            CloseModel(model)
+        End Try
+    End Sub
 End Class
