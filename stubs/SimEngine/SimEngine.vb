@@ -7,6 +7,9 @@
 ' day. It sends output and warning text, progress, status and runtime graph points as it goes,
 ' writes the report files the options name and the message file, and finishes. It sends no
 ' authorisation status and checks no licence.
+' Started with no argument it prints its version line. Started by AutoStat with -A <model> it
+' runs one replication on its own: it reads the files itself, takes the seed from autostat.def
+' and writes the reports and the message file beside the model's .asd folder.
 
 Imports System.IO
 Imports System.Net
@@ -22,6 +25,7 @@ Module SimEngine
     Private Reader As BinaryReader
     Private Writer As BinaryWriter
     Private Stream As NetworkStream
+    Private OutputDir As String = String.Empty ' where the engine running on its own (-A) writes
     Private Paused As Boolean
     Private Stopped As Boolean
     Private Remote As Boolean
@@ -40,7 +44,12 @@ Module SimEngine
         Dim model As String = String.Empty
         Dim runLength As Double = 0
         Dim multiRep As Boolean = False
+        Dim OnItsOwn As Boolean = False
 
+        If args.Length = 0 Then
+            Console.WriteLine("ZalvaNex AP v10.0.3.0 (simulation engine stand-in)")
+            Return 0
+        End If
         For Each arg As String In args
             If arg.StartsWith("-l") OrElse arg.StartsWith("-s") Then
                 Remote = arg.StartsWith("-s")
@@ -49,12 +58,19 @@ Module SimEngine
                 Double.TryParse(arg.Substring(2), runLength)
             ElseIf arg = "-u16" Then
                 FileEncoding = New UnicodeEncoding(False, True)
-            ElseIf arg = "-M" Then
+            ElseIf arg = "-M" OrElse arg = "-A" Then
                 multiRep = True
+                OnItsOwn = OnItsOwn OrElse arg = "-A"
             ElseIf Not arg.StartsWith("-") Then
                 model = arg
             End If
         Next
+        If OnItsOwn AndAlso model <> String.Empty Then
+            OutputDir = Path.GetDirectoryName(Path.GetFullPath(model.Replace("\"c, Path.DirectorySeparatorChar)))
+            Writer = New BinaryWriter(IO.Stream.Null)
+            Run(model, runLength, multiRep)
+            Return 0
+        End If
         Dim colon As Integer = address.LastIndexOf(":"c)
         If colon < 1 OrElse model = String.Empty Then
             Console.Error.WriteLine("usage: asap -l<address>:<port> [-d<days>] [-u8|-u16] [-M] [-o<dir>] <model>")
@@ -312,6 +328,7 @@ Module SimEngine
     End Sub
 
     Private Sub Finish(ByVal command As Integer)
+        If Stream Is Nothing Then Return
         PutInt(command)
         Writer.Flush()
         ' The controller closes the connection once it has the finish.
@@ -332,6 +349,7 @@ Module SimEngine
     End Sub
 
     Private Sub CheckControl()
+        If Stream Is Nothing Then Return
         Do
             While Stream.DataAvailable
                 Dim command As Integer = GetInt()
@@ -372,10 +390,15 @@ Module SimEngine
 
     ''' <summary>The rows of a tab-delimited file, comments ('~') and blank lines left out; Nothing if it is missing.</summary>
     Private Function ReadRecords(ByVal file As String, ByVal header As Boolean) As List(Of String())
-        Dim handle As Byte = OpenFile(21, file)
-        If handle = 0 Then Return Nothing
         Dim data As New MemoryStream()
-        Do
+        If Stream Is Nothing Then
+            file = file.Replace("\"c, Path.DirectorySeparatorChar)
+            If Not IO.File.Exists(file) Then Return Nothing
+            data = New MemoryStream(IO.File.ReadAllBytes(file))
+        End If
+        Dim handle As Byte = If(Stream Is Nothing, CByte(0), OpenFile(21, file))
+        If handle = 0 AndAlso Stream IsNot Nothing Then Return Nothing
+        Do While Stream IsNot Nothing
             PutInt(24) : PutInt(0)
             Writer.Write(handle)
             PutInt(4096)
@@ -386,7 +409,7 @@ Module SimEngine
             data.Write(Reader.ReadBytes(count), 0, count)
             If count < 4096 Then Exit Do
         Loop
-        CloseFile(handle)
+        If Stream IsNot Nothing Then CloseFile(handle)
 
         data.Position = 0
         Dim records As New List(Of String())
@@ -404,6 +427,10 @@ Module SimEngine
 
     ''' <summary>Writes a file in the run's output folder through the controller.</summary>
     Private Sub WriteFile(ByVal file As String, ByVal text As String)
+        If Stream Is Nothing Then
+            IO.File.WriteAllText(Path.Combine(OutputDir, file), text, FileEncoding)
+            Return
+        End If
         Dim handle As Byte = OpenFile(22, file)
         If handle = 0 Then
             Send(WARNING, "WARNING- Unable to create " & file & "." & vbCrLf)
