@@ -9,7 +9,8 @@
 ' authorisation status and checks no licence.
 ' Started with no argument it prints its version line. Started by AutoStat with -A <model> it
 ' runs one replication on its own: it reads the files itself, takes the seed from autostat.def
-' and writes the reports and the message file beside the model's .asd folder.
+' and its run length from astruncntrl.def, and writes the reports and the message file beside
+' the model's .asd folder.
 
 Imports System.IO
 Imports System.Net
@@ -68,6 +69,15 @@ Module SimEngine
         If OnItsOwn AndAlso model <> String.Empty Then
             OutputDir = Path.GetDirectoryName(Path.GetFullPath(model.Replace("\"c, Path.DirectorySeparatorChar)))
             Writer = New BinaryWriter(IO.Stream.Null)
+            ' The run length: the snaps of AutoStat's run control.
+            Dim control As List(Of String()) = ReadRecords(model & ".asd\astruncntrl.def", False)
+            If runLength <= 0 AndAlso control IsNot Nothing Then
+                For Each fields As String() In control
+                    Dim words As String() = String.Join(" ", fields).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+                    Dim at As Integer = Array.IndexOf(words, "snaplen")
+                    If words(0) = "CONTROL" AndAlso at > 0 AndAlso at + 2 < words.Length Then runLength += Val(words(at + 1)) * DaysPerUnit(words(at + 2))
+                Next
+            End If
             Run(model, runLength, multiRep)
             Return 0
         End If

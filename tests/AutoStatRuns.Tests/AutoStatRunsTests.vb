@@ -155,4 +155,31 @@ Public Class AutoStatRunsTests
             CloseModel(model)
         End Try
     End Sub
+    ''' <summary>A ZalvaNex model's run: the engine stand-in runs on its own and writes the report the options name.</summary>
+    <Fact>
+    Public Sub ZalvaNexRunsCompleteThroughTheEngine()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "AutoStatRuns_" & Guid.NewGuid.ToString("N"), "Fab.asd")
+        Directory.CreateDirectory(dir)
+        File.WriteAllText(Path.Combine(dir, "options.def"), "STATION_FILES" & vbTab & "file" & vbTab & "stations.txt" & vbNewLine & _
+            "START_FILES" & vbTab & "file" & vbTab & "starts.txt" & vbNewLine & "REP_FILES" & vbTab & "file" & vbTab & "daily.rpt" & vbTab & "outfile" & vbTab & "daily.rep" & vbNewLine)
+        File.WriteAllText(Path.Combine(dir, "stations.txt"), "NAME" & vbNewLine & "S1" & vbNewLine & "S2" & vbNewLine)
+        File.WriteAllText(Path.Combine(dir, "starts.txt"), "LOT" & vbNewLine & String.Join(vbNewLine, Enumerable.Range(1, 30).Select(Function(i) "L" & i.ToString)) & vbNewLine)
+        Dim model As New APModel(New ModelPathInfo(Path.Combine(dir, "options.def")))
+        ASModel.Model = model
+        model.Properties = New ModelProperties
+        GetType(ASModel).GetMethod("InitAutoStatLegacyCoreObjects", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(model, Nothing)
+        Try
+            Dim report As New DataFile("daily.rep", DataFile.Type.AM_Report)
+            Dim finished As New UserResponse("Finished", report, 2, 1, "Average")
+            ASReportParser.AddParsingRequest(finished)
+            ' Two stations finish a lot a day each: 4 of the 30 lots in 2 days.
+            ASModel.Model.SetupRuns = New RunList From {model.CreateRun(New FactorValuePairList, New RunControl(1, New Time(2, "Days")), 1)}
+            ExecuteSetupRuns(New APRunExecutor)
+            Assert.Equal(1, RunContainer.DoneRunsCount)
+            Assert.Equal(4.0, RunContainer.DoneRuns(0).GetResponseData(finished)(0))
+            Assert.True(File.Exists(Path.Combine(RunContainer.DoneRuns(0).ReportPath, "Fab.message")))
+        Finally
+            CloseModel(model)
+        End Try
+    End Sub
 End Class
