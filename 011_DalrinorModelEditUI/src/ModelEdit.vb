@@ -98,7 +98,7 @@ Module ModelEdit
                 ' resolve against Excel's own current folder.
                 MyExcel.Run(Common.APAddIn.GetOLEAction(Common.APAddIn.AddInType.ModelEdit, Common.APAddIn.OLEAction.LoadFile, XLVersionNumber), IO.Path.GetFullPath(FileName))
             End If
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(MyExcel)
+            If System.Runtime.InteropServices.Marshal.IsComObject(MyExcel) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(MyExcel)
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, MODELEDIT_APP)
             ' Each cleanup step is guarded so that one failing step does not stop the others from

@@ -230,4 +230,20 @@ Public Class MainWindowTests
         Assert.Equal(Path.Combine(Work, "models", "Line") & ".xmdx;false", edit.Arguments(0))
     End Sub
 
+    <Fact>
+    Public Sub ModelEditOpensAModelDefinitionFileInTheModelEditor()
+        Dim xmdx As String = Path.Combine(Work, "models", "Line.xmdx")
+        Dim runs As New IO.StringWriter
+        Dim listener As New Diagnostics.TextWriterTraceListener(runs)
+        Diagnostics.Trace.Listeners.Add(listener)
+        Try
+            Dim modelEdit As Type = Assembly.LoadFrom(Path.Combine(Path.GetDirectoryName(GetType(MainWindowTests).Assembly.Location), "ModelEdit.exe")).GetType("Dalrinor.ModelEdit.UI.ModelEdit")
+            Assert.Equal(0, modelEdit.GetMethod("Main").Invoke(Nothing, New Object() {New String() {xmdx}}))
+        Finally
+            Diagnostics.Trace.Listeners.Remove(listener)
+        End Try
+        Assert.Contains("run ZalvaNexAPModelEditor.xlam!Auto_Open()", runs.ToString())
+        Assert.Contains("run ZalvaNexAPModelEditor.xlam!AP_OLE_EditModel(" & xmdx & ")", runs.ToString())
+    End Sub
+
 End Class
