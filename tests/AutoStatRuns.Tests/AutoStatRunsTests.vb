@@ -182,4 +182,61 @@ Public Class AutoStatRunsTests
             CloseModel(model)
         End Try
     End Sub
+    ''' <summary>A single scenario of three replications, run to its end.</summary>
+    Private Shared Function RunScenario(ByVal model As AMModel, ByVal theResponse As Response) As SingleScenarioAnalysis
+        Dim analysis As New SingleScenarioAnalysis("Scenario")
+        analysis.Replications = 3
+        analysis.ConvertGUIDataToLegacyDataTypes()
+        AnalysisContainer.Add(analysis)
+        NeededRuns(analysis)
+        ExecuteSetupRuns(New AMRunExecutor)
+        Return analysis
+    End Function
+
+    ''' <summary>The summary statistics and confidence interval tables and the bar graph show the runs' values.</summary>
+    <Fact>
+    Public Sub ResultTablesAndBarGraphShowTheRunsStatistics()
+        Dim model As AMModel = OpenAutoModModel()
+        Try
+            Dim total As AMResponse = MillResponse(model, "Total")
+            Dim analysis As SingleScenarioAnalysis = RunScenario(model, total)
+            Assert.Equal(3, analysis.UsedRuns.Count)
+            Dim stats As SummaryStatistics = analysis.GetSummaryStatsOutput.GetStats(0, total)
+            Dim values As New List(Of Double)
+            For Each r As Run In analysis.UsedRuns
+                Dim v As IList(Of Double) = r.GetResponseData(total)
+                values.Add(v(v.Count - 1))
+            Next
+            Assert.Equal(values.Average, stats.Average, 6)
+            Assert.Equal(values.Min, stats.Minimum, 6)
+            Dim table As New ConfidenceIntervalTable(analysis.GetSummaryStatsOutput)
+            table.UpdateCI(0.95)
+            Dim valueAt As New List(Of String)
+            For row As Integer = 0 To table.GetRowCount - 1
+                valueAt.Add(CStr(table.GetValueAt(row, 1)) & "=" & CStr(table.GetValueAt(row, 2)))
+            Next
+            Assert.Contains("# of Runs=3", valueAt)
+
+            BarGraphFrm.Display(analysis)
+            Dim graph As Windows.Forms.Form = Windows.Forms.Application.OpenForms.OfType(Of BarGraphFrm).First
+            Dim chart As ChartFX.WinForms.Chart = graph.Controls.Find("Chart1", True).OfType(Of ChartFX.WinForms.Chart).First
+            ' The user ticks the response to draw.
+            graph.Controls.Find("lstViewResponses", True).OfType(Of Windows.Forms.ListView).First.Items(0).Checked = True
+            Assert.NotNull(chart.DataSourceSettings.DataSource)
+            Using bmp As New Drawing.Bitmap(chart.Width, chart.Height)
+                chart.DrawToBitmap(bmp, New Drawing.Rectangle(0, 0, chart.Width, chart.Height))
+                Dim colored As Integer = 0
+                For x As Integer = 0 To bmp.Width - 1 Step 2
+                    For y As Integer = 0 To bmp.Height - 1 Step 2
+                        Dim c As Drawing.Color = bmp.GetPixel(x, y)
+                        If Math.Abs(CInt(c.R) - CInt(c.B)) > 60 OrElse Math.Abs(CInt(c.G) - CInt(c.B)) > 60 Then colored += 1
+                    Next
+                Next
+                Assert.True(colored > 50, "no bar drawn")
+            End Using
+            graph.Close()
+        Finally
+            CloseModel(model)
+        End Try
+    End Sub
 End Class
