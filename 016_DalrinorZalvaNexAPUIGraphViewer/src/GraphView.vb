@@ -265,7 +265,8 @@ Public Class GraphView
 			MessageBoxIcon.Question)
 
 				Case DialogResult.Yes
-					Me.Save()
+					' Saved here and now: a save queued on the viewer would run after the window is gone.
+					Me.InternalSave(Me.itsChart.Graph.File.FullName, False)
 
 				Case DialogResult.No
 

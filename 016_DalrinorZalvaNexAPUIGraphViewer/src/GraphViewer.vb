@@ -199,6 +199,19 @@ Public Class GraphViewer
         itsPrintToolBarButton.Enabled = state
         itsCopyDataToolBarButton.Enabled = state
         itsCopyImageToolBarButton.Enabled = state
+        ' Mono shows a copy of the menus merged when a view first showed, so the copy's File and
+        ' Edit items are brought in step with these.
+        If state AndAlso Not IsNothing(ActiveMdiChild.MergedMenu) Then
+            For Each merged As MenuItem In ActiveMdiChild.MergedMenu.MenuItems
+                For Each own As MenuItem In itsMainMenu.MenuItems
+                    If own.Text = merged.Text AndAlso own.MenuItems.Count = merged.MenuItems.Count Then
+                        For i As Integer = 0 To own.MenuItems.Count - 1
+                            merged.MenuItems(i).Enabled = own.MenuItems(i).Enabled
+                        Next
+                    End If
+                Next
+            Next
+        End If
         MyBase.OnMdiChildActivate(e)
     End Sub
 
