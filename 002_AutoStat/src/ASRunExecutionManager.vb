@@ -11,6 +11,8 @@ Public NotInheritable Class ASRunExecutionManager
   Private Shared m_Threads As New List(Of ASThreadedRunProcess)
   Private Shared m_Executor As RunListExecutor = Nothing
   Private Shared m_Form As RunExecutionFrm = Nothing
+  Private Shared m_Analyses As New List(Of Analysis)
+  Private Shared m_Until As Date = Date.MaxValue
 
   Private Sub New()
   End Sub
@@ -60,12 +62,9 @@ Public NotInheritable Class ASRunExecutionManager
   ''' <summary>Makes the runs that the analyses still need, beside the done runs, until a time.</summary>
   Private Shared Function DoRunsForAnalyses(ByVal theAnalyses As IEnumerable(Of Analysis), ByVal theUntil As Date, _
                                             Optional ByVal theExtraAnalyses As IEnumerable(Of Analysis) = Nothing) As Boolean
-    Dim needed As New RunList
-    For Each anAnalysis As Analysis In theAnalyses
-      Dim part As New RunList
-      anAnalysis.GetNeededRuns(part, RunContainer.DoneRuns, needed)
-      needed.AddRange(part)
-    Next
+    Dim needed As RunList = NeededRuns(theAnalyses)
+    m_Analyses = New List(Of Analysis)(theAnalyses)
+    m_Until = theUntil
     If Not IsNothing(theExtraAnalyses) Then
       For Each anAnalysis As Analysis In theExtraAnalyses
         Dim part As New RunList
@@ -76,6 +75,17 @@ Public NotInheritable Class ASRunExecutionManager
     If needed.Count = 0 Then Return True
     ASModel.Model.SetupRuns = needed
     Return StartExecution(False, theUntil)
+  End Function
+
+  ''' <summary>The runs that the analyses still need, beside the done runs.</summary>
+  Private Shared Function NeededRuns(ByVal theAnalyses As IEnumerable(Of Analysis)) As RunList
+    Dim needed As New RunList
+    For Each anAnalysis As Analysis In theAnalyses
+      Dim part As New RunList
+      anAnalysis.GetNeededRuns(part, RunContainer.DoneRuns, needed)
+      needed.AddRange(part)
+    Next
+    Return needed
   End Function
 
   Public Shared Sub DoAllRuns()
@@ -103,6 +113,7 @@ Public NotInheritable Class ASRunExecutionManager
     Dim runs As New RunList
     runs.Add(ASModel.Model.CreateRun(theRun.FVals, theRun.RunControl, theRun.RngId))
     ASModel.Model.SetupRuns = runs
+    m_Analyses = New List(Of Analysis)
     If ASModel.Type = ASModel.ModelType.AutoMod Then
       StartExecution(True, Date.MaxValue, New SingleRunExecutor(New AMNormalRunExecutor(True), True))
     Else
@@ -144,11 +155,22 @@ Public NotInheritable Class ASRunExecutionManager
     Return True
   End Function
 
+  ''' <summary>
+  ''' Runs the setup runs until all are done; then analyses whose runs follow from the results
+  ''' (an optimization's next generation) give the next runs, until they need none or the time
+  ''' set is past.
+  ''' </summary>
   Private Shared Sub ExecuteSetupRuns()
     Try
-      m_Executor.ExecuteRuns(ASModel.Model.SetupRuns)
-      Do While m_Running AndAlso m_Executor.CheckRuns()
-        Threading.Thread.Sleep(250)
+      Dim runs As RunList = ASModel.Model.SetupRuns
+      Do While m_Running AndAlso runs.Count > 0
+        m_Executor.ExecuteRuns(runs)
+        Do While m_Running AndAlso Not m_Executor.CheckRuns()
+          Threading.Thread.Sleep(250)
+        Loop
+        If Not m_Running OrElse Now > m_Until Then Exit Do
+        runs = NeededRuns(m_Analyses.FindAll(Function(a As Analysis) Not a.HasFixedRequiredRuns()))
+        If runs.Count > 0 Then ASModel.Model.SetupRuns = runs
       Loop
     Catch ex As Exception
       ASConst.Messages.RaiseOnError_Exception(ex, False, ASConst.MsgType.eERROR)
