@@ -8,6 +8,8 @@ Public Class APVersion
 
     Public Shared Function GetZalvaNexAPVersion(ByVal theFileName As String) As String
         Try
+            ' The controller hands in its install path with backslashes; Mono starts no program by such a path.
+            theFileName = theFileName.Replace("\"c, Path.DirectorySeparatorChar)
             Dim aPList As New ProcessStartInfo(theFileName)
             aPList.WorkingDirectory = Path.Combine(Path.GetDirectoryName(Path.GetDirectoryName(theFileName)), "lib")
             aPList.UseShellExecute = False
