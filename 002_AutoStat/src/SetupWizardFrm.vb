@@ -676,7 +676,7 @@ Public Class SetupWizardFrm
         End Set
     End Property
 
-    Dim m_MaximumExecutionTimeUnits As String
+    Dim m_MaximumExecutionTimeUnits As String = "Days"
     Public Property MaximumExecutionTimeUnits() As String Implements IModelProperties.MaximumExecutionTimeUnits
         Get
             Return m_MaximumExecutionTimeUnits
