@@ -12,9 +12,12 @@ Public Class AutoStatFrm
         ShowRecentModels()
         If Not SimApp.InitializeSimulationApplications() Then
             Me.Close()
-            Return
         End If
-        ' A model given on the command line (as the main program passes it) is opened at once.
+    End Sub
+
+    Private Sub AutoStatFrm_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+        ' A model given on the command line (as the main program passes it) is opened once the
+        ' window shows.
         If My.Application.CommandLineArgs.Count > 0 Then OpenModel(My.Application.CommandLineArgs(0))
     End Sub
 

@@ -1,0 +1,195 @@
+Imports System.Reflection
+Imports AutoStat
+Imports Xunit
+
+''' <summary>
+''' The AutoStat program's jobs on hand-made models. They begin behind the licence check: the model
+''' is opened through ASModel's own code, the program's main window and its tabs follow it, and the
+''' dialogs are answered as a user answers them.
+''' </summary>
+Public Class AutoStatGUITests
+    Implements IDisposable
+
+    ''' <summary>One main window for all tests: its tabs listen to the shared model events.</summary>
+    Private Shared ReadOnly Main As AutoStatGUI.AutoStatFrm
+
+    ''' <summary>
+    ''' The program's start-up check finds the engine in $ASI\bin: here a script that only tells its
+    ''' version, in an $ASI of the tests' own (with a help file, which the program looks for).
+    ''' </summary>
+    Shared Sub New()
+        Dim asi As String = Path.Combine(Path.GetTempPath(), "AutoStatGUITests_ASI")
+        Directory.CreateDirectory(Path.Combine(asi, "bin"))
+        Directory.CreateDirectory(Path.Combine(asi, "lib"))
+        Directory.CreateDirectory(Path.Combine(asi, "help"))
+        File.WriteAllText(Path.Combine(asi, "help", "autostat_automod.chm"), String.Empty)
+        Dim engine As String = Path.Combine(asi, "bin", "asap.exe")
+        File.WriteAllText(engine, "#!/bin/sh" & vbLf & "echo ""ZalvaNex AP v10.0.3.0 (test engine)""" & vbLf)
+        Process.Start("chmod", "+x " & engine).WaitForExit()
+        Environment.SetEnvironmentVariable("ASI", asi)
+        AddHandler m_Timer.Tick, AddressOf AnswerDialogs
+        m_Timer.Start()
+        ' The runner's own arguments reach the window as a model to open, and it says it is none.
+        Main = New AutoStatGUI.AutoStatFrm
+        Main.Show()
+    End Sub
+
+    Private ReadOnly m_Dir As String = Path.Combine(Path.GetTempPath(), "AutoStatGUITests_" & Guid.NewGuid.ToString("N"))
+    ''' <summary>Message boxes shown, the reply to them, and the hand that answers other modal dialogs.</summary>
+    Private Shared ReadOnly m_Messages As New List(Of String)
+    Private Shared ReadOnly m_Timer As New Timer With {.Interval = 50}
+    Private Shared m_Reply As DialogResult = DialogResult.OK
+    Private Shared m_Dialog As Action(Of Form) = Nothing
+
+    Public Sub New()
+        m_Messages.Clear()
+        m_Reply = DialogResult.OK
+        Directory.CreateDirectory(Path.Combine(m_Dir, "Plant.asd"))
+        File.WriteAllText(Path.Combine(m_Dir, "Plant.asd", "options.def"), "ORDER_FILES FILE orders.txt" & vbNewLine & "REP_FILES FILE daily.rpt OUTFILE daily.rep" & vbNewLine)
+        File.WriteAllText(Path.Combine(m_Dir, "Plant.asd", "orders.txt"), "Order" & vbTab & "Qty" & vbNewLine & "A1" & vbTab & "10" & vbNewLine & "A2" & vbTab & "20" & vbNewLine)
+        File.WriteAllText(Path.Combine(m_Dir, "Plant.asd", "orders2.txt"), "Order" & vbTab & "Qty" & vbNewLine & "B1" & vbTab & "30" & vbNewLine)
+        File.WriteAllText(Path.Combine(m_Dir, "daily.rep"), "Daily report" & vbNewLine & "~Snap 1" & vbNewLine & "Jobs" & vbTab & "12" & vbNewLine)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_Reply = DialogResult.No
+        If ASModel.ModelOpen Then FileMenuItem("CloseMenuItem").PerformClick()
+        Directory.Delete(m_Dir, True)
+    End Sub
+
+    Private Shared Sub AnswerDialogs(ByVal sender As Object, ByVal e As EventArgs)
+        Dim dialogs As Form() = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Modal AndAlso f.Visible).ToArray()
+        Dim text As FieldInfo = GetType(MessageBox).GetNestedType("MessageBoxForm", BindingFlags.NonPublic).GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim boxes As Form() = dialogs.Where(Function(f) f.GetType.Name = "MessageBoxForm").ToArray()
+        For Each box As Form In boxes
+            m_Messages.Add(CStr(text.GetValue(box)))
+            box.DialogResult = m_Reply
+        Next
+        ' A dialog is answered only while no message box stands over it.
+        If boxes.Length = 0 AndAlso Not IsNothing(m_Dialog) Then
+            For Each f As Form In dialogs
+                m_Dialog(f)
+            Next
+        End If
+    End Sub
+
+    Private Shared Function Ctl(Of T As Control)(ByVal theParent As Control, ByVal theName As String) As T
+        Return CType(theParent.Controls.Find(theName, True)(0), T)
+    End Function
+
+    ''' <summary>A tab of the main window, brought to the front.</summary>
+    Private Shared Function Tab(ByVal theName As String) As Control
+        Dim theTab As Control = Ctl(Of Control)(Main, theName)
+        Ctl(Of TabControl)(Main, "MainTabControl").SelectedTab = CType(theTab.Parent, TabPage)
+        Return theTab
+    End Function
+
+    Private Shared Function FileMenuItem(ByVal theName As String) As ToolStripItem
+        Return CType(Main.MainMenuStrip.Items("FileMenu"), ToolStripMenuItem).DropDownItems(theName)
+    End Function
+
+    Private Shared Function OpenForm(Of T As Form)() As T
+        Return Application.OpenForms.OfType(Of T).Last()
+    End Function
+
+    Private Function OptionsDef() As String
+        Return Path.Combine(m_Dir, "Plant.asd", "options.def")
+    End Function
+
+    ''' <summary>Opens the hand-made model as the program does past the licence check.</summary>
+    Private Sub OpenModel(Optional ByVal theWizard As Action(Of Form) = Nothing)
+        m_Dialog = If(theWizard, Sub(f As Form) Ctl(Of Button)(f, "CancelBtn").PerformClick())
+        ASModel.GenerateSimulationModel(New ModelPathInfo(OptionsDef))
+        ProgressDialogFrm.Instance(False)?.CloseInstance()
+        m_Dialog = Nothing
+    End Sub
+
+    ''' <summary>Picks a type in a tab's type list and presses New.</summary>
+    Private Shared Sub NewFromTab(ByVal theTab As String, ByVal theType As String)
+        Dim newButton As Button = Ctl(Of Button)(Tab(theTab), "NewButton")
+        newButton.Parent.Controls.OfType(Of ComboBox).First().SelectedItem = theType
+        newButton.PerformClick()
+    End Sub
+
+    Private Shared Sub AddDataFile(ByVal theName As String)
+        DataFileContainer.Add(New DataFile(theName, DataFile.Type.AM_Input, ""))
+    End Sub
+
+    <Fact>
+    Public Sub OpenModelRunsTheSetupWizardAndSaves()
+        ' The wizard: no randomness, no run limit, no warmup; snap length 8 hours; no common random numbers.
+        OpenModel(Sub(f As Form)
+                      Dim radios As Control = Ctl(Of Control)(f, "WizardRadioButtonsControl1")
+                      If radios.Visible Then Ctl(Of RadioButton)(radios, "RadioButton2").Checked = True
+                      Dim drop As Control = Ctl(Of Control)(f, "WizardDropListControl1")
+                      If drop.Visible Then
+                          Ctl(Of NumUpDownControl)(drop, "numValue").Value = 8
+                          Ctl(Of ComboBox)(drop, "TimeUnitsComboBox").SelectedItem = "Hours"
+                      End If
+                      Ctl(Of Button)(f, "NextBtn").PerformClick()
+                  End Sub)
+        Assert.True(ASModel.ModelOpen, "open")
+        Assert.Equal(ASModel.ModelType.ZalvaNexAP, ASModel.Type)
+        Assert.False(ASModel.Model.Properties.Random)
+        Assert.False(ASModel.Model.Properties.Warmup)
+        Assert.Equal(8.0, ASModel.Model.Properties.SampleTime)
+        Assert.Equal(ASConst.FactorTypes.AllAPFactorTypes, Ctl(Of ComboBox)(Main, "cboFactorType").DataSource)
+
+        FileMenuItem("SaveMenuItem").PerformClick()
+        Dim info As New ModelPathInfo(OptionsDef)
+        Assert.True(File.Exists(info.AStatModelXMLFileName), "model file")
+        Assert.True(File.Exists(info.AStatRunsXMLFileName), "runs file")
+        Assert.True(ASModel.Model.Saved, String.Join("|", m_Messages))
+
+        ' Reopened, the model takes its properties from astat.model.xml and no wizard shows.
+        FileMenuItem("CloseMenuItem").PerformClick()
+        Assert.False(ASModel.ModelOpen)
+        OpenModel(Sub(f As Form) Throw New InvalidOperationException("no wizard expected"))
+        Assert.True(ASModel.ModelOpen, "reopened")
+        Assert.False(ASModel.Model.Properties.Random)
+    End Sub
+
+    <Fact>
+    Public Sub ModelPropertiesDialogReplacesTheProperties()
+        OpenModel()
+        ModelPropertiesFrm.ShowModelProperties(ASModel.Model.Properties)
+        Dim frm As ModelPropertiesFrm = OpenForm(Of ModelPropertiesFrm)()
+        Ctl(Of CheckBox)(frm, "chkRandom").Checked = True
+        Ctl(Of NumUpDownControl)(frm, "numSeed").Value = 7
+        Ctl(Of Button)(frm, "btnOK").PerformClick()
+        Assert.True(ASModel.Model.Properties.Random)
+        Assert.Equal(7, ASModel.Model.Properties.SeedIncrement)
+        Assert.False(ASModel.Model.Saved)
+    End Sub
+
+    <Fact>
+    Public Sub EntireDataFileFactorNewEditAndDelete()
+        OpenModel()
+        AddDataFile(Path.Combine(m_Dir, "Plant.asd", "orders.txt"))
+        NewFromTab("FactorsTab", ASConst.FactorTypes.EntireDataFileFactor)
+        Dim frm As EntireDataFileFactorFrm = OpenForm(Of EntireDataFileFactorFrm)()
+        Ctl(Of ComboBox)(frm, "cboDataFile").SelectedIndex = 0
+        Ctl(Of ListBox)(frm, "lstDataFile").Items.Add(New DataFile(Path.Combine(m_Dir, "Plant.asd", "orders2.txt"), DataFile.Type.AM_Input, ""))
+        Ctl(Of TextBox)(frm, "txtName").Text = "Orders"
+        Ctl(Of Button)(frm, "btnOK").PerformClick()
+        Dim factor As DataFileFactor = CType(FactorContainer.Get("Orders"), DataFileFactor)
+        Assert.Contains(factor.AltContents, Function(d As DataFile) d.FileName.EndsWith("orders2.txt"))
+        Dim list As ListBox = Ctl(Of ListBox)(Tab("FactorsTab"), "FactorListBox")
+        Assert.Contains(CObj(factor), list.Items.Cast(Of Object))
+
+        ' Edit: a rename keeps the factor.
+        list.SelectedItem = factor
+        Ctl(Of Button)(Tab("FactorsTab"), "EditButton").PerformClick()
+        frm = OpenForm(Of EntireDataFileFactorFrm)()
+        Ctl(Of TextBox)(frm, "txtName").Text = "All Orders"
+        Ctl(Of Button)(frm, "btnOK").PerformClick()
+        Assert.Equal("All Orders", factor.Name)
+
+        ' Delete: the confirmation lists the factor and Yes removes it.
+        m_Dialog = Sub(f As Form) Ctl(Of Button)(f, "btnYes").PerformClick()
+        list.SelectedItem = factor
+        Ctl(Of Button)(Tab("FactorsTab"), "DeleteButton").PerformClick()
+        Assert.False(FactorContainer.FactorExists("All Orders"))
+        Assert.Empty(list.Items)
+    End Sub
+End Class
