@@ -25,10 +25,17 @@ Public Class Run
   Public Sub New()
   End Sub
 
-  ''' <summary>A new run gets the next free Id; theParent is not used by plain runs.</summary>
+  ''' <summary>
+  ''' A new run gets the next free Id; theParent is not used by plain runs. The run keeps its
+  ''' factor values without those at the factor's default, as the samples it fits are keyed.
+  ''' </summary>
   Public Sub New(ByVal theParent As Object, ByVal theVals As FactorValuePairList, ByVal theRunControl As RunControl, ByVal theRngId As Integer)
     m_Id = IDManager.NextID()
     m_FVals = theVals
+    If Not IsNothing(theVals) Then
+      m_FVals = theVals.Clone
+      m_FVals.RemoveDefaultValues()
+    End If
     m_RunControl = theRunControl
     m_RngId = theRngId
   End Sub

@@ -239,4 +239,54 @@ Public Class AutoStatRunsTests
             CloseModel(model)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' An optimization of the mill's units (1 to 6) for the most loads through: each generation's
+    ''' runs are made until the analysis needs none, as the run manager asks for them; the
+    ''' progress graph then draws the generations.
+    ''' </summary>
+    <Fact>
+    Public Sub OptimizationRunsToItsEnd()
+        Dim model As AMModel = OpenAutoModModel()
+        Try
+            Dim total As AMResponse = MillResponse(model, "Total")
+            Dim sys As ASEntity = model.GetSystemByName("Plant")
+            Dim units As New AMFactor("Mill units", sys, New AMString("Resource"), model.GetEntityByName(sys, New AMString("Resource"), "R_Mill"), New AMString("Default_Capacity"))
+            FactorContainer.Add(units)
+            Dim range As New FactorEditorData(units, FactorEditorData.EditorType.HighLow)
+            range.AddEditorData(New EditorData("1", "", "", "", "", False, ""))
+            range.AddEditorData(New EditorData("6", "", "", "", "", False, ""))
+            Dim opt As New OptimizationAnalysis("Best mill")
+            opt.Replications = 1
+            opt.CoreInitialized = True
+            opt.AddVaryFactorData(range)
+            opt.MaxRepsPerSolution = 1
+            opt.NumParentsInGen = 2
+            opt.MaxGenerations = 3
+            opt.Response = New OptimizationResponse("Throughput", New List(Of ComboRespRowDef) From {New OptRespRowDef("Response", total.Name, 1, "Maximize")}, "Higher Fitness Scores are Better")
+            RunContainer.ParseReports(CType(opt.Response, Response))
+            opt.ConvertGUIDataToLegacyDataTypes()
+            AnalysisContainer.Add(opt)
+            Assert.True(opt.IsReadyToRun)
+            Dim rounds As Integer = 0
+            Do While NeededRuns(opt).Count > 0 AndAlso rounds < 20
+                ExecuteSetupRuns(New AMRunExecutor)
+                rounds += 1
+            Loop
+            ' Only six mills can be tried, so later generations find their runs done.
+            Assert.False(opt.StillRunning)
+            Assert.Equal(3, opt.NumGenerations)
+            Assert.InRange(RunContainer.DoneRunsCount, 6, 20)
+            ' The best parent: a mill of three or more units passes all arrivals (two pass 8 of 10).
+            Assert.InRange(CInt(opt.GetPopulation.GetSolution(0).GetFactorVals(0).Value.ToString_enUS), 3, 6)
+            Assert.Equal(0, RunContainer.ErrorRuns.Count)
+
+            ProgressGraphFrm.Display(opt)
+            Dim graph As Windows.Forms.Form = Windows.Forms.Application.OpenForms.OfType(Of ProgressGraphFrm).First
+            Assert.NotNull(graph.Controls.Find("Chart1", True).OfType(Of ChartFX.WinForms.Chart).First.DataSourceSettings.DataSource)
+            graph.Close()
+        Finally
+            CloseModel(model)
+        End Try
+    End Sub
 End Class
