@@ -88,14 +88,8 @@ Public Class MainFrm
     Private Sub btnZip_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnZip.Click
         Dim model As String = Me.txtModel.Text.Trim
         Dim archive As String = Me.txtArchive.Text.Trim
-        If model = String.Empty OrElse Not File.Exists(model) Then
-            MsgBox("Please choose a model to archive.", MsgBoxStyle.Exclamation, Constants.PRODUCT_NAME)
-            Return
-        End If
-        If archive = String.Empty Then
-            MsgBox("Please choose the archive to write.", MsgBoxStyle.Exclamation, Constants.PRODUCT_NAME)
-            Return
-        End If
+        ' A missing model or an archive that can't be written is told through the Zipper's Err.
+        If model = String.Empty Then Return
 
         Dim worker As New WorkerThread
         Dim zip As New Zipper(archive, GetModelDir(model), worker)
