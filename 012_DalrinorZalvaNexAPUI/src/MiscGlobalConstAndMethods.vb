@@ -751,11 +751,10 @@ Module MiscGlobalConstAndMethods
 
             Dim AutoStatInfo As ProcessStartInfo = Nothing
             If APEnvironment.UseLatestAutoStat Then
-                ' A bare executable name, so it is found by the system's search rules, not beside
-                ' this application.
-                AutoStatInfo = New ProcessStartInfo("autostat.exe", args)
+                ' Started from $ASI\bin, where AutoStatForZalvaNexAPInstalled looks for it.
+                AutoStatInfo = New ProcessStartInfo(APEnvironment.GetBinFile("autostat.exe"), args)
             Else
-                AutoStatInfo = New ProcessStartInfo("astat.exe", args)
+                AutoStatInfo = New ProcessStartInfo(APEnvironment.GetBinFile("astat.exe"), args)
             End If
             Dim AutoStat As Process = Process.Start(AutoStatInfo)
 

@@ -391,7 +391,9 @@ Namespace Dalrinor.ZalvaNexAP.Common
 
         #Region "Shared Functions"
         Public Shared Function GetBinFile(ByVal fileName As String) As String
-            Return Path.Combine(APEnvironment.BinDirectory, fileName)
+            ' The controller keeps $ASI with backslashes; programs started by this path need the
+            ' platform's own separator (a no-op on Windows).
+            Return Path.Combine(APEnvironment.BinDirectory, fileName).Replace("\"c, Path.DirectorySeparatorChar)
         End Function
 
         Public Shared Function GetLibFile(ByVal fileName As String, Optional ByVal useASIVar As Boolean = True) As String
@@ -613,7 +615,7 @@ Namespace Dalrinor.ZalvaNexAP.Common
                 theFileName = theFileName.Substring(0, theFileName.Length - ".lts".Length)
             End If
             Dim p As Process
-            p = APEnvironment.StartProcess("apdt.exe", theFileName)
+            p = APEnvironment.StartProcess(GetBinFile("apdt.exe"), theFileName)
             Return p
         End Function
 
@@ -648,7 +650,7 @@ Namespace Dalrinor.ZalvaNexAP.Common
             Dim theFileName As String
             theFileName = Chr(34) & fileName & Chr(34)
             Dim p As Process
-            p = APEnvironment.StartProcess("APSchedMgr.exe", theFileName)
+            p = APEnvironment.StartProcess(GetBinFile(Global.ZalvaNexAP.Applications.Common.APConstants.SCHEDMGREXE), theFileName)
             Return p
         End Function
 
@@ -659,7 +661,7 @@ Namespace Dalrinor.ZalvaNexAP.Common
         End Function
 
         Public Shared Function OpenGraphViewer(ByVal files() As String) As Process
-            Return APEnvironment.StartProcess("GraphViewer.exe", files)
+            Return APEnvironment.StartProcess(GetGraphViewer(), files)
         End Function
 
         Public Shared Function StartProcess(ByVal fileName As String) As Process
