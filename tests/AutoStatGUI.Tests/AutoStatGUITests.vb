@@ -111,9 +111,22 @@ Public Class AutoStatGUITests
         newButton.PerformClick()
     End Sub
 
-    Private Shared Sub AddDataFile(ByVal theName As String)
-        DataFileContainer.Add(New DataFile(theName, DataFile.Type.AM_Input, ""))
+    Private Shared Sub AddDataFile(ByVal theName As String, Optional ByVal theType As DataFile.Type = DataFile.Type.AM_Input)
+        DataFileContainer.Add(New DataFile(theName, theType, ""))
     End Sub
+
+    ''' <summary>Makes a data-file cell factor on the Qty of order A1 through its dialog.</summary>
+    Private Function NewCellFactor(ByVal theName As String) As DataFileCellFactor
+        AddDataFile(Path.Combine(m_Dir, "Plant.asd", "orders.txt"))
+        NewFromTab("FactorsTab", ASConst.FactorTypes.DataFileCellFactor)
+        Dim frm As DataFileCellFactorFrm = OpenForm(Of DataFileCellFactorFrm)()
+        Ctl(Of ComboBox)(frm, "cboDataFile").SelectedIndex = 0
+        Dim grid As DataGridView = Ctl(Of DataGridView)(frm, "dgvDataFile")
+        grid.CurrentCell = grid.Rows(1).Cells(1)
+        Ctl(Of TextBox)(frm, "txtName").Text = theName
+        Ctl(Of Button)(frm, "btnOK").PerformClick()
+        Return CType(FactorContainer.Get(theName), DataFileCellFactor)
+    End Function
 
     <Fact>
     Public Sub OpenModelRunsTheSetupWizardAndSaves()
@@ -190,6 +203,79 @@ Public Class AutoStatGUITests
         list.SelectedItem = factor
         Ctl(Of Button)(Tab("FactorsTab"), "DeleteButton").PerformClick()
         Assert.False(FactorContainer.FactorExists("All Orders"))
+        Assert.Empty(list.Items)
+    End Sub
+
+    <Fact>
+    Public Sub DataFileCellFactorTakesTheSelectedCell()
+        OpenModel()
+        Dim factor As DataFileCellFactor = NewCellFactor("Qty A1")
+        Assert.Empty(m_Messages)
+        Assert.Equal(1, factor.Row)
+        Assert.Equal(1, factor.Col)
+        Assert.Equal("10", factor.CellContents)
+        Assert.Equal("Integer", factor.CellDataType)
+    End Sub
+
+    <Fact>
+    Public Sub CombinationFactorGoesWithTheFactorItCombines()
+        OpenModel()
+        Dim cell As DataFileCellFactor = NewCellFactor("Qty A1")
+        NewFromTab("FactorsTab", ASConst.FactorTypes.CombinationFactor)
+        Dim frm As CombinationFactorFrm = OpenForm(Of CombinationFactorFrm)()
+        Ctl(Of ListView)(frm, "lstFactors").Items(0).Checked = True
+        Assert.Equal("Combo: Qty A1", Ctl(Of TextBox)(frm, "txtName").Text)
+        Ctl(Of Button)(frm, "btnOk").PerformClick()
+        Dim combo As CombinationFactor = CType(FactorContainer.Get("Combo: Qty A1"), CombinationFactor)
+        Assert.Same(cell, combo.Factors(0))
+
+        ' Deleting the cell factor asks about the combination too; No keeps both, Yes removes both.
+        Dim list As ListBox = Ctl(Of ListBox)(Tab("FactorsTab"), "FactorListBox")
+        Dim listed As New List(Of String)
+        m_Dialog = Sub(f As Form)
+                       listed.AddRange(Ctl(Of ListBox)(f, "lstObjects").Items.Cast(Of Object).Select(Function(o) o.ToString))
+                       Ctl(Of Button)(f, "btnNo").PerformClick()
+                   End Sub
+        list.SelectedItem = cell
+        Ctl(Of Button)(Tab("FactorsTab"), "DeleteButton").PerformClick()
+        Assert.Contains("Combo: Qty A1", String.Join("|", listed))
+        Assert.Equal(2, FactorContainer.AllFactors.Count)
+        m_Dialog = Sub(f As Form) Ctl(Of Button)(f, "btnYes").PerformClick()
+        Ctl(Of Button)(Tab("FactorsTab"), "DeleteButton").PerformClick()
+        Assert.Equal(0, FactorContainer.AllFactors.Count)
+    End Sub
+
+    <Fact>
+    Public Sub UserResponseNewEditAndDelete()
+        OpenModel()
+        AddDataFile(Path.Combine(m_Dir, "daily.rep"), DataFile.Type.AM_Report)
+        NewFromTab("ResponsesTab", ASConst.ResponseTypes.UserResponse)
+        Dim frm As UserResponseFrm = OpenForm(Of UserResponseFrm)()
+        Ctl(Of ListBox)(frm, "lstUserReports").SelectedIndex = 0
+        Ctl(Of TextBox)(frm, "txtSnapSeparator").Text = "~Snap"
+        Dim grid As DataGridView = Ctl(Of DataGridView)(frm, "dgvReport")
+        grid.CurrentCell = grid.Rows(2).Cells(1)
+        Ctl(Of ComboBox)(frm, "cboStatisticType").SelectedItem = "Average"
+        Ctl(Of TextBox)(frm, "txtName").Text = "Jobs"
+        Ctl(Of Button)(frm, "btnOK").PerformClick()
+        Assert.Empty(m_Messages)
+        Dim jobs As UserResponse = CType(ResponseContainer.Get("Jobs"), UserResponse)
+        Assert.Equal(1, jobs.Row)
+        Assert.Equal("Average", jobs.StatisticType)
+        Dim list As ListBox = Ctl(Of ListBox)(Tab("ResponsesTab"), "ResponseListBox")
+        Assert.Contains(CObj(jobs), list.Items.Cast(Of Object))
+
+        list.SelectedItem = jobs
+        Ctl(Of Button)(Tab("ResponsesTab"), "EditButton").PerformClick()
+        frm = OpenForm(Of UserResponseFrm)()
+        Ctl(Of TextBox)(frm, "txtName").Text = "Jobs Done"
+        Ctl(Of Button)(frm, "btnOK").PerformClick()
+        Assert.Equal("Jobs Done", jobs.Name)
+
+        m_Dialog = Sub(f As Form) Ctl(Of Button)(f, "btnYes").PerformClick()
+        list.SelectedItem = jobs
+        Ctl(Of Button)(Tab("ResponsesTab"), "DeleteButton").PerformClick()
+        Assert.Null(ResponseContainer.Get("Jobs Done"))
         Assert.Empty(list.Items)
     End Sub
 End Class
