@@ -1,4 +1,5 @@
 Imports System.Xml
+Imports AMODCommonDotNet
 
 
 Partial Public Class BuildS8
