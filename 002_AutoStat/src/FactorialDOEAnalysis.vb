@@ -290,7 +290,7 @@ Public Class FactorialDOEAnalysis
             If HasCustomRunControl AndAlso IsNothing(m_SamplePolicy) Then
                 ' The policy is assigned through the setter, so it is stored and later reads
                 ' return the same object.
-                SamplePolicy = New SampleMethod(New Time(Me.WarmupTime, WarmupUnits), New Time(Me.SnapLength, Me.SnapUnits), SampleMethod.Type.ReplicationDeletion)
+                Me.SamplePolicy = New SampleMethod(New Time(Me.WarmupTime, WarmupUnits), New Time(Me.SnapLength, Me.SnapUnits), SampleMethod.Type.ReplicationDeletion)
             End If
             Return m_SamplePolicy
         End Get

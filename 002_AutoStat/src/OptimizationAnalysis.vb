@@ -455,7 +455,7 @@ Public Class OptimizationAnalysis
             ' from the warm-up and snapshot settings. Otherwise the result can be Nothing, and
             ' callers then fall back to the model's SampleMethod.
             If HasCustomRunControl AndAlso IsNothing(m_SamplePolicy) Then
-                SamplePolicy = New SampleMethod(New Time(WarmupTime, WarmupUnits), New Time(SnapLength, SnapUnits), SampleMethod.Type.ReplicationDeletion)
+                Me.SamplePolicy = New SampleMethod(New Time(WarmupTime, WarmupUnits), New Time(SnapLength, SnapUnits), SampleMethod.Type.ReplicationDeletion)
             End If
             Return m_SamplePolicy
         End Get

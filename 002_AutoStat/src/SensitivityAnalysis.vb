@@ -325,7 +325,7 @@ Public Class SensitivityAnalysis
             ' With custom run control a replication-deletion policy is created on first read from
             ' the warmup and snap settings.
             If HasCustomRunControl AndAlso IsNothing(m_SamplePolicy) Then
-                SamplePolicy = New SampleMethod(New Time(WarmupTime, WarmupUnits), New Time(SnapLength, SnapUnits), SampleMethod.Type.ReplicationDeletion)
+                Me.SamplePolicy = New SampleMethod(New Time(WarmupTime, WarmupUnits), New Time(SnapLength, SnapUnits), SampleMethod.Type.ReplicationDeletion)
             End If
             Return m_SamplePolicy
         End Get

@@ -279,7 +279,7 @@ Public Class SingleFactorAnalysis
       ' can therefore be rebuilt on first read. CreateSamples reads SamplePolicy again, but by
       ' then m_SamplePolicy is set, so this does not loop.
       If HasCustomRunControl AndAlso IsNothing(m_SamplePolicy) Then
-        SamplePolicy = New SampleMethod(New Time(WarmupTime, WarmupUnits), _
+        Me.SamplePolicy = New SampleMethod(New Time(WarmupTime, WarmupUnits), _
                                         New Time(SnapLength, SnapUnits), _
                                         SampleMethod.Type.ReplicationDeletion)
       End If

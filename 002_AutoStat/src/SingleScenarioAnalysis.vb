@@ -216,7 +216,7 @@ Public Class SingleScenarioAnalysis
             ' before CreateSample runs means the nested read of SamplePolicy in CreateSample finds
             ' it set and does not recurse.
             If Me.HasCustomRunControl AndAlso IsNothing(m_SamplePolicy) Then
-                SamplePolicy = New SampleMethod(New Time(WarmupTime, WarmupUnits), New Time(SnapLength, SnapUnits), SampleMethod.Type.ReplicationDeletion)
+                Me.SamplePolicy = New SampleMethod(New Time(WarmupTime, WarmupUnits), New Time(SnapLength, SnapUnits), SampleMethod.Type.ReplicationDeletion)
             End If
             Return m_SamplePolicy
         End Get

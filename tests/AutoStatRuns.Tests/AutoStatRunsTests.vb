@@ -289,4 +289,40 @@ Public Class AutoStatRunsTests
             CloseModel(model)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Custom run control: the scenario's runs warm up 2 hours and sample 6, which the model's
+    ''' reports follow; running on until a time adds a run beyond the replications.
+    ''' </summary>
+    <Fact>
+    Public Sub CustomRunControlAndRunsUntilATime()
+        Dim model As AMModel = OpenAutoModModel()
+        Try
+            Dim total As AMResponse = MillResponse(model, "Total")
+            Dim analysis As New SingleScenarioAnalysis("Short")
+            analysis.Replications = 2
+            analysis.HasCustomRunControl = True
+            analysis.WarmupTime = 2
+            analysis.WarmupUnits = "Hours"
+            analysis.SnapLength = 6
+            analysis.SnapUnits = "Hours"
+            analysis.ConvertGUIDataToLegacyDataTypes()
+            AnalysisContainer.Add(analysis)
+            Assert.Equal(2, NeededRuns(analysis).Count)
+            ExecuteSetupRuns(New AMRunExecutor)
+            Dim extra As New RunList
+            analysis.GetExtraRuns(extra)
+            ASModel.Model.SetupRuns = extra
+            ExecuteSetupRuns(New AMRunExecutor)
+            Assert.Equal(3, analysis.UsedRuns.Count)
+            For Each r As Run In analysis.UsedRuns
+                Dim v As IList(Of Double) = r.GetResponseData(total)
+                ' 6 2/3 loads an hour through the two-unit mill and the 5-place queue, noise within 5%
+                Assert.InRange(v(0), 12, 15)
+                Assert.InRange(v(1), 38, 42)
+            Next
+        Finally
+            CloseModel(model)
+        End Try
+    End Sub
 End Class
