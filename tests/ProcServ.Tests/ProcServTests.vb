@@ -1,10 +1,11 @@
 Imports System.Net
 Imports System.Net.Sockets
-Imports AutoStat
+Imports Dalrinor.ZalvaNexAP.Common
+Imports Dalrinor.ZalvaNexAP.UI
 Imports ProcServ
 
 ''' <summary>
-''' The process server on loopback, driven by AutoStat's own remote client.
+''' The process server on loopback, driven by AutoStat's and the main window's own clients.
 ''' </summary>
 Public Class ProcServTests
     Implements IDisposable
@@ -34,15 +35,15 @@ Public Class ProcServTests
         Directory.Delete(m_LocalDir, True)
     End Sub
 
-    Private Function Connect() As RemoteRunnerClient
+    Private Function Connect() As AutoStat.RemoteRunnerClient
         m_Server.StartServer()
-        Return New RemoteRunnerClient("127.0.0.1", ProcServConfig.Port, m_LocalDir, Nothing)
+        Return New AutoStat.RemoteRunnerClient("127.0.0.1", ProcServConfig.Port, m_LocalDir, Nothing)
     End Function
 
     <Fact>
     Public Sub FilesTravelToTheRunFolderAndBack()
         File.WriteAllText(Path.Combine(m_LocalDir, "model.mff"), "speed 3" & vbLf & "ü")
-        Dim theClient As RemoteRunnerClient = Connect()
+        Dim theClient As AutoStat.RemoteRunnerClient = Connect()
         Assert.True(theClient.DoConnect(), theClient.GetError())
         Assert.Equal(m_ExecDir, theClient.GetRemoteBaseDirectory())
 
@@ -60,17 +61,17 @@ Public Class ProcServTests
 
     <Fact>
     Public Sub ARemoteCommandRunsInTheExecutionFolderAndReportsItsExitCode()
-        Dim theClient As RemoteRunnerClient = Connect()
+        Dim theClient As AutoStat.RemoteRunnerClient = Connect()
         Assert.True(theClient.DoConnect(), theClient.GetError())
         Assert.True(theClient.SetEnvVariable("RUNNAME", "first"))
         Assert.True(theClient.StartCommand("sh -c ""echo $RUNNAME > run.out; exit 3"""))
-        Assert.Equal(ASConst.RunStatus.Finished, theClient.CommandState())
+        Assert.Equal(AutoStat.ASConst.RunStatus.Finished, theClient.CommandState())
         Assert.Equal(3, theClient.GetExitCode())
         Assert.True(theClient.GetFile("run.out", String.Empty, m_LocalDir), theClient.GetError())
         Assert.Equal("first", File.ReadAllText(Path.Combine(m_LocalDir, "run.out")).Trim())
 
         Assert.True(theClient.StartCommand("no-such-program-here"))
-        Assert.Equal(ASConst.RunStatus.StartFailed, theClient.CommandState())
+        Assert.Equal(AutoStat.ASConst.RunStatus.StartFailed, theClient.CommandState())
         theClient.Dispose()
     End Sub
 
@@ -103,11 +104,44 @@ Public Class ProcServTests
         End Using
     End Function
 
+    ''' <summary>
+    ''' A model run from the main window on a server: its simulation asks the server to start the
+    ''' engine, which calls the main window back and runs the model.
+    ''' </summary>
+    <Fact>
+    Public Sub AMainWindowRunOnTheServerCompletes()
+        File.Copy(Path.Combine(Environment.GetEnvironmentVariable("ASI"), "bin", "asap.exe"), Path.Combine(m_ExecDir, "asap.exe"))
+        m_Server.StartServer()
+        Dim theAsd As String = Directory.CreateDirectory(Path.Combine(m_LocalDir, "Line.asd")).FullName
+        File.WriteAllText(Path.Combine(theAsd, "options.def"), "SIM_HORIZON" & vbTab & "2" & vbTab & "days" & vbCrLf & _
+            "STATION_FILES" & vbTab & "file" & vbTab & "stations.txt" & vbCrLf & "STNREP_FILES" & vbTab & "file" & vbTab & "stnrep.txt" & vbCrLf)
+        File.WriteAllText(Path.Combine(theAsd, "stations.txt"), "STNNAME" & vbCrLf & "Lathe1" & vbCrLf & "Mill1" & vbCrLf)
+        File.WriteAllText(Path.Combine(theAsd, "stnrep.txt"), "STNNAME" & vbCrLf & "Mill1" & vbCrLf)
+        APEnvironment.EncodingFormat = "UTF-8"
+        Dim theModel As New APModel("Line", theAsd)
+        theModel.server = "127.0.0.1-" & ProcServConfig.Port.ToString()
+        Dalrinor.ZalvaNexAP.UI.ZalvaNexAP.servers.Add(New APServer("127.0.0.1", ProcServConfig.Port))
+
+        Dim theSimulation As New APSimulation(theModel)
+        theSimulation.runWindow.Show()
+        theSimulation.simThread = New Threading.Thread(AddressOf theSimulation.simulate)
+        theSimulation.simThread.Start()
+        Dim theLimit As Date = Date.Now.AddSeconds(60)
+        While theSimulation.simThread.IsAlive AndAlso Date.Now < theLimit
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+        theSimulation.runWindow.Dispose()
+
+        Assert.Contains("Read STATION_FILES file stations.txt: 2 records.", File.ReadAllText(Path.Combine(m_LocalDir, "Line.output")))
+        Assert.Equal("Mill1", File.ReadAllLines(Path.Combine(m_LocalDir, "stnrep.rep"))(1).Split(ControlChars.Tab)(0))
+    End Sub
+
     <Fact>
     Public Sub AMachineThatIsNotAllowedIsRefused()
         ProcServConfig.ClearAllMachines()
         ProcServConfig.AddMachine("198.51.100.7")
-        Dim theClient As RemoteRunnerClient = Connect()
+        Dim theClient As AutoStat.RemoteRunnerClient = Connect()
         Assert.False(theClient.DoConnect())
         Assert.StartsWith("Remote error: The machine 127.0.0.1 may not connect", theClient.GetError())
     End Sub
