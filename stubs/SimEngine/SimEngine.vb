@@ -5,7 +5,8 @@
 ' commands, and steps a simple flow computed from them: the lots of the start and order files are
 ' released evenly over the run length and the stations of the station files each finish one lot a
 ' day. It sends output and warning text, progress, status and runtime graph points as it goes,
-' writes the report files the options name and the message file, and finishes. It sends no
+' writes the report files the options name, the report-only graphs, a Gantt trace when the options
+' turn it on and the message file, and finishes. It sends no
 ' authorisation status and checks no licence.
 ' Started with no argument it prints its version line. Started by AutoStat with -A <model> it
 ' runs one replication on its own: it reads the files itself, takes the seed from autostat.def
@@ -33,11 +34,16 @@ Module SimEngine
     Private FileEncoding As Encoding = New UTF8Encoding(False)
     Private Messages As New StringBuilder
 
-    Private Class RuntimeGraph
+    ''' <summary>A graph of graph.def: shown while running, or written as a report when the run ends.</summary>
+    Private Class Graph
+        Public File As String
+        Public Runtime As Boolean
         Public Name As String
         Public Template As String
         Public Refresh As Double = 1
+        Public Unit As String = "day"
         Public Statistics As New List(Of String())
+        Public Samples As New StringBuilder
     End Class
 
     Function Main(ByVal args() As String) As Integer
@@ -119,6 +125,8 @@ Module SimEngine
         Dim reports As New List(Of String())
         Dim keyword As String = String.Empty
         Dim horizon As Double = 0
+        Dim gantt As Boolean = False
+        Dim start As Date = Date.Today
         For Each fields As String() In options
             If fields(0) <> String.Empty Then keyword = fields(0).ToUpper()
             If fields.Length >= 3 AndAlso String.Compare(fields(1), "file", True) = 0 AndAlso fields(2) <> String.Empty Then
@@ -133,6 +141,10 @@ Module SimEngine
                 ElseIf keyword.EndsWith("_FILES") OrElse keyword.EndsWith("_FILE") Then
                     inputs.Add(New String() {keyword, fields(2)})
                 End If
+            ElseIf keyword = "GANTT_TRACE_ON" AndAlso fields.Length >= 2 Then
+                gantt = "YT1".Contains(fields(1).Trim().ToUpper().PadRight(1).Substring(0, 1))
+            ElseIf keyword = "SIM_START" AndAlso fields.Length >= 2 Then
+                Date.TryParse(fields(1), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, start)
             ElseIf keyword = "SIM_HORIZON" AndAlso fields.Length >= 2 Then
                 Double.TryParse(fields(1), horizon)
                 If fields.Length >= 3 Then horizon *= DaysPerUnit(fields(2))
@@ -187,16 +199,17 @@ Module SimEngine
         Next
         If stations.Count = 0 Then Send(WARNING, "WARNING- The model has no stations; no lot is finished." & vbCrLf)
 
-        ' The runtime graphs that the controller listed in graph.def.
-        Dim graphs As New List(Of RuntimeGraph)
+        ' The graphs that the controller listed in graph.def; the runtime ones are made now.
+        Dim graphs As New List(Of Graph)
         Dim graphDef As List(Of String()) = ReadRecords(modelDir & "graph.def", False)
         If graphDef IsNot Nothing Then
             For Each fields As String() In graphDef
-                Dim graph As RuntimeGraph = ReadGraphDefinition(modelDir & fields(0))
+                Dim graph As Graph = ReadGraphDefinition(modelDir, fields(0))
                 If graph IsNot Nothing Then graphs.Add(graph)
             Next
         End If
-        For Each graph As RuntimeGraph In graphs
+        Dim shown As List(Of Graph) = graphs.FindAll(Function(g) g.Runtime)
+        For Each graph As Graph In shown
             PutInt(1) : PutInt(0) : PutInt(2) : PutInt(0) : PutInt(graph.Statistics.Count)
             PutString(graph.Name) : PutString(graph.Template) : PutDouble(graph.Refresh)
             PutInt(graph.Statistics.Count)
@@ -214,6 +227,8 @@ Module SimEngine
         Dim capacity As Double = 0
         Dim finished(Math.Max(stations.Count, 1) - 1) As Integer
         Dim done As Integer = 0
+        Dim trace As New StringBuilder("<SIMSTART>" & vbTab & start.ToString("MM/dd/yy hh:mm:ss tt", Globalization.CultureInfo.InvariantCulture) & vbTab & _
+                                       "<SIMEND>" & vbTab & start.AddDays(runLength).ToString("MM/dd/yy hh:mm:ss tt", Globalization.CultureInfo.InvariantCulture) & vbCrLf)
         Send(OUTPUT, "Simulating " & runLength.ToString() & " days: " & lots.ToString() & " lots on " & stations.Count.ToString() & " stations." & vbCrLf)
         For k As Integer = 1 To steps
             CheckControl()
@@ -222,17 +237,23 @@ Module SimEngine
             If multiRep AndAlso k < steps Then target = Math.Min(lots, target + random.Next(0, 2))
             released = Math.Max(released, target)
             capacity += stations.Count * dt
+            Dim before() As Integer = CType(finished.Clone(), Integer())
             While done < released AndAlso done < Math.Floor(capacity)
                 finished(done Mod finished.Length) += 1
                 done += 1
             End While
             Dim time As Double = dt * k
+            ' The Gantt trace: each station busy (1) in a step where it finished a lot, idle (2) otherwise.
+            For i As Integer = 0 To stations.Count - 1
+                trace.Append(String.Format("{0}{1}{2}{1}{3}{1}<Status>{1}{4}", i + 1, vbTab, CLng((time - dt) * 86400), CLng(time * 86400), If(finished(i) > before(i), 1, 2)) & vbCrLf)
+            Next
             Messages.Append(String.Format("{0:0.###}{1}{2}{1}{3}{1}{4}", time, vbTab, released, done, released - done) & vbCrLf)
             If Remote Then Send(MESSAGE, Messages.ToString()) : Messages.Length = 0
 
-            For g As Integer = 0 To graphs.Count - 1
-                PutInt(1) : PutInt(0) : PutInt(3) : PutInt(0) : PutInt(g + 1) : PutDouble(time)
-                For Each stat As String() In graphs(g).Statistics
+            For Each graph As Graph In graphs
+                If graph.Runtime Then PutInt(1) : PutInt(0) : PutInt(3) : PutInt(0) : PutInt(shown.IndexOf(graph) + 1) : PutDouble(time)
+                graph.Samples.Append((time * DaysPerUnit(graph.Unit, True)).ToString())
+                For Each stat As String() In graph.Statistics
                     Dim station As Integer = stations.IndexOf(stat(0))
                     Dim value As Double = done
                     If stat(2).ToUpper().Contains("WIP") Then
@@ -240,8 +261,10 @@ Module SimEngine
                     ElseIf station >= 0 Then
                         value = finished(station)
                     End If
-                    Writer.Write(CByte(1)) : PutDouble(value)
+                    If graph.Runtime Then Writer.Write(CByte(1)) : PutDouble(value)
+                    graph.Samples.Append(vbTab & value.ToString())
                 Next
+                graph.Samples.Append(vbCrLf)
             Next
             PutInt(1) : PutInt(0) : PutInt(4) : PutInt(k) : Writer.Write(CByte(k * 100 \ steps))
             Status("Running ... " & (k * 100 \ steps).ToString() & "%")
@@ -264,20 +287,39 @@ Module SimEngine
             End If
             WriteFile(report(2), text.ToString())
         Next
+        ' The report-only graphs, written under their definition's name for the controller to import.
+        For Each graph As Graph In graphs.FindAll(Function(g) Not g.Runtime)
+            Dim header As New StringBuilder("CLOCKTIME(" & graph.Unit & ")")
+            For Each stat As String() In graph.Statistics
+                header.Append(vbTab & stat(0) & "~" & stat(1) & ":" & stat(2))
+            Next
+            WriteFile(graph.File, header.ToString() & vbCrLf & graph.Samples.ToString())
+        Next
+        If gantt Then
+            Dim entities As New StringBuilder()
+            For i As Integer = 0 To stations.Count - 1
+                entities.Append("Station" & vbTab & stations(i) & vbTab & (i + 1).ToString() & vbCrLf)
+            Next
+            WriteFile(name & ".gve", entities.ToString())
+            WriteFile(name & ".gvm", "<MODE>" & vbTab & "Status" & vbCrLf & "Status" & vbTab & "Busy" & vbTab & "1" & vbCrLf & "Status" & vbTab & "Idle" & vbTab & "2" & vbCrLf)
+            WriteFile(name & ".gvr", trace.ToString())
+        End If
         If Not Remote Then WriteFile(name & ".message", "Time" & vbTab & "Released" & vbTab & "Finished" & vbTab & "WIP" & vbCrLf & Messages.ToString())
 
         Finish(If(Stopped, 13, 8))
     End Sub
 
-    Private Function ReadGraphDefinition(ByVal file As String) As RuntimeGraph
+    Private Function ReadGraphDefinition(ByVal modelDir As String, ByVal file As String) As Graph
         ' A report definition: a header of field names, then one row for each statistic.
-        Dim records As List(Of String()) = ReadRecords(file, False)
+        Dim records As List(Of String()) = ReadRecords(modelDir & file, False)
         If records Is Nothing OrElse records.Count < 2 Then Return Nothing
         Dim header As New List(Of String)(records(0))
         Dim col As Func(Of String(), String, String) = Function(f, n) If(header.IndexOf(n) >= 0 AndAlso header.IndexOf(n) < f.Length, f(header.IndexOf(n)), String.Empty)
         Dim first As String() = records(1)
-        If String.Compare(col(first, "GRAPHONLY"), "True", True) <> 0 Then Return Nothing
-        Dim graph As New RuntimeGraph()
+        Dim graph As New Graph()
+        graph.File = file
+        graph.Runtime = String.Compare(col(first, "GRAPHONLY"), "True", True) = 0
+        If col(first, "REPUNITS") <> String.Empty Then graph.Unit = col(first, "REPUNITS")
         graph.Name = col(first, "GRAPHNAME")
         graph.Template = col(first, "GRAPHTEMPLATE")
         Double.TryParse(col(first, "GRAPHREFRESH"), graph.Refresh)
@@ -287,13 +329,16 @@ Module SimEngine
         Return graph
     End Function
 
-    Private Function DaysPerUnit(ByVal unit As String) As Double
+    ''' <summary>Days in one unit, or with perDay the units in one day.</summary>
+    Private Function DaysPerUnit(ByVal unit As String, Optional ByVal perDay As Boolean = False) As Double
+        Dim days As Double = 1
         Select Case unit.ToLower().TrimEnd("s"c)
-            Case "w", "wk", "week" : Return 7
-            Case "h", "hr", "hour" : Return 1 / 24
-            Case "m", "min", "minute" : Return 1 / 1440
-            Case Else : Return 1
+            Case "w", "wk", "week" : days = 7
+            Case "h", "hr", "hour" : days = 1 / 24
+            Case "m", "min", "minute" : days = 1 / 1440
+            Case "sec", "second" : days = 1 / 86400
         End Select
+        Return If(perDay, 1 / days, days)
     End Function
 
 #Region " Protocol "

@@ -21,7 +21,8 @@ Public Class RunTests
         File.WriteAllText(Path.Combine(asd, "options.def"), String.Join(vbCrLf, _
             "~ options of the Line model", "SIM_HORIZON" & vbTab & "5" & vbTab & "days", _
             "STATION_FILES" & vbTab & "file" & vbTab & "stations.txt", "START_FILES" & vbTab & "file" & vbTab & "starts.txt", _
-            "ORDER_FILES" & vbTab & "file" & vbTab & "orders.txt", "STNREP_FILES" & vbTab & "file" & vbTab & "stnrep.txt") & vbCrLf)
+            "ORDER_FILES" & vbTab & "file" & vbTab & "orders.txt", "STNREP_FILES" & vbTab & "file" & vbTab & "stnrep.txt", _
+            "SIM_START" & vbTab & "01/05/2026 08:00:00", "GANTT_TRACE_ON" & vbTab & "yes") & vbCrLf)
         File.WriteAllText(Path.Combine(asd, "stations.txt"), "STNNAME" & vbTab & "STNFAM" & vbCrLf & "Lathe1" & vbTab & "Lathes" & vbCrLf & "Lathe2" & vbTab & "Lathes" & vbCrLf & "Mill1" & vbTab & "Mills" & vbCrLf)
         Dim starts As String = "LOT" & vbTab & "PART" & vbCrLf
         For i As Integer = 1 To 12
@@ -61,15 +62,18 @@ Public Class RunTests
     <Fact>
     Public Sub RunWritesOutputWarningMessageReportsAndRuntimeGraph()
         Dim model As APModel = NewModel("standard")
-        Dim graph As APContinuousReportGraphDef = CType(model.Graphs.NewGraph("Flow"), APContinuousReportGraphDef)
-        Dim group As New APStatisticGroup()
-        group.EntityType = APEntityType.STN
-        group.EntityName = "Lathe1"
-        group.Statistic = APStatistic.AVGPROC
-        graph.StatisticGroups.Add(group)
-        graph.RuntimeGraph = True
-        model.Graphs.Add(graph)
-        model.GraphsToBuild.Add("Flow")
+        ' A graph shown while running and one the engine writes as a report for the controller to import.
+        For Each name As String In New String() {"Flow", "Mills"}
+            Dim graph As APContinuousReportGraphDef = CType(model.Graphs.NewGraph(name), APContinuousReportGraphDef)
+            Dim group As New APStatisticGroup()
+            group.EntityType = APEntityType.STN
+            group.EntityName = If(name = "Flow", "Lathe1", "Mill1")
+            group.Statistic = APStatistic.AVGPROC
+            graph.StatisticGroups.Add(group)
+            graph.RuntimeGraph = (name = "Flow")
+            model.Graphs.Add(graph)
+            model.GraphsToBuild.Add(name)
+        Next
 
         Dim sim As APSimulation = Run(model)
         Dim models As String = Path.GetDirectoryName(model.PathName)
@@ -83,13 +87,17 @@ Public Class RunTests
                      File.ReadAllLines(Path.Combine(models, "stnrep.rep")))
         Assert.Equal(100, CType(RunControl(sim, "ProgressBar1"), ProgressBar).Value)
         Assert.Contains("Flow", CType(RunControl(sim, "TabControl1"), TabControl).TabPages.Cast(Of TabPage).Select(Function(t) t.Text))
-        Assert.NotEmpty(Directory.GetFiles(models, "Flow.*"))
+        Assert.True(File.Exists(Path.Combine(models, "Flow.apg")))
+        Assert.True(File.Exists(Path.Combine(models, "Mills.apg")))
+        Assert.False(File.Exists(Path.Combine(models, "Mills.rdf")))
+        Assert.Contains("1" & vbTab & "0" & vbTab & "21600" & vbTab & "<Status>" & vbTab & "2", File.ReadAllLines(Path.Combine(models, "Line.gvr")))
 
         ' The results view lists what the run wrote.
         Dim filter As New RunResultsFilter(model)
         filter.Reset(models)
         Assert.True(filter.IsValid(Path.Combine(models, "Line.output")))
         Assert.True(filter.IsValid(Path.Combine(models, "stnrep.rep")))
+        Assert.True(filter.IsValid(Path.Combine(models, "Line.gvr")))
         sim.runWindow.Dispose()
     End Sub
 
