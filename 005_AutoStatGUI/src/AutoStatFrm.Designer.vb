@@ -33,6 +33,11 @@ Partial Class AutoStatFrm
         Me.ModelMenu = New System.Windows.Forms.ToolStripMenuItem
         Me.PropertiesMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.SetupWizardMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.AutoModAuditMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.ResponseAuditMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.ParallelSetupMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.HelpMenu = New System.Windows.Forms.ToolStripMenuItem
+        Me.AboutMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.MainTabControl = New System.Windows.Forms.TabControl
         Me.FactorsTabPage = New System.Windows.Forms.TabPage
         Me.FactorsTab = New AutoStatGUI.FactorsTabUserControl
@@ -49,7 +54,7 @@ Partial Class AutoStatFrm
         '
         'MainMenuStrip1
         '
-        Me.MainMenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FileMenu, Me.ModelMenu})
+        Me.MainMenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FileMenu, Me.ModelMenu, Me.HelpMenu})
         Me.MainMenuStrip1.Name = "MainMenuStrip1"
         Me.MainMenuStrip1.Text = "MainMenuStrip1"
         '
@@ -83,7 +88,7 @@ Partial Class AutoStatFrm
         '
         'ModelMenu
         '
-        Me.ModelMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.PropertiesMenuItem, Me.SetupWizardMenuItem})
+        Me.ModelMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.PropertiesMenuItem, Me.SetupWizardMenuItem, Me.AutoModAuditMenuItem, Me.ResponseAuditMenuItem, Me.ParallelSetupMenuItem})
         Me.ModelMenu.Name = "ModelMenu"
         Me.ModelMenu.Text = "&Model"
         '
@@ -96,6 +101,32 @@ Partial Class AutoStatFrm
         '
         Me.SetupWizardMenuItem.Name = "SetupWizardMenuItem"
         Me.SetupWizardMenuItem.Text = "Setup &Wizard..."
+        '
+        'AutoModAuditMenuItem
+        '
+        Me.AutoModAuditMenuItem.Name = "AutoModAuditMenuItem"
+        Me.AutoModAuditMenuItem.Text = "&AutoMod Audit Setup..."
+        '
+        'ResponseAuditMenuItem
+        '
+        Me.ResponseAuditMenuItem.Name = "ResponseAuditMenuItem"
+        Me.ResponseAuditMenuItem.Text = "&Response Audit Setup..."
+        '
+        'ParallelSetupMenuItem
+        '
+        Me.ParallelSetupMenuItem.Name = "ParallelSetupMenuItem"
+        Me.ParallelSetupMenuItem.Text = "Parallel &Execution Setup..."
+        '
+        'HelpMenu
+        '
+        Me.HelpMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.AboutMenuItem})
+        Me.HelpMenu.Name = "HelpMenu"
+        Me.HelpMenu.Text = "&Help"
+        '
+        'AboutMenuItem
+        '
+        Me.AboutMenuItem.Name = "AboutMenuItem"
+        Me.AboutMenuItem.Text = "&About AutoStat..."
         '
         'MainTabControl
         '
@@ -173,6 +204,11 @@ Partial Class AutoStatFrm
     Friend WithEvents ModelMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents PropertiesMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents SetupWizardMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AutoModAuditMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ResponseAuditMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ParallelSetupMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AboutMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MainTabControl As System.Windows.Forms.TabControl
     Friend WithEvents FactorsTabPage As System.Windows.Forms.TabPage
     Friend WithEvents FactorsTab As AutoStatGUI.FactorsTabUserControl

@@ -129,6 +129,9 @@ Public Class AutoStatFrm
         CloseMenuItem.Enabled = ASModel.ModelOpen
         PropertiesMenuItem.Enabled = ASModel.ModelOpen
         SetupWizardMenuItem.Enabled = ASModel.ModelOpen
+        AutoModAuditMenuItem.Enabled = (ASModel.Type = ASModel.ModelType.AutoMod)
+        ResponseAuditMenuItem.Enabled = ASModel.ModelOpen
+        ParallelSetupMenuItem.Enabled = ASModel.ModelOpen
     End Sub
 
     Private Sub OpenMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenMenuItem.Click
@@ -158,6 +161,29 @@ Public Class AutoStatFrm
     Private Sub SetupWizardMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SetupWizardMenuItem.Click
         Dim theWizard As New SetupWizardFrm(ASModel.Model.Properties)
         If theWizard.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then ASModel.Model.Properties = New ModelProperties(theWizard)
+    End Sub
+
+    Private Sub AutoModAuditMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AutoModAuditMenuItem.Click
+        AutoModAuditSetupFrm.ShowAutoModAuditSetup()
+    End Sub
+
+    Private Sub ResponseAuditMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ResponseAuditMenuItem.Click
+        ResponseAuditSetupFrm.ShowResponseAuditSetup()
+    End Sub
+
+    Private Sub ParallelSetupMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ParallelSetupMenuItem.Click
+        If ASModel.Type = ASModel.ModelType.AutoMod Then
+            Dim theSetup As New AutoModParallelExecutionSetupFrm
+            theSetup.ShowDialog(Me)
+        Else
+            Dim theSetup As New ZalvaNexAPParallelExecutionSetupFrm
+            theSetup.ShowDialog(Me)
+        End If
+    End Sub
+
+    Private Sub AboutMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AboutMenuItem.Click
+        Dim theAbout As New AutoStatDetailsFrm
+        theAbout.ShowDialog(Me)
     End Sub
 
 #End Region

@@ -278,4 +278,88 @@ Public Class AutoStatGUITests
         Assert.Null(ResponseContainer.Get("Jobs Done"))
         Assert.Empty(list.Items)
     End Sub
+
+    ''' <summary>A user response on the report's Jobs line, added as the response dialog adds it.</summary>
+    Private Function AddJobsResponse() As UserResponse
+        Dim report As New DataFile(Path.Combine(m_Dir, "daily.rep"), DataFile.Type.AM_Report, "")
+        report.SnapSeparator = "~Snap"
+        DataFileContainer.Add(report)
+        Dim jobs As New UserResponse("Jobs", report, 1, 1, "Average")
+        ASReportParser.AddParsingRequest(jobs)
+        Return jobs
+    End Function
+
+    <Fact>
+    Public Sub CombinationResponseWeighsItsTerms()
+        OpenModel()
+        AddJobsResponse()
+        NewFromTab("ResponsesTab", ASConst.ResponseTypes.CombinationResponse)
+        Dim frm As CombinationResponseFrm = OpenForm(Of CombinationResponseFrm)()
+        Dim grid As DataGridView = Ctl(Of DataGridView)(frm, "dgvResponse")
+        If grid.Rows.Count = 0 Then Ctl(Of Button)(frm, "btnAppendTerm").PerformClick()
+        grid.Rows(0).Cells(0).Value = "Response"
+        grid.Rows(0).Cells(1).Value = "Jobs"
+        grid.Rows(0).Cells(2).Value = "2"
+        Ctl(Of TextBox)(frm, "txtName").Text = "Twice Jobs"
+        Ctl(Of Button)(frm, "btnOK").PerformClick()
+        Assert.Empty(m_Messages)
+        Assert.IsType(Of CombinationResponse)(ResponseContainer.Get("Twice Jobs"))
+        Assert.Contains(ResponseContainer.Get("Twice Jobs"), Ctl(Of ListBox)(Tab("ResponsesTab"), "ResponseListBox").Items.Cast(Of Object))
+    End Sub
+
+    <Fact>
+    Public Sub ResponseAuditSetupKeepsTheAudits()
+        OpenModel()
+        AddJobsResponse()
+        CType(Main.MainMenuStrip.Items("ModelMenu"), ToolStripMenuItem).DropDownItems("ResponseAuditMenuItem").PerformClick()
+        Dim frm As ResponseAuditSetupFrm = OpenForm(Of ResponseAuditSetupFrm)()
+        Dim grid As DataGridView = Ctl(Of DataGridView)(frm, "dgvResponseAudits")
+        grid.Rows(0).Cells(0).Value = "Jobs"
+        grid.Rows(0).Cells(2).Value = "5"
+        Ctl(Of Button)(frm, "btnOK").PerformClick()
+        ProgressDialogFrm.Instance(False)?.CloseInstance()
+        Dim audit As ResponseAuditDef = AuditContainer.AllResponseAudits.Single()
+        Assert.Equal("Jobs", audit.ResponseName)
+        Assert.Equal(5.0, audit.Value)
+        Assert.False(ASModel.Model.Saved)
+    End Sub
+
+    <Theory>
+    <InlineData("Single Scenario")>
+    <InlineData("Warmup")>
+    Public Sub AnalysisIsDefinedAndShowsItsRuns(ByVal theType As String)
+        OpenModel()
+        NewFromTab("AnalysisTab", theType)
+        Dim frm As AnalysisFrm = OpenForm(Of AnalysisFrm)()
+        Ctl(Of TextBox)(frm, "txtName").Text = "My " & theType
+        Ctl(Of Button)(frm, "btnOK").PerformClick()
+        Assert.Empty(m_Messages)
+        Dim analysis As Analysis = AnalysisContainer.AllAnalyses.Single()
+        Assert.Equal("My " & theType, analysis.Name)
+        Dim tree As TreeView = Ctl(Of TreeView)(Tab("AnalysisTab"), "tvAnalysis")
+        tree.SelectedNode = tree.Nodes(0)
+        Assert.Equal(ASEnvironment.FormatRequiredRunsMessage(analysis), Ctl(Of Label)(Tab("AnalysisTab"), "lblRequiredRunsMessage").Text)
+        Assert.True(analysis.NumberOfRunsNeeded() > 0)
+    End Sub
+
+    <Fact>
+    Public Sub EmptyNamesGetTheDialogsOwnMessage()
+        OpenModel()
+        AddJobsResponse()
+        NewFromTab("ResponsesTab", ASConst.ResponseTypes.CombinationResponse)
+        Dim response As CombinationResponseFrm = OpenForm(Of CombinationResponseFrm)()
+        Ctl(Of TextBox)(response, "txtName").Text = "  "
+        Ctl(Of Button)(response, "btnOK").PerformClick()
+        NewFromTab("FactorsTab", ASConst.FactorTypes.EntireDataFileFactor)
+        Dim factor As EntireDataFileFactorFrm = OpenForm(Of EntireDataFileFactorFrm)()
+        Ctl(Of Button)(factor, "btnOK").PerformClick()
+        NewFromTab("AnalysisTab", "Single Scenario")
+        Dim analysis As AnalysisFrm = OpenForm(Of AnalysisFrm)()
+        Ctl(Of TextBox)(analysis, "txtName").Text = String.Empty
+        Ctl(Of Button)(analysis, "btnOK").PerformClick()
+        Assert.Equal(New String() {"The Name cannot be empty.", "The Name cannot be empty.", "The Name cannot be empty."}, m_Messages.ToArray)
+        Assert.Equal(1, ResponseContainer.AllResponses.Count)
+        Assert.Equal(0, FactorContainer.AllFactors.Count)
+        Assert.Equal(0, AnalysisContainer.AllAnalyses.Count)
+    End Sub
 End Class
