@@ -325,4 +325,43 @@ Public Class AutoStatRunsTests
             CloseModel(model)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' The runs tab: a run marked as an error run leaves the scenario's statistics, and unused
+    ''' runs and error runs are deleted with their reports.
+    ''' </summary>
+    <Fact>
+    Public Sub MarkErrorRunsAndDeleteUnusedAndErrorRuns()
+        Dim model As AMModel = OpenAutoModModel()
+        Try
+            Dim total As AMResponse = MillResponse(model, "Total")
+            Dim analysis As SingleScenarioAnalysis = RunScenario(model, total)
+            ASModel.Model.SetupRuns = New RunList From {model.CreateRun(New FactorValuePairList, New RunControl(1, New Time(8, "Hours")), 9)}
+            ExecuteSetupRuns(New AMRunExecutor)
+            Assert.Equal(4, RunContainer.DoneRunsCount)
+            Dim unused As List(Of Run) = RunContainer.UnusedRuns
+            Assert.Equal(1, unused.Count)
+            Assert.Equal(9, unused(0).RngId)
+
+            Dim marked As Run = analysis.UsedRuns(0)
+            RunContainer.MakeErrorRun(marked)
+            Assert.Equal(2, analysis.UsedRuns.Count)
+            Assert.Equal(2.0, analysis.GetSummaryStatsOutput.GetStats(0, total).NumberOfSamples)
+            Assert.Contains("Identified as Error Run by User", marked.ErrorReasons)
+
+            Dim unusedReports As String = unused(0).ReportPath
+            Assert.True(Directory.Exists(unusedReports))
+            RunContainer.DeleteRuns(unused)
+            RunContainer.DeleteErrorRuns(New List(Of Run)(RunContainer.ErrorRuns.Runs))
+            Assert.Equal(2, RunContainer.DoneRunsCount)
+            Assert.Equal(0, RunContainer.ErrorRuns.Count)
+            Dim until As DateTime = DateTime.Now.AddSeconds(10)
+            Do While Directory.Exists(unusedReports) AndAlso DateTime.Now < until
+                Threading.Thread.Sleep(100)
+            Loop
+            Assert.False(Directory.Exists(unusedReports))
+        Finally
+            CloseModel(model)
+        End Try
+    End Sub
 End Class
