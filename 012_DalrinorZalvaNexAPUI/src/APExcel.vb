@@ -65,7 +65,7 @@ Friend Class APExcel
 
                     Select Case theAction
 
-                        Case OLEAction.OpenModelDefFile, OLEAction.CreateNewModel
+                        Case OLEAction.OpenModelDefFile, OLEAction.CreateNewModel, OLEAction.QuickEdit
                             ' get contents of .def file
                             modelOLEargs = GetModelDefinitionFileName(.pathWithoutASD(), _
                                                                       theExcel.ModelEditorXLVersion)
@@ -104,7 +104,7 @@ Friend Class APExcel
                                 doCleanup = True
                             End Try
 
-                        Case OLEAction.ImportModel, OLEAction.ExportModel
+                        Case OLEAction.ImportModel, OLEAction.ExportModel, OLEAction.SelectiveImport
                             ' no options argument
 
                             ' no macro argument is required

@@ -231,6 +231,19 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub QuickEditTakesTheDefinitionFileAndSelectiveImportTheOptionsFile()
+        Tree.SelectedNode = Line(OpenProject())
+        Click("mnuModelQuickEdit")
+        Dim runs As IList(Of Microsoft.Office.Interop.Excel.MacroRun) = APExcelMgr.getAPExcelForModel(ModelPath, False).xlModelEditor.MacroRuns
+        Assert.Equal("ZalvaNexAPModelEditor.xlam!AP_OLE_QuickEdit", runs(runs.Count - 1).Macro)
+        Assert.Equal(Path.Combine(Work, "models", "Line") & ".xmdx;false", runs(runs.Count - 1).Arguments(0))
+        Click("mnuModelSelImport")
+        runs = APExcelMgr.getAPExcelForModel(ModelPath, False).xlModelEditor.MacroRuns
+        Assert.Equal("ZalvaNexAPModelEditor.xlam!AP_OLE_SelectiveImport", runs(runs.Count - 1).Macro)
+        Assert.Equal(ModelPath & "\options.def;false", runs(runs.Count - 1).Arguments(0))
+    End Sub
+
+    <Fact>
     Public Sub ModelEditOpensAModelDefinitionFileInTheModelEditor()
         Dim xmdx As String = Path.Combine(Work, "models", "Line.xmdx")
         Dim runs As New IO.StringWriter
