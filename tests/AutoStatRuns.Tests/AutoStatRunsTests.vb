@@ -364,4 +364,59 @@ Public Class AutoStatRunsTests
             CloseModel(model)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Varying the mill's units (1 to 3): compare all to all shows the gain of each step from the
+    ''' runs, and the line graph draws the scenarios.
+    ''' </summary>
+    <Fact>
+    Public Sub VaryOneFactorComparesScenariosAndDrawsTheLineGraph()
+        Dim model As AMModel = OpenAutoModModel()
+        Try
+            Dim total As AMResponse = MillResponse(model, "Total")
+            Dim sys As ASEntity = model.GetSystemByName("Plant")
+            Dim units As New AMFactor("Mill units", sys, New AMString("Resource"), model.GetEntityByName(sys, New AMString("Resource"), "R_Mill"), New AMString("Default_Capacity"))
+            FactorContainer.Add(units)
+            Dim range As New FactorEditorData(units, FactorEditorData.EditorType.BeginEndIncrement)
+            For Each v As String In New String() {"1", "3", "1"}
+                range.AddEditorData(New EditorData(v, "", "", "", "", False, ""))
+            Next
+            Dim analysis As New SingleFactorAnalysis("Units")
+            analysis.Replications = 2
+            analysis.AddVaryFactorData(range)
+            analysis.ConvertGUIDataToLegacyDataTypes()
+            AnalysisContainer.Add(analysis)
+            Assert.Equal(6, NeededRuns(analysis).Count)
+            ExecuteSetupRuns(New AMRunExecutor)
+            Assert.Equal(6, analysis.UsedRuns.Count)
+
+            Dim table As New CompareAllToAllTable
+            table.Display(analysis)
+            table.ConfId = 0.95
+            Dim diffs As New List(Of Double)
+            For row As Integer = 0 To table.GetRowCount - 1
+                If CStr(table.GetValueAt(row, 1)) = "Ave. Diff." Then
+                    For col As Integer = 2 To table.GetColumnCount - 1
+                        Dim d As Double
+                        If Double.TryParse(CStr(table.GetValueAt(row, col)), d) Then diffs.Add(Math.Abs(d))
+                    Next
+                End If
+            Next
+            ' The sampled 10 days pass 3 1/3, 6 2/3 and 8 1/3 loads an hour with 1, 2 and 3 units:
+            ' the differences are about 400, 800 and 1200.
+            diffs.Sort()
+            Assert.Equal(3, diffs.Count)
+            For i As Integer = 0 To 2
+                Assert.InRange(diffs(i), 400 * (i + 1) * 0.9, 400 * (i + 1) * 1.1)
+            Next
+
+            LineGraphFrm.Display(analysis)
+            Dim graph As Windows.Forms.Form = Windows.Forms.Application.OpenForms.OfType(Of LineGraphFrm).First
+            graph.Controls.Find("lstViewResponses", True).OfType(Of Windows.Forms.ListView).First.Items(0).Checked = True
+            Assert.NotNull(graph.Controls.Find("Chart1", True).OfType(Of ChartFX.WinForms.Chart).First.DataSourceSettings.DataSource)
+            graph.Close()
+        Finally
+            CloseModel(model)
+        End Try
+    End Sub
 End Class
