@@ -84,7 +84,9 @@ Namespace ZalvaNexAP.Applications.Compare.RemoteLib
 
 	End Class
 
-	Public Class APControllerNode : Inherits MarshalByRefObject
+	' Handed to the controller's information object as a value: its channel deserializes no remote
+	' object references (TypeFilterLevel.Low).
+	<Serializable()> Public Class APControllerNode
 
 #Region " Constructors "
 
