@@ -327,8 +327,8 @@ namespace PathEditor
                 us.squeezeunits = fields[4].Text;
                 us.prefix = fields[5].Text.Trim();
                 us.controlpointtype = fields[6].Text.Trim();
-                if (us.name == "" || us.controlpointtype == "" || UserSpec.sUserSpecs.ContainsKey(us.name) || !(us.distanceBetweenPoints > 0))
-                    throw new FormatException("A spec needs a new name, a point type and a distance between points above zero.");
+                if (us.name == "" || us.controlpointtype == "" || !(us.distanceBetweenPoints > 0))
+                    throw new FormatException("A spec needs a name, a point type and a distance between points above zero.");
                 UserSpec.Create(us, lvuserspecs);
                 FillTypes();
             }
