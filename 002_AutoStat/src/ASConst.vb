@@ -489,8 +489,8 @@ Public Module ASConst
   End Class
 
   Public NotInheritable Class FactorEditModes
-    Public Shared ReadOnly VaryFactorsMode As String() = {"Individual Values", "Begin, End and Increment", "Minimum and Maximum"}
-    Public Shared ReadOnly OptimizationMode As String() = {"Individual Values", "Begin, End and Increment"}
+    Public Shared ReadOnly VaryFactorsMode As String() = {"Individual Values", "Begin, End and Increment"}
+    Public Shared ReadOnly OptimizationMode As String() = {"Individual Values", "Minimum and Maximum"}
   End Class
 
   Public NotInheritable Class FitnessScores
