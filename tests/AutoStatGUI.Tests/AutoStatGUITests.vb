@@ -115,14 +115,14 @@ Public Class AutoStatGUITests
         DataFileContainer.Add(New DataFile(theName, theType, ""))
     End Sub
 
-    ''' <summary>Makes a data-file cell factor on the Qty of order A1 through its dialog.</summary>
-    Private Function NewCellFactor(ByVal theName As String) As DataFileCellFactor
+    ''' <summary>Makes a data-file cell factor on an order's Qty (A1 unless told) through its dialog.</summary>
+    Private Function NewCellFactor(ByVal theName As String, Optional ByVal theRow As Integer = 1) As DataFileCellFactor
         AddDataFile(Path.Combine(m_Dir, "Plant.asd", "orders.txt"))
         NewFromTab("FactorsTab", ASConst.FactorTypes.DataFileCellFactor)
         Dim frm As DataFileCellFactorFrm = OpenForm(Of DataFileCellFactorFrm)()
         Ctl(Of ComboBox)(frm, "cboDataFile").SelectedIndex = 0
         Dim grid As DataGridView = Ctl(Of DataGridView)(frm, "dgvDataFile")
-        grid.CurrentCell = grid.Rows(1).Cells(1)
+        grid.CurrentCell = grid.Rows(theRow).Cells(1)
         Ctl(Of TextBox)(frm, "txtName").Text = theName
         Ctl(Of Button)(frm, "btnOK").PerformClick()
         Return CType(FactorContainer.Get(theName), DataFileCellFactor)
@@ -361,5 +361,66 @@ Public Class AutoStatGUITests
         Assert.Equal(1, ResponseContainer.AllResponses.Count)
         Assert.Equal(0, FactorContainer.AllFactors.Count)
         Assert.Equal(0, AnalysisContainer.AllAnalyses.Count)
+    End Sub
+
+    ''' <summary>Gives the selected factor of an analysis the values 10 to 20 in the editor shown.</summary>
+    Private Shared Sub SetFactorValues(ByVal frm As AnalysisFrm)
+        Dim highLow As Control = Ctl(Of Control)(frm, "HighLowFactorEditor1")
+        Dim begEnd As Control = Ctl(Of Control)(frm, "BeginEndIncrementFactorEditor1")
+        Dim entry As Func(Of Control, String, TextBox) = Function(e, n) Ctl(Of TextBox)(Ctl(Of Control)(e, n), "txtVal1")
+        If highLow.Visible Then
+            entry(highLow, "DataEditorLow").Text = "10"
+            entry(highLow, "DataEditorHigh").Text = "20"
+        ElseIf begEnd.Visible Then
+            entry(begEnd, "DataEditorBeg").Text = "10"
+            entry(begEnd, "DataEditorEnd").Text = "20"
+            entry(begEnd, "DataEditorInc").Text = "5"
+        Else
+            Dim values As Control = Ctl(Of Control)(frm, "ValueFactorEditor1")
+            For Each v As String In New String() {"10", "20"}
+                entry(values, "DataEditorValue").Text = v
+                Ctl(Of Button)(values, "btnAdd").PerformClick()
+            Next
+        End If
+    End Sub
+
+    <Theory>
+    <InlineData("Vary One Factor", 1)>
+    <InlineData("Vary Multiple Factors", 2)>
+    <InlineData("Factorial DOE", 2)>
+    <InlineData("Sensitivity Analysis", 2)>
+    <InlineData("Optimization", 1)>
+    Public Sub AnalysisVaryingFactorsIsDefinedAndShowsItsRuns(ByVal theType As String, ByVal theFactorCount As Integer)
+        OpenModel()
+        NewCellFactor("Qty A1")
+        If theFactorCount > 1 Then NewCellFactor("Qty A2", 2)
+        AddJobsResponse()
+        NewFromTab("AnalysisTab", theType)
+        Dim frm As AnalysisFrm = OpenForm(Of AnalysisFrm)()
+        Ctl(Of TextBox)(frm, "txtName").Text = "My " & theType
+        Dim factors As ListView = Ctl(Of ListView)(frm, "lstViewVaryFactors")
+        For i As Integer = 0 To theFactorCount - 1
+            ' The user presses the mouse on the list, which keeps the values given to the factor before.
+            GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(factors, New Object() {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+            factors.Items(i).Checked = True
+            SetFactorValues(frm)
+        Next
+        If theType = "Optimization" Then
+            Ctl(Of TextBox)(frm, "txtFFRName").Text = "Fitness"
+            Dim terms As DataGridView = Ctl(Of DataGridView)(frm, "dgvResponse")
+            If terms.Rows.Count = 0 Then Ctl(Of Button)(frm, "btnAppendTerm").PerformClick()
+            terms.Rows(0).Cells(0).Value = "Response"
+            terms.Rows(0).Cells(1).Value = "Jobs"
+            terms.Rows(0).Cells(2).Value = "1"
+        End If
+        Ctl(Of Button)(frm, "btnOK").PerformClick()
+        Assert.Empty(m_Messages)
+        Dim analysis As Analysis = AnalysisContainer.AllAnalyses.Single()
+        Assert.Equal("My " & theType, analysis.Name)
+        Dim tree As TreeView = Ctl(Of TreeView)(Tab("AnalysisTab"), "tvAnalysis")
+        tree.SelectedNode = tree.Nodes(0)
+        Assert.Equal(ASEnvironment.FormatRequiredRunsMessage(analysis), Ctl(Of Label)(Tab("AnalysisTab"), "lblRequiredRunsMessage").Text)
+        ' An optimisation does not know its runs beforehand (-1).
+        Assert.Equal(If(theType = "Optimization", -1, theFactorCount * 2), Math.Min(analysis.NumberOfRunsNeeded(), theFactorCount * 2))
     End Sub
 End Class
