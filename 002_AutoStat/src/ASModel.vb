@@ -567,6 +567,8 @@ Public MustInherit Class ASModel
             _RunTimeEstimator.ClearAllRefs()
             _RunTimeEstimator = Nothing
         End If
+        ' The samples hold the closed model's runs and responses.
+        If SamplesManager.HasInstance Then SamplesManager.Instance.ClearAllRefs()
     End Sub
     Public MustOverride Function DoRead() As Boolean
     Public MustOverride Function GenerateCurrentLastChangedInfo() As Boolean

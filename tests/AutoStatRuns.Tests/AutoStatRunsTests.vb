@@ -33,11 +33,15 @@ Public Class AutoStatRunsTests
         Return model
     End Function
 
+    ''' <summary>As the program closes a model.</summary>
     Private Shared Sub CloseModel(ByVal model As ASModel)
+        Dim basePath As String = model.PathInfo.BasePath
+        model.Closed()
         ASModel.RaiseOnModelClosedEvent()
+        model.ClearAllRefs()
         ASModel.Model = Nothing
         Try
-            Directory.Delete(model.PathInfo.BasePath, True)
+            Directory.Delete(basePath, True)
         Catch ex As IOException
         End Try
     End Sub
@@ -193,9 +197,9 @@ Public Class AutoStatRunsTests
         Return analysis
     End Function
 
-    ''' <summary>The summary statistics and confidence interval tables and the bar graph show the runs' values.</summary>
+    ''' <summary>The summary statistics and confidence interval tables, the bar graph and the outliers graph show the runs' values.</summary>
     <Fact>
-    Public Sub ResultTablesAndBarGraphShowTheRunsStatistics()
+    Public Sub ResultTablesAndBarAndOutliersGraphsShowTheRuns()
         Dim model As AMModel = OpenAutoModModel()
         Try
             Dim total As AMResponse = MillResponse(model, "Total")
@@ -235,6 +239,12 @@ Public Class AutoStatRunsTests
                 Assert.True(colored > 50, "no bar drawn")
             End Using
             graph.Close()
+
+            ' The outliers graph: the runs' values past the warm-up in bins.
+            OutliersGraphFrm.Display()
+            Dim outliers As Windows.Forms.Form = Windows.Forms.Application.OpenForms.OfType(Of OutliersGraphFrm).First
+            Assert.NotNull(outliers.Controls.Find("Chart1", True).OfType(Of ChartFX.WinForms.Chart).First.DataSourceSettings.DataSource)
+            outliers.Close()
         Finally
             CloseModel(model)
         End Try
@@ -415,6 +425,31 @@ Public Class AutoStatRunsTests
             graph.Controls.Find("lstViewResponses", True).OfType(Of Windows.Forms.ListView).First.Items(0).Checked = True
             Assert.NotNull(graph.Controls.Find("Chart1", True).OfType(Of ChartFX.WinForms.Chart).First.DataSourceSettings.DataSource)
             graph.Close()
+        Finally
+            CloseModel(model)
+        End Try
+    End Sub
+
+    ''' <summary>A warm-up analysis: runs of ten 4-hour snaps, drawn by the warm-up graph.</summary>
+    <Fact>
+    Public Sub WarmupGraphDrawsTheRunsSnaps()
+        Dim model As AMModel = OpenAutoModModel()
+        Try
+            Dim total As AMResponse = MillResponse(model, "Total")
+            Dim analysis As New WarmupAnalysis(10, 4, "Hours")
+            analysis.Replications = 2
+            AnalysisContainer.Add(analysis)
+            Dim runs As RunList = NeededRuns(analysis)
+            Assert.Equal(10, runs(0).RunControl.SnapCount)
+            ExecuteSetupRuns(New AMRunExecutor)
+            Assert.Equal(2, analysis.UsedRuns.Count)
+            Assert.Equal(10, analysis.UsedRuns(0).GetResponseData(total).Count)
+
+            WarmupGraphFrm.Display(analysis)
+            Dim graph As Windows.Forms.Form = Windows.Forms.Application.OpenForms.OfType(Of WarmupGraphFrm).First
+            Assert.NotNull(graph.Controls.Find("Chart1", True).OfType(Of ChartFX.WinForms.Chart).First.DataSourceSettings.DataSource)
+            graph.Close()
+
         Finally
             CloseModel(model)
         End Try
