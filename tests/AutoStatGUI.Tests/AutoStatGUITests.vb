@@ -423,4 +423,98 @@ Public Class AutoStatGUITests
         ' An optimisation does not know its runs beforehand (-1).
         Assert.Equal(If(theType = "Optimization", -1, theFactorCount * 2), Math.Min(analysis.NumberOfRunsNeeded(), theFactorCount * 2))
     End Sub
+
+    ''' <summary>
+    ''' An AutoMod model as the model's program describes it in the .astat folder: a process system
+    ''' with a resource and a queue, and the resource statistics. It is read by AMModel's own code;
+    ''' the engine checks before it need an AutoMod installation and stay untried.
+    ''' </summary>
+    Private Function OpenAutoModModel() As AMModel
+        Dim modelPath As String = Path.Combine(m_Dir, "Line.dir", "Line.mod")
+        Directory.CreateDirectory(Path.Combine(m_Dir, "Line.dir"))
+        Directory.CreateDirectory(Path.Combine(m_Dir, "Line.astat"))
+        File.WriteAllText(modelPath, String.Empty)
+        File.WriteAllText(Path.Combine(m_Dir, "Line.astat", "Line.automodxml"), _
+            "<AutoModConfiguration><AutoModVersion>12.6</AutoModVersion><EntityCount>2</EntityCount>" & _
+            "<ProcessSystem><Name>Plant</Name>" & _
+            "<Queue><Name>Buffer</Name><Default_Capacity>10</Default_Capacity></Queue>" & _
+            "<Resource><Name>Machine</Name><Default_Capacity>2</Default_Capacity></Resource>" & _
+            "</ProcessSystem></AutoModConfiguration>")
+        File.WriteAllText(Path.Combine(m_Dir, "Line.astat", "Line.automodresponse"), _
+            "<AutoModResponses><AutoModVersion>12.6</AutoModVersion><ObjectType><Name>Resource</Name><TableName>Resources</TableName>" & _
+            "<Response><Name>Util</Name><Field>Util</Field><ColumnName>Util</ColumnName><DataType>Double</DataType><StatType>Average</StatType></Response>" & _
+            "</ObjectType></AutoModResponses>")
+        Dim model As New AMModel(New ModelPathInfo(modelPath), False, Nothing)
+        Assert.True(model.DoRead(), String.Join("|", m_Messages))
+        ASModel.Model = model
+        model.Properties = New ModelProperties
+        Return model
+    End Function
+
+    Private Shared Sub CloseAutoModModel()
+        ASModel.RaiseOnModelClosedEvent()
+        ASModel.Model = Nothing
+    End Sub
+
+    <Fact>
+    Public Sub AutoModFactorOnAnEntitysAttribute()
+        OpenAutoModModel()
+        Try
+            ASEnvironment.ShowCreateNewFactorDialog(ASConst.FactorTypes.AutoModFactor)
+            Dim factorFrm As AutoModFactorFrm = OpenForm(Of AutoModFactorFrm)()
+            Ctl(Of ComboBox)(factorFrm, "cboEntity").SelectedIndex = Ctl(Of ComboBox)(factorFrm, "cboEntity").FindStringExact("Resource")
+            Ctl(Of ListBox)(factorFrm, "lstEntity").SelectedIndex = 0
+            Ctl(Of ListBox)(factorFrm, "lstAttribute").SelectedIndex = 0
+            Ctl(Of TextBox)(factorFrm, "txtName").Text = "Machines"
+            Ctl(Of Button)(factorFrm, "btnOK").PerformClick()
+            Assert.Empty(m_Messages)
+            Dim factor As AMFactor = CType(FactorContainer.Get("Machines"), AMFactor)
+            Assert.Equal("Machine", factor.Entity.ToString)
+        Finally
+            CloseAutoModModel()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AutoModResponseOnAnEntitysStatistic()
+        OpenAutoModModel()
+        Try
+            ASEnvironment.ShowCreateNewResponseDialog(ASConst.ResponseTypes.AutoModResponse)
+            Dim responseFrm As AutoModResponseFrm = OpenForm(Of AutoModResponseFrm)()
+            Ctl(Of ComboBox)(responseFrm, "cboEntity").SelectedIndex = 0
+            Ctl(Of ListBox)(responseFrm, "lstEntity").SelectedIndex = 0
+            Ctl(Of ListBox)(responseFrm, "lstStatistic").SelectedIndex = 0
+            Ctl(Of TextBox)(responseFrm, "txtName").Text = "Machine Util"
+            Ctl(Of Button)(responseFrm, "btnOK").PerformClick()
+            Assert.Empty(m_Messages)
+            Assert.IsType(Of AMResponse)(ResponseContainer.Get("Machine Util"))
+        Finally
+            CloseAutoModModel()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AutoModAuditSetupKeepsTheAudits()
+        OpenAutoModModel()
+        Try
+            AutoModAuditSetupFrm.ShowAutoModAuditSetup()
+            Dim auditFrm As AutoModAuditSetupFrm = OpenForm(Of AutoModAuditSetupFrm)()
+            Dim audits As DataGridView = Ctl(Of DataGridView)(auditFrm, "dgvAudits")
+            Dim rows As ToolStripMenuItem = CType(Ctl(Of MenuStrip)(auditFrm, "MainMenu").Items("RowsToolStripMenuItem"), ToolStripMenuItem)
+            rows.DropDownItems("AppendRowToolStripMenuItem").PerformClick()
+            Dim row As DataGridViewRow = audits.Rows(audits.Rows.Count - 1)
+            row.Cells(0).Value = "Plant"
+            row.Cells(1).Value = "Resource"
+            row.Cells(2).Value = "Util"
+            row.Cells(5).Value = "0.9"
+            Ctl(Of Button)(auditFrm, "btnOK").PerformClick()
+            ProgressDialogFrm.Instance(False)?.CloseInstance()
+            Assert.Empty(m_Messages)
+            Dim audit As AutoModAuditDef = AuditContainer.AllAutoModAudits.Last()
+            Assert.Equal("Resource", audit.EntityType)
+            Assert.Equal(0.9, audit.Value)
+        Finally
+            CloseAutoModModel()
+        End Try
+    End Sub
 End Class
