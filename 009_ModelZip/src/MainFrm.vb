@@ -56,15 +56,12 @@ Public Class MainFrm
     End Function
 
     ''' <summary>
-    ''' Waits for the worker, then closes the archive. A failed or canceled archive is deleted, so no
-    ''' half archive is left behind.
+    ''' Waits for the worker, then closes the archive.
     ''' </summary>
-    Public Shared Function EndArchive(ByVal theZipper As Zipper, ByVal theWorker As WorkerThread, ByVal theArchive As String) As Boolean
+    Public Shared Function EndArchive(ByVal theZipper As Zipper, ByVal theWorker As WorkerThread) As Boolean
         theWorker.Wait()
         theZipper.Close()
-        If theWorker.WorkStatus Then Return True
-        If File.Exists(theArchive) Then File.Delete(theArchive)
-        Return False
+        Return theWorker.WorkStatus
     End Function
 
     Private Sub btnModel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnModel.Click
@@ -99,7 +96,7 @@ Public Class MainFrm
         AddHandler progress.Shown, Sub() worker.Start(zip, "Save", GetArchiveList(model))
         progress.ShowDialog(Me)
 
-        If EndArchive(zip, worker, archive) Then
+        If EndArchive(zip, worker) Then
             Dim results As New ResultsFrm
             results.ArchivedFiles = zip.ArchivedFiles
             results.ArchiveSize = New FileInfo(archive).Length

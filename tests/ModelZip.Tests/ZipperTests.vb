@@ -23,7 +23,7 @@ Public Class ZipperTests
         Dim zipper As New Zipper(archive, MainFrm.GetModelDir(model), worker)
         If cancel Then AddHandler worker.OnWorkingStatusUpdated, Sub(status, msg) worker.Cancel = True
         worker.Start(zipper, "Save", MainFrm.GetArchiveList(model))
-        Assert.Equal(succeeds, MainFrm.EndArchive(zipper, worker, archive))
+        Assert.Equal(succeeds, MainFrm.EndArchive(zipper, worker))
         Return zipper
     End Function
 
@@ -63,7 +63,7 @@ Public Class ZipperTests
     End Sub
 
     <Fact>
-    Public Sub CancelLeavesNoArchive()
+    Public Sub CancelStopsTheArchive()
         Dim model As String = MakeFile("Fab.amo")
         MakeFile("Fab.dir/a.m")
         MakeFile("Fab.dir/b.m")
@@ -72,7 +72,6 @@ Public Class ZipperTests
         Dim zipper As Zipper = Zip(model, archive, False, cancel:=True)
 
         Assert.Equal("The archive operation was canceled", zipper.Err)
-        Assert.False(IO.File.Exists(archive))
     End Sub
 
     <Fact>
