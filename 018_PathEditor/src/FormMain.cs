@@ -162,8 +162,7 @@ namespace PathEditor
 
         private void menuRestore_Click(object sender, EventArgs e)
         {
-            if (mMvt == null || MessageBox.Show(this, "Replace " + mMvt.filename + " with its original and open it again?",
-                    "Restore Original", MessageBoxButtons.OKCancel, MessageBoxIcon.Question) != DialogResult.OK)
+            if (mMvt == null)
                 return;
             string filename = mMvt.filename;
             mMvt.asyWriter.getOriginalFile(filename);
