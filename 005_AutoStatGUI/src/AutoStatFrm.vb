@@ -16,9 +16,12 @@ Public Class AutoStatFrm
     End Sub
 
     Private Sub AutoStatFrm_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
-        ' A model given on the command line (as the main program passes it) is opened once the
-        ' window shows.
-        If My.Application.CommandLineArgs.Count > 0 Then OpenModel(My.Application.CommandLineArgs(0))
+        ' A model given on the command line is opened once the window shows. The main program
+        ' passes a ZalvaNex AP model as its .asd folder, which holds options.def.
+        If My.Application.CommandLineArgs.Count = 0 Then Return
+        Dim theModelPath As String = My.Application.CommandLineArgs(0)
+        If IO.Directory.Exists(theModelPath) Then theModelPath = IO.Path.Combine(theModelPath, "options.def")
+        OpenModel(theModelPath)
     End Sub
 
     Private Sub AutoStatFrm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
