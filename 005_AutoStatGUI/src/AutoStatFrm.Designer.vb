@@ -36,8 +36,6 @@ Partial Class AutoStatFrm
         Me.AutoModAuditMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.ResponseAuditMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.ParallelSetupMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.HelpMenu = New System.Windows.Forms.ToolStripMenuItem
-        Me.AboutMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.MainTabControl = New System.Windows.Forms.TabControl
         Me.FactorsTabPage = New System.Windows.Forms.TabPage
         Me.FactorsTab = New AutoStatGUI.FactorsTabUserControl
@@ -54,7 +52,7 @@ Partial Class AutoStatFrm
         '
         'MainMenuStrip1
         '
-        Me.MainMenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FileMenu, Me.ModelMenu, Me.HelpMenu})
+        Me.MainMenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FileMenu, Me.ModelMenu})
         Me.MainMenuStrip1.Name = "MainMenuStrip1"
         Me.MainMenuStrip1.Text = "MainMenuStrip1"
         '
@@ -116,17 +114,6 @@ Partial Class AutoStatFrm
         '
         Me.ParallelSetupMenuItem.Name = "ParallelSetupMenuItem"
         Me.ParallelSetupMenuItem.Text = "Parallel &Execution Setup..."
-        '
-        'HelpMenu
-        '
-        Me.HelpMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.AboutMenuItem})
-        Me.HelpMenu.Name = "HelpMenu"
-        Me.HelpMenu.Text = "&Help"
-        '
-        'AboutMenuItem
-        '
-        Me.AboutMenuItem.Name = "AboutMenuItem"
-        Me.AboutMenuItem.Text = "&About AutoStat..."
         '
         'MainTabControl
         '
@@ -207,8 +194,6 @@ Partial Class AutoStatFrm
     Friend WithEvents AutoModAuditMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ResponseAuditMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ParallelSetupMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents HelpMenu As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents AboutMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MainTabControl As System.Windows.Forms.TabControl
     Friend WithEvents FactorsTabPage As System.Windows.Forms.TabPage
     Friend WithEvents FactorsTab As AutoStatGUI.FactorsTabUserControl

@@ -184,11 +184,6 @@ Public Class AutoStatFrm
         End If
     End Sub
 
-    Private Sub AboutMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AboutMenuItem.Click
-        Dim theAbout As New AutoStatDetailsFrm
-        theAbout.ShowDialog(Me)
-    End Sub
-
 #End Region
 
 End Class
