@@ -26,6 +26,7 @@ Public Class MainWindowTests
         Directory.CreateDirectory(Path.Combine(dir, "lib"))
         Directory.CreateDirectory(Path.Combine(dir, "work", "models", "Line.asd"))
         File.WriteAllText(Path.Combine(dir, "work", "models", "Line.xmdx"), "model definition")
+        File.WriteAllText(Path.Combine(dir, "work", "models", "Line.asd", "options.def"), "")
         File.WriteAllText(Path.Combine(dir, "lib", "ZalvaNexAPModelEditor.xlam"), "")
         Environment.SetEnvironmentVariable("ASI", dir)
         Return dir
@@ -241,6 +242,46 @@ Public Class MainWindowTests
         runs = APExcelMgr.getAPExcelForModel(ModelPath, False).xlModelEditor.MacroRuns
         Assert.Equal("ZalvaNexAPModelEditor.xlam!AP_OLE_SelectiveImport", runs(runs.Count - 1).Macro)
         Assert.Equal(ModelPath & "\options.def;false", runs(runs.Count - 1).Arguments(0))
+    End Sub
+
+    <Fact>
+    Public Sub FindModelAddsTheModelsFoundOnDiskToAProject()
+        Dim project As APProjectNode = APProjectNode.createNewProject("Found", Nothing)
+        Click("mnuModelSearch")
+        Dim search As ModelSearch = m_Form.FindModelSearchForm()
+        Dim ctl As Func(Of String, Control) = Function(name) search.Controls.Find(name, True)(0)
+        ctl("txtPath").Text = Work
+        CType(ctl("rdoZalvaNexAP"), RadioButton).Checked = True
+        CType(ctl("btnSearch"), Button).PerformClick()
+        Dim until As Date = Now.AddSeconds(20)
+        While Not ctl("btnOK").Enabled AndAlso Now < until
+            Application.DoEvents()
+        End While
+        CType(ctl("btnOK"), Button).PerformClick()
+        Application.DoEvents()
+        Dim found As APModelNode = Assert.IsType(Of APModelNode)(project.Nodes(0))
+        Assert.Equal(ModelPath, found.model.PathName)
+    End Sub
+
+    <Fact>
+    Public Sub OptionsSetTheFoldersAndTheOutputEncoding()
+        m_Form.BeginInvoke(New MethodInvoker(Sub()
+                                                 Dim options As Form = Program.options
+                                                 Dim ctl As Func(Of String, Control) = Function(name) options.Controls.Find(name, True)(0)
+                                                 ctl("txtProject").Text = Work
+                                                 ctl("txtAPModel").Text = Path.Combine(Work, "models")
+                                                 ctl("txtAMModel").Text = Work
+                                                 ctl("cboOutFormat").Text = "UTF-16 Little Endian"
+                                                 CType(ctl("chkAskToSaveProject"), CheckBox).Checked = False
+                                                 CType(ctl("cmdOK"), Button).PerformClick()
+                                             End Sub))
+        Click("mnuToolsOptions")
+        Assert.False(Program.options.Visible)
+        Assert.Equal(Work.Replace("/"c, "\"c), APEnvironment.defaultProjectDirectory)
+        Assert.Equal(Path.Combine(Work, "models"), APEnvironment.DefaultAPModelDirectory)
+        Assert.Equal("UTF-16 Little Endian", APEnvironment.EncodingFormat)
+        Assert.True(APEnvironment.AutoSaveProjects)
+        APEnvironment.EncodingFormat = "UTF-8"
     End Sub
 
     <Fact>
