@@ -10,7 +10,8 @@ Imports ZalvaNexAP.Applications.SimAppsSharedDefs.Common
 ''' The process server. It listens on this machine's loopback address at the configured port and
 ''' serves each connection on its own thread. A connection opens with a request header:
 ''' "*RemoteRunner* -h host [-d dir]" starts a command session (files both ways, environment,
-''' folders, one command at a time with its exit code); "CMD_Q time" and "CMD_Q apversion" are
+''' folders, one command at a time with its exit code, run in the folder that the last run files
+''' went to); "CMD_Q time" and "CMD_Q apversion" are
 ''' answered with "CMD_A value"; anything else is a command line to start in the execution folder
 ''' (the engine, which then calls its client back), answered with one byte, 0 when it started.
 ''' </summary>
@@ -134,6 +135,7 @@ Public Class ASAPServer
         Dim theBaseDir As String = ProcServConfig.ExecutionPath
         Dim theDirIndex As Integer = theHeader.IndexOf(" -d ")
         If theDirIndex >= 0 Then theBaseDir = Path.Combine(theBaseDir, theHeader.Substring(theDirIndex + 4).Trim())
+        Dim theWorkDir As String = theBaseDir
         Dim theEnvironment As New Dictionary(Of String, String)
         Dim theProcess As Process = Nothing
         theIO.WriteUTF8("RemoteRunner Ok " & CurrentMilliSeconds().ToString())
@@ -171,13 +173,13 @@ Public Class ASAPServer
                     Case "recvfile"
                         Call New FileReceive(theIO, theBaseDir, m_Log).doIt()
                     Case "recvrunfile"
-                        Directory.CreateDirectory(Path.Combine(theBaseDir, theArgs))
-                        Call New FileReceive(theIO, Path.Combine(theBaseDir, theArgs), m_Log).doIt()
+                        theWorkDir = Directory.CreateDirectory(Path.Combine(theBaseDir, theArgs)).FullName
+                        Call New FileReceive(theIO, theWorkDir, m_Log).doIt()
                     Case "sendrunfile"
                         Dim theRunDir As String = theArgs.Split(" "c)(0)
                         Call New FileSender(theIO, Path.Combine(theBaseDir, theRunDir), theArgs.Substring(theRunDir.Length).Trim(), m_Log).doIt()
                     Case "execute"
-                        theProcess = StartCommand(theArgs, theBaseDir, theEnvironment)
+                        theProcess = StartCommand(theArgs, theWorkDir, theEnvironment)
                         If theProcess Is Nothing Then
                             theIO.WriteUTF8("STARTFAIL: The command " & theArgs & " could not be started")
                         Else
@@ -218,7 +220,8 @@ Public Class ASAPServer
     ''' <summary>
     ''' Starts a command line in theWorkDir. "AST_EX password" in front hands the one-time
     ''' password to the engine in AsIAx711. The program is looked for as given (from theWorkDir),
-    ''' then beside this server; its output goes to the log. Nothing when it can't start.
+    ''' then by its name in theWorkDir and beside this server; its output goes to the log.
+    ''' Nothing when it can't start.
     ''' </summary>
     Public Function StartCommand(ByVal theCommand As String, ByVal theWorkDir As String, ByVal theEnvironment As Dictionary(Of String, String)) As Process
         Dim theArgs As String = theCommand.Trim()
@@ -228,7 +231,7 @@ Public Class ASAPServer
             theInfo.EnvironmentVariables("AsIAx711") = SplitFirst(theArgs)
             theProgram = SplitFirst(theArgs)
         End If
-        For Each theCandidate As String In New String() {Path.Combine(theWorkDir, theProgram), Path.Combine(Application.StartupPath, Path.GetFileName(theProgram))}
+        For Each theCandidate As String In New String() {Path.Combine(theWorkDir, theProgram), Path.Combine(theWorkDir, Path.GetFileName(theProgram)), Path.Combine(Application.StartupPath, Path.GetFileName(theProgram))}
             If File.Exists(theCandidate) OrElse File.Exists(theCandidate & ".exe") Then
                 theProgram = If(File.Exists(theCandidate), theCandidate, theCandidate & ".exe")
                 Exit For
