@@ -123,6 +123,13 @@ Public Class LauncherTests
     End Sub
 
     <Fact>
+    Public Sub DiagnosticsToolOpensTheRunWithoutItsLtsExtension()
+        Dim exe As String = Target("apdt.exe")
+        APEnvironment.OpenAPDiagnosticsTool(Path.Combine(Work, "run.lts")).WaitForExit()
+        Assert.Equal("apdt.exe " & Path.Combine(Work, "run"), Logged(exe))
+    End Sub
+
+    <Fact>
     Public Sub AutoModUtilitiesAndProcessServerStartBesideAutoMod()
         Target("am2.exe")
         Dim pathEditor As String = Target("PathEditor.exe")
