@@ -4,7 +4,7 @@ Imports System.IO
 Imports System.Xml
 
 ''' <summary>
-''' The server's settings, kept in procserv.xml beside the program: port, retries, log file,
+''' The server's settings, kept in procserv.cfg (XML) beside the program: port, retries, log file,
 ''' execution folder and the machines that may connect. They are read once, at first use.
 ''' </summary>
 Public Class ProcServConfig
@@ -23,7 +23,7 @@ Public Class ProcServConfig
 
     Public Shared ReadOnly Property ConfigFileName() As String
         Get
-            Return Path.Combine(Path.GetDirectoryName(GetType(ProcServConfig).Assembly.Location), "procserv.xml")
+            Return Path.Combine(Path.GetDirectoryName(GetType(ProcServConfig).Assembly.Location), "procserv.cfg")
         End Get
     End Property
 
