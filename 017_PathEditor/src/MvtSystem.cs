@@ -1,5 +1,6 @@
 using System;
 using System.Collections;
+using System.Globalization;
 namespace PathEditor
 {
     /// <summary>
@@ -168,7 +169,7 @@ namespace PathEditor
             ArrayList pointDist = new ArrayList();
 
             foreach (ControlPoint pt in path.existingPoints)
-                pointDist.Add(Double.Parse(pt.distFromStart));
+                pointDist.Add(Double.Parse(pt.distFromStart, CultureInfo.InvariantCulture));
             // An extra sentinel past the end so the last stretch of the path is filled by the same
             // loop.
             pointDist.Add(length + firstPointDist); //add extra one past the end.
@@ -183,7 +184,7 @@ namespace PathEditor
 
                 while (workingDist >=firstPointDist) //place backwards down the path.
                 {
-                    ControlPoint _temp = new ControlPoint(spec, string.Format("{0}_{1}", prefix, nextAutoId++), path.name, workingDist.ToString());
+                    ControlPoint _temp = new ControlPoint(spec, string.Format("{0}_{1}", prefix, nextAutoId++), path.name, workingDist.ToString(CultureInfo.InvariantCulture));
                     path.addedPoints.Add(_temp);
                     pointsPlaced++;
                     workingDist -= distBetweenPoints;
@@ -194,7 +195,7 @@ namespace PathEditor
 
                 if ((distFromStart - (pointsPlaced * distBetweenPoints)) - squeezeDistance >=  (lastExistPoint + squeezeDistance))
                 {
-                    ControlPoint point = new ControlPoint(spec, string.Format("{0}_{1}", prefix, nextAutoId++), path.name, ((lastExistPoint + ((distFromStart - (pointsPlaced * distBetweenPoints)) - lastExistPoint) / 2).ToString()));
+                    ControlPoint point = new ControlPoint(spec, string.Format("{0}_{1}", prefix, nextAutoId++), path.name, ((lastExistPoint + ((distFromStart - (pointsPlaced * distBetweenPoints)) - lastExistPoint) / 2).ToString(CultureInfo.InvariantCulture)));
                     path.addedPoints.Add(point);
                 }
                 lastExistPoint = distFromStart;
