@@ -81,12 +81,18 @@ namespace PathEditor
             }
             if (mMvt != null)
             {
-                // A point whose type is not defined (DefaultControlPoint when its line names none)
-                // gets that type with default values, since the canvas draws by it.
+                // A point whose type is not defined gets that type with default values.
+                string undefined = "";
                 foreach (GuidePath gp in mMvt.gpathsHash.Values)
                     foreach (ControlPoint cp in gp.existingPoints)
                         if (!CPointType.sCpointTypes.ContainsKey(cp.type))
+                        {
+                            undefined += String.Format("{0} (type {1})\n", cp.name, cp.type);
                             new CPointType(new string[] { cp.type });
+                        }
+                if (undefined != "")
+                    MessageBox.Show(this, "These control points name an undefined type; it is defined with default values:\n" + undefined,
+                        "Attention", MessageBoxButtons.OK, MessageBoxIcon.Warning);
                 foreach (UserSpec us in UserSpec.sUserSpecs.Values)
                     if (!CPointType.sCpointTypes.ContainsKey(us.controlpointtype))
                         new CPointType(new string[] { us.controlpointtype });
