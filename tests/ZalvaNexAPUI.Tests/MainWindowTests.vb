@@ -201,6 +201,24 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub DropAnAutoModModelOnAProjectAndOpenItsWindow()
+        Dim project As APProjectNode = OpenProject()
+        Dim modelDir As String = Path.Combine(Work, "models", "Conv.dir")
+        Directory.CreateDirectory(modelDir)
+        File.WriteAllText(Path.Combine(modelDir, "Conv.mod"), "")
+        Tree.SelectedNode = project
+        Raise("MainTreeView_DragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {Path.Combine(modelDir, "Conv.mod")}), 0, 0, 0, DragDropEffects.Move, DragDropEffects.Move))
+        Dim model As AMModelNode = Nothing
+        For Each node As TreeNode In project.Nodes
+            If TypeOf node Is AMModelNode Then model = CType(node, AMModelNode)
+        Next
+        Assert.NotNull(model)
+        Assert.Equal("Conv", model.Model.ID)
+        m_Form.ActivateSelectedAutoModModel(model)
+        Assert.Equal("Conv", model.ModelForm.Controls.Find("txtID", True)(0).Text)
+    End Sub
+
+    <Fact>
     Public Sub ModelWindowShowsTheModelsSettingsAndRunOptions()
         Dim model As APModelNode = Line(OpenProject())
         m_Form.ActivateSelectedZalvaNexAPModel(model)
