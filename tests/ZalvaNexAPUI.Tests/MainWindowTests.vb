@@ -234,6 +234,23 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub SingleWindowModeReusesOneModelWindow()
+        Dim project As APProjectNode = OpenProject()
+        APModelNode.createDefaultModelNode(ModelPath, project, True)
+        Dim first As APModelNode = Line(project)
+        Dim second As APModelNode = CType(project.Nodes(1), APModelNode)
+        Dim modelWindows As Func(Of Integer) = Function() Array.FindAll(m_Form.MdiChildren, Function(f) TypeOf f Is APModelForm).Length
+        m_Form.ActivateSelectedZalvaNexAPModel(first)
+        m_Form.ActivateSelectedZalvaNexAPModel(second)
+        Assert.Equal(1, modelWindows())
+        Click("mnuUseSingleWindow")
+        m_Form.ActivateSelectedZalvaNexAPModel(first)
+        Assert.Equal(2, modelWindows())
+        Click("mnuUseSingleWindow")
+        Assert.Equal(1, modelWindows())
+    End Sub
+
+    <Fact>
     Public Sub ModelEditorOpensTheModelInExcel()
         Tree.SelectedNode = Line(OpenProject())
         Click("mnuModelEdit")
