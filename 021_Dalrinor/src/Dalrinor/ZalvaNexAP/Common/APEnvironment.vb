@@ -548,7 +548,7 @@ Namespace Dalrinor.ZalvaNexAP.Common
         End Function
 
         Public Shared Function OpenWordPad(ByVal files() As String) As Process
-            Return APEnvironment.StartProcess("write", files)
+            Return APEnvironment.StartProcess(HostProgram("write"), files)
         End Function
 
         Public Shared Function OpenNotepad(ByVal fileName As String) As Process
@@ -558,7 +558,16 @@ Namespace Dalrinor.ZalvaNexAP.Common
         End Function
 
         Public Shared Function OpenNotepad(ByVal files() As String) As Process
-            Return APEnvironment.StartProcess("notepad", files)
+            Return APEnvironment.StartProcess(HostProgram("notepad"), files)
+        End Function
+
+        ''' <summary>
+        ''' A host program started by its bare name is looked for in the starting program's folder
+        ''' first, as Windows does; Mono looks only in the current folder and on PATH.
+        ''' </summary>
+        Private Shared Function HostProgram(ByVal name As String) As String
+            Dim inBin As String = GetBinFile(name & ".exe")
+            Return If(File.Exists(inBin), inBin, name)
         End Function
 
         Public Shared Function OpenTextFileInExcel(ByVal theFileName As String, Optional ByVal [readOnly] As Boolean = False, Optional ByVal useASIVar As Boolean = True) As Boolean
