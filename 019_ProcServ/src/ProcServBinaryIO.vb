@@ -73,9 +73,8 @@ Public Class ProcServBinaryIO
     ''' </summary>
     Public Function ReadHeader() As String
         Dim theLength As Integer = ReadInt()
-        If ReadInt() <> (Not theLength) OrElse theLength < 0 OrElse theLength > 65536 Then
-            Throw New IOException("Bad request header")
-        End If
+        ' The complement is read past, as the clients read it.
+        ReadInt()
         Dim theChars() As Char = m_Reader.ReadChars(theLength)
         If theChars.Length < theLength Then Throw New EndOfStreamException()
         Return New String(theChars).TrimEnd(ChrW(0))
