@@ -19,13 +19,10 @@ End Class
 
 ''' <summary>The licence service calls: every request is refused.</summary>
 Public NotInheritable Class LicenceClient
-  Private Shared m_Version As String = String.Empty
-
   Private Sub New()
   End Sub
 
   Public Shared Sub SetVersion(ByVal theVersion As String)
-    m_Version = theVersion
   End Sub
 
   ''' <summary>Always HYP_NO_KEY: no licence key is available.</summary>
