@@ -141,6 +141,37 @@ Public Class RunTests
         sim.runWindow.Dispose()
     End Sub
 
+    ''' <summary>
+    ''' The results view's Message and Reports on a finished run, as the model window's buttons call
+    ''' them: the message file goes to WordPad (the host-utility stand-in in $ASI/bin logs its command
+    ''' line), the reports to the report viewer add-in opened through the Excel stand-in.
+    ''' </summary>
+    <Fact>
+    Public Sub ResultsOpenTheMessageFileAndTheReportViewer()
+        Dim model As APModel = NewModel("results")
+        Run(model).runWindow.Dispose()
+        Dim tree As New APModelResultsTreeView()
+        tree.Model = model
+        Dim results As APModelResultsNode = tree.SelectedResultsNode
+        Assert.True(results.HasMessageFile AndAlso results.HasReports AndAlso results.HasNewGantts)
+
+        Dim log As String = Path.Combine(Environment.GetEnvironmentVariable("ASI"), "bin", "write.log")
+        File.Delete(log)
+        results.OpenMessageFile()
+        For i As Integer = 1 To 100
+            If File.Exists(log) AndAlso File.ReadAllText(log).EndsWith(Environment.NewLine) Then Exit For
+            Thread.Sleep(100)
+        Next
+        Assert.Equal("write.exe " & Path.Combine(Path.GetDirectoryName(model.PathName), "Line.message"), File.ReadAllText(log).TrimEnd())
+
+        results.OpenReports()
+        Dim excel As Microsoft.Office.Interop.Excel.Application = Dalrinor.ZalvaNexAP.APAddInMgr.APExcelMgr.getAPExcelForModel(model.PathName, False).xlReportViewer
+        Assert.Equal("ZalvaNexAPReportViewer.xlam", excel.ActiveWorkbook.Name)
+        Dim report As Microsoft.Office.Interop.Excel.MacroRun = excel.MacroRuns(excel.MacroRuns.Count - 1)
+        Assert.Equal(model.pathWithoutASD, report.Arguments(0))
+        Assert.Equal("ZalvaNexAPReportViewer.xlam!AP_OLE_OpenReport", report.Macro)
+    End Sub
+
     ''' <summary>The unattended run: the program with a project and a model name, as a process.</summary>
     <Fact>
     Public Sub UnattendedRunExitsWithTheCodesExitCodes()
