@@ -55,6 +55,9 @@ Public Class APRemoteRunnerClient
     Public Sub ModelRun()
         Status = ASConst.RunStatus.Running
         Dim result As RemoteRunStatus = m_Simulation.Simulate()
+        ' Dropping the simulation makes a later KillCommand do nothing for this finished run. It
+        ' is dropped before the final status, which lets the executor set up its next run.
+        m_Simulation = Nothing
         If IsNothing(result) Then
             Status = ASConst.RunStatus.Failed
             m_StatusMessage = "Attempted run failed."
@@ -69,8 +72,6 @@ Public Class APRemoteRunnerClient
                 m_StatusMessage = result.Message
             End If
         End If
-        ' Dropping the simulation makes a later KillCommand do nothing for this finished run.
-        m_Simulation = Nothing
     End Sub
 #End If
 

@@ -532,8 +532,9 @@ Public Class APSimulation
                         ReDim theBuf(nFileNameBufLen - 1)
                         strRelativeFileName = m_ServDataIn.ReadUTF8(theBuf, nFileNameBufLen)
 
-                        ' Make sure the filename has the proper directory separators.
-                        strMassagedFileName = strRelativeFileName.Replace(Path.AltDirectorySeparatorChar, Path.DirectorySeparatorChar)
+                        ' Make sure the filename has the proper directory separators (the engine's
+                        ' backslashes too, where they are not the separator).
+                        strMassagedFileName = strRelativeFileName.Replace("\"c, Path.DirectorySeparatorChar).Replace(Path.AltDirectorySeparatorChar, Path.DirectorySeparatorChar)
 
                         ' If it is just a file name (no directoryname, then assume it is relative to
                         ' the path of the asd file. Otherwise just use the relative path (which
@@ -576,8 +577,9 @@ Public Class APSimulation
                         ReDim theBuf(nFileNameBufLen - 1)
                         strRelativeFileName = m_ServDataIn.ReadUTF8(theBuf, nFileNameBufLen)
 
-                        ' Make sure the filename has the proper directory separators.
-                        strMassagedFileName = strRelativeFileName.Replace(Path.AltDirectorySeparatorChar, Path.DirectorySeparatorChar)
+                        ' Make sure the filename has the proper directory separators (the engine's
+                        ' backslashes too, where they are not the separator).
+                        strMassagedFileName = strRelativeFileName.Replace("\"c, Path.DirectorySeparatorChar).Replace(Path.AltDirectorySeparatorChar, Path.DirectorySeparatorChar)
 
                         ' Output files are always placed in the output directory.
                         If Not strMassagedFileName.Contains(Path.DirectorySeparatorChar) Then
@@ -754,8 +756,9 @@ Public Class APSimulation
                         ReDim theBuf(nFileNameBufLen - 1)
                         strRelativeFileName = m_ServDataIn.ReadUTF8(theBuf, nFileNameBufLen)
 
-                        ' Make sure the filename has the proper directory separators.
-                        strMassagedFileName = strRelativeFileName.Replace(Path.AltDirectorySeparatorChar, Path.DirectorySeparatorChar)
+                        ' Make sure the filename has the proper directory separators (the engine's
+                        ' backslashes too, where they are not the separator).
+                        strMassagedFileName = strRelativeFileName.Replace("\"c, Path.DirectorySeparatorChar).Replace(Path.AltDirectorySeparatorChar, Path.DirectorySeparatorChar)
 
                         ' If it is just a file name (no directoryname, then assume it is relative to
                         ' the path of the asd file. Otherwise just use the relative path (which

@@ -144,7 +144,8 @@ End Class
 ''' <summary>
 ''' Moves a run's reports from where the engine wrote them into the run's own folder: an AutoMod
 ''' model's .dir folder (the executor's copy of it for runs in a sub folder), a ZalvaNex model's
-''' base folder. The standard output files are copied.
+''' base folder (the executor's report folder for runs through the controller). The standard
+''' output files are copied.
 ''' </summary>
 Public Class AMRunReportResultSaver
   Inherits RunResultSaver
@@ -153,6 +154,8 @@ Public Class AMRunReportResultSaver
       m_DestPath = thisRun.ReportPath
       If TypeOf theExec Is AMSubDirRunExecutor Then
         m_ReportSrcPath = Path.Combine(CType(theExec, AMSubDirRunExecutor).SubDir, ASModel.Model.Name & ".dir")
+      ElseIf TypeOf theExec Is APRemoteRunExecutor Then
+        m_ReportSrcPath = CType(theExec, APRemoteRunExecutor).ReportDir
       ElseIf ASModel.Type = ASModel.ModelType.AutoMod Then
         m_ReportSrcPath = ASModel.Model.PathInfo.DirPath
       Else

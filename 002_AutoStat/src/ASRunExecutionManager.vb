@@ -241,7 +241,8 @@ Public Class ASThreadedRunProcess
   ''' A child process executor's command is started before Start returns, so that the executor is
   ''' polled with its process: a command without a folder from the install's bin folder, a program
   ''' named without its .exe as Windows starts it. A run that can't start finishes at once, and
-  ''' the executor, finding no process, fails it.
+  ''' the executor, finding no process, fails it. A remote executor's run is started on a thread
+  ''' of its own.
   ''' </summary>
   Public Sub Start()
     Dim child As ChildSRunExecutor = TryCast(m_Executor, ChildSRunExecutor)
@@ -265,6 +266,18 @@ Public Class ASThreadedRunProcess
         RunContainer.RaiseAfterLegacyCoreExecuteRunEvent(Me, False, m_Run)
         Return
       End Try
+    End If
+    ' A remote executor's run goes on its own thread until the server reports it done.
+    Dim remote As Threading.ThreadStart = Nothing
+    If TypeOf m_Executor Is APRemoteRunExecutor Then
+      remote = Sub() CType(m_Executor, APRemoteRunExecutor).ThreadedModelRun()
+    ElseIf TypeOf m_Executor Is AMRemoteRunExecutor Then
+      remote = Sub() CType(m_Executor, AMRemoteRunExecutor).ThreadedModelRun()
+    End If
+    If Not IsNothing(remote) Then
+      Dim r As New Threading.Thread(remote)
+      r.IsBackground = True
+      r.Start()
     End If
     Dim t As New Threading.Thread(AddressOf Watch)
     t.IsBackground = True

@@ -11,7 +11,8 @@
 ' Started with no argument it prints its version line. Started by AutoStat with -A <model> it
 ' runs one replication on its own: it reads the files itself, takes the seed from autostat.def
 ' and its run length from astruncntrl.def, and writes the reports and the message file beside
-' the model's .asd folder.
+' the model's .asd folder. Started with -A<folder> through the controller, it reads those two
+' files from that folder.
 
 Imports System.IO
 Imports System.Net
@@ -27,6 +28,7 @@ Module SimEngine
     Private Reader As BinaryReader
     Private Writer As BinaryWriter
     Private Stream As NetworkStream
+    Private FactorDir As String = String.Empty ' where AutoStat's run files are (-A)
     Private OutputDir As String = String.Empty ' where the engine running on its own (-A) writes
     Private Paused As Boolean
     Private Stopped As Boolean
@@ -65,9 +67,16 @@ Module SimEngine
                 Double.TryParse(arg.Substring(2), runLength)
             ElseIf arg = "-u16" Then
                 FileEncoding = New UnicodeEncoding(False, True)
-            ElseIf arg = "-M" OrElse arg = "-A" Then
+            ElseIf arg = "-M" Then
                 multiRep = True
-                OnItsOwn = OnItsOwn OrElse arg = "-A"
+            ElseIf arg.StartsWith("-A") Then
+                ' AutoStat's run: -A alone runs on its own, -A<folder> names its run files' folder.
+                multiRep = True
+                ' Mono's argument split joins "-A<folder>\ -O<output>" into one argument.
+                FactorDir = arg.Substring(2)
+                If FactorDir.LastIndexOf("-O") > 0 Then FactorDir = FactorDir.Substring(0, FactorDir.LastIndexOf("-O"))
+                FactorDir = FactorDir.TrimEnd("\"c, "/"c, " "c)
+                OnItsOwn = OnItsOwn OrElse FactorDir = String.Empty
             ElseIf Not arg.StartsWith("-") Then
                 model = arg
             End If
@@ -75,15 +84,7 @@ Module SimEngine
         If OnItsOwn AndAlso model <> String.Empty Then
             OutputDir = Path.GetDirectoryName(Path.GetFullPath(model.Replace("\"c, Path.DirectorySeparatorChar)))
             Writer = New BinaryWriter(IO.Stream.Null)
-            ' The run length: the snaps of AutoStat's run control.
-            Dim control As List(Of String()) = ReadRecords(model & ".asd\astruncntrl.def", False)
-            If runLength <= 0 AndAlso control IsNot Nothing Then
-                For Each fields As String() In control
-                    Dim words As String() = String.Join(" ", fields).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
-                    Dim at As Integer = Array.IndexOf(words, "snaplen")
-                    If words(0) = "CONTROL" AndAlso at > 0 AndAlso at + 2 < words.Length Then runLength += Val(words(at + 1)) * DaysPerUnit(words(at + 2))
-                Next
-            End If
+            FactorDir = model & ".asd"
             Run(model, runLength, multiRep)
             Return 0
         End If
@@ -150,6 +151,15 @@ Module SimEngine
                 If fields.Length >= 3 Then horizon *= DaysPerUnit(fields(2))
             End If
         Next
+        ' AutoStat's run control gives the run length: the snaps of its astruncntrl.def.
+        Dim runControl As List(Of String()) = If(FactorDir = String.Empty, Nothing, ReadRecords(FactorDir & "\astruncntrl.def", False))
+        If runLength <= 0 AndAlso runControl IsNot Nothing Then
+            For Each fields As String() In runControl
+                Dim words As String() = String.Join(" ", fields).Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries)
+                Dim at As Integer = Array.IndexOf(words, "snaplen")
+                If words(0) = "CONTROL" AndAlso at > 0 AndAlso at + 2 < words.Length Then runLength += Val(words(at + 1)) * DaysPerUnit(words(at + 2))
+            Next
+        End If
         If runLength <= 0 Then runLength = horizon
         If runLength <= 0 Then
             Dim control As List(Of String()) = ReadRecords(modelDir & "runcntrl.def", False)
@@ -169,7 +179,7 @@ Module SimEngine
         ' A replication takes its seed from autostat.def, which the controller writes before each run.
         Dim seed As Integer = 0
         If multiRep Then
-            Dim autostat As List(Of String()) = ReadRecords(modelDir & "autostat.def", False)
+            Dim autostat As List(Of String()) = ReadRecords(If(FactorDir = String.Empty, modelDir, FactorDir & "\") & "autostat.def", False)
             If autostat IsNot Nothing Then
                 For Each fields As String() In autostat
                     If fields(0) = "STARTSEED" AndAlso fields.Length >= 2 Then seed = CInt(Val(fields(1)) Mod Integer.MaxValue)

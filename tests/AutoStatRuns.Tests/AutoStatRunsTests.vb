@@ -159,9 +159,8 @@ Public Class AutoStatRunsTests
             CloseModel(model)
         End Try
     End Sub
-    ''' <summary>A ZalvaNex model's run: the engine stand-in runs on its own and writes the report the options name.</summary>
-    <Fact>
-    Public Sub ZalvaNexRunsCompleteThroughTheEngine()
+    ''' <summary>A ZalvaNex model made in a new folder: two stations, thirty lots, a daily report.</summary>
+    Private Shared Function OpenZalvaNexModel() As APModel
         Dim dir As String = Path.Combine(Path.GetTempPath(), "AutoStatRuns_" & Guid.NewGuid.ToString("N"), "Fab.asd")
         Directory.CreateDirectory(dir)
         File.WriteAllText(Path.Combine(dir, "options.def"), "STATION_FILES" & vbTab & "file" & vbTab & "stations.txt" & vbNewLine & _
@@ -172,6 +171,13 @@ Public Class AutoStatRunsTests
         ASModel.Model = model
         model.Properties = New ModelProperties
         GetType(ASModel).GetMethod("InitAutoStatLegacyCoreObjects", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(model, Nothing)
+        Return model
+    End Function
+
+    ''' <summary>A ZalvaNex model's run: the engine stand-in runs on its own and writes the report the options name.</summary>
+    <Fact>
+    Public Sub ZalvaNexRunsCompleteThroughTheEngine()
+        Dim model As APModel = OpenZalvaNexModel()
         Try
             Dim report As New DataFile("daily.rep", DataFile.Type.AM_Report)
             Dim finished As New UserResponse("Finished", report, 2, 1, "Average")
@@ -183,6 +189,51 @@ Public Class AutoStatRunsTests
             Assert.Equal(4.0, RunContainer.DoneRuns(0).GetResponseData(finished)(0))
             Assert.True(File.Exists(Path.Combine(RunContainer.DoneRuns(0).ReportPath, "Fab.message")))
         Finally
+            CloseModel(model)
+        End Try
+    End Sub
+
+    ''' <summary>Two local ZalvaNex runs at once, as the parallel setup sets them: the engine talks to each run's controller.</summary>
+    <Fact>
+    Public Sub ZalvaNexParallelRuns()
+        Dim model As APModel = OpenZalvaNexModel()
+        Dim grid As New Windows.Forms.DataGridView
+        For i As Integer = 1 To 5
+            grid.Columns.Add("c" & i.ToString, "c" & i.ToString)
+        Next
+        grid.AllowUserToAddRows = False
+        grid.Rows.Add("Yes", "2", "Local", "2", "")
+        ServerContainer.CreateAPServerList(grid)
+        ' The controller serves the engine files inside the working folder only: the model's
+        ' folder, where choosing the model in the open dialog leaves it.
+        Dim cwd As String = Directory.GetCurrentDirectory
+        Directory.SetCurrentDirectory(model.PathInfo.ASDPath)
+        Try
+            Dim report As New DataFile("daily.rep", DataFile.Type.AM_Report)
+            Dim finished As New UserResponse("Finished", report, 2, 1, "Average")
+            ASReportParser.AddParsingRequest(finished)
+            Dim runs As New RunList
+            For d As Integer = 1 To 3
+                runs.Add(model.CreateRun(New FactorValuePairList, New RunControl(1, New Time(d, "Days")), d))
+            Next
+            ASModel.Model.SetupRuns = runs
+            Dim executor As New APRunExecutor
+            executor.InitExecutorsBeforeRunning()
+            Assert.Equal(2, executor.ExecuteRuns(ASModel.Model.SetupRuns))
+            Dim until As DateTime = DateTime.Now.AddMinutes(2)
+            Do While executor.CheckRuns() = False AndAlso DateTime.Now < until
+                Threading.Thread.Sleep(250)
+            Loop
+            Assert.Equal(0, RunContainer.ErrorRuns.Count)
+            Assert.Equal(3, RunContainer.DoneRunsCount)
+            For Each r As Run In RunContainer.DoneRuns
+                ' Two lots a day, less one where the engine's steps round the capacity down.
+                Dim days As Double = r.RunControl.GetSnapLenOf(0).INUnits(Units.DAYS)
+                Assert.InRange(r.GetResponseData(finished)(0), 2 * days - 1, 2 * days)
+            Next
+        Finally
+            Directory.SetCurrentDirectory(cwd)
+            ServerContainer.CreateAMServerList(New Windows.Forms.DataGridView, True, 1)
             CloseModel(model)
         End Try
     End Sub
