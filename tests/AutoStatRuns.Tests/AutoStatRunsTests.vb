@@ -304,7 +304,7 @@ Public Class AutoStatRunsTests
     ''' <summary>
     ''' An optimization of the mill's units (1 to 6) for the most loads through: each generation's
     ''' runs are made until the analysis needs none, as the run manager asks for them; the
-    ''' progress graph then draws the generations.
+    ''' progress graph then draws the generations and the history tells them.
     ''' </summary>
     <Fact>
     Public Sub OptimizationRunsToItsEnd()
@@ -346,6 +346,12 @@ Public Class AutoStatRunsTests
             Dim graph As Windows.Forms.Form = Windows.Forms.Application.OpenForms.OfType(Of ProgressGraphFrm).First
             Assert.NotNull(graph.Controls.Find("Chart1", True).OfType(Of ChartFX.WinForms.Chart).First.DataSourceSettings.DataSource)
             graph.Close()
+            ' The history lists the generations and why the search ended.
+            HistoryFrm.Display(opt)
+            Dim history As Windows.Forms.Form = Windows.Forms.Application.OpenForms.OfType(Of HistoryFrm).First
+            Dim lines As Windows.Forms.ListBox = history.Controls.Find("lstHistory", True).OfType(Of Windows.Forms.ListBox).First
+            Assert.Contains("Terminating.", lines.Items.Cast(Of Object).Select(Function(o) o.ToString.Trim))
+            history.Close()
         Finally
             CloseModel(model)
         End Try
