@@ -841,6 +841,8 @@ Public Class APModelResultsTreeView
 		' On a right-click the menus act on the node under the mouse, which may differ from the
 		' selection. Clicking empty space clears the menu.
 		If Not itsLeftMouseBtn Then EnsureCorrectContextMenu(CType(GetNodeAt(e.X, e.Y), APFileFolderNode))
+		' The base raises MouseDown, through which Mono's tree view selects and expands the node clicked.
+		MyBase.OnMouseDown(e)
 	End Sub
 
 	Private Sub Watch(ByVal theModel As SimModel, Optional ByVal monitor As Boolean = True)

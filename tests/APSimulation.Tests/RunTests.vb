@@ -115,6 +115,22 @@ Public Class RunTests
         Assert.Contains("Replication seed 0", File.ReadAllText(Path.Combine(cfd, "Conf_2_7_1.nrd", "Line.output")))
         Assert.Contains("Replication seed 7", File.ReadAllText(Path.Combine(cfd, "Conf_2_7_2.nrd", "Line.output")))
         Assert.True(File.Exists(Path.Combine(cfd, "Conf_2_7_2.nrd", "stnrep.rep")))
+
+        ' The results tree lists the replications, and a click selects one for the model window's buttons.
+        Using form As New Form()
+            Dim tree As New APModelResultsTreeView() With {.Dock = DockStyle.Fill}
+            form.Controls.Add(tree)
+            form.Show()
+            tree.Model = model
+            Dim confidence As TreeNode = tree.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Confidence")
+            confidence.ExpandAll()
+            Dim replication As TreeNode = confidence.Nodes(0).Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Run 1")
+            Dim click As New MouseEventArgs(MouseButtons.Left, 1, replication.Bounds.X + 2, replication.Bounds.Y + 2, 0)
+            For Each handler As String In New String() {"OnMouseDown", "OnMouseUp"}
+                GetType(Control).GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tree, New Object() {click})
+            Next
+            Assert.Equal(Path.Combine(cfd, "Conf_2_7_1.nrd"), tree.SelectedResultsNode.Path)
+        End Using
         sim.runWindow.Dispose()
     End Sub
 
