@@ -434,7 +434,7 @@ Public Class AutoStatRunsTests
 
     ''' <summary>
     ''' Varying the mill's units (1 to 3): compare all to all shows the gain of each step from the
-    ''' runs, and the line graph draws the scenarios.
+    ''' runs, the line graph draws the scenarios, and the scenario and run results list them.
     ''' </summary>
     <Fact>
     Public Sub VaryOneFactorComparesScenariosAndDrawsTheLineGraph()
@@ -482,6 +482,22 @@ Public Class AutoStatRunsTests
             graph.Controls.Find("lstViewResponses", True).OfType(Of Windows.Forms.ListView).First.Items(0).Checked = True
             Assert.NotNull(graph.Controls.Find("Chart1", True).OfType(Of ChartFX.WinForms.Chart).First.DataSourceSettings.DataSource)
             graph.Close()
+
+            ' The scenario results list the three scenarios, the run results the six runs.
+            ScenarioResultsFrm.Display(analysis)
+            Dim scenarios As Windows.Forms.Form = Windows.Forms.Application.OpenForms.OfType(Of ScenarioResultsFrm).First
+            Dim scenarioGrid As Windows.Forms.DataGridView = scenarios.Controls.Find("dgvScnResults", True).OfType(Of Windows.Forms.DataGridView).First
+            Dim until As DateTime = DateTime.Now.AddSeconds(10)
+            Do While scenarioGrid.Rows.Count < 3 AndAlso DateTime.Now < until   ' filled from a thread
+                Windows.Forms.Application.DoEvents()
+                Threading.Thread.Sleep(50)
+            Loop
+            Assert.True(scenarioGrid.Rows.Count >= 3)
+            scenarios.Close()
+            RunResultsFrm.Display(analysis)
+            Dim runResults As Windows.Forms.Form = Windows.Forms.Application.OpenForms.OfType(Of RunResultsFrm).First
+            Assert.Equal(6, runResults.Controls.Find("lstUsedRuns", True).OfType(Of Windows.Forms.ListView).First.Items.Count)
+            runResults.Close()
         Finally
             CloseModel(model)
         End Try
