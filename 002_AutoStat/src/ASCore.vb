@@ -201,14 +201,8 @@ Public Class FactorValuePairList
     End Get
   End Property
 
-  ''' <summary>A value for a factor already in the list replaces the old one.</summary>
+  ''' <summary>Adds the pair; a factor's list of values (a range's entries) holds it more than once.</summary>
   Public Sub AddFactorValuePair(ByVal theFVP As FactorValuePair)
-    For i As Integer = 0 To m_List.Count - 1
-      If m_List(i).Factor Is theFVP.Factor Then
-        m_List(i) = theFVP
-        Return
-      End If
-    Next
     m_List.Add(theFVP)
   End Sub
   Public Sub AddFactorValuePairList(ByVal theList As FactorValuePairList)

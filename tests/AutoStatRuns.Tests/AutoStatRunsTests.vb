@@ -527,4 +527,43 @@ Public Class AutoStatRunsTests
             CloseModel(model)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Varying the mill's units and the queue's places together: the four scenarios run, and the
+    ''' multiple factor graph draws a response against one factor for each value of the other.
+    ''' </summary>
+    <Fact>
+    Public Sub VarySeveralFactorsDrawsTheMultipleFactorGraph()
+        Dim model As AMModel = OpenAutoModModel()
+        Try
+            MillResponse(model, "Total")
+            Dim sys As ASEntity = model.GetSystemByName("Plant")
+            Dim analysis As New MultFactorAnalysis("Units and places")
+            analysis.Replications = 1
+            For Each f As String() In New String()() {New String() {"Mill units", "Resource", "R_Mill", "1", "2"}, New String() {"Queue places", "Queue", "Q_In", "2", "8"}}
+                Dim factor As New AMFactor(f(0), sys, New AMString(f(1)), model.GetEntityByName(sys, New AMString(f(1)), f(2)), New AMString("Default_Capacity"))
+                FactorContainer.Add(factor)
+                Dim values As New FactorEditorData(factor, FactorEditorData.EditorType.MultiEntry)
+                values.AddEditorData(New EditorData(f(3), "", "", "", "", False, ""))
+                values.AddEditorData(New EditorData(f(4), "", "", "", "", False, ""))
+                analysis.AddVaryFactorData(values)
+            Next
+            analysis.ConvertGUIDataToLegacyDataTypes()
+            AnalysisContainer.Add(analysis)
+            Assert.Equal(4, NeededRuns(analysis).Count)
+            ExecuteSetupRuns(New AMRunExecutor)
+            Assert.Equal(4, analysis.UsedRuns.Count)
+
+            MultipleFactorGraphFrm.Display(analysis)
+            Dim graph As Windows.Forms.Form = Windows.Forms.Application.OpenForms.OfType(Of MultipleFactorGraphFrm).First
+            graph.Controls.Find("lstViewResponses", True).OfType(Of Windows.Forms.ListView).First.Items(0).Checked = True
+            For Each item As Windows.Forms.ListViewItem In graph.Controls.Find("lstFactorValues", True).OfType(Of Windows.Forms.ListView).First.Items
+                item.Checked = True
+            Next
+            Assert.NotNull(graph.Controls.Find("Chart1", True).OfType(Of ChartFX.WinForms.Chart).First.DataSourceSettings.DataSource)
+            graph.Close()
+        Finally
+            CloseModel(model)
+        End Try
+    End Sub
 End Class
