@@ -248,7 +248,7 @@ Public Class AutoStatRunsTests
         Return analysis
     End Function
 
-    ''' <summary>The summary statistics and confidence interval tables, the bar graph and the outliers graph show the runs' values.</summary>
+    ''' <summary>The summary statistics and confidence interval tables, the bar graph, the used runs and the outliers graph show the runs' values.</summary>
     <Fact>
     Public Sub ResultTablesAndBarAndOutliersGraphsShowTheRuns()
         Dim model As AMModel = OpenAutoModModel()
@@ -290,6 +290,23 @@ Public Class AutoStatRunsTests
                 Assert.True(colored > 50, "no bar drawn")
             End Using
             graph.Close()
+
+            ' The runs used by the analysis, listed with their values.
+            DisplayRunsFrm.Display(analysis, False)
+            Dim used As Windows.Forms.Form = Windows.Forms.Application.OpenForms.OfType(Of DisplayRunsFrm).First
+            Dim tree As Windows.Forms.TreeView = used.Controls.Find("tvRuns", True).OfType(Of Windows.Forms.TreeView).First
+            Dim texts As New List(Of String)
+            Dim walk As Action(Of Windows.Forms.TreeNodeCollection) = Sub(nodes)
+                                                                         For Each n As Windows.Forms.TreeNode In nodes
+                                                                             texts.Add(n.Text)
+                                                                             walk(n.Nodes)
+                                                                         Next
+                                                                     End Sub
+            walk(tree.Nodes)
+            For Each r As Run In analysis.UsedRuns
+                Assert.Contains(texts, Function(t) t.Contains(r.ToString))
+            Next
+            used.Close()
 
             ' The outliers graph: the runs' values past the warm-up in bins.
             OutliersGraphFrm.Display()
