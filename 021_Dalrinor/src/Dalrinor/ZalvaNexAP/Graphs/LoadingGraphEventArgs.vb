@@ -1,5 +1,3 @@
-Imports System
-
 Namespace Dalrinor.ZalvaNexAP.Graphs
 	''' <summary>
 	''' Names the graph being loaded and its zero-based position among the graphs to load.

@@ -12,7 +12,6 @@ Namespace Dalrinor.ZalvaNexAP.UI
 
         Private itsImageList As ImageList
         Private itsImageIndexes As New Hashtable
-        Private itsForceOwnerDraw As New Hashtable
 
         Public Sub New()
             MyBase.New()
@@ -49,8 +48,10 @@ Namespace Dalrinor.ZalvaNexAP.UI
             AddHandler item.DrawItem, AddressOf OnDrawItem
         End Sub
 
+        ''' <summary>
+        ''' The designers set it to False: only the items given an image index are drawn here.
+        ''' </summary>
         Public Sub SetForceMenuOwnerDrawEvents(ByVal control As Control, ByVal value As Boolean)
-            itsForceOwnerDraw(control) = value
         End Sub
 
         ''' <summary>
