@@ -362,7 +362,7 @@ Public Class AMModelNode
         ' model run should be available(e.g. menu), even run is not without interaction.
         Model.SetPreferredResultsNodeName() 'in case user changed options related to TimeStamp
         Dim theAction As AMEnvironment.AMAction = AMEnvironment.AMAction.Run
-        ' A model that cannot run without a build is launched with ModifyAndRun instead.
+        ' A model that cannot run without a build is launched with BuildAndRun instead.
         If Not Model.CanRunWithoutBuild Then theAction = AMEnvironment.AMAction.BuildAndRun
 
         If AMEnvironment.LaunchAutoMod(Model, theAction) Then

@@ -645,7 +645,7 @@ Public Class APProjectNode
       Case "Confidence Run"
         Return APRuntype.confidenceRun
       Case Else
-        ' Empty or unrecognised run-type text maps to oneTime.
+        ' Empty or unrecognised run-type text maps to Standard.
         Return APRuntype.Standard
     End Select
   End Function

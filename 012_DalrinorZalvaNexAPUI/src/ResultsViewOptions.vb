@@ -54,8 +54,7 @@ End Class
 
 ''' <summary>
 ''' Layout settings for the graph editor: pane sizes plus separate list settings for the editable
-''' and read-only graph lists. There is no constructor, so ListOptions and ReadOnlyListOptions
-''' must be assigned before View, ReadOnlyView, Export or Import are used.
+''' and read-only graph lists.
 ''' </summary>
 Public Class GraphEditorViewOptions
 #Region " Constructors "
