@@ -75,8 +75,6 @@ Public Class Application
         End Get
     End Property
 
-    Public Property DisplayAlerts() As Boolean
-
     Public Property WindowState() As XlWindowState
         Get
             Return itsWindowState
@@ -177,7 +175,7 @@ Public Class Workbooks
             Optional ByVal IgnoreReadOnlyRecommended As Object = Nothing, Optional ByVal Origin As Object = Nothing, Optional ByVal Delimiter As Object = Nothing) As Workbook
         Dim split As Char = Nothing
         If TypeOf Delimiter Is String AndAlso CStr(Delimiter).Length > 0 Then split = CStr(Delimiter)(0)
-        Return Add(Workbook.Load(itsApplication, Filename, TypeOf [ReadOnly] Is Boolean AndAlso CBool([ReadOnly]), split))
+        Return Add(Workbook.Load(itsApplication, Filename, split))
     End Function
 
     ''' <summary>Opens a delimited text file: tab-separated unless Comma, Semicolon, Space or Other says otherwise.</summary>
@@ -195,7 +193,7 @@ Public Class Workbooks
         ElseIf TypeOf Other Is Boolean AndAlso CBool(Other) AndAlso TypeOf OtherChar Is String AndAlso CStr(OtherChar).Length > 0 Then
             split = CStr(OtherChar)(0)
         End If
-        Add(Workbook.Load(itsApplication, Filename, False, split))
+        Add(Workbook.Load(itsApplication, Filename, split))
     End Sub
 
     Private Function Add(ByVal book As Workbook) As Workbook
@@ -228,12 +226,10 @@ Public Class Workbook
     Private ReadOnly itsApplication As Application
     Private ReadOnly itsSheets As New Sheets
     Private ReadOnly itsFullName As String
-    Private ReadOnly itsReadOnly As Boolean
 
-    Private Sub New(ByVal application As Application, ByVal fullName As String, ByVal [readOnly] As Boolean)
+    Private Sub New(ByVal application As Application, ByVal fullName As String)
         itsApplication = application
         itsFullName = fullName
-        itsReadOnly = [readOnly]
         Saved = True
     End Sub
 
@@ -241,9 +237,9 @@ Public Class Workbook
     ''' Workbook files (.xls, .xla and the like) open as one empty sheet; any other file is read as
     ''' text, one line a row, cells split at the delimiter (given, else comma for .csv, else tab).
     ''' </summary>
-    Friend Shared Function Load(ByVal application As Application, ByVal fileName As String, ByVal [readOnly] As Boolean, ByVal delimiter As Char) As Workbook
+    Friend Shared Function Load(ByVal application As Application, ByVal fileName As String, ByVal delimiter As Char) As Workbook
         If Not File.Exists(fileName) Then Throw New FileNotFoundException("Excel stand-in: cannot find " & fileName, fileName)
-        Dim book As New Workbook(application, IO.Path.GetFullPath(fileName), [readOnly])
+        Dim book As New Workbook(application, IO.Path.GetFullPath(fileName))
         Dim sheet As New Worksheet(IO.Path.GetFileNameWithoutExtension(fileName))
         book.itsSheets.Add(sheet)
         Dim ext As String = IO.Path.GetExtension(fileName).ToLowerInvariant()
@@ -272,41 +268,11 @@ Public Class Workbook
         End Get
     End Property
 
-    Public ReadOnly Property Path() As String
-        Get
-            Return IO.Path.GetDirectoryName(itsFullName)
-        End Get
-    End Property
-
-    Public ReadOnly Property [ReadOnly]() As Boolean
-        Get
-            Return itsReadOnly
-        End Get
-    End Property
-
     Public Property Saved() As Boolean
 
     Public ReadOnly Property Worksheets() As Sheets
         Get
             Return itsSheets
-        End Get
-    End Property
-
-    Public ReadOnly Property Sheets() As Sheets
-        Get
-            Return itsSheets
-        End Get
-    End Property
-
-    Public ReadOnly Property ActiveSheet() As Worksheet
-        Get
-            Return itsSheets(1)
-        End Get
-    End Property
-
-    Public ReadOnly Property Application() As Application
-        Get
-            Return itsApplication
         End Get
     End Property
 
@@ -410,18 +376,6 @@ Public Class Range
         End Get
     End Property
 
-    Public ReadOnly Property Row() As Integer
-        Get
-            Return itsRow
-        End Get
-    End Property
-
-    Public ReadOnly Property Column() As Integer
-        Get
-            Return itsColumn
-        End Get
-    End Property
-
     Public Property Value2() As Object
         Get
             Return itsSheet.GetValue(itsRow, itsColumn)
@@ -429,20 +383,5 @@ Public Class Range
         Set(ByVal value As Object)
             itsSheet.SetValue(itsRow, itsColumn, value)
         End Set
-    End Property
-
-    Public Property Value() As Object
-        Get
-            Return Value2
-        End Get
-        Set(ByVal value As Object)
-            Value2 = value
-        End Set
-    End Property
-
-    Public ReadOnly Property Text() As String
-        Get
-            Return Convert.ToString(Value2)
-        End Get
     End Property
 End Class
