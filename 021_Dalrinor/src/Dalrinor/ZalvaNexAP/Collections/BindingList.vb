@@ -33,10 +33,6 @@ Namespace Dalrinor.ZalvaNexAP.Collections
             Return List.Contains(value)
         End Function
 
-        Public Function IndexOf(ByVal value As Object) As Integer
-            Return List.IndexOf(value)
-        End Function
-
         ''' <summary>
         ''' Moves an item of the list to the given index and reports one ItemMoved change.
         ''' </summary>

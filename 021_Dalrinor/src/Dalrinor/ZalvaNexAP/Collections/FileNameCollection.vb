@@ -29,12 +29,6 @@ Namespace Dalrinor.ZalvaNexAP.Collections
             itsNames.Clear()
         End Sub
 
-        Public ReadOnly Property Count() As Integer
-            Get
-                Return itsNames.Count
-            End Get
-        End Property
-
         ''' <summary>
         ''' Setting it replaces the entries with the file's non-empty lines.
         ''' </summary>
