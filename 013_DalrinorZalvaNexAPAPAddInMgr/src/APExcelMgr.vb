@@ -151,6 +151,23 @@ Public Class APExcelMgr
 
     End Sub
 
+    ''' <summary>
+    ''' Releases the model's Excel of the given add-in type, clears that field and drops the
+    ''' model's entry once neither Excel is left.
+    ''' </summary>
+    <CLSCompliant(False)> _
+    Public Shared Sub releaseExcelObject(ByRef theAPExcel As APExcelApps, ByVal theType As ZalvaNexAPAddInMgr.AddInType, Optional ByVal callQuit As Boolean = True)
+        If theType = ZalvaNexAPAddInMgr.AddInType.ModelEditor Then
+            releaseExcelObject(theAPExcel.xlModelEditor, callQuit)
+            theAPExcel.xlModelEditor = Nothing
+        Else
+            releaseExcelObject(theAPExcel.xlReportViewer, callQuit)
+            theAPExcel.xlReportViewer = Nothing
+        End If
+        theAPExcel.accessCode(theType) = 0
+        removeIfAllExcelAreClosed(theAPExcel)
+    End Sub
+
     ' *******************************************************************************
     ' * getAddInMgrAccessCode()
     ' *
@@ -173,23 +190,6 @@ Public Class APExcelMgr
     ' * -----  ---------------  -------  -----------------------------------------------
     ' * 1.1    05/24/2010                Initial revision.
 
-
-    ''' <summary>
-    ''' Releases the model's Excel of the given add-in type, clears that field and drops the
-    ''' model's entry once neither Excel is left.
-    ''' </summary>
-    <CLSCompliant(False)> _
-    Public Shared Sub releaseExcelObject(ByRef theAPExcel As APExcelApps, ByVal theType As ZalvaNexAPAddInMgr.AddInType, Optional ByVal callQuit As Boolean = True)
-        If theType = ZalvaNexAPAddInMgr.AddInType.ModelEditor Then
-            releaseExcelObject(theAPExcel.xlModelEditor, callQuit)
-            theAPExcel.xlModelEditor = Nothing
-        Else
-            releaseExcelObject(theAPExcel.xlReportViewer, callQuit)
-            theAPExcel.xlReportViewer = Nothing
-        End If
-        theAPExcel.accessCode(theType) = 0
-        removeIfAllExcelAreClosed(theAPExcel)
-    End Sub
 
     Public Shared Function getAddInMgrAccessCode() As Integer
         ' A Static local keeps its value across calls, so every caller in the process shares one
