@@ -12,6 +12,7 @@ Imports ZalvaNexAP.Applications.Compare.RemoteLib
 ''' backslashes, as the main window sets it.
 ''' </summary>
 Public Class LauncherTests
+    Implements IDisposable
 
     Private Shared ReadOnly Root As String = MakeRoot()
     Private Shared ReadOnly Bin As String = Path.Combine(Root, "bin")
@@ -48,6 +49,41 @@ Public Class LauncherTests
         Next
         Return "(not started)"
     End Function
+
+    Private ReadOnly besideRunner As New List(Of String)
+
+    ''' <summary>
+    ''' The stand-in under the launched name, with the files named, put beside the running executable
+    ''' (the test runner), where the extension wizard and licence menus look for their programs; Dispose
+    ''' takes away what was put there.
+    ''' </summary>
+    Private Function BesideRunnerTarget(ByVal name As String, ByVal ParamArray files As String()) As String
+        Dim here As String = Path.GetDirectoryName(GetType(LauncherTests).Assembly.Location)
+        Dim dir As String = Path.GetDirectoryName(Application.ExecutablePath)
+        For Each f As String In files
+            If Not File.Exists(Path.Combine(dir, f)) Then
+                File.Copy(Path.Combine(here, f), Path.Combine(dir, f))
+                besideRunner.Add(Path.Combine(dir, f))
+            End If
+        Next
+        Dim exe As String = Path.Combine(dir, name)
+        File.Copy(Path.Combine(here, "HostUtility.exe"), exe, True)
+        File.Delete(Path.ChangeExtension(exe, ".log"))
+        besideRunner.AddRange({exe, Path.ChangeExtension(exe, ".log")})
+        Return exe
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f As String In besideRunner
+            File.Delete(f)
+        Next
+    End Sub
+
+    ''' <summary>A menu item of the main window clicked, as the user does.</summary>
+    Private Shared Sub ClickMenu(ByVal name As String)
+        MainWindowWithProject()
+        CType(GetType(APMainForm).GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Program.mainForm, Nothing), MenuItem).PerformClick()
+    End Sub
 
     Private Shared Sub SetShared(ByVal name As String, ByVal value As Object)
         GetType(APEnvironment).GetField(name, BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, value)
@@ -140,6 +176,23 @@ Public Class LauncherTests
         AMEnvironment.LaunchProcessServer()
         Assert.Equal("PathEditor.exe", Logged(pathEditor))
         Assert.Equal("procserv.exe -s", Logged(procServ))
+    End Sub
+
+    <Fact>
+    Public Sub ExtensionWizardGetsTheEngineVersionAndTheUpgradeMode()
+        Dim exe As String = BesideRunnerTarget("APExtWizard.exe", "APExtTemplate.xml", "APExtWiz2005.Template.xml", "APExtWiz2010.Template.xml")
+        ClickMenu("mnuWizard")
+        Assert.Equal("APExtWizard.exe 10.0.3", Logged(exe))
+        File.Delete(Path.ChangeExtension(exe, ".log"))
+        ClickMenu("mnuUpgradeProj")
+        Assert.Equal("APExtWizard.exe 10.0.3 UpgradeVCProjMode", Logged(exe))
+    End Sub
+
+    <Fact>
+    Public Sub LicenceMenuStartsTheLicenceManagerForThisProduct()
+        Dim exe As String = BesideRunnerTarget("SimLM.exe")
+        ClickMenu("mnuAuthorize")
+        Assert.Equal("SimLM.exe AP", Logged(exe))
     End Sub
 
 End Class
