@@ -142,10 +142,9 @@ Public Class ASReportParser
 End Class
 
 ''' <summary>
-''' Moves a run's reports from where the engine wrote them into the run's own folder: an AutoMod
-''' model's .dir folder (the executor's copy of it for runs in a sub folder), a ZalvaNex model's
-''' base folder (the executor's report folder for runs through the controller). The standard
-''' output files are copied.
+''' Moves a run's reports from where the engine wrote them into the run's own folder: the model's
+''' base folder (the executor's sub folder for AutoMod runs in a sub folder, its report folder for
+''' ZalvaNex runs through the controller). The standard output files are copied.
 ''' </summary>
 Public Class AMRunReportResultSaver
   Inherits RunResultSaver
@@ -153,11 +152,9 @@ Public Class AMRunReportResultSaver
     Try
       m_DestPath = thisRun.ReportPath
       If TypeOf theExec Is AMSubDirRunExecutor Then
-        m_ReportSrcPath = Path.Combine(CType(theExec, AMSubDirRunExecutor).SubDir, ASModel.Model.Name & ".dir")
+        m_ReportSrcPath = CType(theExec, AMSubDirRunExecutor).SubDir
       ElseIf TypeOf theExec Is APRemoteRunExecutor Then
         m_ReportSrcPath = CType(theExec, APRemoteRunExecutor).ReportDir
-      ElseIf ASModel.Type = ASModel.ModelType.AutoMod Then
-        m_ReportSrcPath = ASModel.Model.PathInfo.DirPath
       Else
         m_ReportSrcPath = ASModel.Model.PathInfo.BasePath
       End If

@@ -110,7 +110,10 @@ Public Class ASAPServer
                 theIO.WriteHeader("CMD_A " & CurrentMilliSeconds().ToString())
                 theIO.Flush()
             ElseIf theHeader = "CMD_Q apversion" Then
-                theIO.WriteHeader("CMD_A " & APVersion.GetZalvaNexAPVersion(Path.Combine(Application.StartupPath, "asap.exe")))
+                ' The engine that a run request starts: in the execution folder, else beside this server.
+                Dim theEngine As String = Path.Combine(ProcServConfig.ExecutionPath, "asap.exe")
+                If Not File.Exists(theEngine) Then theEngine = Path.Combine(Application.StartupPath, "asap.exe")
+                theIO.WriteHeader("CMD_A " & APVersion.GetZalvaNexAPVersion(theEngine))
                 theIO.Flush()
             Else
                 Log(0, "Run request from " & thePeer.ToString() & ": " & theHeader)

@@ -9,8 +9,11 @@
 ' where each unit of capacity serves 4 an hour; the queues' capacities block some of them. The
 ' values of each snap follow from that with noise drawn from the seed. It writes the tables
 ' <system>.Resource.rep and <system>.Queue.rep, the list of reports (<model>.replist), the report
-' (<model>.report) and the message file into <model>.dir. A resource without capacity stops the
-' run with an error (exit code 1). It checks no licence.
+' (<model>.report), the print file (<model>.print: a line a snap) and the message file beside
+' <model>.dir, where the main window and AutoStat's remote runs look for them. A resource
+' without capacity stops the run with an error (exit code 1). It checks no licence.
+' The lib folder beside it holds runtimefiles.txt, the runtime files that AutoStat sends to a
+' process server before remote runs.
 
 Imports System.Globalization
 Imports System.Reflection
@@ -143,6 +146,8 @@ Module AutoModRun
         Dim snaps As New List(Of Double)
         Dim seed As Integer = 0
         Dim messages As New StringBuilder
+        Dim prints As New StringBuilder
+        Dim outDir As String = Path.GetDirectoryName(Path.GetFullPath(dir))
         Dim mff As String = Path.Combine(dir, name & ".mff")
         If File.Exists(mff) Then
             For Each line As String In File.ReadAllLines(mff)
@@ -171,7 +176,7 @@ Module AutoModRun
         For Each r As Entity In resources
             If r.Value("Default_Capacity", 1) <= 0 Then
                 messages.AppendLine("Error: resource " & r.Name & " has no capacity; the run stops.")
-                File.WriteAllText(Path.Combine(dir, name & ".message"), messages.ToString)
+                File.WriteAllText(Path.Combine(outDir, name & ".message"), messages.ToString)
                 Console.Error.WriteLine("Resource " & r.Name & " has no capacity.")
                 Return 1
             End If
@@ -208,21 +213,22 @@ Module AutoModRun
                 AddRow(tables, q.System & ".Queue.rep", snap, "Name" & vbTab & "Total" & vbTab & "Average" & vbTab & "Max", _
                        q.Name & vbTab & Math.Round(through).ToString(Inv) & vbTab & average.ToString("0.####", Inv) & vbTab & Math.Min(cap, Math.Ceiling(average * 2)).ToString(Inv))
             Next
-            messages.AppendLine(String.Format(Inv, "Snap {0}: {1:0.##} hours, {2:0} loads through", snap + 1, len, through))
+            prints.AppendLine(String.Format(Inv, "Snap {0}: {1:0.##} hours, {2:0} loads through", snap + 1, len, through))
         Next
 
         Dim repList As New StringBuilder
         Dim report As New StringBuilder(name & " report" & vbCrLf)
         Dim i As Integer = 1
         For Each kv As KeyValuePair(Of String, StringBuilder) In tables
-            File.WriteAllText(Path.Combine(dir, kv.Key), kv.Value.ToString)
+            File.WriteAllText(Path.Combine(outDir, kv.Key), kv.Value.ToString)
             repList.Append(i.ToString & vbTab & kv.Key & vbCrLf)
             report.Append(vbCrLf & kv.Key & vbCrLf & kv.Value.ToString)
             i += 1
         Next
-        File.WriteAllText(Path.Combine(dir, name & ".replist"), repList.ToString)
-        File.WriteAllText(Path.Combine(dir, name & ".report"), report.ToString)
-        File.WriteAllText(Path.Combine(dir, name & ".message"), messages.ToString)
+        File.WriteAllText(Path.Combine(outDir, name & ".replist"), repList.ToString)
+        File.WriteAllText(Path.Combine(outDir, name & ".report"), report.ToString)
+        File.WriteAllText(Path.Combine(outDir, name & ".print"), prints.ToString)
+        File.WriteAllText(Path.Combine(outDir, name & ".message"), messages.ToString)
         Return 0
     End Function
 

@@ -237,6 +237,89 @@ Public Class AutoStatRunsTests
             CloseModel(model)
         End Try
     End Sub
+    ''' <summary>A process server on this machine's loopback (019), serving runs in a bin folder of its own with the engine.</summary>
+    Private Shared Function StartProcessServer() As ProcServ.ASAPServer
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        ProcServ.ProcServConfig.Port = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
+        probe.Stop()
+        Dim root As String = Path.Combine(Path.GetTempPath(), "AutoStatRuns_" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(Path.Combine(root, "lib"))
+        ProcServ.ProcServConfig.ExecutionPath = Directory.CreateDirectory(Path.Combine(root, "bin")).FullName
+        File.Copy(Path.Combine(ASEnvironment.ASIEnvVar, "bin", "asap.exe"), Path.Combine(ProcServ.ProcServConfig.ExecutionPath, "asap.exe"))
+        ProcServ.ProcServConfig.ConnectFromAll = True
+        Dim server As New ProcServ.ASAPServer(New ProcServ.LogWriter())
+        server.StartServer()
+        Return server
+    End Function
+
+    Private Shared Sub StopProcessServer(ByVal server As ProcServ.ASAPServer)
+        server.StopServer()
+        ServerContainer.CreateAMServerList(New Windows.Forms.DataGridView, True, 1)
+        Directory.Delete(Path.GetDirectoryName(ProcServ.ProcServConfig.ExecutionPath), True)
+    End Sub
+
+    ''' <summary>An AutoMod run on a process server, as the parallel setup names it: the runtime and the model go there, the reports come back.</summary>
+    <Fact>
+    Public Sub AutoModRunCompletesThroughTheProcessServer()
+        Dim model As AMModel = OpenAutoModModel()
+        Dim server As ProcServ.ASAPServer = StartProcessServer()
+        Dim grid As New Windows.Forms.DataGridView
+        For i As Integer = 1 To 4
+            grid.Columns.Add("c" & i.ToString, "c" & i.ToString)
+        Next
+        grid.AllowUserToAddRows = False
+        ' The setup form's columns: use, server, runs, port.
+        grid.Rows.Add("Yes", "127.0.0.1", "1", ProcServ.ProcServConfig.Port.ToString)
+        ServerContainer.CreateAMServerList(grid, False, 0)
+        Try
+            Dim total As AMResponse = MillResponse(model, "Total")
+            ASModel.Model.SetupRuns = New RunList From {model.CreateRun(New FactorValuePairList, New RunControl(1, New Time(8, "Hours")), 1)}
+            ExecuteSetupRuns(New AMRunExecutor)
+            Assert.Equal(0, RunContainer.ErrorRuns.Count)
+            Assert.Equal(1, RunContainer.DoneRunsCount)
+            ' 8 hours of the two-unit mill, as in the local runs; the run went in the server's run folder.
+            Assert.InRange(RunContainer.DoneRuns(0).GetResponseData(total)(0), 50, 70)
+            Assert.True(File.Exists(Path.Combine(ProcServ.ProcServConfig.ExecutionPath, "AMRR0", "Plant.Resource.rep")))
+        Finally
+            StopProcessServer(server)
+            CloseModel(model)
+        End Try
+    End Sub
+
+    ''' <summary>A ZalvaNex run on a process server: it starts the engine, which reads the model through the run's controller.</summary>
+    <Fact>
+    Public Sub ZalvaNexRunCompletesThroughTheProcessServer()
+        Dim model As APModel = OpenZalvaNexModel()
+        Dim server As ProcServ.ASAPServer = StartProcessServer()
+        Dim grid As New Windows.Forms.DataGridView
+        For i As Integer = 1 To 5
+            grid.Columns.Add("c" & i.ToString, "c" & i.ToString)
+        Next
+        grid.AllowUserToAddRows = False
+        grid.Rows.Add("No", "0", "Local", "0", "")
+        ' The setup form's columns: use, runs, server, port, version.
+        grid.Rows.Add("Yes", "1", "127.0.0.1", ProcServ.ProcServConfig.Port.ToString, "")
+        ServerContainer.CreateAPServerList(grid)
+        ' The controller serves the engine the files inside the working folder: the model's folder.
+        Dim cwd As String = Directory.GetCurrentDirectory
+        Directory.SetCurrentDirectory(model.PathInfo.ASDPath)
+        Try
+            Dim report As New DataFile("daily.rep", DataFile.Type.AM_Report)
+            Dim finished As New UserResponse("Finished", report, 2, 1, "Average")
+            ASReportParser.AddParsingRequest(finished)
+            ASModel.Model.SetupRuns = New RunList From {model.CreateRun(New FactorValuePairList, New RunControl(1, New Time(2, "Days")), 1)}
+            ExecuteSetupRuns(New APRunExecutor)
+            Assert.Equal(0, RunContainer.ErrorRuns.Count)
+            Assert.Equal(1, RunContainer.DoneRunsCount)
+            Assert.Equal(4.0, RunContainer.DoneRuns(0).GetResponseData(finished)(0))
+        Finally
+            Directory.SetCurrentDirectory(cwd)
+            StopProcessServer(server)
+            CloseModel(model)
+        End Try
+    End Sub
+
     ''' <summary>A single scenario of three replications, run to its end.</summary>
     Private Shared Function RunScenario(ByVal model As AMModel, ByVal theResponse As Response) As SingleScenarioAnalysis
         Dim analysis As New SingleScenarioAnalysis("Scenario")
