@@ -21,10 +21,6 @@ Public NotInheritable Class ASEnvironment
   Public Delegate Sub ReportViewerSelectionChangedDelegate()
   Public Shared Event OnAutoModReportViewerSelectionChanged As ReportViewerSelectionChangedDelegate
 
-  Public Shared Sub RaiseReportViewerSelectionChanged()
-    RaiseEvent OnAutoModReportViewerSelectionChanged()
-  End Sub
-
   ''' <summary>The install folder named by the ASI environment variable, or empty.</summary>
   Public Shared ReadOnly Property ASIEnvVar As String
     Get

@@ -197,11 +197,7 @@ Public NotInheritable Class ASEnum
     RUNTIME_GRAPH_MESSAGE = 10001
   End Enum
   Public Enum NetConnectionCmdType
-    NetConnectionCmdFOpenR = 22
-    NetConnectionCmdFOpenW = 23
-    NetConnectionCmdFWrite = 25
-    NetConnectionCmdFClose = 26
-    NetConnectionCmdMkDir = 31
+    NetConnectionCmdFOpenW = 22
     NetConnectionCmdFileExists = 37
     NetConnectionCmdQuit = 99
   End Enum
