@@ -1,5 +1,3 @@
-Option Strict On
-
 ''' <summary>
 ''' AutoStat's constants: message texts, keywords, defaults and the value lists that the forms
 ''' bind to. A module, so its nested types are reachable without the ASConst qualifier.

@@ -1,5 +1,3 @@
-Option Strict On
-
 ''' <summary>
 ''' The statistics the result tables rest on: mean and standard deviation, Student t quantiles,
 ''' confidence interval half widths (one sample, paired and Welch), rounding to significant
