@@ -262,10 +262,7 @@ Public Class Run
     End Sub
     ''' <summary>Restarts after the highest Id of the runs still held.</summary>
     Public Shared Sub ResetIDs()
-      SyncLock m_Lock
-        m_NextID = 1
-        m_NextRngID = 1
-      End SyncLock
+      HardReset()
       For Each r As Run In RunContainer.DoneRuns
         UpdateNextIDs(r)
       Next
