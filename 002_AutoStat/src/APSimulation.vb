@@ -293,9 +293,9 @@ Public Class APSimulation
             Dim theServer As TcpListener = Nothing
             Dim localAddr As IPAddress = Nothing
 
-            ' If we are running locally, bind only to the loopback addr.
-            ' If we are running remotely, bind to the first internetwork addr we find.
-            If LocalRun Then
+            ' If we are running locally, or through a process server on the loopback, bind only to
+            ' the loopback addr. If we are running remotely, bind to the first internetwork addr we find.
+            If LocalRun OrElse IPAddress.IsLoopback(m_ProcIPAddress) Then
                 localAddr = IPAddress.Parse("127.0.0.1")
             Else
                 For Each theAddr As IPAddress In Dns.GetHostEntry(Dns.GetHostName()).AddressList

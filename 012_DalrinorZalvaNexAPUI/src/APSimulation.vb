@@ -983,8 +983,8 @@ Public Class APSimulation
 			' Set the server IPAddress to something bogus, so we know we didn't find a real one.
 			IPAddress = Nothing
 
-			If localRun Then
-				'Look for localhost to use when connecting to a local machine
+			If localRun OrElse Net.IPAddress.IsLoopback(procIPAddress) Then
+				'Look for localhost to use when connecting to a local machine, or to a process server on the loopback
 				IPAddress = IPAddress.Parse("127.0.0.1")
 			Else
 				'Look for the first InterNetwork Address
