@@ -173,9 +173,12 @@ namespace SysaVo.ChartFX
                 if (dlg.ShowDialog(chart) == DialogResult.OK) document.Print();
         }
 
+        /// <summary>Mono's preview leaves its own controller on the document: it is put back so Print prints.</summary>
         public void PrintPreview()
         {
+            var controller = document.PrintController;
             using (var dlg = new PrintPreviewDialog { Document = document }) dlg.ShowDialog(chart);
+            document.PrintController = controller;
         }
 
         public void PageSetup()

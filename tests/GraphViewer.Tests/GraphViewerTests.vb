@@ -43,6 +43,62 @@ Public Class GraphViewerTests
         Return text.ToString()
     End Function
 
+    ' From a timer: once an open dialog holds a button or radio button with each text, clicks them in turn.
+    Private Shared Sub ClickInNextDialog(ByVal ParamArray texts As String())
+        OnNextDialog(Of Form)(Function(dialog)
+                                  Dim found As New List(Of Object)
+                                  For Each text As String In texts
+                                      Dim button As Control = FindButton(dialog, text)
+                                      If button Is Nothing Then Return False
+                                      found.Add(button)
+                                  Next
+                                  For Each button As Object In found
+                                      button.PerformClick()
+                                  Next
+                                  Return True
+                              End Function)
+    End Sub
+
+    ' From a timer: hands each open dialog of type T to the action until the action takes one.
+    Private Shared Sub OnNextDialog(Of T As Form)(ByVal action As Func(Of T, Boolean))
+        Dim timer As New Timer With {.Interval = 200}
+        AddHandler timer.Tick, Sub()
+                                   For Each dialog As Form In Application.OpenForms
+                                       If TypeOf dialog Is T AndAlso dialog.Visible AndAlso action(CType(dialog, T)) Then
+                                           timer.Stop()
+                                           Exit Sub
+                                       End If
+                                   Next
+                               End Sub
+        timer.Start()
+    End Sub
+
+    Private Shared Function FindButton(ByVal parent As Control, ByVal text As String) As Control
+        For Each child As Control In parent.Controls
+            If TypeOf child Is ButtonBase AndAlso child.Text = text Then Return child
+            Dim inner As Control = FindButton(child, text)
+            If inner IsNot Nothing Then Return inner
+        Next
+        Return Nothing
+    End Function
+
+    ' Runs the print and returns the PDF that the printer (.ci/printer.sh: CUPS-PDF into ~/PDF) writes for it.
+    Private Shared Function PrintedPdf(ByVal print As Action) As String
+        Dim folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Directory.CreateDirectory(folder)
+        Dim before As New List(Of String)(Directory.GetFiles(folder, "*.pdf"))
+        print()
+        Dim until As Date = Now.AddSeconds(30)
+        While Now < until
+            For Each pdf As String In Directory.GetFiles(folder, "*.pdf")
+                If Not before.Contains(pdf) AndAlso File.ReadAllText(pdf).Contains("%%EOF") Then Return File.ReadAllText(pdf)
+            Next
+            Application.DoEvents()
+            Threading.Thread.Sleep(100)
+        End While
+        Return ""
+    End Function
+
     <Fact>
     Public Sub OpenFilesOnTheQueueShowsOneWindowEach()
         Dim viewer As New GraphViewer
@@ -147,6 +203,55 @@ Public Class GraphViewerTests
         Assert.IsType(Of InvalidOperationException)(e)
         Dim messages As New Resources.ResourceManager("Messages", GetType(GraphViewer).Assembly)
         Assert.Equal("Unable to open notes.txt: " & e.Message, String.Format(messages.GetString("Open.Failure"), "notes.txt", e.Message))
+    End Sub
+
+    <Fact>
+    Public Sub PageSetupTurnsThePrintedPageToLandscape()
+        Dim view As GraphView = OpenView("Queues.apg")
+        ClickInNextDialog("L&andscape", "OK")
+        view.PageSetup()
+
+        Dim pdf As String = PrintedPdf(AddressOf view.Print)
+
+        Assert.Matches("/MediaBox \[0 0 84\d 59\d\]", pdf)
+    End Sub
+
+    <Fact>
+    Public Sub PrintPreviewDrawsTheChartAndPrintingGoesOnAfterIt()
+        Dim view As GraphView = OpenView("Queues.apg")
+        Dim pages As Drawing.Printing.PreviewPageInfo() = Nothing
+        OnNextDialog(Of PrintPreviewDialog)(Function(dialog)
+                                                Dim preview As New Drawing.Printing.PreviewPrintController
+                                                dialog.Document.PrintController = preview
+                                                dialog.Document.Print()
+                                                pages = preview.GetPreviewPageInfo()
+                                                dialog.Close()
+                                                Return True
+                                            End Function)
+        view.PrintPreview()
+
+        Assert.Equal(1, pages.Length)
+        Dim page As New Drawing.Bitmap(pages(0).Image)
+        Dim coloured As Boolean = False
+        For x As Integer = 0 To page.Width - 1 Step 2
+            For y As Integer = 0 To page.Height - 1 Step 2
+                Dim c As Drawing.Color = page.GetPixel(x, y)
+                coloured = coloured OrElse c.R <> c.B
+            Next
+        Next
+        Assert.True(coloured, "the series are drawn on the page")
+        Assert.StartsWith("%PDF", PrintedPdf(AddressOf view.Print))
+    End Sub
+
+    <Fact>
+    Public Sub PrintWritesTheChartOnThePrinterChosen()
+        Dim view As GraphView = OpenView("Utilization.apg")
+        ClickInNextDialog("OK")
+
+        Dim pdf As String = PrintedPdf(AddressOf view.PrintDialog)
+
+        Assert.StartsWith("%PDF", pdf)
+        Assert.Matches("/MediaBox \[0 0 59\d 84\d\]", pdf)
     End Sub
 
 End Class
