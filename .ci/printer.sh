@@ -5,8 +5,8 @@
 set -uo pipefail
 export DEBIAN_FRONTEND=noninteractive
 if ! command -v cupsd >/dev/null || ! command -v lpadmin >/dev/null || [ ! -x /usr/lib/cups/backend/cups-pdf ]; then
-  apt-get install -y --no-install-recommends cups cups-client cups-bsd printer-driver-cups-pdf \
-    || { apt-get update && apt-get install -y --no-install-recommends cups cups-client cups-bsd printer-driver-cups-pdf; } || exit 1
+  apt-get install -y --no-install-recommends cups cups-client printer-driver-cups-pdf \
+    || { apt-get update && apt-get install -y --no-install-recommends cups cups-client printer-driver-cups-pdf; } || exit 1
 fi
 running() { lpstat -r 2>/dev/null | grep -q "scheduler is running"; }
 running || /usr/sbin/cupsd || exit 1

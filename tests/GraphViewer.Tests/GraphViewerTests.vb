@@ -207,6 +207,7 @@ Public Class GraphViewerTests
 
     <Fact>
     Public Sub PageSetupTurnsThePrintedPageToLandscape()
+        Assert.True(Drawing.Printing.PrinterSettings.InstalledPrinters.Count > 0, "no printer (.ci/printer.sh adds one)")
         Dim view As GraphView = OpenView("Queues.apg")
         ClickInNextDialog("L&andscape", "OK")
         view.PageSetup()
@@ -218,6 +219,7 @@ Public Class GraphViewerTests
 
     <Fact>
     Public Sub PrintPreviewDrawsTheChartAndPrintingGoesOnAfterIt()
+        Assert.True(Drawing.Printing.PrinterSettings.InstalledPrinters.Count > 0, "no printer (.ci/printer.sh adds one)")
         Dim view As GraphView = OpenView("Queues.apg")
         Dim pages As Drawing.Printing.PreviewPageInfo() = Nothing
         OnNextDialog(Of PrintPreviewDialog)(Function(dialog)
@@ -245,6 +247,7 @@ Public Class GraphViewerTests
 
     <Fact>
     Public Sub PrintWritesTheChartOnThePrinterChosen()
+        Assert.True(Drawing.Printing.PrinterSettings.InstalledPrinters.Count > 0, "no printer (.ci/printer.sh adds one)")
         Dim view As GraphView = OpenView("Utilization.apg")
         ClickInNextDialog("OK")
 

@@ -195,4 +195,46 @@ Public Class GanttViewerTests
         Assert.Equal("Stn1" & vbTab & "01/05/26 08:00:00 AM" & vbTab & "01/05/26 09:00:00 AM" & vbTab & "1.000" & vbTab & "PROCSTATE" & vbTab, lines(1))
     End Sub
 
+    <Fact>
+    Public Sub PrintPreviewMakesThePageOfTheChartAndItsLegend()
+        Assert.True(Printing.PrinterSettings.InstalledPrinters.Count > 0, "no printer (.ci/printer.sh adds one)")
+        Dim gc As APGanttContainer = Read(OldFormatRun())
+        m_Main.OpenColorScheme(Path.Combine(m_Dir, "print.gvs"), False)
+        WaitFor(Function() m_Main.AllColorSchemes.Count = 1)
+        Dim view As New APGanttView(m_Main, New ArrayList(CType(gc.EntityTypes("Stn"), ArrayList)), gc.SimStart, gc.SimEnd, "State", m_Main.AllColorSchemes.Values.Cast(Of APColorScheme)().First(), Nothing)
+        view.Show()
+        WaitFor(Function() CType(view.Controls.Find("picGantt", True)(0), PictureBox).BackgroundImage IsNot Nothing)
+        Dim pages As Printing.PreviewPageInfo() = Nothing
+        Dim timer As New Timer()
+        timer.Interval = 200
+        AddHandler timer.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms
+                                       Dim dialog As PrintPreviewDialog = TryCast(f, PrintPreviewDialog)
+                                       If dialog IsNot Nothing AndAlso dialog.Visible Then
+                                           timer.Stop()
+                                           Dim preview As New Printing.PreviewPrintController
+                                           dialog.Document.PrintController = preview
+                                           dialog.Document.Print()
+                                           pages = preview.GetPreviewPageInfo()
+                                           dialog.Close()
+                                           Exit Sub
+                                       End If
+                                   Next
+                               End Sub
+        timer.Start()
+
+        CallPrivate(view, "mnuPrintPreview_Click", Nothing, EventArgs.Empty)
+
+        Assert.Equal(1, pages.Length)
+        Dim page As New Bitmap(pages(0).Image)
+        Dim coloured As Boolean = False
+        For x As Integer = 0 To page.Width - 1 Step 4
+            For y As Integer = 0 To page.Height - 1 Step 4
+                coloured = coloured OrElse page.GetPixel(x, y).R <> page.GetPixel(x, y).B
+            Next
+        Next
+        Assert.True(coloured, "the chart is drawn on the page")
+        view.Close()
+    End Sub
+
 End Class
