@@ -91,7 +91,11 @@ Public Class GraphViewerTests
         Dim until As Date = Now.AddSeconds(30)
         While Now < until
             For Each pdf As String In Directory.GetFiles(folder, "*.pdf")
-                If Not before.Contains(pdf) AndAlso File.ReadAllText(pdf).Contains("%%EOF") Then Return File.ReadAllText(pdf)
+                Dim text As String = If(before.Contains(pdf), "", File.ReadAllText(pdf))
+                If text.Contains("%%EOF") Then
+                    File.Delete(pdf)
+                    Return text
+                End If
             Next
             Application.DoEvents()
             Threading.Thread.Sleep(100)
