@@ -170,6 +170,14 @@ Public Class ReportViewer
         Return bSuccess
     End Function
 
+    ''' <summary>The model's viewer; one named without a folder that the install's bin folder holds (notepad.exe) is started from there.</summary>
+    Private Shared Function ViewerPath() As String
+        Dim viewer As String = ASModel.Model.Properties.MessageFileViewer
+        Dim inBin As String = Path.Combine(Path.Combine(ASEnvironment.ASIEnvVar, "bin"), viewer)
+        If Not Path.IsPathRooted(viewer) AndAlso File.Exists(inBin) Then Return inBin
+        Return viewer
+    End Function
+
     Public Shared Function OpenMessageFile(ByVal theRun As Run) As Boolean
         Dim bSuccess As Boolean = True
         If Not ASModel.Model.Properties.MessageFileViewer = String.Empty Then
@@ -181,7 +189,7 @@ Public Class ReportViewer
                     msgFilePath = """" & msgFilePath & """"
                     Dim p As New Process
                     ' The viewer is started with the path as its argument and is not waited on.
-                    p.StartInfo = New ProcessStartInfo(ASModel.Model.Properties.MessageFileViewer, msgFilePath)
+                    p.StartInfo = New ProcessStartInfo(ViewerPath(), msgFilePath)
                     p.Start()
                 Catch ex As Exception
                     MsgBox(ASConst.Messages.ErrorAttemptingToShowMessageFile(msgFilePath, ex.Message, ASModel.Model.Properties.MessageFileViewer), MsgBoxStyle.Exclamation, "Notice")
@@ -244,7 +252,7 @@ Public Class ReportViewer
                     'add quotations for absolute path in case of spaces
                     msgFilePath = """" & msgFilePath & """"
                     Dim p As New Process
-                    p.StartInfo = New ProcessStartInfo(ASModel.Model.Properties.MessageFileViewer, msgFilePath)
+                    p.StartInfo = New ProcessStartInfo(ViewerPath(), msgFilePath)
                     p.Start()
                 Catch ex As Exception
                     MsgBox(ASConst.Messages.ErrorAttemptingToShowReportFile(msgFilePath, ex.Message, ASModel.Model.Properties.MessageFileViewer), MsgBoxStyle.Exclamation, "Notice")
