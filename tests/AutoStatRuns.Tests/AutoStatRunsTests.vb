@@ -320,6 +320,80 @@ Public Class AutoStatRunsTests
         End Try
     End Sub
 
+    ''' <summary>Do some runs: of two analyses the user ticks one in the dialog, and only its runs are made.</summary>
+    <Fact>
+    Public Sub DoSomeRunsMakesTheTickedAnalysisRuns()
+        Dim model As AMModel = OpenAutoModModel()
+        Try
+            MillResponse(model, "Total")
+            Dim picked As New SingleScenarioAnalysis("Picked")
+            picked.Replications = 2
+            Dim other As New SingleScenarioAnalysis("Other")
+            other.Replications = 3
+            For Each a As SingleScenarioAnalysis In New SingleScenarioAnalysis() {picked, other}
+                a.ConvertGUIDataToLegacyDataTypes()
+                AnalysisContainer.Add(a)
+            Next
+            Dim frm As New DoSomeRunsFrm
+            Dim shown As New List(Of String)
+            AddHandler frm.Shown, Sub()
+                                      Dim item As Windows.Forms.ListViewItem = frm.Controls.Find("lstAnalysis", True).OfType(Of Windows.Forms.ListView).First.Items.Cast(Of Windows.Forms.ListViewItem).First(Function(i) i.Tag Is picked)
+                                      shown.Add(item.SubItems(1).Text)
+                                      item.Checked = True
+                                      shown.Add(frm.Controls.Find("lblEstimate", True)(0).Text)
+                                      frm.Controls.Find("btnOK", True).OfType(Of Windows.Forms.Button).First.PerformClick()
+                                  End Sub
+            ' As the run manager does: the dialog's chosen analyses give the setup runs.
+            Assert.Equal(Windows.Forms.DialogResult.OK, frm.ShowDialog())
+            Assert.Equal(New String() {"Requires 2 Runs", "2 runs are required."}, shown)
+            Assert.Equal(New Analysis() {picked}, frm.SelectedAnalyses())
+            frm.Dispose()
+            NeededRuns(picked)
+            ExecuteSetupRuns(New AMRunExecutor)
+            Assert.Equal(2, RunContainer.DoneRunsCount)
+            Assert.Equal(2, picked.UsedRuns.Count)
+            ' The other analysis takes the picked runs as its first two replications and still needs its third.
+            Assert.Equal(1, other.NumberOfRunsNeeded())
+        Finally
+            CloseModel(model)
+        End Try
+    End Sub
+
+    ''' <summary>The used runs' Message File button starts the model's viewer (the host's notepad) on the run's message file.</summary>
+    <Fact>
+    Public Sub MessageFileButtonOpensTheRunsMessageFileInTheViewer()
+        Dim model As AMModel = OpenAutoModModel()
+        Try
+            Dim analysis As SingleScenarioAnalysis = RunScenario(model, MillResponse(model, "Total"))
+            Dim theRun As Run = analysis.UsedRuns(0)
+            Dim msgFile As String = Path.Combine(theRun.ReportPath, "Plant.message")
+            Assert.Contains("Seed", File.ReadAllText(msgFile))
+            DisplayRunsFrm.Display(analysis, False)
+            Dim frm As Windows.Forms.Form = Windows.Forms.Application.OpenForms.OfType(Of DisplayRunsFrm).First
+            Dim tree As Windows.Forms.TreeView = frm.Controls.Find("tvRuns", True).OfType(Of Windows.Forms.TreeView).First
+            Dim nodes As New List(Of Windows.Forms.TreeNode)
+            Dim walk As Action(Of Windows.Forms.TreeNodeCollection) = Sub(ns)
+                                                                         For Each n As Windows.Forms.TreeNode In ns
+                                                                             nodes.Add(n)
+                                                                             walk(n.Nodes)
+                                                                         Next
+                                                                     End Sub
+            walk(tree.Nodes)
+            tree.SelectedNode = nodes.First(Function(n) n.Tag Is theRun)
+            Dim log As String = Path.Combine(ASEnvironment.ASIEnvVar, "bin", "notepad.log")
+            Dim before As Integer = If(File.Exists(log), File.ReadAllLines(log).Length, 0)
+            frm.Controls.OfType(Of Windows.Forms.ToolStrip).SelectMany(Function(t) t.Items.Cast(Of Windows.Forms.ToolStripItem)).First(Function(i) i.Name = "TSBtnMsgFile").PerformClick()
+            Dim until As DateTime = DateTime.Now.AddSeconds(20)
+            Do While (Not File.Exists(log) OrElse File.ReadAllLines(log).Length = before) AndAlso DateTime.Now < until
+                Threading.Thread.Sleep(100)
+            Loop
+            Assert.Equal("notepad.exe " & msgFile, File.ReadAllLines(log).Skip(before).Single)
+            frm.Close()
+        Finally
+            CloseModel(model)
+        End Try
+    End Sub
+
     ''' <summary>A single scenario of three replications, run to its end.</summary>
     Private Shared Function RunScenario(ByVal model As AMModel, ByVal theResponse As Response) As SingleScenarioAnalysis
         Dim analysis As New SingleScenarioAnalysis("Scenario")
