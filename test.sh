@@ -1,5 +1,5 @@
 #!/usr/bin/env bash
-# Builds every part of the suite (Suite.sln) and runs every test project under Mono.
+# Builds every part of the suite (Suite.sln) and runs every test project under Mono, on an Xvfb display.
 # Prints the runner's totals as "N passed, N failed" and exits non-zero when a test fails.
 set -uo pipefail
 cd "$(dirname "$0")"
@@ -7,10 +7,16 @@ export ASI="$PWD/build/ASI" MONO_IOMAP=all
 dotnet build Suite.sln -nologo -clp:ErrorsOnly -m:4 || { echo "build failed"; exit 1; }
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 mkdir -p build/results
+# One X server (Xvfb) for all the tests, on a display number that nothing else holds.
+n=100; while [ -e /tmp/.X$n-lock ] || [ -e /tmp/.X11-unix/X$n ]; do n=$((n + 1)); done
+Xvfb :$n -screen 0 1280x1024x24 -nolisten tcp >/dev/null 2>&1 & xvfb=$!
+trap 'kill $xvfb 2>/dev/null' EXIT
+for i in $(seq 50); do [ -e /tmp/.X11-unix/X$n ] && break; sleep 0.2; done
+export DISPLAY=:$n
 passed=0; failed=0; rc=0
 for dll in build/tests/*/*.Tests.dll; do
   name=$(basename "$dll" .dll)
-  xvfb-run -a mono "$runner" "$dll" -noappdomain -parallel none -xml "build/results/$name.xml" || rc=1
+  timeout 1200 mono "$runner" "$dll" -noappdomain -parallel none -xml "build/results/$name.xml" || rc=1
   if [ -f "build/results/$name.xml" ]; then
     read -r p f < <(python3 - "build/results/$name.xml" <<'PY'
 import sys, xml.etree.ElementTree as ET
