@@ -16,7 +16,9 @@ export DISPLAY=:$n
 passed=0; failed=0; rc=0
 for dll in build/tests/*/*.Tests.dll; do
   name=$(basename "$dll" .dll)
-  timeout 1200 mono "$runner" "$dll" -noappdomain -parallel none -xml "build/results/$name.xml" || rc=1
+  run() { timeout 1200 mono "$runner" "$dll" -noappdomain -parallel none -xml "build/results/$name.xml"; }
+  # Now and then a test process finds the X server refusing it; that assembly runs once more.
+  run || { grep -q "Could not open display" "build/results/$name.xml" 2>/dev/null && echo "$name: no display, once more" && sleep 2 && run; } || rc=1
   if [ -f "build/results/$name.xml" ]; then
     read -r p f < <(python3 - "build/results/$name.xml" <<'PY'
 import sys, xml.etree.ElementTree as ET
