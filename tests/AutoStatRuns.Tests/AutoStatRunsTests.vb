@@ -55,6 +55,12 @@ Public Class AutoStatRunsTests
         Return r
     End Function
 
+    ''' <summary>The factor on the mill's number of units.</summary>
+    Private Shared Function MillUnits(ByVal model As AMModel) As AMFactor
+        Dim sys As ASEntity = model.GetSystemByName("Plant")
+        Return New AMFactor("Mill units", sys, New AMString("Resource"), model.GetEntityByName(sys, New AMString("Resource"), "R_Mill"), New AMString("Default_Capacity"))
+    End Function
+
     ''' <summary>The run manager's loop: the executor runs the setup runs until none is left.</summary>
     Private Shared Sub ExecuteSetupRuns(ByVal executor As RunListExecutor)
         executor.InitExecutorsBeforeRunning()
@@ -141,8 +147,7 @@ Public Class AutoStatRunsTests
     Public Sub RunWhoseModelExitsWithAnErrorIsAnErrorRun()
         Dim model As AMModel = OpenAutoModModel()
         Try
-            Dim sys As ASEntity = model.GetSystemByName("Plant")
-            Dim units As New AMFactor("Mill units", sys, New AMString("Resource"), model.GetEntityByName(sys, New AMString("Resource"), "R_Mill"), New AMString("Default_Capacity"))
+            Dim units As AMFactor = MillUnits(model)
             Dim vals As New FactorValuePairList
             vals.AddFactorValuePair(New FactorValuePair(units, New IntegerValue(New IntegerType(), 0)))
             Dim good As New FactorValuePairList
@@ -485,8 +490,7 @@ Public Class AutoStatRunsTests
         Dim model As AMModel = OpenAutoModModel()
         Try
             Dim total As AMResponse = MillResponse(model, "Total")
-            Dim sys As ASEntity = model.GetSystemByName("Plant")
-            Dim units As New AMFactor("Mill units", sys, New AMString("Resource"), model.GetEntityByName(sys, New AMString("Resource"), "R_Mill"), New AMString("Default_Capacity"))
+            Dim units As AMFactor = MillUnits(model)
             FactorContainer.Add(units)
             Dim range As New FactorEditorData(units, FactorEditorData.EditorType.HighLow)
             range.AddEditorData(New EditorData("1", "", "", "", "", False, ""))
@@ -615,8 +619,7 @@ Public Class AutoStatRunsTests
         Dim model As AMModel = OpenAutoModModel()
         Try
             Dim total As AMResponse = MillResponse(model, "Total")
-            Dim sys As ASEntity = model.GetSystemByName("Plant")
-            Dim units As New AMFactor("Mill units", sys, New AMString("Resource"), model.GetEntityByName(sys, New AMString("Resource"), "R_Mill"), New AMString("Default_Capacity"))
+            Dim units As AMFactor = MillUnits(model)
             FactorContainer.Add(units)
             Dim range As New FactorEditorData(units, FactorEditorData.EditorType.BeginEndIncrement)
             For Each v As String In New String() {"1", "3", "1"}
