@@ -364,6 +364,9 @@ Public Module ASConst
     Public Shared Function NoMessageFile(ByVal theFile As Object) As String
       Return String.Format("The message file {0} does not exist.", theFile)
     End Function
+    Public Shared Function ResponseOutOfRange(ByVal theResponse As Object, ByVal theCompare As Object, ByVal theLimit As Object, ByVal theValue As Object) As String
+      Return String.Format("Audit {0} {1} {2}: {0} is out of range ({3}).", theResponse, theCompare, theLimit, theValue)
+    End Function
   End Class
 
   Public NotInheritable Class ScriptMessages
@@ -444,7 +447,7 @@ Public Module ASConst
 
   ''' <summary>Item 0 means no level chosen; the others are confidence levels between 0 and 1.</summary>
   Public NotInheritable Class ConfidenceIntervals
-    Public Shared ReadOnly AllIntervals As String() = {"None", "0.80", "0.90", "0.95", "0.99"}
+    Public Shared ReadOnly AllIntervals As String() = {"None", "0.8", "0.9", "0.95", "0.99"}
     Public Shared Function IsNumeric(ByVal theValue As String) As Boolean
       Dim d As Double
       Return Double.TryParse(theValue, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, d)

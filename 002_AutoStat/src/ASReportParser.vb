@@ -29,7 +29,7 @@ Public Class ASReportParser
     End Get
   End Property
 
-  ''' <summary>A finished run: its responses are read and its message file audited, then it is added.</summary>
+  ''' <summary>A finished run: its responses are read and it is audited, then it is added.</summary>
   Public Shared Sub AddParsingRequest(ByVal theRun As Run)
     If Not theRun.IsErrorRun Then
       For Each r As Response In ResponseContainer.AllResponses
@@ -59,6 +59,29 @@ Public Class ASReportParser
   Private Shared Sub AuditRun(ByVal theRun As Run)
     AuditContainer.Auditor.ExecuteMsgFileAudit(theRun)
     theRun.AuditResults.UpdateResults(AuditResult.AuditType.Message, New List(Of String)(AuditContainer.Auditor.Results))
+    ' The entity audits: each audited entity's statistic in each snap of the run's report.
+    AuditContainer.Auditor.Reset()
+    For Each kv As KeyValuePair(Of String, List(Of AutoModAuditDef)) In AuditContainer.AutoModAuditReportFiles
+      Dim rows As List(Of String()) = If(ReadTable(Path.Combine(theRun.ReportPath, kv.Key)), New List(Of String()))
+      For Each a As AutoModAuditDef In kv.Value
+        For Each ent As ASEntity In a.EntityList
+          Dim vals As List(Of Double) = TableValues(rows, ent.Name, a.StatResp.ColumnName)
+          For i As Integer = 0 To theRun.RunControl.SnapCount - 1
+            AuditContainer.Auditor.ExecuteAudit(a, ent, If(i < vals.Count, vals(i), Double.NaN), theRun.RunControl.GetSnapLenOf(i).INUnits(Units.SECONDS))
+          Next
+        Next
+      Next
+    Next
+    theRun.AuditResults.UpdateResults(AuditResult.AuditType.AutoMod, New List(Of String)(AuditContainer.Auditor.Results))
+    ' The response audits: each of the run's values of the response.
+    Dim failures As New List(Of String)
+    For Each a As ResponseAuditDef In AuditContainer.AllResponseAudits
+      Dim r As Response = ResponseContainer.Get(a.ResponseName)
+      For Each v As Double In r.GetAllSamples(theRun, r.DefaultSampleMethod)
+        If a.DoCompare(v, a.Compare, a.Value) Then failures.Add(ASConst.AuditMessages.ResponseOutOfRange(a.ResponseName, a.Compare, a.Value, v))
+      Next
+    Next
+    theRun.AuditResults.UpdateResults(AuditResult.AuditType.Response, failures)
   End Sub
 
   Private Shared Sub ParseResponse(ByVal theRun As Run, ByVal theResponse As Response)

@@ -122,6 +122,9 @@ Public Class AutoStatTests
         Assert.Equal(2.3646242516 * Math.Sqrt(32.0 / 7.0) / Math.Sqrt(8), st.GetHalfWidth(0.95), 6)
         st.Samples = New List(Of Double)(New Double() {3, 1, 2})
         Assert.Equal(2.0, st.Median, 9)
+        ' Of an odd count the middle value: the third of five.
+        st.Samples = New List(Of Double)(New Double() {1254, 1263, 1273, 1295, 1317})
+        Assert.Equal(1273.0, st.Median, 9)
     End Sub
 
     <Fact>
@@ -133,6 +136,24 @@ Public Class AutoStatTests
         Assert.Equal(11.5 - hw, Cell(table.GetRowCount, AddressOf table.GetValueAt, "CI Low", 2), 6)
         Assert.Equal(11.5 + hw, Cell(table.GetRowCount, AddressOf table.GetValueAt, "CI High", 2), 6)
         Assert.Equal(4.0, Cell(table.GetRowCount, AddressOf table.GetValueAt, "# of Runs", 2), 6)
+    End Sub
+
+    ''' <summary>The confidence interval window opens on the 0.9 level of its list, the table filled at that level.</summary>
+    <Fact>
+    Public Sub ConfidenceIntervalWindowOpensOnNinetyPercent()
+        Dim model As APModel = OpenModel()
+        Try
+            Throughput()
+            ConfidenceIntervalsFrm.Display(ConfidenceIntervalsFrm.FormType.ConfidenceIntervals, New ScenarioAnalysis(New ScenarioOutput(New List(Of Double()) From {A, B}, New List(Of Integer()) From {New Integer() {1, 2, 3, 4}, New Integer() {1, 2, 3, 4}}), 0))
+            Dim frm As Windows.Forms.Form = Windows.Forms.Application.OpenForms.OfType(Of ConfidenceIntervalsFrm).First
+            Assert.Equal("0.9", frm.Controls.Find("cboConfidenceLevel", True)(0).Text)
+            Dim grid As Windows.Forms.DataGridView = frm.Controls.Find("dgvData", True).OfType(Of Windows.Forms.DataGridView).First
+            Dim low As Windows.Forms.DataGridViewRow = grid.Rows.Cast(Of Windows.Forms.DataGridViewRow).First(Function(r) CStr(r.Cells(1).Value) = "CI Low")
+            Assert.Equal(11.5 - 2.3533634348 * Math.Sqrt(5.0 / 3.0) / 2, CDbl(low.Cells(2).Value), 6)   ' t(0.95, 3) s / sqrt(n)
+            frm.Close()
+        Finally
+            CloseModel(model)
+        End Try
     End Sub
 
     <Fact>

@@ -107,6 +107,30 @@ Public Class AutoStatRunsTests
             CloseModel(model)
         End Try
     End Sub
+    ''' <summary>
+    ''' The mill's total audited as the audit setups make them: an AutoMod audit (above 55) and a
+    ''' response audit (below 20). Runs of 2, 4 and 12 hours pass about 13, 27 and 80 loads.
+    ''' </summary>
+    <Fact>
+    Public Sub RunsAreAuditedOnTheirReportsAndResponses()
+        Dim model As AMModel = OpenAutoModModel()
+        Try
+            MillResponse(model, "Total")
+            Dim amGrid As New Windows.Forms.DataGridView With {.ColumnCount = 8, .AllowUserToAddRows = False}
+            amGrid.Rows.Add("Plant", "Resource", "Total", ">", "the number", "55", AutoModAuditDef.EXCEPT_FOR, "")
+            AuditContainer.CreateAutoModAuditList(amGrid)
+            Dim respGrid As New Windows.Forms.DataGridView With {.ColumnCount = 3, .AllowUserToAddRows = False}
+            respGrid.Rows.Add("Mill Total", "<", "20")
+            AuditContainer.CreateResponseAuditList(respGrid)
+            ASModel.Model.SetupRuns = New RunList From {model.CreateRun(New FactorValuePairList, New RunControl(1, New Time(2, "Hours")), 1), _
+                model.CreateRun(New FactorValuePairList, New RunControl(1, New Time(4, "Hours")), 2), model.CreateRun(New FactorValuePairList, New RunControl(1, New Time(12, "Hours")), 3)}
+            ExecuteSetupRuns(New AMRunExecutor)
+            Dim failures As IEnumerable(Of String) = RunContainer.DoneRuns.Runs.OrderBy(Function(r) r.RngId).Select(Function(r) String.Join(" ", r.AuditResults.Results.Select(Function(a) a.Type.ToString & a.Results.Count)))
+            Assert.Equal(New String() {"Message0 AutoMod0 Response1", "Message0 AutoMod0 Response0", "Message0 AutoMod1 Response0"}, failures)
+        Finally
+            CloseModel(model)
+        End Try
+    End Sub
     ''' <summary>Two local runs at once, as the AutoMod parallel setup sets them: each in its own copy of the model.</summary>
     <Fact>
     Public Sub ParallelRunsGoTwoAtATimeInTheirOwnFolders()
