@@ -54,6 +54,8 @@ Public Class ASReportParser
       AuditRun(r)
     Next
     AuditContainer.RaiseOnAuditResultsChangedEvent()
+    ' The setup window's "Executing Audits" dialog closes once the runs are audited again.
+    If Not IsNothing(ProgressDialogFrm.Instance(False)) Then ProgressDialogFrm.Instance(False).CloseInstance()
   End Sub
 
   Private Shared Sub AuditRun(ByVal theRun As Run)
