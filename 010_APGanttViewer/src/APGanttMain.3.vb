@@ -62,6 +62,11 @@ Partial Public Class APGanttMain
 		' The handler is attached to a Shared event for the life of the process.
 		AddHandler ColorScheme.OnColorSchemeIndexChanged, AddressOf OnColorSchemeIndexChanged_Handler
 
+		' Under Mono, InvokeRequired is False on every thread until the handle's creation has
+		' ended, and a form first shown without a handle raises HandleCreated and Load inside it.
+		' Made here, the handle is complete when Load opens the color schemes and the run.
+		CreateHandle()
+
 	End Sub
 
 	Public ReadOnly Property [PreviousEntities]() As Dictionary(Of String, List(Of String))
@@ -165,18 +170,14 @@ Partial Public Class APGanttMain
 	End Property
 
 	''' <summary>
-	''' HandleCreated fires before Load, so the configuration read here is in place when Load
-	''' applies the window size.
+	''' The configuration is read first, so it is in place when the window size is applied.
 	''' </summary>
-	Private Sub APGanttMain_HandleCreated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.HandleCreated
+	Private Sub APGanttMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 		mySplashScreen.Message = "Reading Configuration File..."
 		APGanttConfig.ReadConfigFile(Me)
 		mySplashScreen.Message = "Reading Previous Entities File..."
 		APGanttConfig.ReadPreviousEntitiesFile(Me)
 		If theArgFileName <> String.Empty Then Me.OpenGanttFile(theArgFileName)
-	End Sub
-
-	Private Sub APGanttMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 		Me.Size = APGanttConfig.MainWinSize
 		' Set after the size is applied, so that resize does not write the size back; Resize
 		' stores the size only in the Normal state.

@@ -6,7 +6,8 @@ Imports ZalvaNexAP.Applications.Gantt
 ''' <summary>
 ''' Runs the viewer's own read job (ReadGanttFile, which the main form queues for a file it opens)
 ''' on hand-made runs, then the colour scheme and details jobs on what it read. The main form is
-''' built as the program builds it but never shown, so the test host's command line opens nothing.
+''' built as the program builds it; only the start test shows it, with its own run in place of the
+''' test host's command line.
 ''' </summary>
 Public Class GanttViewerTests
 
@@ -156,6 +157,29 @@ Public Class GanttViewerTests
         Dim reread As APColorScheme = m_Main.AllColorSchemes.Values.Cast(Of APColorScheme)().First(Function(s) s.FileName = copy)
         Assert.Equal(Color.FromArgb(255, 1, 2, 3).ToArgb(), reread.GanttColors(APGanttColors.MinorGrid).ToArgb())
         Assert.Equal(Color.FromArgb(255, 10, 20, 30).ToArgb(), CType(reread.GetGanttModeColors("Status").ColorTable("Busy"), APDiscreteColor).Color.ToArgb())
+    End Sub
+
+    <Fact>
+    Public Sub StartOpensTheConfiguredColorSchemesAndSelectsTheSavedOne()
+        Dim cfg As String = Path.Combine(Path.GetDirectoryName(Application.ExecutablePath), "apgv.cfg")
+        Dim saved As String = If(File.Exists(cfg), File.ReadAllText(cfg), Nothing)
+        Dim lines As New List(Of String) From {"<ConfigurationOptions SelectedColorScheme=""Print"">"}
+        For Each name As String In {"Plant", "Print", "Office", "Night", "Day"}
+            lines.Add("<ColorScheme FileName=""" & Write(name & ".gvs", "<ColorScheme />") & """ />")
+        Next
+        lines.Add("</ConfigurationOptions>")
+        File.WriteAllLines(cfg, lines)
+        Try
+            ' As the program starts on a run: the run named on its command line, then shown.
+            m_Main.GetType().GetField("theArgFileName", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(m_Main, OldFormatRun())
+            m_Main.Show()
+            WaitFor(Function() m_Main.AllColorSchemes.Count = 5 AndAlso m_Main.OpenRunCount = 1)
+
+            Assert.Equal("Print", m_Main.SelectedColorScheme.Name)
+            Assert.Equal(5, CType(m_Main.Controls.Find("cboColorScheme", True)(0), ComboBox).Items.Count)
+        Finally
+            If saved Is Nothing Then File.Delete(cfg) Else File.WriteAllText(cfg, saved)
+        End Try
     End Sub
 
     <Fact>
