@@ -209,10 +209,9 @@ Module MiscGlobalConstAndMethods
         i = pathName.LastIndexOf("\"c) + 1
         If i > 0 AndAlso i < pathName.Length Then
             Dim model As String = pathName.Substring(i, 1)
-            model = model.ToUpper()
             model = model & pathName.Substring(i + 1, pathName.Length - i - 1)
-            ' Strips from the last ".a" or ".x", so "c:/models/plant.asd" gives "Plant". The first
-            ' letter is upper-cased. A name that starts with ".a" or ".x" keeps its extension
+            ' Strips from the last ".a" or ".x", so "c:/models/plant.asd" gives "plant", in the
+            ' case the path has. A name that starts with ".a" or ".x" keeps its extension
             ' because i must be above 0.
             i = model.LastIndexOf(".a")
             If i > 0 Then
@@ -375,14 +374,15 @@ Module MiscGlobalConstAndMethods
     End Function
 
     Public Function basePathWithoutASD(ByVal thePathName As String) As String
-        ' The whole path is lower-cased, so every name derived from it is lower-case.
-        thePathName = thePathName.ToLower()
-        ' Matches ".asd" anywhere, so "C:\M\P.asd\options.def" gives "c:\m\p". An unrecognised
+        ' Matching uses a lower-cased copy, but the result is cut from the path as given, so its
+        ' case is kept.
+        Dim lowcasePath As String = thePathName.ToLower()
+        ' Matches ".asd" anywhere, so "C:\M\P.asd\options.def" gives "C:\M\P". An unrecognised
         ' path gives "".
-        Dim i As Integer = thePathName.LastIndexOf(".asd")
+        Dim i As Integer = lowcasePath.LastIndexOf(".asd")
         If i > 0 Then Return thePathName.Substring(0, i)
-        If thePathName.EndsWith(".xmd") Then Return thePathName.Substring(0, thePathName.Length - ".xmd".Length)
-        If thePathName.EndsWith(".xmdx") Then Return thePathName.Substring(0, thePathName.Length - ".xmdx".Length)
+        If lowcasePath.EndsWith(".xmd") Then Return thePathName.Substring(0, thePathName.Length - ".xmd".Length)
+        If lowcasePath.EndsWith(".xmdx") Then Return thePathName.Substring(0, thePathName.Length - ".xmdx".Length)
         Return ""
     End Function
 
@@ -390,8 +390,8 @@ Module MiscGlobalConstAndMethods
                                             ByRef theOptionsName As String, _
                                             ByRef theXMDName As String, _
                                             ByRef theXMDXName As String)
-        ' "C:\M\Plant.asd" gives "c:\m\plant.asd\options.def", "c:\m\plant.xmd" and
-        ' "c:\m\plant.xmdx". All three are empty when the path is not recognised.
+        ' "C:\M\Plant.asd" gives "C:\M\Plant.asd\options.def", "C:\M\Plant.xmd" and
+        ' "C:\M\Plant.xmdx". All three are empty when the path is not recognised.
         thePathName = basePathWithoutASD(thePathName)
         If thePathName <> String.Empty Then
             theOptionsName = thePathName & ".asd\options.def"

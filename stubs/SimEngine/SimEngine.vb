@@ -111,7 +111,6 @@ Module SimEngine
     Private Sub Run(ByVal model As String, ByVal runLength As Double, ByVal multiRep As Boolean)
         Dim modelDir As String = model & ".asd\"
         Dim name As String = model.Substring(Math.Max(model.LastIndexOf("\"c), model.LastIndexOf("/"c)) + 1)
-        If name.Length > 0 Then name = Char.ToUpper(name(0)) & name.Substring(1)
 
         Status("Reading model")
         Dim options As List(Of String()) = ReadRecords(modelDir & "options.def", False)

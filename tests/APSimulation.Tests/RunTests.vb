@@ -13,10 +13,10 @@ Public Class RunTests
 
     Private Shared ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "APSimulation.Tests")
 
-    Private Shared Function MakeModel(ByVal folder As String) As String
+    Private Shared Function MakeModel(ByVal folder As String, Optional ByVal name As String = "Line") As String
         Dim models As String = Path.Combine(Root, folder, "models")
         If Directory.Exists(models) Then Directory.Delete(models, True)
-        Dim asd As String = Path.Combine(models, "Line.asd")
+        Dim asd As String = Path.Combine(models, name & ".asd")
         Directory.CreateDirectory(asd)
         File.WriteAllText(Path.Combine(asd, "options.def"), String.Join(vbCrLf, _
             "~ options of the Line model", "SIM_HORIZON" & vbTab & "5" & vbTab & "days", _
@@ -33,9 +33,9 @@ Public Class RunTests
         Return asd
     End Function
 
-    Private Shared Function NewModel(ByVal folder As String) As APModel
+    Private Shared Function NewModel(ByVal folder As String, Optional ByVal name As String = "Line") As APModel
         APEnvironment.EncodingFormat = "UTF-8"
-        Return New APModel("Line", MakeModel(folder))
+        Return New APModel(name, MakeModel(folder, name))
     End Function
 
     ''' <summary>Starts the run as the main window does and waits for it, keeping the window's messages going.</summary>
@@ -160,11 +160,12 @@ Public Class RunTests
     ''' <summary>
     ''' The results view's Message and Reports on a finished run, as the model window's buttons call
     ''' them: the message file goes to WordPad (the host-utility stand-in in $ASI/bin logs its command
-    ''' line), the reports to the report viewer add-in opened through the Excel stand-in.
+    ''' line), the reports to the report viewer add-in opened through the Excel stand-in. The model is
+    ''' named as the README says (models/line.asd); the run's files take that name.
     ''' </summary>
     <Fact>
     Public Sub ResultsOpenTheMessageFileAndTheReportViewer()
-        Dim model As APModel = NewModel("results")
+        Dim model As APModel = NewModel("results", "line")
         Run(model).runWindow.Dispose()
         Dim tree As New APModelResultsTreeView()
         tree.Model = model
@@ -178,7 +179,7 @@ Public Class RunTests
             If File.Exists(log) AndAlso File.ReadAllText(log).EndsWith(Environment.NewLine) Then Exit For
             Thread.Sleep(100)
         Next
-        Assert.Equal("write.exe " & Path.Combine(Path.GetDirectoryName(model.PathName), "Line.message"), File.ReadAllText(log).TrimEnd())
+        Assert.Equal("write.exe " & Path.Combine(Path.GetDirectoryName(model.PathName), "line.message"), File.ReadAllText(log).TrimEnd())
 
         results.OpenReports()
         Dim excel As Microsoft.Office.Interop.Excel.Application = Dalrinor.ZalvaNexAP.APAddInMgr.APExcelMgr.getAPExcelForModel(model.PathName, False).xlReportViewer

@@ -77,13 +77,10 @@ Namespace Dalrinor.ZalvaNexAP.Common
     End Function ' GetBasePath
 
     ''' <summary>
-    ''' Only the first letter is raised ("foo" gives "Foo"). A one-character name keeps its case.
+    ''' The name keeps the case of the path ("C:\M\foo.dir\foo.mod" gives "foo").
     ''' </summary>
     Public Shared Function GetModelName(ByVal thePath As String) As String
       Dim aName As String = Path.GetFileNameWithoutExtension(GetBasePath(thePath))
-      If aName.Length > 1 Then
-        aName = aName.Substring(0, 1).ToUpper() + aName.Substring(1)
-      End If
       Return aName
     End Function ' GetModelName
 
@@ -223,8 +220,7 @@ Namespace Dalrinor.ZalvaNexAP.Common
         Return thePath
       End If
 
-      ' The folder keeps the original case but the file name is capitalized: "C:\M\foo.arc" gives
-      ' "C:\M\foo.dir\Foo.mod".
+      ' The file is named like its folder: "C:\M\foo.arc" gives "C:\M\foo.dir\foo.mod".
       Return Path.Combine(GetBasePath(thePath) + ".dir", GetModelName(thePath) + ".mod")
 
     End Function ' GetMODFileName
