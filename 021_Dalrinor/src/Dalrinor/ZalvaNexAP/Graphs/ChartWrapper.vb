@@ -427,8 +427,10 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
                 Dim stream As New System.IO.MemoryStream(itsBuffer)
                 chart.Deserialize(stream)
                 ' Applied after Deserialize, so the stored range and clock time are the last
-                ' values set. With no buffer, nothing is applied at all.
-                chart.SetDateRange(itsStartDate, itsRunLength)
+                ' values set. With no buffer, nothing is applied at all. A graph read from its file
+                ' has no run length (Start, RunLength and ClockTime are not saved), and the chart
+                ' then keeps its own range.
+                If itsRunLength > 0 Then chart.SetDateRange(itsStartDate, itsRunLength)
                 chart.ClockTime = itsClockTime
             End If
         End Sub

@@ -1548,9 +1548,11 @@ Namespace Dalrinor.ZalvaNexAP.Graphs.UI
 		End Sub
 
 		' Update the icon visibility
-		Private Shared Sub UpdateVisibility(ByVal ctrl As Control, _
+		Private Sub UpdateVisibility(ByVal ctrl As Control, _
 		 ByVal visible As Boolean, Optional ByVal waitTillComplete As Boolean = False)
-			If Not ctrl.InvokeRequired Then
+			' The check is made on the editor, not on ctrl: a hidden panel or picture has no handle
+			' yet, and showing it from a pool thread would make its handle on that thread.
+			If Not Me.InvokeRequired Then
 				ctrl.Visible = visible
 			Else
 				Dim handler As New UpdateVisibilityHandler(AddressOf UpdateVisibility)
@@ -1559,9 +1561,9 @@ Namespace Dalrinor.ZalvaNexAP.Graphs.UI
 				' animation posts with BeginInvoke, so its 200 ms timing is not held up by the UI
 				' thread.
 				If (waitTillComplete) Then
-					ctrl.Invoke(handler, New Object() {ctrl, visible, waitTillComplete})
+					Me.Invoke(handler, New Object() {ctrl, visible, waitTillComplete})
 				Else
-					ctrl.BeginInvoke(handler, New Object() {ctrl, visible, waitTillComplete})
+					Me.BeginInvoke(handler, New Object() {ctrl, visible, waitTillComplete})
 				End If
 			End If
 		End Sub

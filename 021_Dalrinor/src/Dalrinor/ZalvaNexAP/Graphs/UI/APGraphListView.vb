@@ -18,9 +18,9 @@ Partial Public Class APGraphListView
 
     Private itsGraphs As APGraphCollection
     ''' <summary>
-    ''' This collection wraps the same underlying items as the base ListView.Items. Only calls made
-    ''' through this type run the lookup and check-state bookkeeping, because its Add, Remove and
-    ''' Clear shadow the base members rather than override them.
+    ''' This collection works on the items of the base ListView.Items, which the control draws and
+    ''' selects from. Only calls made through this type run the lookup and check-state bookkeeping,
+    ''' because its Add, Remove and Clear shadow the base members rather than override them.
     ''' </summary>
     Private itsItems As New APGraphListViewItemCollection(Me)
     Private itsCheckList As IList
@@ -528,27 +528,49 @@ Partial Public Class APGraphListView
             itsOwner = owner
         End Sub
 
+        ' The list view's own items. Under Mono a collection made with New(owner) keeps a list of
+        ' its own, which the control never draws nor selects from, so every call goes here.
+        Private ReadOnly Property ListItems() As ListView.ListViewItemCollection
+            Get
+                Return DirectCast(itsOwner, ListView).Items
+            End Get
+        End Property
+
+        Public Shadows ReadOnly Property Count() As Integer
+            Get
+                Return ListItems.Count
+            End Get
+        End Property
+
+        Public Shadows Function GetEnumerator() As IEnumerator
+            Return ListItems.GetEnumerator()
+        End Function
+
+        Public Shadows Sub RemoveAt(ByVal index As Integer)
+            ListItems.RemoveAt(index)
+        End Sub
+
         Public Shadows Function Add(ByVal graph As APGraph) As APGraphListViewItem
             Return Add(New APGraphListViewItem(graph))
         End Function
 
         Public Shadows Function Add(ByVal item As APGraphListViewItem) As APGraphListViewItem
-            MyBase.Add(item)
+            ListItems.Add(item)
             OnInsert(item)
             Return item
         End Function
 
         Public Overloads Sub AddRange(ByVal items() As APGraphListViewItem)
-            MyBase.AddRange(CType(items, ListViewItem()))
+            ListItems.AddRange(CType(items, ListViewItem()))
         End Sub
 
         Public Shadows Sub Remove(ByVal item As APGraphListViewItem)
-            MyBase.Remove(item)
+            ListItems.Remove(item)
             OnRemove(item)
         End Sub
 
         Public Shadows Sub Clear()
-            MyBase.Clear()
+            ListItems.Clear()
             OnClear()
         End Sub
 
@@ -565,7 +587,7 @@ Partial Public Class APGraphListView
         End Sub
 
         Public Overloads Sub Insert(ByVal index As Integer, ByVal item As APGraphListViewItem)
-            MyBase.Insert(index, item)
+            ListItems.Insert(index, item)
             OnInsert(item)
         End Sub
 
@@ -595,14 +617,14 @@ Partial Public Class APGraphListView
 
         Default Public Overloads Property Item(ByVal index As Integer) As APGraphListViewItem
             Get
-                Item = CType(MyBase.Item(index), APGraphListViewItem)
+                Item = CType(ListItems(index), APGraphListViewItem)
             End Get
 
             Set(ByVal Value As APGraphListViewItem)
                 ' The old item's bookkeeping is removed before the replacement's is added, so the
                 ' lookup and the checked list stay consistent.
                 OnRemove(Item(index))
-                MyBase.Item(index) = Value
+                ListItems(index) = Value
                 OnInsert(Value)
             End Set
         End Property
