@@ -234,6 +234,31 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub GraphsTabListsTheModelsGraphs()
+        ' A graph definition in the model's Line.asg folder, written through the model's graph collection.
+        Dim definitions As New APModel("Line", ModelPath)
+        definitions.Graphs.Add(definitions.Graphs.NewGraph("Flow"))
+        Dim model As APModelNode = Line(OpenProject())
+        m_Form.ActivateSelectedZalvaNexAPModel(model)
+        Dim window As APModelForm = model.modelForm
+        Dim tabs As TabControl = CType(window.Controls.Find("modelTabControl", True)(0), TabControl)
+        Dim graphs As ListView = CType(window.Controls.Find("lvGraphs", True)(0), ListView)
+        Dim show As Action(Of String) = Sub(tab)
+                                            tabs.SelectedTab = CType(window.Controls.Find(tab, True)(0), TabPage)
+                                            Dim until As Date = Now.AddSeconds(20)
+                                            Do
+                                                Application.DoEvents()
+                                            Loop Until graphs.Visible OrElse tab <> "tabGraphs" OrElse Now > until
+                                        End Sub
+        ' The first showing loads the graphs on pool threads; back on the tab later, the list shows at once.
+        show("tabGraphs")
+        show("tabDetails")
+        show("tabGraphs")
+        Assert.True(graphs.Visible)
+        Assert.Equal(New String() {"Flow"}, graphs.Items.Cast(Of ListViewItem).Select(Function(item) item.Text).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub SingleWindowModeReusesOneModelWindow()
         Dim project As APProjectNode = OpenProject()
         APModelNode.createDefaultModelNode(ModelPath, project, True)
