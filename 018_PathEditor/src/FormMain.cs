@@ -459,8 +459,8 @@ namespace PathEditor
         {
             MenuStrip menu = new MenuStrip();
             ToolStripMenuItem file = new ToolStripMenuItem("File");
-            file.DropDownItems.Add(new ToolStripMenuItem("&Open...", null, menuOpen_Click, Keys.Control | Keys.O));
-            file.DropDownItems.Add(new ToolStripMenuItem("&Save", null, delegate { if (mMvt != null) Save(mMvt.filename); }, Keys.Control | Keys.S));
+            file.DropDownItems.Add(new ToolStripMenuItem("&Open...", null, menuOpen_Click) { ShortcutKeys = Keys.Control | Keys.O });
+            file.DropDownItems.Add(new ToolStripMenuItem("&Save", null, delegate { if (mMvt != null) Save(mMvt.filename); }) { ShortcutKeys = Keys.Control | Keys.S });
             file.DropDownItems.Add("Save &As...", null, menuSaveAs_Click);
             file.DropDownItems.Add("&Restore Original", null, menuRestore_Click);
             file.DropDownItems.Add(new ToolStripSeparator());
