@@ -48,6 +48,7 @@ Public Class StartupFrm
 
 		If Not IsNothing(frm) Then
 			frm.ShowDialog()
+			frm.Dispose()
 		End If
 
 		Close()
