@@ -63,9 +63,9 @@ Partial Public Class BuildS8
 
         Dim taskResourceObj As TaskResource
 
-        ' Any runtime error from here on jumps to L0 and skips the remaining steps, including
-        ' writing the model files. One example is reading InnerXml of a node that
-        ' SelectSingleNode did not find.
+        ' Any runtime error from here on jumps to L0, which returns False and skips the
+        ' remaining steps, including writing the model files. One example is reading InnerXml
+        ' of a node that SelectSingleNode did not find.
         On Error GoTo L0
         BuildAmodModel = True
         FormS8.rtfMsg.Text = vbNullString
@@ -1921,7 +1921,7 @@ Partial Public Class BuildS8
 
         Return BuildAmodModel
 L0:
-        Return BuildAmodModel
+        Return False
     End Function
 
 End Class

@@ -91,6 +91,20 @@ Public Class S8BuilderTests
     End Sub
 
     <Fact>
+    Public Sub ConvertReportsABuildThatStopsOnAMissingElement()
+        ' line.xml without the work entry point's Routemode
+        Dim doc As New XmlDocument()
+        doc.Load(m_Model)
+        Dim entry As XmlNode = doc.SelectSingleNode("//SimulationObject[@Type='Work Entry Point']")
+        entry.RemoveChild(entry.SelectSingleNode("Routemode"))
+        Dim model As String = Path.Combine(m_Dir, "noroute.xml")
+        doc.Save(model)
+        m_Form = New frmS8()
+        Assert.Equal(frmS8.Error.Converting, m_Form.Convert2Amod(model, Win(m_Dir), "noroute", "sdxarc"))
+        Assert.False(Directory.Exists(Path.Combine(m_Dir, "noroute.sdxarc")))
+    End Sub
+
+    <Fact>
     Public Sub DialogConvertsAndKeepsThePaths()
         ShowForm()
         Ctl(Of TextBox)("txtSimul8").Text = m_Model
