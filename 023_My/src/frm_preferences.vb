@@ -686,23 +686,4 @@ Public Class frm_preferences
         save_defs("dtrace.def")
     End Sub
 
-    Private Sub Open_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem2.Click
-        Dim myopen As New OpenFileDialog
-        myopen.Filter = "Defaults(*.def)|*.def"
-        If myopen.ShowDialog = DialogResult.OK Then
-            defs = read_defs(myopen.FileName)
-            fill_values(m_index)
-        End If
-    End Sub
-
-    Private Sub SaveAs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem3.Click
-        Dim mysave As New SaveFileDialog
-        mysave.Filter = "Defaults(*.def)|*.def"
-        If mysave.ShowDialog = DialogResult.OK Then save_defs(mysave.FileName)
-    End Sub
-
-    Private Sub Exit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
-        Me.Close()
-    End Sub
-
 End Class
