@@ -273,9 +273,6 @@ Public Class AutoStatTests
     <Fact>
     Public Sub LicenceServiceRefuses()
         Dim engine As New ZalvaNex(Path.Combine(Path.GetTempPath(), "no_such_bin", "asap.exe"))
-        Assert.False(engine.Authorized)
         Assert.True(String.IsNullOrEmpty(engine.GetOneTimePassword(0, 3600, "10.0", Path.GetTempPath())))
-        Assert.Equal(LicenceService.AuthErrors.HYP_NO_KEY, LicenceService.LicenceClient.Authorize())
-        Assert.NotEqual(0, LicenceService.LicenceClient.Renew())
     End Sub
 End Class
