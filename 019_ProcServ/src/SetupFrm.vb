@@ -265,20 +265,20 @@ Public Class SetupFrm
             ' Both explicit and inherited rules are read, with accounts translated to NTAccount
             ' names.
             If GAS IsNot Nothing Then
-            For Each FSAR As FileSystemAccessRule In GAS.GetAccessRules(True, True, GetType(NTAccount))
-                ' A rule counts only when its rights equal FullControl, ReadData or Write exactly.
-                ' Both read and write must be found among the Allow rules.
-                If FSAR.FileSystemRights.CompareTo(FileSystemRights.FullControl) = 0 AndAlso _
-                        FSAR.AccessControlType.CompareTo(AccessControlType.Allow) = 0 Then
-                    CanRead = True : CanWrite = True
-                ElseIf FSAR.FileSystemRights.CompareTo(FileSystemRights.ReadData) = 0 AndAlso _
-                        FSAR.AccessControlType.CompareTo(AccessControlType.Allow) = 0 Then
-                    CanRead = True
-                ElseIf FSAR.FileSystemRights.CompareTo(FileSystemRights.Write) = 0 AndAlso _
-                  FSAR.AccessControlType.CompareTo(AccessControlType.Allow) = 0 Then
-                    CanWrite = True
-                End If
-            Next
+                For Each FSAR As FileSystemAccessRule In GAS.GetAccessRules(True, True, GetType(NTAccount))
+                    ' A rule counts only when its rights equal FullControl, ReadData or Write exactly.
+                    ' Both read and write must be found among the Allow rules.
+                    If FSAR.FileSystemRights.CompareTo(FileSystemRights.FullControl) = 0 AndAlso _
+                            FSAR.AccessControlType.CompareTo(AccessControlType.Allow) = 0 Then
+                        CanRead = True : CanWrite = True
+                    ElseIf FSAR.FileSystemRights.CompareTo(FileSystemRights.ReadData) = 0 AndAlso _
+                            FSAR.AccessControlType.CompareTo(AccessControlType.Allow) = 0 Then
+                        CanRead = True
+                    ElseIf FSAR.FileSystemRights.CompareTo(FileSystemRights.Write) = 0 AndAlso _
+                      FSAR.AccessControlType.CompareTo(AccessControlType.Allow) = 0 Then
+                        CanWrite = True
+                    End If
+                Next
             End If
             If CanRead = False Then
                 MsgBox("You do not have permissions to read the folder " & ExecPath & ".", MsgBoxStyle.Critical, "Process Server")
