@@ -1,6 +1,5 @@
 using System;
 using System.Collections;
-using System.Globalization;
 namespace PathEditor
 {
     /// <summary>
@@ -169,7 +168,7 @@ namespace PathEditor
             ArrayList pointDist = new ArrayList();
 
             foreach (ControlPoint pt in path.existingPoints)
-                pointDist.Add(Double.Parse(pt.distFromStart, CultureInfo.InvariantCulture));
+                pointDist.Add(Double.Parse(pt.distFromStart));
             // An extra sentinel past the end so the last stretch of the path is filled by the same
             // loop.
             pointDist.Add(length + firstPointDist); //add extra one past the end.
@@ -184,7 +183,7 @@ namespace PathEditor
 
                 while (workingDist >=firstPointDist) //place backwards down the path.
                 {
-                    ControlPoint _temp = new ControlPoint(spec, string.Format("{0}_{1}", prefix, nextAutoId++), path.name, workingDist.ToString(CultureInfo.InvariantCulture));
+                    ControlPoint _temp = new ControlPoint(spec, string.Format("{0}_{1}", prefix, nextAutoId++), path.name, workingDist.ToString());
                     path.addedPoints.Add(_temp);
                     pointsPlaced++;
                     workingDist -= distBetweenPoints;
@@ -195,7 +194,7 @@ namespace PathEditor
 
                 if ((distFromStart - (pointsPlaced * distBetweenPoints)) - squeezeDistance >=  (lastExistPoint + squeezeDistance))
                 {
-                    ControlPoint point = new ControlPoint(spec, string.Format("{0}_{1}", prefix, nextAutoId++), path.name, ((lastExistPoint + ((distFromStart - (pointsPlaced * distBetweenPoints)) - lastExistPoint) / 2).ToString(CultureInfo.InvariantCulture)));
+                    ControlPoint point = new ControlPoint(spec, string.Format("{0}_{1}", prefix, nextAutoId++), path.name, ((lastExistPoint + ((distFromStart - (pointsPlaced * distBetweenPoints)) - lastExistPoint) / 2).ToString()));
                     path.addedPoints.Add(point);
                 }
                 lastExistPoint = distFromStart;

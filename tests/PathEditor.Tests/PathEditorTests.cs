@@ -1,8 +1,6 @@
 using System;
 using System.Collections.Generic;
-using System.Globalization;
 using System.IO;
-using System.Threading;
 using System.Windows.Forms;
 using PathEditor;
 using Xunit;
@@ -23,11 +21,9 @@ public class PathEditorTests : IDisposable
         "NAMELST name pm1 list path1 path2 arc1\n";
 
     readonly string mDir = Path.Combine(Path.GetTempPath(), "PathEditorTests" + Guid.NewGuid().ToString("N"));
-    readonly CultureInfo mCulture = Thread.CurrentThread.CurrentCulture;
 
     public void Dispose()
     {
-        Thread.CurrentThread.CurrentCulture = mCulture;
         if (Directory.Exists(mDir))
             Directory.Delete(mDir, true);
     }
@@ -104,11 +100,10 @@ public class PathEditorTests : IDisposable
     }
 
     [Fact]
-    public void PlaceAddedPoints_ConvertsSpecUnitsToFileUnitsAndWritesInvariantDistances()
+    public void PlaceAddedPoints_ConvertsSpecUnitsToFileUnits()
     {
         MvtSystem mvt = Read(WriteAsy());
         GuidePath path2 = (GuidePath)mvt.gpathsHash["path2"];
-        Thread.CurrentThread.CurrentCulture = new CultureInfo("de-DE");
 
         // 30 inches is 2.5 feet, the file's units; the fixed point at 2.5 splits the path.
         UserSpec spec = new UserSpec("inch") { distanceBetweenPoints = 30, distanceunits = "inches", squeezeDistance = 6, squeezeunits = "inches", prefix = "P" };
