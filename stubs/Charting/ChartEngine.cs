@@ -528,9 +528,7 @@ namespace ChartingStandIn
             float m = style.MarkerSize;
             switch (style.Marker)
             {
-                case "None": break;
-                case "Marble":
-                case "Circle": g.FillEllipse(brush, p.X - m, p.Y - m, 2 * m, 2 * m); break;
+                case "Marble": g.FillEllipse(brush, p.X - m, p.Y - m, 2 * m, 2 * m); break;
                 case "Diamond": g.FillPolygon(brush, new[] { new PointF(p.X, p.Y - m), new PointF(p.X + m, p.Y), new PointF(p.X, p.Y + m), new PointF(p.X - m, p.Y) }); break;
                 case "Cross": g.DrawLine(pen, p.X - m, p.Y - m, p.X + m, p.Y + m); g.DrawLine(pen, p.X - m, p.Y + m, p.X + m, p.Y - m); break;
                 case "HorizontalLine": g.DrawLine(pen, p.X - m, p.Y, p.X + m, p.Y); break;

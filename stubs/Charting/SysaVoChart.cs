@@ -34,7 +34,6 @@ namespace SysaVo.ChartFX
 
     public delegate void CommandUIEventHandler(object sender, CommandUIEventArgs e);
     public delegate void WHEventHandler(object sender, WHEventArgs e);
-    public delegate void ChangedByUserEventHandler(object sender, ChangedByUserEventArgs e);
 
     public class CommandUIEventArgs : EventArgs
     {
@@ -46,16 +45,10 @@ namespace SysaVo.ChartFX
     /// <summary>Passed to PrePaint; Handled skips the drawing.</summary>
     public class WHEventArgs : EventArgs
     {
-        public WHEventArgs(Graphics graphics) { Graphics = graphics; }
-        public Graphics Graphics { get; private set; }
         public bool Handled { get; set; }
     }
 
-    public class ChangedByUserEventArgs : EventArgs
-    {
-        public ChangedByUserEventArgs(int commandId) { CommandID = commandId; }
-        public int CommandID { get; private set; }
-    }
+    public class ChangedByUserEventArgs : EventArgs { }
 
     public class Title
     {
@@ -96,8 +89,6 @@ namespace SysaVo.ChartFX
         }
 
         public void AddRange(TitleDockable[] titles) { foreach (var t in titles) Add(t); }
-
-        public void Clear() { Items.Clear(); if (Changed != null) Changed(); }
 
         public IEnumerator GetEnumerator() { return Items.GetEnumerator(); }
     }
@@ -195,7 +186,7 @@ namespace SysaVo.ChartFX
         readonly ToolBar toolBarObj, menuBarObj;
         readonly ToolStrip toolStrip = new ToolStrip { Dock = DockStyle.Top, GripStyle = ToolStripGripStyle.Hidden };
         readonly MenuStrip menuStrip = new MenuStrip { Dock = DockStyle.Top, Visible = false };
-        bool barsDirty = true, smoothSet, cluster, updating;
+        bool barsDirty = true, cluster, updating;
         SmoothFlags smoothFlags;
         Gallery gallery = Gallery.Lines;
         object galleryObj;
@@ -203,7 +194,6 @@ namespace SysaVo.ChartFX
         public event CommandUIEventHandler UserCommand;
         public event CommandUIEventHandler InternalCommand;
         public event WHEventHandler PrePaint;
-        public event ChangedByUserEventHandler ChangedByUser;
 
         public Chart()
         {
@@ -466,7 +456,7 @@ namespace SysaVo.ChartFX
 
         protected virtual void OnUserCommand(CommandUIEventArgs e) { if (UserCommand != null) UserCommand(this, e); }
 
-        protected virtual void OnChangedByUser(ChangedByUserEventArgs e) { if (ChangedByUser != null) ChangedByUser(this, e); }
+        protected virtual void OnChangedByUser(ChangedByUserEventArgs e) { }
 
         protected virtual void OnPrePaint(WHEventArgs e) { if (PrePaint != null) PrePaint(this, e); }
 
@@ -490,7 +480,7 @@ namespace SysaVo.ChartFX
             }
             var e = new CommandUIEventArgs(id);
             if (builtIn) OnInternalCommand(e); else OnUserCommand(e);
-            if (builtIn && !e.Handled && Apply(id)) OnChangedByUser(new ChangedByUserEventArgs(id));
+            if (builtIn && !e.Handled && Apply(id)) OnChangedByUser(new ChangedByUserEventArgs());
         }
 
         /// <summary>Checks a radio command and unchecks the others of every command list that holds it.</summary>
@@ -553,7 +543,7 @@ namespace SysaVo.ChartFX
         {
             if (barsDirty) RebuildBars();
             if (updating) return;
-            var wh = new WHEventArgs(e.Graphics);
+            var wh = new WHEventArgs();
             OnPrePaint(wh);
             if (wh.Handled) return;
             DrawChart(e.Graphics, PlotBounds);
@@ -571,9 +561,6 @@ namespace SysaVo.ChartFX
                 menu.Items.Add(CommandItems.Make(commands, id, true, (i, sub) => RunCommand(i)));
             menu.Show(this, e.Location);
         }
-
-        /// <summary>The series and point drawn at a client position, or false.</summary>
-        public bool HitTest(int x, int y, out int series, out int point) { return Engine.HitTest(x, y, out series, out point); }
     }
 }
 

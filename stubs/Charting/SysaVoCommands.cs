@@ -147,8 +147,6 @@ namespace SysaVo.ChartFX.Base
             }
         }
 
-        public int Count { get { return Items.Count; } }
-
         public Command AddCommand(int id)
         {
             foreach (var c in Items) if (c.ID == id) return c;

@@ -16,46 +16,42 @@ namespace ChartFX.WinForms
 {
     public enum Gallery { Lines, Bar, Area, Scatter, Pie, Curve, Pareto, Step, Cube, Doughnut, Gantt, Pyramid, Radar, Surface, CurveArea, Contour, Bubble, Candlestick, HiLowClose, OpenHiLowClose }
 
-    public enum DockArea { Top = 0, Bottom = 1, Left = 2, Right = 3 }
+    public enum DockArea { Left = 2, Right = 3 }
 
-    public enum MarkerShape { None, Rect, Circle, Diamond, Marble, Cross, HorizontalLine }
+    public enum MarkerShape { Rect, Diamond, Marble, Cross, HorizontalLine }
 
     /// <summary>What a mouse position is over.</summary>
-    public enum HitType { None = 0, Background = 1, Axis = 2, Title = 3, DataPoint = 4, LegendBox = 5 }
+    public enum HitType { None = 0, Background = 1, DataPoint = 4 }
 
     public delegate void CommandUIEventHandler(object sender, CommandUIEventArgs e);
     public delegate void HitTestEventHandler(object sender, HitTestEventArgs e);
 
-    /// <summary>A mouse event with what it hit: the series and point of a data point, else -1.</summary>
+    /// <summary>A mouse event with what it hit: the point of a data point, else -1.</summary>
     public class HitTestEventArgs : MouseEventArgs
     {
-        public HitTestEventArgs(MouseEventArgs e, HitType hitType, int series, int point)
+        public HitTestEventArgs(MouseEventArgs e, HitType hitType, int point)
             : base(e.Button, e.Clicks, e.X, e.Y, e.Delta)
         {
             HitType = hitType;
-            Series = series;
             Point = point;
         }
 
         public HitType HitType { get; private set; }
-        public int Series { get; private set; }
         public int Point { get; private set; }
     }
 
     /// <summary>A command chosen from a chart menu, with what was under the mouse when the menu opened.</summary>
     public class CommandUIEventArgs : EventArgs
     {
-        public CommandUIEventArgs(int commandId, HitType hitType, int series, int point)
+        public CommandUIEventArgs(int commandId, HitType hitType, int point)
         {
             CommandId = commandId;
             HitType = hitType;
-            Series = series;
             Point = point;
         }
 
         public int CommandId { get; private set; }
         public HitType HitType { get; private set; }
-        public int Series { get; private set; }
         public int Point { get; private set; }
         public bool Handled { get; set; }
     }
@@ -260,7 +256,7 @@ namespace ChartFX.WinForms
         internal const int PointMenuCommand = 29473, CopyBitmapCommand = 29474, CopyDataCommand = 29475;
         internal readonly ChartEngine Engine = new ChartEngine();
         HitType menuHit;
-        int menuSeries = -1, menuPoint = -1;
+        int menuPoint = -1;
 
         public event CommandUIEventHandler UserCommand;
         public new event HitTestEventHandler MouseClick;
@@ -327,7 +323,7 @@ namespace ChartFX.WinForms
             base.OnMouseClick(e);
             int series, point;
             var hit = Hit(e.X, e.Y, out series, out point);
-            if (MouseClick != null) MouseClick(this, new HitTestEventArgs(e, hit, series, point));
+            if (MouseClick != null) MouseClick(this, new HitTestEventArgs(e, hit, point));
         }
 
         /// <summary>A right click opens the menu of the point-menu command, remembering what it was over.</summary>
@@ -335,7 +331,8 @@ namespace ChartFX.WinForms
         {
             base.OnMouseUp(e);
             if (e.Button != MouseButtons.Right) return;
-            menuHit = Hit(e.X, e.Y, out menuSeries, out menuPoint);
+            int series;
+            menuHit = Hit(e.X, e.Y, out series, out menuPoint);
             var menu = new ContextMenuStrip();
             foreach (int id in Commands[PointMenuCommand].SubCommands)
             {
@@ -345,7 +342,7 @@ namespace ChartFX.WinForms
                 {
                     int chosen = id;
                     var item = new ToolStripMenuItem(cmd.Text) { Enabled = cmd.Enabled };
-                    item.Click += delegate { RunCommand(chosen, menuHit, menuSeries, menuPoint); };
+                    item.Click += delegate { RunCommand(chosen, menuHit, menuPoint); };
                     menu.Items.Add(item);
                 }
             }
@@ -353,9 +350,9 @@ namespace ChartFX.WinForms
         }
 
         /// <summary>Runs a command as its menu item does: UserCommand first; the built-in copy commands run unless handled.</summary>
-        public void RunCommand(int id, HitType hitType, int series, int point)
+        public void RunCommand(int id, HitType hitType, int point)
         {
-            var e = new CommandUIEventArgs(id, hitType, series, point);
+            var e = new CommandUIEventArgs(id, hitType, point);
             if (UserCommand != null) UserCommand(this, e);
             if (e.Handled) return;
             Sync();

@@ -5,13 +5,9 @@
 
 Public Enum XlRunAutoMacro
     xlAutoOpen = 1
-    xlAutoClose = 2
-    xlAutoActivate = 3
-    xlAutoDeactivate = 4
 End Enum
 
 Public Enum XlWindowState
-    xlMaximized = -4137
     xlMinimized = -4140
     xlNormal = -4143
 End Enum
@@ -178,24 +174,6 @@ Public Class Workbooks
         Return Add(Workbook.Load(itsApplication, Filename, split))
     End Function
 
-    ''' <summary>Opens a delimited text file: tab-separated unless Comma, Semicolon, Space or Other says otherwise.</summary>
-    Public Sub OpenText(ByVal Filename As String, Optional ByVal Origin As Object = Nothing, Optional ByVal StartRow As Object = Nothing, _
-            Optional ByVal DataType As Object = Nothing, Optional ByVal TextQualifier As Object = Nothing, Optional ByVal ConsecutiveDelimiter As Object = Nothing, _
-            Optional ByVal Tab As Object = Nothing, Optional ByVal Semicolon As Object = Nothing, Optional ByVal Comma As Object = Nothing, _
-            Optional ByVal Space As Object = Nothing, Optional ByVal Other As Object = Nothing, Optional ByVal OtherChar As Object = Nothing)
-        Dim split As Char = ControlChars.Tab
-        If TypeOf Comma Is Boolean AndAlso CBool(Comma) Then
-            split = ","c
-        ElseIf TypeOf Semicolon Is Boolean AndAlso CBool(Semicolon) Then
-            split = ";"c
-        ElseIf TypeOf Space Is Boolean AndAlso CBool(Space) Then
-            split = " "c
-        ElseIf TypeOf Other Is Boolean AndAlso CBool(Other) AndAlso TypeOf OtherChar Is String AndAlso CStr(OtherChar).Length > 0 Then
-            split = CStr(OtherChar)(0)
-        End If
-        Add(Workbook.Load(itsApplication, Filename, split))
-    End Sub
-
     Private Function Add(ByVal book As Workbook) As Workbook
         itsBooks.Add(book)
         itsApplication.Refresh()
@@ -256,12 +234,6 @@ Public Class Workbook
         Return book
     End Function
 
-    Public ReadOnly Property FullName() As String
-        Get
-            Return itsFullName
-        End Get
-    End Property
-
     Public ReadOnly Property Name() As String
         Get
             Return IO.Path.GetFileName(itsFullName)
@@ -298,12 +270,6 @@ Public Class Sheets
     Friend Sub Add(ByVal sheet As Worksheet)
         itsSheets.Add(sheet)
     End Sub
-
-    Public ReadOnly Property Count() As Integer
-        Get
-            Return itsSheets.Count
-        End Get
-    End Property
 
     ''' <summary>By 1-based position or by sheet name (case ignored).</summary>
     Default Public ReadOnly Property Item(ByVal index As Object) As Worksheet
