@@ -208,8 +208,7 @@ Module MiscGlobalConstAndMethods
         ' when the path ends in one; both cases return "".
         i = pathName.LastIndexOf("\"c) + 1
         If i > 0 AndAlso i < pathName.Length Then
-            Dim model As String = pathName.Substring(i, 1)
-            model = model & pathName.Substring(i + 1, pathName.Length - i - 1)
+            Dim model As String = pathName.Substring(i)
             ' Strips from the last ".a" or ".x", so "c:/models/plant.asd" gives "plant", in the
             ' case the path has. A name that starts with ".a" or ".x" keeps its extension
             ' because i must be above 0.
