@@ -226,11 +226,7 @@ Public Class AutoStatRunsTests
     <Fact>
     Public Sub ZalvaNexParallelRuns()
         Dim model As APModel = OpenZalvaNexModel()
-        Dim grid As New Windows.Forms.DataGridView
-        For i As Integer = 1 To 5
-            grid.Columns.Add("c" & i.ToString, "c" & i.ToString)
-        Next
-        grid.AllowUserToAddRows = False
+        Dim grid As New Windows.Forms.DataGridView With {.ColumnCount = 5, .AllowUserToAddRows = False}
         grid.Rows.Add("Yes", "2", "Local", "2", "")
         ServerContainer.CreateAPServerList(grid)
         ' The controller serves the engine files inside the working folder only: the model's
@@ -293,11 +289,7 @@ Public Class AutoStatRunsTests
     Public Sub AutoModRunCompletesThroughTheProcessServer()
         Dim model As AMModel = OpenAutoModModel()
         Dim server As ProcServ.ASAPServer = StartProcessServer()
-        Dim grid As New Windows.Forms.DataGridView
-        For i As Integer = 1 To 4
-            grid.Columns.Add("c" & i.ToString, "c" & i.ToString)
-        Next
-        grid.AllowUserToAddRows = False
+        Dim grid As New Windows.Forms.DataGridView With {.ColumnCount = 4, .AllowUserToAddRows = False}
         ' The setup form's columns: use, server, runs, port.
         grid.Rows.Add("Yes", "127.0.0.1", "1", ProcServ.ProcServConfig.Port.ToString)
         ServerContainer.CreateAMServerList(grid, False, 0)
@@ -321,11 +313,7 @@ Public Class AutoStatRunsTests
     Public Sub ZalvaNexRunCompletesThroughTheProcessServer()
         Dim model As APModel = OpenZalvaNexModel()
         Dim server As ProcServ.ASAPServer = StartProcessServer()
-        Dim grid As New Windows.Forms.DataGridView
-        For i As Integer = 1 To 5
-            grid.Columns.Add("c" & i.ToString, "c" & i.ToString)
-        Next
-        grid.AllowUserToAddRows = False
+        Dim grid As New Windows.Forms.DataGridView With {.ColumnCount = 5, .AllowUserToAddRows = False}
         grid.Rows.Add("No", "0", "Local", "0", "")
         ' The setup form's columns: use, runs, server, port, version.
         grid.Rows.Add("Yes", "1", "127.0.0.1", ProcServ.ProcServConfig.Port.ToString, "")
