@@ -281,13 +281,16 @@ Public Class AutoModAuditSetupFrm
         ' The order of steps matters. InitializeEntityTypeForSystem reads the System cell and
         ' clears the Entity Type cell, and InitializeStatisticsForEntityType clears the Statistic
         ' cell. So each value is set before the list that depends on it is built, and after the
-        ' list it belongs to. Swapping any pair would wipe a loaded value.
+        ' list it belongs to. Swapping any pair would wipe a loaded value. The first row's items
+        ' bind the grid, which opens an edit on its still empty first cell; that edit is ended
+        ' before the values are set, so its empty text is not committed over the loaded System.
         For Each anAudit As AutoModAuditDef In audits
             dgvAudits.Rows.Add()
             ' AllowUserToAddRows is False, so there is no new-row placeholder and the added row is
             ' always the last one.
             Dim theNewRowIndex As Integer = dgvAudits.Rows.Count - 1
             InitializeComboBoxCellItems(theNewRowIndex)
+            ForceDataGridViewToEndEdit()
 
             dgvAudits.Rows(theNewRowIndex).Cells(0).Value = anAudit.System
             InitializeEntityTypeForSystem(theNewRowIndex)

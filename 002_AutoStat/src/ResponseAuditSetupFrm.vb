@@ -282,7 +282,9 @@ Public Class ResponseAuditSetupFrm
     End Property
     ''' <summary>
     ''' Each row gets its response items before its values are set, so the stored names are valid
-    ''' choices. An empty audit list still shows one default row.
+    ''' choices. An empty audit list still shows one default row. The first row's items bind the
+    ''' grid, which opens an edit on its still empty first cell; that edit is ended before the
+    ''' values are set, so its empty text is not committed over the loaded response.
     ''' </summary>
     Private Sub InitializeResponseAuditSetupForm()
         Dim RowIndex As Integer
@@ -290,6 +292,7 @@ Public Class ResponseAuditSetupFrm
             dgvResponseAudits.Rows.Add()
             RowIndex = dgvResponseAudits.Rows.Count - 1
             InitializeComboBoxCellItems(RowIndex)
+            ForceDataGridViewToEndEdit()
             dgvResponseAudits.Rows(RowIndex).Cells(0).Value = theResponseAudit.ResponseName
             dgvResponseAudits.Rows(RowIndex).Cells(1).Value = theResponseAudit.Compare
             dgvResponseAudits.Rows(RowIndex).Cells(2).Value = theResponseAudit.Value.ToString

@@ -131,6 +131,41 @@ Public Class AutoStatRunsTests
             CloseModel(model)
         End Try
     End Sub
+    ''' <summary>Both audit setups opened again on saved audits show every row whole, and OK with no change keeps the audits.</summary>
+    <Fact>
+    Public Sub AuditSetupsOpenedAgainKeepTheSavedAudits()
+        Dim model As AMModel = OpenAutoModModel()
+        Try
+            MillResponse(model, "Total")
+            MillResponse(model, "Utilization")
+            Dim amGrid As New Windows.Forms.DataGridView With {.ColumnCount = 8, .AllowUserToAddRows = False}
+            amGrid.Rows.Add("Plant", "Resource", "Total", ">", "the number", "1280", AutoModAuditDef.EXCEPT_FOR, "")
+            amGrid.Rows.Add("Plant", "Resource", "Utilization", ">", "the number", "0.82", AutoModAuditDef.EXCEPT_FOR, "")
+            AuditContainer.CreateAutoModAuditList(amGrid)
+            Dim respGrid As New Windows.Forms.DataGridView With {.ColumnCount = 3, .AllowUserToAddRows = False}
+            respGrid.Rows.Add("Mill Total", "<", "1260")
+            respGrid.Rows.Add("Mill Utilization", ">=", "0.5")
+            AuditContainer.CreateResponseAuditList(respGrid)
+            Dim saved As Func(Of String) = Function() String.Join(";", AuditContainer.AllAutoModAudits.Select(Function(a) a.System & a.EntityType & a.Statistic & a.Compare & a.Value)) & _
+                                                      String.Join(";", AuditContainer.AllResponseAudits.Select(Function(a) a.ResponseName & a.Compare & a.Value))
+            Dim before As String = saved()
+            Dim rowsOf As Func(Of Windows.Forms.Form, Integer, IEnumerable(Of String)) = Function(frm, cols) frm.Controls.OfType(Of Windows.Forms.DataGridView).Single.Rows.Cast(Of Windows.Forms.DataGridViewRow). _
+                Select(Function(r) String.Join(",", r.Cells.Cast(Of Windows.Forms.DataGridViewCell).Take(cols).Select(Function(c) c.Value)))
+            ' Each window as the Model menu opens it, read back from the saved audits, then OK.
+            AutoModAuditSetupFrm.ShowAutoModAuditSetup()
+            Dim amFrm As Windows.Forms.Form = Windows.Forms.Application.OpenForms.OfType(Of AutoModAuditSetupFrm).Single
+            Assert.Equal(New String() {"Plant,Resource,Total,>,the number,1280", "Plant,Resource,Utilization,>,the number,0.82"}, rowsOf(amFrm, 6))
+            CType(amFrm.Controls.Find("btnOK", True)(0), Windows.Forms.Button).PerformClick()
+            ResponseAuditSetupFrm.ShowResponseAuditSetup()
+            Dim respFrm As Windows.Forms.Form = Windows.Forms.Application.OpenForms.OfType(Of ResponseAuditSetupFrm).Single
+            Assert.Equal(New String() {"Mill Total,<,1260", "Mill Utilization,>=,0.5"}, rowsOf(respFrm, 3))
+            CType(respFrm.Controls.Find("btnOK", True)(0), Windows.Forms.Button).PerformClick()
+            Assert.False(amFrm.Visible OrElse respFrm.Visible)
+            Assert.Equal(before, saved())
+        Finally
+            CloseModel(model)
+        End Try
+    End Sub
     ''' <summary>Two local runs at once, as the AutoMod parallel setup sets them: each in its own copy of the model.</summary>
     <Fact>
     Public Sub ParallelRunsGoTwoAtATimeInTheirOwnFolders()
