@@ -362,6 +362,7 @@ Public Class ResponseAuditSetupFrm
     Private Sub SetDefaultEntriesForRow(ByVal RowIndex As Integer)
         Dim theComboBoxCell As DataGridViewComboBoxCell
         InitializeComboBoxCellItems(RowIndex)
+        ForceDataGridViewToEndEdit()
         theComboBoxCell = DirectCast(dgvResponseAudits.Rows(RowIndex).Cells(0), DataGridViewComboBoxCell)
         If theComboBoxCell.Items.Count > 0 Then
             theComboBoxCell.Value = theComboBoxCell.Items(0)

@@ -131,13 +131,21 @@ Public Class AutoStatRunsTests
             CloseModel(model)
         End Try
     End Sub
-    ''' <summary>Both audit setups opened again on saved audits show every row whole, and OK with no change keeps the audits.</summary>
+    ''' <summary>The response setup opens on a whole default row; both audit setups opened again on saved audits show every row whole, and OK with no change keeps the audits.</summary>
     <Fact>
     Public Sub AuditSetupsOpenedAgainKeepTheSavedAudits()
         Dim model As AMModel = OpenAutoModModel()
         Try
             MillResponse(model, "Total")
             MillResponse(model, "Utilization")
+            Dim rowsOf As Func(Of Windows.Forms.Form, Integer, IEnumerable(Of String)) = Function(frm, cols) frm.Controls.OfType(Of Windows.Forms.DataGridView).Single.Rows.Cast(Of Windows.Forms.DataGridViewRow). _
+                Select(Function(r) String.Join(",", r.Cells.Cast(Of Windows.Forms.DataGridViewCell).Take(cols).Select(Function(c) c.Value)))
+            ' With no response audit saved, the window opens on its default row.
+            AuditContainer.CreateResponseAuditList(New Windows.Forms.DataGridView With {.AllowUserToAddRows = False})
+            ResponseAuditSetupFrm.ShowResponseAuditSetup()
+            Dim firstFrm As Windows.Forms.Form = Windows.Forms.Application.OpenForms.OfType(Of ResponseAuditSetupFrm).Single
+            Assert.Equal(New String() {"Mill Total,<,0.0"}, rowsOf(firstFrm, 3))
+            firstFrm.Close()
             Dim amGrid As New Windows.Forms.DataGridView With {.ColumnCount = 8, .AllowUserToAddRows = False}
             amGrid.Rows.Add("Plant", "Resource", "Total", ">", "the number", "1280", AutoModAuditDef.EXCEPT_FOR, "")
             amGrid.Rows.Add("Plant", "Resource", "Utilization", ">", "the number", "0.82", AutoModAuditDef.EXCEPT_FOR, "")
@@ -149,8 +157,6 @@ Public Class AutoStatRunsTests
             Dim saved As Func(Of String) = Function() String.Join(";", AuditContainer.AllAutoModAudits.Select(Function(a) a.System & a.EntityType & a.Statistic & a.Compare & a.Value)) & _
                                                       String.Join(";", AuditContainer.AllResponseAudits.Select(Function(a) a.ResponseName & a.Compare & a.Value))
             Dim before As String = saved()
-            Dim rowsOf As Func(Of Windows.Forms.Form, Integer, IEnumerable(Of String)) = Function(frm, cols) frm.Controls.OfType(Of Windows.Forms.DataGridView).Single.Rows.Cast(Of Windows.Forms.DataGridViewRow). _
-                Select(Function(r) String.Join(",", r.Cells.Cast(Of Windows.Forms.DataGridViewCell).Take(cols).Select(Function(c) c.Value)))
             ' Each window as the Model menu opens it, read back from the saved audits, then OK.
             AutoModAuditSetupFrm.ShowAutoModAuditSetup()
             Dim amFrm As Windows.Forms.Form = Windows.Forms.Application.OpenForms.OfType(Of AutoModAuditSetupFrm).Single
