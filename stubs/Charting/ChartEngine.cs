@@ -43,9 +43,9 @@ namespace ChartingStandIn
         public Kind Kind = Kind.Lines;
         public string Title = "", XTitle = "", YTitle = "";
         public bool Legend = true, LegendRight = true, ThreeD, ShowPointLabels, Smooth;
-        public double YMin = double.NaN, YMax = double.NaN, YStep = double.NaN;
+        public double YMin = double.NaN, YMax = double.NaN, YStep = double.NaN, XStep = double.NaN;
         public int Decimals = -1, LabelAngle, FirstLabel, RightGap;
-        /// <summary>The X distance between axis labels when the points have X values (0: one label per point), and custom label steps.</summary>
+        /// <summary>The distance between axis labels, in X values or in points (0: one label per point), and custom label steps.</summary>
         public double LabelValue;
         public ICollection CustomSteps;
         readonly List<KeyValuePair<GraphicsPath, Point>> hits = new List<KeyValuePair<GraphicsPath, Point>>();
@@ -410,8 +410,8 @@ namespace ChartingStandIn
             if (!string.IsNullOrEmpty(XTitle))
                 g.DrawString(XTitle, font, Brushes.Black, plot.Left + (plot.Width - g.MeasureString(XTitle, font).Width) / 2, area.Bottom - font.Height);
 
-            // X positions: X values scaled, or category slots.
-            bool useX = XValues.Count >= n && n > 0;
+            // X positions: X values scaled, or category slots (bar kinds and radar take no X values).
+            bool useX = XValues.Count >= n && n > 0 && !IsBarKind(Kind) && Kind != Kind.Radar;
             double xlo = 0, xhi = 1;
             if (useX)
             {
@@ -421,12 +421,15 @@ namespace ChartingStandIn
                 if (xhi <= xlo) xhi = xlo + 1;
             }
             float slot = n > 0 ? (float)plot.Width / n : plot.Width;
-            Func<int, float> xOf = p => useX ? (float)(plot.Left + slot / 2 + (XValues[p] - xlo) / (xhi - xlo) * (plot.Width - slot)) : plot.Left + slot * (p + 0.5f);
+            Func<double, float> at = v => useX ? (float)(plot.Left + slot / 2 + (v - xlo) / (xhi - xlo) * (plot.Width - slot)) : (float)(plot.Left + slot * (v + 0.5));
+            Func<int, float> xOf = p => at(useX ? XValues[p] : p);
 
-            // X labels: with X values and a LabelValue, label i stands at i * LabelValue (or at the sum of
-            // the first i + 1 custom steps); otherwise label i names point i. Labels before FirstLabel
-            // are skipped, and a label that would overlap the previous one is left out.
-            bool byValue = useX && LabelValue > 0;
+            // X labels: with a LabelValue, label i stands at i * LabelValue (or at the sum of the first
+            // i + 1 custom steps), in X values or in points; otherwise label i names point i. Labels
+            // before FirstLabel are skipped, from there one label in Step / LabelValue is drawn, and a
+            // label that would overlap the previous one is left out.
+            bool byValue = n > 0 && LabelValue > 0;
+            int every = XStep > 0 ? Math.Max(1, (int)Math.Round(XStep / (byValue ? LabelValue : 1))) : 1;
             var steps = byValue && CustomSteps != null ? new List<double>() : null;
             if (steps != null) foreach (var v in CustomSteps) steps.Add(ToDouble(v));
             int labelCount = byValue ? PointLabels.Count : n;
@@ -435,9 +438,9 @@ namespace ChartingStandIn
             for (int i = 0; i < labelCount; i++)
             {
                 if (byValue) position = steps != null && i < steps.Count ? position + steps[i] : i * LabelValue;
-                if (i < FirstLabel) continue;
+                if (i < FirstLabel || (i - FirstLabel) % every != 0) continue;
                 string text = byValue ? Convert.ToString(PointLabels[i], CultureInfo.CurrentCulture) : PointLabel(i);
-                float x = byValue ? (float)(plot.Left + slot / 2 + (position - xlo) / (xhi - xlo) * (plot.Width - slot)) : xOf(i);
+                float x = byValue ? at(position) : xOf(i);
                 if (x < plot.Left - 1 || x > plot.Right + 1) continue;
                 float width = LabelAngle == 0 ? g.MeasureString(text, font).Width : font.Height;
                 if (x - width / 2 < lastRight + 4) continue;

@@ -114,9 +114,8 @@ namespace SysaVo.ChartFX
         public double LabelValue { get { return isX ? engine.LabelValue : 0; } set { if (isX) engine.LabelValue = value; } }
         public double Min { get { return isX ? double.NaN : engine.YMin; } set { if (!isX) engine.YMin = value; } }
         public double Max { get { return isX ? double.NaN : engine.YMax; } set { if (!isX) engine.YMax = value; } }
-        public double Step { get { return isX ? stepX : engine.YStep; } set { if (isX) stepX = value; else engine.YStep = value; } }
+        public double Step { get { return isX ? engine.XStep : engine.YStep; } set { if (isX) engine.XStep = value; else engine.YStep = value; } }
         public int FirstLabel { get { return isX ? engine.FirstLabel : 0; } set { if (isX) engine.FirstLabel = value; } }
-        double stepX = double.NaN;
     }
 
     public class LegendBoxObject

@@ -195,6 +195,71 @@ Public Class GraphViewerTests
         Assert.False(view.Show3D)
     End Sub
 
+    ' The saved picture's bars (coloured columns just above the axis) and X-axis labels (dark columns just below it), left to right: each one's middle.
+    Private Function BarsAndLabels(ByVal view As GraphView) As Integer()()
+        view.SaveAs(Path.Combine(m_Dir, "bars.bmp"))
+        Using picture As New Drawing.Bitmap(Path.Combine(m_Dir, "bars.bmp"))
+            Dim coloured As Func(Of Drawing.Color, Boolean) = Function(c) Math.Abs(CInt(c.R) - c.B) > 60
+            Dim axis As Integer = 0
+            For y As Integer = 0 To picture.Height - 1
+                For x As Integer = 0 To picture.Width / 2
+                    If coloured(picture.GetPixel(x, y)) Then axis = y
+                Next
+            Next
+            Dim middles As New List(Of Integer())
+            For Each band As Integer() In New Integer()() {New Integer() {axis - 2, axis - 2, 1}, New Integer() {axis + 7, axis + 11, 6}}
+                Dim found As New List(Of Integer)
+                Dim first As Integer = -1, last As Integer = -100
+                For x As Integer = 0 To picture.Width - 1
+                    Dim hit As Boolean = False
+                    For y As Integer = band(0) To band(1)
+                        Dim c As Drawing.Color = picture.GetPixel(x, y)
+                        hit = hit OrElse If(band(2) = 1, coloured(c), c.GetBrightness() < 0.4 AndAlso Not coloured(c))
+                    Next
+                    If hit AndAlso x - last > band(2) Then
+                        If first >= 0 Then found.Add((first + last) \ 2)
+                        first = x
+                    End If
+                    If hit Then last = x
+                Next
+                If first >= 0 Then found.Add((first + last) \ 2)
+                middles.Add(found.ToArray())
+            Next
+            Return middles.ToArray()
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub TimeGraphBarsAreLabelledWithTheirOwnTimes()
+        Dim graph As New Dalrinor.ZalvaNexAP.Graphs.APContinuousReportGraph
+        graph.Name = "Lathe queue"
+        Dim stat As Integer = graph.CreateEntityStatistic("~FACTORY:AVGBLOCKED").ID
+        For Each time As Double In New Double() {0.5, 1, 1.5, 2}
+            graph.Samples(time, stat) = 1 + time
+        Next
+        Dim view As New GraphView With {.Size = New Drawing.Size(700, 400)}
+        m_Forms.Add(view)
+        view.Open(Path.Combine(m_Dir, "Lathe queue.apg"), graph)
+        view.Show()
+        view.Graph.ChartData.ChartType = Dalrinor.ZalvaNexAP.Graphs.ChartType.Bar
+        Application.DoEvents()
+
+        Assert.Equal(New String() {"0:12:0:0", "1:0:0:0", "1:12:0:0", "2:0:0:0"}, New ArrayList(view.Graph.Chart.AxisX.Labels).ToArray(GetType(String)))
+        Dim drawn As Integer()() = BarsAndLabels(view)
+        Assert.Equal(4, drawn(1).Length)
+        Assert.Equal(4, drawn(0).Length)
+        For i As Integer = 0 To 3
+            Assert.InRange(drawn(1)(i), drawn(0)(i) - 3, drawn(0)(i) + 3)
+        Next
+
+        ' A label step of 2 in the graph's options labels every other bar.
+        view.Graph.LabelStepper.Amount = 2
+        Dim stepped As Integer()() = BarsAndLabels(view)
+        Assert.Equal(2, stepped(1).Length)
+        Assert.InRange(stepped(1)(0), drawn(0)(0) - 3, drawn(0)(0) + 3)
+        Assert.InRange(stepped(1)(1), drawn(0)(2) - 3, drawn(0)(2) + 3)
+    End Sub
+
     <Fact>
     Public Sub AFileThatIsNotAGraphFailsWithTheOpenMessage()
         Dim notes As String = Path.Combine(m_Dir, "notes.txt")
