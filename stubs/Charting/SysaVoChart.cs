@@ -398,11 +398,19 @@ namespace SysaVo.ChartFX
             else Clipboard.SetImage(RenderChart(ChartSize));
         }
 
-        /// <summary>Reads what Export(Text) writes: the data and any settings lines.</summary>
+        /// <summary>
+        /// Reads what Export(Text) writes: the data and any settings lines. A layout (settings lines)
+        /// replaces the commands the program added, which it adds again after the import.
+        /// </summary>
         public void Import(FileFormat format, Stream stream)
         {
             if (format != FileFormat.Text) throw new NotSupportedException("Only text files can be imported.");
-            Engine.ReadText(new StreamReader(stream), ReadSetting);
+            bool layout = false;
+            Engine.ReadText(new StreamReader(stream), (key, value) =>
+            {
+                if (!layout) { layout = true; commands.Items.RemoveAll(c => !IsBuiltIn(c.ID) && c.ID != SystemMenuCommand); }
+                ReadSetting(key, value);
+            });
             Invalidate();
         }
 

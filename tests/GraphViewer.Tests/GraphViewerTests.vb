@@ -261,6 +261,24 @@ Public Class GraphViewerTests
     End Sub
 
     <Fact>
+    Public Sub ModeMenuTurnsTheGraphIntoStatistics()
+        Dim view As GraphView = OpenView("Utilization.apg")
+        Dim charts As New List(Of Control) From {view}
+        While Not TypeOf charts(0) Is SysaVo.ChartFX.Chart
+            charts.AddRange(charts(0).Controls.Cast(Of Control)())
+            charts.RemoveAt(0)
+        End While
+        Dim chart As SysaVo.ChartFX.Chart = CType(charts(0), SysaVo.ChartFX.Chart)
+        Dim mode As SysaVo.ChartFX.Command = chart.Commands.Cast(Of SysaVo.ChartFX.Command)().Single(Function(c) c.Text = "Mode")
+
+        Assert.Equal(2, mode.SubCommandID.Count)
+        chart.RunCommand(mode.SubCommandID(1))
+
+        Assert.Equal(Dalrinor.ZalvaNexAP.Graphs.GraphMode.Statistic, view.Graph.Mode)
+        Assert.Equal(New String() {"Lathe:Util", "Press:Util"}, New ArrayList(view.Graph.Chart.AxisX.Labels).ToArray(GetType(String)))
+    End Sub
+
+    <Fact>
     Public Sub AFileThatIsNotAGraphFailsWithTheOpenMessage()
         Dim notes As String = Path.Combine(m_Dir, "notes.txt")
         File.WriteAllText(notes, "not a graph")

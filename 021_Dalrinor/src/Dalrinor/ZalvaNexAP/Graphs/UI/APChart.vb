@@ -762,11 +762,11 @@ Namespace Dalrinor.ZalvaNexAP.Graphs.UI
 			Dim chart As APChartFXChart = DirectCast(sender, APChartFXChart)
 			If Not IsNothing(itsGraph) Then
 				Select Case (e.ID)
-					Case 10
+					Case GraphCommandID.TimeMode
 						itsGraph.Mode = GraphMode.Time
 						e.Handled = True
 
-					Case 11
+					Case GraphCommandID.StatisticMode
 						itsGraph.Mode = GraphMode.Statistic
 						e.Handled = True
 
