@@ -251,8 +251,8 @@ Public Class GraphView
 	End Sub
 
 	''' <summary>
-	''' Yes saves to the graph's own file path. Only Cancel keeps the window open, even if that
-	''' save fails.
+	''' Yes saves to the window's own file, the one opened or last saved as a graph. Only Cancel
+	''' keeps the window open, even if that save fails.
 	''' </summary>
 	Protected Overrides Sub OnClosing(ByVal e As System.ComponentModel.CancelEventArgs)
 		MyBase.OnClosing(e)
@@ -266,7 +266,7 @@ Public Class GraphView
 
 				Case DialogResult.Yes
 					' Saved here and now: a save queued on the viewer would run after the window is gone.
-					Me.InternalSave(Me.itsChart.Graph.File.FullName, False)
+					Me.InternalSave(Me.FileName, False)
 
 				Case DialogResult.No
 
@@ -294,7 +294,7 @@ Public Class GraphView
 	End Sub
 
 	Public Sub Save() Implements IFileView.Save
-		Me.Save(Me.itsChart.Graph.File.FullName, False)
+		Me.Save(Me.FileName, False)
 	End Sub
 
 	Public Sub SaveAs(ByVal fileName As String) Implements IFileView.SaveAs

@@ -143,15 +143,26 @@ Public Class GraphViewerTests
     End Sub
 
     <Fact>
-    Public Sub SaveWritesTheGraphFileNamedAfterTheGraph()
-        Dim view As GraphView = OpenView("Queues.apg")
+    Public Sub SaveWritesTheFileThatWasOpened()
+        Dim folder As String = Directory.CreateDirectory(Path.Combine(m_Dir, "gv")).FullName
+        File.Copy(Path.Combine(m_Dir, "Queues.apg"), Path.Combine(folder, "Queues.apg"))
+        Dim viewer As New GraphViewer
+        m_Forms.Add(viewer)
+        viewer.Show()
+        viewer.Open(Path.Combine(folder, "Queues.apg"))
+        Dim until As Date = Now.AddSeconds(20)
+        While viewer.MdiChildren.Length = 0 AndAlso Now < until
+            Application.DoEvents()
+        End While
+        Dim view As GraphView = CType(viewer.MdiChildren(0), GraphView)
         view.Show3D = True
-        File.Delete(Path.Combine(m_Dir, "Queues.apg"))
 
-        view.Save()
+        viewer.Menu.MenuItems(0).MenuItems.Cast(Of MenuItem)().Single(Function(item) item.Text = "&Save").PerformClick()
+        While view.Dirty AndAlso Now < until
+            Application.DoEvents()
+        End While
 
-        Assert.False(view.Dirty)
-        Assert.True(OpenView("Queues.apg").Show3D)
+        Assert.True(OpenView(Path.Combine("gv", "Queues.apg")).Show3D)
     End Sub
 
     <Fact>
