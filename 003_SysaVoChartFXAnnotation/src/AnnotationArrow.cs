@@ -51,14 +51,13 @@ namespace SysaVo.ChartFX.Annotation
 		public AdjustableArrowCap StartCap
 		{
 			get {return _startCap != null ? _startCap.AdjustableCap : null;}
-			// Setting null still wraps it in a non-null holder, so null checks on _startCap do not
-			// see it as missing.
-			set {_startCap = new SerializableArrowCap(value);}
+			// Setting null clears the holder, so null checks on _startCap see it as missing.
+			set {_startCap = value != null ? new SerializableArrowCap(value) : null;}
 		}
 		public AdjustableArrowCap EndCap
 		{
 			get {return _endCap != null ? _endCap.AdjustableCap : null;}
-			set {_endCap = new SerializableArrowCap(value);}
+			set {_endCap = value != null ? new SerializableArrowCap(value) : null;}
 		}
 
 		/// <summary>
