@@ -181,13 +181,13 @@ namespace SysaVo.ChartFX.Annotation
 			int		i;
 			Point	pt = Point.Empty;
 
-			// With no axis given, the mirror line is placed at half the width and height, which
-			// are not offset by the rectangle's position.
+			// With no axis given, the mirror line is placed at the center of the bounding
+			// rectangle.
 			if (axis < 0)
 			{
 				Rectangle r = _rect;
-				pt.X = r.Width/2;
-				pt.Y = r.Height/2;
+				pt.X = r.Left + r.Width/2;
+				pt.Y = r.Top + r.Height/2;
 			}
 			else
 				pt.X = pt.Y = axis;
@@ -377,6 +377,14 @@ namespace SysaVo.ChartFX.Annotation
 				maxy = Math.Max(maxy, _vertices[i].Y);
 			}
 			_committedRect = _oldRect = _rect = Rectangle.FromLTRB(minx, miny, maxx, maxy);
+
+			if (_vertices.Length > _capVertex)
+			{
+				_numOld = _capVertex;
+				Point[] newPts = new Point[_numOld];
+				System.Array.Copy(_vertices, 0, newPts, 0, _capVertex);
+				_vertices = newPts;
+			}
 
 			//If user wants to do his own manipulation of points, he should call
 			//	RecalcBounds to calculate properly his bounds
