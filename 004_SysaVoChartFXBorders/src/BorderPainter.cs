@@ -299,7 +299,7 @@ namespace SysaVo.ChartFX.Borders
 			{
 				if (Images[i] != null)
 					ImageSizes[i] = Images[i].Size;
-				else if (MaskImages[i] != null)
+				else if (MaskImages != null && MaskImages[i] != null)
 					ImageSizes[i] = MaskImages[i].Size;
 			}
 
@@ -424,11 +424,11 @@ namespace SysaVo.ChartFX.Borders
 		{
 			if (Images != null)
 				foreach (Bitmap bmp in Images)
-					if (bmp != null)
+					if (bmp != null && (StockImages == null || Array.IndexOf(StockImages, bmp) < 0))
 						bmp.Dispose();
 			if (MaskImages != null)
 				foreach (Image bmp in MaskImages)
-					if (bmp != null)
+					if (bmp != null && (StockMasks == null || Array.IndexOf(StockMasks, bmp) < 0))
 						bmp.Dispose();
 			if (CornerImages != null)
 				foreach (Image bmp in CornerImages)
