@@ -226,10 +226,12 @@ namespace EvmeLix.Windows.Forms {
 						}
 					} // end if
 
-					((ExplorerListViewItem) Items[Items.Count-1]).SubItemName = ".. ("+parentName+")";
-					((ExplorerListViewItem) Items[Items.Count-1]).SubItemTypeName = ResourceFactory.GetLabel(FileSystemListViewLabels.ParentFolderTypename);
-					((ExplorerListViewItem) Items[Items.Count-1]).SubItemModifiedDate = "";
-					((ExplorerListViewItem) Items[Items.Count-1]).SubItemSize = "";
+					if(Items.Count > 0) {
+						((ExplorerListViewItem) Items[Items.Count-1]).SubItemName = ".. ("+parentName+")";
+						((ExplorerListViewItem) Items[Items.Count-1]).SubItemTypeName = ResourceFactory.GetLabel(FileSystemListViewLabels.ParentFolderTypename);
+						((ExplorerListViewItem) Items[Items.Count-1]).SubItemModifiedDate = "";
+						((ExplorerListViewItem) Items[Items.Count-1]).SubItemSize = "";
+					}
 				}
 			}
 		}
