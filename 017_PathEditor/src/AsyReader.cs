@@ -150,7 +150,7 @@ namespace PathEditor
                             mystate = CPS_PLACED;
 
                     if (mystate == READING_CPS)
-                        if (line[0] != 'C' && !line.Contains("CPOINT name"))
+                        if (line[0] != 'C' || !line.Contains("CPOINT name"))
                             mystate = CPS_PLACED;
                         else
                             cpoint = cpoint + line + '\n';
