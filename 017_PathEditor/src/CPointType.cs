@@ -412,8 +412,8 @@ namespace PathEditor
         }
 
         /// <summary>
-        /// Output always says "release distance" and "align leadingpap" whatever releaseRule and
-        /// alignment hold, and every type except DefaultControlPoint names DefaultControlPoint as
+        /// Output writes releaseRule and alignment, falling back to "distance" and "leadingpap"
+        /// when unset, and every type except DefaultControlPoint names DefaultControlPoint as
         /// its type.
         /// </summary>
         public override string ToString()
@@ -421,10 +421,14 @@ namespace PathEditor
             string toReturn = String.Format("CPOINTTYPE name {0} ", Name);
             if (Name != "DefaultControlPoint")
                 toReturn += "type DefaultControlPoint ";
-            toReturn += String.Format("release distance {0} {1} ", releaseNum, releaseUnits);
+            string rule = releaseRule ?? "distance";
+            if (rule == "distance" || rule == "time")
+                toReturn += String.Format("release {0} {1} {2} ", rule, releaseNum, releaseUnits);
+            else
+                toReturn += String.Format("release {0} ", rule);
             if (capacity != null)
                 toReturn += String.Format("cap {0} ", capacity);
-            toReturn += "align leadingpap ";
+            toReturn += String.Format("align {0} ", alignment ?? "leadingpap");
             if(enrouteLimit != null)
                 toReturn += String.Format("limit {0} ",enrouteLimit);
             
