@@ -184,9 +184,9 @@ namespace PathEditor
             res = res + String.Format(" type {0} piece", type);
             if (centerPoint != null)
             {
-                // Zero coordinates are not written. If all three centre coordinates are zero, no
-                // cen key appears, so reading the line back gives a straight segment.
-                if (centerPoint.getX() != 0) res = res + String.Format(" cenx {0}", centerPoint.getX());
+                // Zero coordinates are not written. If all three centre coordinates are zero, cenx
+                // is still written, so reading the line back gives an arc segment.
+                if (centerPoint.getX() != 0 || (centerPoint.getY() == 0 && centerPoint.getZ() == 0)) res = res + String.Format(" cenx {0}", centerPoint.getX());
                 if (centerPoint.getY() != 0) res = res + String.Format(" ceny {0}", centerPoint.getY());
                 if (centerPoint.getZ() != 0) res = res + String.Format(" cenz {0}", centerPoint.getZ());
             }
