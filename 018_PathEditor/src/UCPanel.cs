@@ -666,7 +666,9 @@ namespace PathEditor
 
 			switch(this.mSplit[0])
 			{
-				case "Userspec" 		: 	UCPanel.sFoundPathId = -1;
+				case "Userspec" 		: 	if ( MyMainForm.BackGroundWorkerGenerate.IsBusy )
+												break;
+											UCPanel.sFoundPathId = -1;
 
 											foreach (ListViewItem lvi1 in MyMainForm.lvpaths.Items)
 												lvi1.Selected = false;
@@ -699,9 +701,9 @@ namespace PathEditor
 												{
 													pth = pth1;
 													// Keys are the distances returned by EndsToPoint;
-													// two equal distances make SortedList.Add throw. The
+													// two equal distances keep the later path. The
 													// last index, the largest key, is the path chosen.
-													mTwoClosestPathEnds.Add( pth.EndsToPoint( p ),(ClassPath)pth );
+													mTwoClosestPathEnds[ pth.EndsToPoint( p ) ] = pth;
 												}
 												
 												pth = (ClassPath) mTwoClosestPathEnds.GetByIndex(mTwoClosestPathEnds.Count - 1);
@@ -793,8 +795,8 @@ namespace PathEditor
 			{
 				zoomtype = UCPanel.mLastzoom;	
 				
-				// if last zoom was banding, use all
-				if ( zoomtype == ZoomType.Banding )
+				// if last zoom was banding or none was stored yet, use all
+				if ( zoomtype == ZoomType.Banding || zoomtype == ZoomType.Nothing )
 					zoomtype = ZoomType.All;
 			}
 			else
@@ -802,7 +804,6 @@ namespace PathEditor
 
 			switch ( zoomtype )
 			{
-				// Reached when no zoom has been stored yet (Nothing); the spans stay zero.
 				case ZoomType.Last				: break;
 
 				case ZoomType.ControlPoint		: GraphicsPath 	gp = new GraphicsPath();
