@@ -65,8 +65,8 @@ namespace SysaVo.ChartFX.Annotation
 		}
 		public AdjustableArrowCap ArrowCap
 		{
-			get {return _arrowCap.AdjustableCap;}
-			set {_arrowCap = new SerializableArrowCap (value);}
+			get {return _arrowCap != null ? _arrowCap.AdjustableCap : null;}
+			set {_arrowCap = value != null ? new SerializableArrowCap (value) : null;}
 		}
 		public bool UseArrow
 		{
