@@ -43,6 +43,23 @@ namespace ChartExtensions.Tests
             return created;
         }
 
+        /// <summary>Draws a polygon as the mouse does: a click at each corner, then a double click on the last.</summary>
+        static AnnotationPolygon DrawPolygon(AnnotationX annX, params Point[] corners)
+        {
+            annX.NewObjectType = typeof(AnnotationPolygon);
+            IMouseX mouse = annX;
+            foreach (var pt in corners)
+            {
+                mouse.MouseMove(At(pt.X, pt.Y));
+                mouse.MouseDown(At(pt.X, pt.Y));
+                mouse.MouseUp(At(pt.X, pt.Y));
+            }
+            var last = corners[corners.Length - 1];
+            mouse.MouseDown(At(last.X, last.Y, 2));
+            mouse.MouseUp(At(last.X, last.Y));
+            return (AnnotationPolygon)annX.List[annX.List.Count - 1];
+        }
+
         static Bitmap Picture(Chart chart, string name)
         {
             string file = Path.Combine(Path.GetTempPath(), "ChartExtensions.Tests." + name + ".png");
@@ -65,19 +82,9 @@ namespace ChartExtensions.Tests
                 balloon.Text = "Peak";
 
                 annX.DefaultFillColor = Color.Lime;
-                annX.NewObjectType = typeof(AnnotationPolygon);
-                IMouseX mouse = annX;
-                foreach (var pt in new[] { new Point(60, 200), new Point(160, 200), new Point(110, 260) })
-                {
-                    mouse.MouseMove(At(pt.X, pt.Y));
-                    mouse.MouseDown(At(pt.X, pt.Y));
-                    mouse.MouseUp(At(pt.X, pt.Y));
-                }
-                mouse.MouseDown(At(110, 260, 2));
-                mouse.MouseUp(At(110, 260));
+                var polygon = DrawPolygon(annX, new Point(60, 200), new Point(160, 200), new Point(110, 260));
 
                 Assert.Equal(3, annX.List.Count);
-                var polygon = (AnnotationPolygon)annX.List[2];
                 Assert.Equal(3, polygon.NumVertex);
                 Assert.Equal(new Rectangle(40, 40, 100, 50), arrow.Rectangle);
                 Assert.Same(balloon, annX.HitTest(260, 70));
@@ -92,7 +99,7 @@ namespace ChartExtensions.Tests
             }
         }
 
-        /// <summary>Drags an arrow by its line and a group of two by one member.</summary>
+        /// <summary>Drags an arrow by its line and a group of two by one member, and flips a polygon in place from the tool bar.</summary>
         [Fact]
         public void ObjectsMoveWithTheMouseAndGroupsMoveTogether()
         {
@@ -127,10 +134,14 @@ namespace ChartExtensions.Tests
                 mouse.MouseUp(At(210, 180));
                 Assert.Equal(new Rectangle(80, 60, 100, 50), arrow.Rectangle);
                 Assert.Equal(new Rectangle(210, 160, 60, 40), box.Rectangle);
+
+                var polygon = DrawPolygon(annX, new Point(60, 200), new Point(160, 200), new Point(110, 260));
+                chart.Controls.OfType<ToolStrip>().SelectMany(s => s.Items.OfType<ToolStripItem>()).First(i => i.Text == "Flip Vertical").PerformClick();
+                Assert.Equal(new[] { new Point(60, 260), new Point(160, 260), new Point(110, 200) }, polygon.Vertices.Cast<Point>());
             }
         }
 
-        /// <summary>Draws a chart inside an image border tinted with the chart's frame colour.</summary>
+        /// <summary>Draws a chart inside an image border tinted with the chart's frame colour, then inside a border made of the user's own pieces.</summary>
         [Fact]
         public void ImageBorderFramesTheChart()
         {
@@ -151,6 +162,17 @@ namespace ChartExtensions.Tests
                     var edge = bmp.GetPixel(3, 150);
                     Assert.True(edge.R > 0 && edge.G == 0 && edge.B == 0, "A border colour tints the frame: " + edge);
                 }
+
+                string folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "ChartExtensions.Tests.frame")).FullName;
+                for (int i = 1; i <= 8; i++)                                              // corners and edges, no mask
+                    using (var piece = new Bitmap(8, 8))
+                    {
+                        using (var g = Graphics.FromImage(piece)) g.Clear(Color.Green);
+                        piece.Save(Path.Combine(folder, "border0" + i + ".bmp"), System.Drawing.Imaging.ImageFormat.Bmp);
+                    }
+                chart.BorderObject = new ImageBorder(Path.Combine(folder, "border01.bmp"));
+                using (var bmp = Picture(chart, "file-border"))
+                    Assert.Equal(Color.Green.ToArgb(), bmp.GetPixel(3, 150).ToArgb());
             }
         }
     }
