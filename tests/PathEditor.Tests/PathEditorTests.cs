@@ -1,13 +1,16 @@
 using System;
 using System.Collections.Generic;
+using System.Drawing;
 using System.IO;
+using System.Reflection;
 using System.Windows.Forms;
 using PathEditor;
 using Xunit;
 
 public class PathEditorTests : IDisposable
 {
-    // A hand-made movement file: header, straight and arc paths, point types, points, a tail.
+    // A hand-made movement file: header, straight and arc paths, point types, points, a tail
+    // whose first line begins with C but is not a CPOINT line.
     const string Asy =
         "UNITS Feet Seconds\n" +
         "PMSYS name pm1\n" +
@@ -16,8 +19,10 @@ public class PathEditorTests : IDisposable
         "GPATH name arc1 type DefaultPath piece cenx 80 ceny 10 begx 100 begy 10 endx 80 endy 30 angle 900\n" +
         "CPOINTTYPE name DefaultControlPoint release distance 0 Feet cap 1 align leadingpap limit Infinite scale 1 color 4 nrot 0 nscale 1\n" +
         "CPOINTTYPE name Station type DefaultControlPoint release distance 0 Feet cap Infinite align leadingpap scale 2 color 1\n" +
+        "CPOINTTYPE name Gate type DefaultControlPoint release time 5 Seconds cap 1 align trailingpap limit Infinite scale 1 color 2 nrot 0 nscale 1\n" +
         "CPOINT name cp1 type Station cap Infinite at path1 50 color 1\n" +
         "CPOINT name cp2 at path2 2.5\n" +
+        "CPOINTLST name stops list cp1 cp2\n" +
         "NAMELST name pm1 list path1 path2 arc1\n";
 
     readonly string mDir = Path.Combine(Path.GetTempPath(), "PathEditorTests" + Guid.NewGuid().ToString("N"));
@@ -75,7 +80,8 @@ public class PathEditorTests : IDisposable
         Assert.Equal(Asy, File.ReadAllText(file + ".bak"));
         string written = File.ReadAllText(file);
         Assert.Contains("CPOINT name cp1 type Station cap Infinite at path1 50 color 1", written);
-        Assert.EndsWith("NAMELST name pm1 list path1 path2 arc1\n", written);
+        Assert.Contains("CPOINTTYPE name Gate type DefaultControlPoint release time 5 Seconds cap 1 align trailingpap limit Infinite scale 1 color 2 nrot 0 nscale 1", written);
+        Assert.EndsWith("CPOINTLST name stops list cp1 cp2\nNAMELST name pm1 list path1 path2 arc1\n", written);
 
         MvtSystem again = Read(file);
         Assert.Equal(new[] { "arc1", "path1", "path2" }, Sorted(again.gpathsHash.Keys));
@@ -134,5 +140,36 @@ public class PathEditorTests : IDisposable
         CPointType.delete("UserSpecDefault", types);
         Assert.Empty(types.Items);
         Assert.Null(CPointType.findbyname("UserSpecDefault"));
+    }
+
+    [Fact]
+    public void DropSpecOnTwoWayLaneAndAgainWhileBusy_AddsPoints()
+    {
+        // Two paths along the same line, one each way: any point on it is as far from both.
+        Directory.CreateDirectory(mDir);
+        string file = Path.Combine(mDir, "lanes.asy");
+        File.WriteAllText(file, "UNITS Feet Seconds\n" +
+            "GPATH name east type DefaultPath piece begx 0 begy 0 endx 100 endy 0\n" +
+            "GPATH name west type DefaultPath piece begx 100 begy 0 endx 0 endy 0\n");
+        using (FormMain form = new FormMain(file))
+        {
+            form.Show();
+            UserSpec.Create(new UserSpec("lanes") { distanceBetweenPoints = 10, distanceunits = "feet", squeezeDistance = 2, squeezeunits = "feet", prefix = "AP" }, form.lvuserspecs);
+
+            // The middle of the line, 50 feet along, on the screen.
+            PointF mid = new PointF(5000 * UCPanel.ZoomLevel + UCPanel.sScroll.X, UCPanel.sScroll.Y);
+            Point screen = form.ucPanel.PointToScreen(Point.Round(mid));
+            DragEventArgs e = new DragEventArgs(new DataObject(form.lvuserspecs.Items[0]), 0, screen.X, screen.Y, DragDropEffects.Copy, DragDropEffects.Copy);
+            typeof(Control).GetMethod("OnDragEnter", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(form.ucPanel, new object[] { e });
+            MethodInfo drop = typeof(Control).GetMethod("OnDragDrop", BindingFlags.NonPublic | BindingFlags.Instance);
+            drop.Invoke(form.ucPanel, new object[] { e });
+            // The worker stays busy until its completion is handled, so this drop comes while busy.
+            drop.Invoke(form.ucPanel, new object[] { e });
+            while (form.BackGroundWorkerGenerate.IsBusy)
+                Application.DoEvents();
+            Application.DoEvents();
+
+            Assert.NotEmpty(form.lvpnts_added.Items);
+        }
     }
 }
