@@ -312,8 +312,9 @@ namespace ChartFX.WinForms
             base.OnPaint(e);
         }
 
-        HitType Hit(int x, int y, out int series, out int point)
+        HitType Hit(int x, int y, out int point)
         {
+            int series;
             if (Engine.HitTest(x, y, out series, out point)) return HitType.DataPoint;
             return ClientRectangle.Contains(x, y) ? HitType.Background : HitType.None;
         }
@@ -321,8 +322,8 @@ namespace ChartFX.WinForms
         protected override void OnMouseClick(MouseEventArgs e)
         {
             base.OnMouseClick(e);
-            int series, point;
-            var hit = Hit(e.X, e.Y, out series, out point);
+            int point;
+            var hit = Hit(e.X, e.Y, out point);
             if (MouseClick != null) MouseClick(this, new HitTestEventArgs(e, hit, point));
         }
 
@@ -331,8 +332,7 @@ namespace ChartFX.WinForms
         {
             base.OnMouseUp(e);
             if (e.Button != MouseButtons.Right) return;
-            int series;
-            menuHit = Hit(e.X, e.Y, out series, out menuPoint);
+            menuHit = Hit(e.X, e.Y, out menuPoint);
             var menu = new ContextMenuStrip();
             foreach (int id in Commands[PointMenuCommand].SubCommands)
             {
