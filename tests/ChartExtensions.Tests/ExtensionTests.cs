@@ -125,8 +125,8 @@ namespace ChartExtensions.Tests
                 annX.ToolBar = true;
                 form.Show();
                 Application.DoEvents();
-                var group = chart.Controls.OfType<ToolStrip>().SelectMany(s => s.Items.OfType<ToolStripItem>()).First(i => i.Text == "Group");
-                group.PerformClick();
+                Func<string, ToolStripItem> tool = text => chart.Controls.OfType<ToolStrip>().SelectMany(s => s.Items.OfType<ToolStripItem>()).First(i => i.Text == text);
+                tool("Group").PerformClick();
 
                 mouse.MouseDown(At(200, 170));
                 Assert.Equal(2, annX.SelectionList.Count);
@@ -136,7 +136,7 @@ namespace ChartExtensions.Tests
                 Assert.Equal(new Rectangle(210, 160, 60, 40), box.Rectangle);
 
                 var polygon = DrawPolygon(annX, new Point(60, 200), new Point(160, 200), new Point(110, 260));
-                chart.Controls.OfType<ToolStrip>().SelectMany(s => s.Items.OfType<ToolStripItem>()).First(i => i.Text == "Flip Vertical").PerformClick();
+                tool("Flip Vertical").PerformClick();
                 Assert.Equal(new[] { new Point(60, 260), new Point(160, 260), new Point(110, 200) }, polygon.Vertices.Cast<Point>());
             }
         }
