@@ -441,6 +441,7 @@ Public Class APConvertProj_v93
                 'ARE BEING TERMINATED...
             Else
                 MsgBox(ex.Message, MsgBoxStyle.Critical, "AP Extension Upgrade Wizard")
+                FinishUpgrade()
             End If
         End Try
     End Sub
@@ -556,6 +557,10 @@ Public Class APConvertProj_v93
         btnUpgrade.Enabled = False
         btnUpgradeAll.Enabled = False
         btnBrowse.Enabled = False
+        chkAllDirs.Enabled = False
+        chkCustExt.Enabled = False
+        chkUserExt.Enabled = False
+        chkASIExt.Enabled = False
         ' Read-only instead of disabled stops edits that would raise TextChanged, start a new
         ' search and clear the rows whose Index values the running upgrade writes to.
         txtPath.ReadOnly = True
@@ -567,6 +572,10 @@ Public Class APConvertProj_v93
         ' Upgrade All comes back only if there are rows to upgrade.
         btnUpgradeAll.Enabled = (lstProject.Items.Count > 0)
         btnBrowse.Enabled = True
+        chkAllDirs.Enabled = True
+        chkCustExt.Enabled = Not chkAllDirs.Checked
+        chkUserExt.Enabled = Not chkAllDirs.Checked
+        chkASIExt.Enabled = Not chkAllDirs.Checked
         txtPath.ReadOnly = False
     End Sub
 
