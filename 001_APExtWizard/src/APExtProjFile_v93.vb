@@ -75,6 +75,7 @@ Public Class APExtProjFile_v93
 
             'read file and change project file for specified changes
             myReader = New StreamReader(theFileName)
+            Try
             myLine = String.Empty
             isZalvaNexAPExtensionProject = False
             hasSTLUtil = False
@@ -193,7 +194,9 @@ Public Class APExtProjFile_v93
                 fileArray.Add(myLine)
                 myLine = myReader.ReadLine()
             End While
+            Finally
             myReader.Close()
+            End Try
 
             ' The file is written only if all three markers were seen and something changed.
             ' Otherwise it is left untouched and the message says why.
