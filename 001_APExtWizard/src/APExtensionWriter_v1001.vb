@@ -128,9 +128,10 @@ Public NotInheritable Class APExtensionWriter_v1001
     ''' </summary>
     ''' <remarks></remarks>
     Private Shared Sub WriteAllFiles()
-        ' Only the project and make file writers create the ProjectPath\ProjectName folder. Every
-        ' writer after them expects that folder to exist. Each writer reports its own failure in a
+        ' The ProjectPath\ProjectName folder is created here first. Every writer expects that
+        ' folder to exist. Each writer reports its own failure in a
         ' message box, and the rest still run.
+        System.IO.Directory.CreateDirectory(System.IO.Path.Combine(ProjectPath, ProjectName))
         If CreateVCProjectFile Then WriteVSProjectFile()
         If CreateSunMakeFile Then WriteSUNMakeFile()
         WriteProjectHeaderFile()
@@ -234,6 +235,7 @@ Public NotInheritable Class APExtensionWriter_v1001
             theOutFile = New System.IO.StreamWriter(theProjectFileName, False)
         Catch exc As Exception
             MsgBox("Unable to create the project file '" + theProjectFileName + "'." + Chr(13) + Chr(10) + exc.Message)
+            theInFile.Close()
             Return False
         End Try
 
@@ -390,6 +392,7 @@ Public NotInheritable Class APExtensionWriter_v1001
             theOutFile = New System.IO.StreamWriter(theProjectFileName, False)
         Catch exc As Exception
             MsgBox("Unable to create the project file '" + theProjectFileName + "'." + Chr(13) + Chr(10) + exc.Message)
+            theInFile.Close()
             Return False
         End Try
 
@@ -771,7 +774,7 @@ Public NotInheritable Class APExtensionWriter_v1001
                 Dim test As System.Diagnostics.Process = New System.Diagnostics.Process()
 
                 test.StartInfo = New System.Diagnostics.ProcessStartInfo(programName)
-                test.StartInfo.Arguments = (GetFileName(WizardConst.FileType.ProjectFile))
+                test.StartInfo.Arguments = ("""" & GetFileName(WizardConst.FileType.ProjectFile) & """")
                 ' The executable is started directly rather than through the shell, with the
                 ' project file path as its only argument.
                 test.StartInfo.UseShellExecute = False
