@@ -178,6 +178,7 @@ Public NotInheritable Class APExtensionWriter_v1003
       theOutFile = New StreamWriter(theOutputFile, False)
     Catch e As Exception
       MsgBox("Unable to create the project file '" & theOutputFile & "'." & vbCrLf & e.Message)
+      theTemplateFile.Close()
       Return False
     End Try
 
@@ -255,6 +256,7 @@ Public NotInheritable Class APExtensionWriter_v1003
       Catch e As Exception
       End Try
     End Try
+    Return True
   End Function
 
   Public Shared Function WriteVS2010FiltersFile() As Boolean
@@ -278,6 +280,7 @@ Public NotInheritable Class APExtensionWriter_v1003
       theOutFile = New StreamWriter(theOutputFile, False)
     Catch e As Exception
       MsgBox("Unable to create the project file '" & theOutputFile & "'." & vbCrLf & e.Message)
+      theTemplateFile.Close()
       Return False
     End Try
 
@@ -341,6 +344,7 @@ Public NotInheritable Class APExtensionWriter_v1003
       theOutFile = New StreamWriter(theOutputFile, False)
     Catch e As Exception
       MsgBox("Unable to create the project file '" & theOutputFile & "'." & vbCrLf & e.Message)
+      theTemplateFile.Close()
       Return False
     End Try
 
