@@ -194,6 +194,9 @@ Public NotInheritable Class APExtensionWriter_v93
     Public Shared Function WriteProjectMakeFiles() As Boolean
         Dim destfilename As String
         Dim sourcefilename As String
+        If System.IO.Directory.Exists(System.IO.Path.Combine(ProjectPath, ProjectName)) = False Then
+            System.IO.Directory.CreateDirectory(System.IO.Path.Combine(ProjectPath, ProjectName))
+        End If
         ' Pass 0 handles the Visual Studio project and pass 1 the Sun make file. A failure on pass
         ' 0 returns before pass 1 is tried.
         For mystyle As Integer = 0 To 1
@@ -227,6 +230,7 @@ Public NotInheritable Class APExtensionWriter_v93
                     outFile = New System.IO.StreamWriter(destfilename, False)
                 Catch Except As Exception
                     MsgBox("Unable to create the project file '" & destfilename & "'." & vbCrLf & Except.Message)
+                    inFile.Close()
                     Return False
                 End Try
 
@@ -600,7 +604,7 @@ Public NotInheritable Class APExtensionWriter_v93
             If myDevenv <> String.Empty Then
                 Dim myprocess As New System.Diagnostics.Process
                 myprocess.StartInfo = New System.Diagnostics.ProcessStartInfo(myDevenv)
-                myprocess.StartInfo.Arguments = GetFileName(WizardConst.FileType.ProjectFile)
+                myprocess.StartInfo.Arguments = """" & GetFileName(WizardConst.FileType.ProjectFile) & """"
                 ' Starts the executable directly, passing the project file path as its only
                 ' argument.
                 myprocess.StartInfo.UseShellExecute = False
