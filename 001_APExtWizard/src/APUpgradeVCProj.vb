@@ -49,6 +49,8 @@ Public Class APUpgradeVCProj
 #Region " REGION: Constructor"
    Public Sub New()
       InitializeComponent()
+      ' The handle is created here so the search thread can marshal its calls to the UI thread.
+      Dim formHandle As IntPtr = Me.Handle
       fbdPath.Description = "Select the ZalvaNex AP Extension Project Path."
       ' Setting the text raises TextChanged, which starts the first search.
       txtPath.Text = APEnvironment.ASIEnvVar
@@ -118,6 +120,7 @@ Public Class APUpgradeVCProj
          End If
       Catch ex As Exception
       End Try
+      MySearchThread = Nothing
 
       btnUpgradeAll.Enabled = False
       lstProject.BeginUpdate()
@@ -140,7 +143,7 @@ Public Class APUpgradeVCProj
          Dim DirCount As Long = 0
          Dim ProjectList As New ArrayList()
          GetProjectFilesFromPath(SearchPath, ProjectList, DirCount, IncludeAllSubDirs, IncludeCustExt, IncludeUserExt, IncludeASIExt)
-         FinishSearch(ProjectList)
+         FinishSearchIfCurrent(ProjectList, Threading.Thread.CurrentThread)
       Catch ex As Exception
          ' Aborting a running search when a new one starts raises this exception, and it is
          ' expected, so it is not reported.
@@ -251,6 +254,15 @@ Public Class APUpgradeVCProj
       End If
    End Sub
 
+   Private Delegate Sub FinishSearchIfCurrentDelegate(ByVal theList As ArrayList, ByVal theThread As Threading.Thread)
+   Private Sub FinishSearchIfCurrent(ByVal theList As ArrayList, ByVal theThread As Threading.Thread)
+      If InvokeRequired Then
+         BeginInvoke(New FinishSearchIfCurrentDelegate(AddressOf FinishSearchIfCurrent), New Object() {theList, theThread})
+      ElseIf theThread Is MySearchThread Then
+         FinishSearch(theList)
+      End If
+   End Sub
+
    Private Delegate Function GetString() As String
    Private Function SearchPath() As String
       If InvokeRequired Then
@@ -326,12 +338,13 @@ Public Class APUpgradeVCProj
             UpdateUpgradeStatus(resString, Project.Index)
          Next
 
-         FinishUpgrade()
       Catch ex As Exception
          If TypeOf ex Is System.Threading.ThreadAbortException Then
          Else
             MsgBox(ex.Message, MsgBoxStyle.Critical, "AP Extension Upgrade Wizard")
          End If
+      Finally
+         FinishUpgrade()
       End Try
    End Sub
 
@@ -402,6 +415,10 @@ Public Class APUpgradeVCProj
       btnBrowse.Enabled = False
       txtPath.ReadOnly = True
       chkBackup.Enabled = False
+      chkAllDirs.Enabled = False
+      chkCustExt.Enabled = False
+      chkUserExt.Enabled = False
+      chkASIExt.Enabled = False
    End Sub
 
    Private Sub AllowChanges()
@@ -410,6 +427,10 @@ Public Class APUpgradeVCProj
       btnBrowse.Enabled = True
       txtPath.ReadOnly = False
       chkBackup.Enabled = True
+      chkAllDirs.Enabled = True
+      chkCustExt.Enabled = (chkAllDirs.Checked = False)
+      chkUserExt.Enabled = (chkAllDirs.Checked = False)
+      chkASIExt.Enabled = (chkAllDirs.Checked = False)
    End Sub
 
 
