@@ -131,6 +131,7 @@ Public Class APUpgradeVCProj_v1001
         Catch ex As Exception
             'Ignore errors 
         End Try
+        MySearchThread = Nothing
 
         'Lockout upgrade all when list refreshes
         btnUpgradeAll.Enabled = False
@@ -148,6 +149,9 @@ Public Class APUpgradeVCProj_v1001
 
         ' Lets the cleared list and the label repaint before the search thread starts.
         Application.DoEvents()
+
+        ' A call made during DoEvents has already started a search for the current path.
+        If Not IsNothing(MySearchThread) Then Exit Sub
 
         MySearchThread = New Threading.Thread(AddressOf ProjectFilesSearch)
         MySearchThread.IsBackground = True
@@ -324,6 +328,7 @@ Public Class APUpgradeVCProj_v1001
         Catch ex As Exception
             If Not TypeOf (ex) Is Threading.ThreadAbortException Then
                 MsgBox(ex.Message, MsgBoxStyle.Critical, "AP Extension Upgrade Wizard")
+                FinishUpgrade()
             End If
         End Try
     End Sub
@@ -393,6 +398,10 @@ Public Class APUpgradeVCProj_v1001
         chkWin32.Enabled = False
         chkx64.Enabled = False
         chkBackup.Enabled = False
+        chkAllDirs.Enabled = False
+        chkCustExt.Enabled = False
+        chkUserExt.Enabled = False
+        chkASIExt.Enabled = False
     End Sub
     Private Sub AllowChanges()
         btnUpgrade.Enabled = lstProject.SelectedItems.Count > 0
@@ -402,6 +411,10 @@ Public Class APUpgradeVCProj_v1001
         chkWin32.Enabled = True
         chkx64.Enabled = True
         chkBackup.Enabled = True
+        chkAllDirs.Enabled = True
+        chkCustExt.Enabled = Not chkAllDirs.Checked
+        chkUserExt.Enabled = Not chkAllDirs.Checked
+        chkASIExt.Enabled = Not chkAllDirs.Checked
     End Sub
 #End Region
 
