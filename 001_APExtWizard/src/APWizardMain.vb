@@ -143,7 +143,7 @@ Public Class APWizardMain
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         Dim vcxprojFile As String
         Dim vcprojFile As String
-        Dim extLocation As String = Trim(txtLocation.Text)
+        Dim extLocation As String = Trim(Me.ExtensionPath)
         Dim extName As String = Trim(txtName.Text)
 
         ' For example, location "C:\ext" and name "Foo" give "C:\ext\Foo\Foo.vcxproj". The older
@@ -304,7 +304,7 @@ Public Class APWizardMain
         Else
             Dim vcxprojFile As String
             Dim vcprojFile As String
-            Dim extLocation As String = Trim(Me.txtLocation.Text)
+            Dim extLocation As String = Trim(Me.ExtensionPath)
             Dim extName As String = Trim(Me.txtName.Text)
             ' With no location yet, the existence check is skipped and the name alone decides.
             If extLocation <> String.Empty Then
