@@ -131,6 +131,9 @@ Public NotInheritable Class AttributeElement
                     line = line.Replace("stlutil", APSTLUTIL)
                 End If
                 'The rest of code replaces the stlport library with the appropriate version
+                If config = Configuration.DEBUGCHK_WIN32 OrElse config = Configuration.DEBUG_WIN32 OrElse config = Configuration.RELEASE_WIN32 Then
+                    line = line.Replace("$(ASI)/lib/ap_stlport_vc71", "$(ASI)\lib\ap_stlport_vc71")
+                End If
                 If config = Configuration.DEBUGCHK_WIN32 Then
                     'add or upgrade debugchk stlport library
                     If Not line.Contains("ap_stlport_vc") Then
