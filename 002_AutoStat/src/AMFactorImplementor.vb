@@ -18,7 +18,7 @@ Public Class AMFactorImplementor
   Public Overloads Overrides Function DoFactors(ByVal fvals As FactorValuePairList, ByVal rc As RunControl, ByVal randomseed As RandomSeed) As Boolean
     ' first write the modification file...
 
-    Dim writer As StreamWriter
+    Dim writer As StreamWriter = Nothing
     Try
       writer = New StreamWriter(ASModel.Model.PathInfo.ModelMffFileName)
       writer.WriteLine("*** Modification File")
@@ -33,6 +33,14 @@ Public Class AMFactorImplementor
     Catch e As IOException
       ASConst.Messages.RaiseOnError("IO error writing modification file: " & e.Message, ASConst.MsgType.eERROR)
       Return False
+    Finally
+      ' Closing again after an IO error can fail the same way; that error was already raised.
+      If writer IsNot Nothing Then
+        Try
+          writer.Close()
+        Catch ex As IOException
+        End Try
+      End If
     End Try
 
     Return True
