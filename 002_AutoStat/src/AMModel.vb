@@ -145,6 +145,7 @@ Public Class AMModel
 			End If
 		End If
 
+		Return True
 	End Function
 
 	Public Overrides Sub Closed()
