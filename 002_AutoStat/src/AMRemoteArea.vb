@@ -125,6 +125,10 @@ Public Class AMRemoteArea
     Dim SuccessOnRetry As Boolean = False
     ' Retries every 5 s and gives up once more than 30 s have passed since the start. Ignoring
     ' connect time, that is attempts at about 0, 5, ... 35 s, eight in all.
+    If _Client IsNot Nothing Then
+      _Client.Dispose()
+      _Client = Nothing
+    End If
     While True
       _Client = New RemoteRunnerClient(_Machine.Name, _Machine.Port, ASEnvironment.ASIEnvVar, Nothing)
       Dim rv As Boolean = _Client.DoConnect
@@ -135,6 +139,7 @@ Public Class AMRemoteArea
         ' Set on any failure, so the success message appears only after at least one failed
         ' attempt.
         SuccessOnRetry = True
+        _Client.Dispose()
         _Client = Nothing
         If ((ASEnvironment.CurrentMilliSeconds() - sTime) > 30000) Then
           ' Give up if we've been trying for more than 30 seconds
