@@ -140,6 +140,7 @@ Public Class AMRemoteRunExecutor
 
         If Not StartTheRun() Then
             Me.InError = True
+            Me.[m_Status] = ASConst.RunStatus.StartFailed
             Return ASConst.RunStatus.StartFailed
         End If
 
@@ -170,7 +171,8 @@ Public Class AMRemoteRunExecutor
             End If
 
         Catch ex As Exception
-
+            LastError = ex.Message
+            retval = ASConst.RunStatus.[SaveReportsFailed]
         End Try
 
         ' A report retrieval failure takes precedence over the state the remote command
@@ -178,7 +180,7 @@ Public Class AMRemoteRunExecutor
         SyncLock StateMutex
             If retval = ASConst.RunStatus.[SaveReportsFailed] Then
                 Me.[m_Status] = ASConst.RunStatus.[SaveReportsFailed]
-                Return rs
+                Return ASConst.RunStatus.[SaveReportsFailed]
 
             End If
 
