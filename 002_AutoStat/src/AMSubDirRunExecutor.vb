@@ -86,6 +86,7 @@ Public Class AMSubDirRunExecutor
         File.Copy(ASModel.Model.PathInfo.ModelExeFileName, Path.Combine(m_SubDir, (ASModel.Model.Name & ".exe")))
       Catch ex As Exception
         LastError = "Couldn't copy model executable"
+        Return False
       End Try
     End If
     ' Only folders are made here for data and report files. The data files are copied in
