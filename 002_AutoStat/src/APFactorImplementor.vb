@@ -25,10 +25,10 @@ Public Class APFactorImplementor
 
     Public Overrides Function DoFactors(ByVal fvals As FactorValuePairList, ByVal rc As RunControl, ByVal randomseed As RandomSeed) As Boolean
 
+        ' Create a new autostat.def file
+        Dim OutFile As StreamWriter = Nothing
+        Dim RunCntrlFile As StreamWriter = Nothing
         Try
-            ' Create a new autostat.def file
-            Dim OutFile As StreamWriter
-            Dim RunCntrlFile As StreamWriter
             ' False overwrites, so each run replaces the previous run's definitions.
             OutFile = New StreamWriter(Path.Combine(ASModel.Model.PathInfo.ASDPath, "autostat.def"), False)
             RunCntrlFile = New StreamWriter(Path.Combine(ASModel.Model.PathInfo.ASDPath, "astruncntrl.def"), False)
@@ -53,6 +53,20 @@ Public Class APFactorImplementor
         Catch ex As Exception
             ASConst.Messages.RaiseOnError_Exception(ex, False, ASConst.MsgType.eERROR)
             Return False
+        Finally
+            ' Closing again after an error can fail the same way; that error was already raised.
+            Try
+                If Not (OutFile Is Nothing) Then
+                    OutFile.Dispose()
+                End If
+            Catch ex As IOException
+            End Try
+            Try
+                If Not (RunCntrlFile Is Nothing) Then
+                    RunCntrlFile.Dispose()
+                End If
+            Catch ex As IOException
+            End Try
         End Try
 
         Return True
