@@ -80,8 +80,9 @@ Public Class APRemoteRunnerClient
     ''' left as it is.
     ''' </summary>
     Public Sub KillCommand()
-        If Not IsNothing(m_Simulation) Then
-            m_Simulation.StopRun()
+        Dim sim As APSimulation = m_Simulation
+        If Not IsNothing(sim) Then
+            sim.StopRun()
             If Status = ASConst.RunStatus.Running Then
                 m_Simulation = Nothing
                 Status = ASConst.RunStatus.Failed
