@@ -331,6 +331,7 @@ Public Class APSimulation
             m_RunStatus = New RemoteRunStatus(ASEnum.RunPhase.APSIM_CONNECT, _
                                               ASEnum.RunStatus.FAILED_CONNECTION, _
                                               "Start Server Failed: " & ex.Message)
+            Call Me.AbortSimulation()
             Exit Sub
         End Try
     End Sub
@@ -886,13 +887,18 @@ Public Class APSimulation
         ' Abort.
         Try
             m_ModelThread.IsBackground = True
-            m_ModelThread.Abort()
+            If m_ModelThread IsNot Thread.CurrentThread Then m_ModelThread.Abort()
         Catch theException As Exception
             ' Hush.
         End Try
         Try
             m_ServerThread.IsBackground = True
-            m_ServerThread.Abort()
+            If m_ServerThread IsNot Thread.CurrentThread Then m_ServerThread.Abort()
+        Catch theException As Exception
+            ' Hush.
+        End Try
+        Try
+            If Not IsNothing(m_Server) Then m_Server.Stop()
         Catch theException As Exception
             ' Hush.
         End Try
@@ -942,18 +948,20 @@ Public Class APSimulation
                 Try
                     theTCPClient = New TcpClient(m_RunServer.Name, m_RunServer.Port)
                     bConnected = True
-                Catch ex As IO.IOException
+                Catch ex As SocketException
                     nConnectTimeOut += 1
                     If nConnectTimeOut > 5 Then
                         ASConst.Messages.RaiseOnError_Exception(ex, False, ASConst.MsgType.eERROR)
+                        Return 0
                     End If
-                    ' Give this some time to recover before we bother the server again.
+                    ' Give this some time to recover before we bother the server again: up to a
+                    ' second more for each failed try.
                     Dim randomGen As New Random()
-                    Dim sleepTime As Integer = (nConnectTimeOut * (randomGen.Next() * 10))
+                    Dim sleepTime As Integer = (nConnectTimeOut * (randomGen.Next(100) * 10))
                     ASConst.Messages.RaiseOnError("Exception trying to connect to " & m_RunServer.Name & _
-                                               " to get AP version.  Will sleep " & sleepTime & ". " & ex.Message, ASConst.MsgType.eWARNING)
+                                               " to get AP version.  Will sleep " & sleepTime & " ms. " & ex.Message, ASConst.MsgType.eWARNING)
                     Try
-                        System.Threading.Thread.Sleep(New TimeSpan(sleepTime))
+                        System.Threading.Thread.Sleep(sleepTime)
                     Catch ex2 As Exception
                         ' Suppress.
                     End Try
@@ -1007,6 +1015,8 @@ Public Class APSimulation
             ' In this case, we just continue with no simulated date/time.
             ASConst.Messages.RaiseOnError("Exception trying to get AP Build from process server: " & ex.Message, ASConst.MsgType.eERROR)
             Return 0
+        Finally
+            If Not IsNothing(theTCPClient) Then theTCPClient.Close()
         End Try
 
         Return 0
