@@ -34,10 +34,16 @@ Public Class ASBinaryReader
         Return m_Reader.ReadString
     End Function
 
+    ''' <summary>
+    ''' Returns how many bytes came, which near the end of the stream can be fewer than theCount.
+    ''' At the end of the stream it throws an IOException, so a reader's retry count runs out
+    ''' instead of looping.
+    ''' </summary>
     Public Function ReadBytes(ByRef theBuffer() As Byte, ByVal theCount As Integer) As Integer
         theBuffer = m_Reader.ReadBytes(theCount)
+        If theBuffer.Length = 0 AndAlso theCount > 0 Then Throw New System.IO.EndOfStreamException()
 
-        Return theCount
+        Return theBuffer.Length
     End Function
 
 
