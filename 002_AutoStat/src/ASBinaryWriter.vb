@@ -37,10 +37,10 @@ Public Class ASBinaryWriter
         Dim aSize As Integer = thestream8.GetByteCount(theData)
         ' The upper bound is aSize + 1, so the array holds two prefix bytes plus the text.
         Dim aValue() As Byte = New Byte(aSize + 1) {}
-        aValue(0) = CByte(0 And &HFF)
-        ' The high prefix byte is always zero, so only lengths of 0 to 255 fit; "héllo" is 6 bytes
+        aValue(0) = CByte(aSize >> 8)
+        ' The prefix is the big-endian byte length, so lengths of 0 to 65535 fit; "héllo" is 6 bytes
         ' and goes out as 00 06 then the 6 bytes.
-        aValue(1) = CByte(aSize)
+        aValue(1) = CByte(aSize And &HFF)
         Array.Copy(thestream8.GetBytes(theData), 0, aValue, 2, aSize)
         m_Writer.Write(aValue)
     End Sub
