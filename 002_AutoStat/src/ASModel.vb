@@ -90,7 +90,7 @@ Public MustInherit Class ASModel
     End Function
     Public Shared Function SaveModelRuns() As Boolean
         SyncLock SaveRunsMutex
-            Model.WriteModelRuns()
+            Return Model.WriteModelRuns()
         End SyncLock
     End Function
     ''' <summary>
@@ -234,7 +234,7 @@ Public MustInherit Class ASModel
                 SimModel = New APModel(ThePathInfo)
             End If
         End If
-        If Not IsError AndAlso Not SimModel.DoRead() Then
+        If Not IsError AndAlso (IsNothing(SimModel) OrElse Not SimModel.DoRead()) Then
             IsError = True
         End If
         ' Model is set only after DoRead succeeds, so a failed open leaves Model as it was.
