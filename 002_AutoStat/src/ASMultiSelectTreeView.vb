@@ -189,9 +189,9 @@ Public Class ASMultiSelectTreeView
         Set(ByVal Value As List(Of TreeNode))
             'first unpaint all existing nodes
             Me.PaintNodes(False)
-            ' Passing in the list from the getter empties it here before it is reassigned.
+            ' The list from the getter is kept as it is; any other list replaces it.
             ' Nothing leaves the list empty rather than Nothing.
-            m_SelectedNodes.Clear()
+            If Value IsNot m_SelectedNodes Then m_SelectedNodes.Clear()
 
             'now replace with the new ones
             If IsNothing(Value) Then
