@@ -910,7 +910,7 @@ Public MustInherit Class Analysis
                             End If
                         Next
 
-                        If (runLists(i).Item(z).RngId <= maxRNG_ID AndAlso runUsedArray(runLists(i).Item(z).RngId) = 0) Then
+                        If (runLists(i).Item(z).RngId <= maxRNG_ID) Then
                             runUsedArray(runLists(i).Item(z).RngId) += 1
                         End If
                     Next
@@ -938,11 +938,11 @@ Public MustInherit Class Analysis
                     End If
                 Next
 
-                ' At this point every entry of runUsedArray is 0 or 1, because it is only
-                ' incremented from 0. The insertion test above never succeeds, so
-                ' _RunListOrder is in ascending RngId order, and this loop keeps the
-                ' NumberOfSamples smallest IDs. For example, lists with RngIds {3,5,7} and
-                ' {5,9} and NumberOfSamples = 2 give the order [3,5].
+                ' At this point each entry of runUsedArray counts the lists that use that
+                ' RngId. _RunListOrder is sorted by that count, most shared first, with ties
+                ' in ascending RngId order, and this loop keeps the first NumberOfSamples
+                ' IDs. For example, lists with RngIds {3,5,7} and {5,9} and
+                ' NumberOfSamples = 2 give the order [5,3].
                 While _RunListOrder.Count > Me.NumberOfSamples
                     _RunListOrder.Remove(_RunListOrder.Last)
                 End While
@@ -950,7 +950,7 @@ Public MustInherit Class Analysis
         End If
 
         ' The lists are trimmed in place. Using the {3,5,7} and {5,9} example with order
-        ' [3,5], the first list keeps 3 and 5 and the second keeps 5.
+        ' [5,3], the first list keeps 3 and 5 and the second keeps 5.
         If Me.CRN = 2 AndAlso runLists.Count > 0 Then
             For j As Integer = 0 To runLists.Count - 1
 
@@ -1068,6 +1068,8 @@ Public MustInherit Class Analysis
         If Not doneruns Is Nothing AndAlso doneruns.Equals(setupruns) Then setupruns = Nothing
 
         ' don't want to double count them
+        ' Setup runs are not counted here: the callers qualify them with QualifySamples and
+        ' take them off themselves.
         Dim haveq As Integer = ANumSamplesHave(vals, valiter, sm, doneruns)
         ' For example, need = 10 with 4 samples already available gives 6 runs, or 1 run when
         ' the method can do many samples in one run.
@@ -1157,6 +1159,10 @@ Public MustInherit Class Analysis
                         If Not bIsUnique Then
                             rng_id = _FirstRun + ListId
                             ListId += 1
+                            Do While list1.Contains(rng_id) OrElse list2.Contains(rng_id)
+                                rng_id = _FirstRun + ListId
+                                ListId += 1
+                            Loop
 
                             list1.Add(rng_id)
                             ListIterator = list1.Count
