@@ -83,14 +83,13 @@ Partial Public Class AnalysisFrm
                 If Not IsNothing(dgvRow.Cells(0).Value) Then
                     If dgvRow.Cells(0).Value.ToString = "Factor" Then
                         Dim dgvcmboColumn As DataGridViewComboBoxCell = CType(dgvRow.Cells(1), DataGridViewComboBoxCell)
-                        ' Same order as in the delete handler. The new name is then added so a row
-                        ' can pick the renamed factor, but a row that held the old name is left
-                        ' empty.
+                        ' The new name is added first so a row that held the old name can move to
+                        ' it while its value stays in the item list; the old name is then removed.
+                        dgvcmboColumn.Items.Add(theFactor.Name)
                         If Not IsNothing(dgvcmboColumn.Value) AndAlso dgvcmboColumn.Value.ToString = theOrginalName Then
-                            dgvcmboColumn.Value = Nothing
+                            dgvcmboColumn.Value = theFactor.Name
                         End If
                         dgvcmboColumn.Items.Remove(theOrginalName)
-                        dgvcmboColumn.Items.Add(theFactor.Name)
                     End If
                 End If
             Next
@@ -169,14 +168,15 @@ Partial Public Class AnalysisFrm
         If cboRunControl.SelectedItem.ToString = "Custom" Then
             ' The dialog starts from the current values. On Cancel they stay unchanged, but the
             ' run control still counts as custom.
-            Dim customFrm As New CustomRunControlFrm(m_WarmupTime, m_WarmupUnits, m_SnapLength, m_SnapUnits)
-            Dim dlgResult As DialogResult = customFrm.ShowDialog()
-            If dlgResult = Windows.Forms.DialogResult.OK Then
-                m_WarmupTime = customFrm.WarmupLength
-                m_WarmupUnits = customFrm.WarmupTimeUnits
-                m_SnapLength = customFrm.SnapLength
-                m_SnapUnits = customFrm.SnapTimeUnits
-            End If
+            Using customFrm As New CustomRunControlFrm(m_WarmupTime, m_WarmupUnits, m_SnapLength, m_SnapUnits)
+                Dim dlgResult As DialogResult = customFrm.ShowDialog()
+                If dlgResult = Windows.Forms.DialogResult.OK Then
+                    m_WarmupTime = customFrm.WarmupLength
+                    m_WarmupUnits = customFrm.WarmupTimeUnits
+                    m_SnapLength = customFrm.SnapLength
+                    m_SnapUnits = customFrm.SnapTimeUnits
+                End If
+            End Using
             m_HasCustomRunControl = True
         Else
             SetRunControlFromModelProperties()
