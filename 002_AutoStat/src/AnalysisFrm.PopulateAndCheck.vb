@@ -333,7 +333,7 @@ Partial Public Class AnalysisFrm
                 ' refer to the same object here.
                 InitializeVaryFactorData(m_EditAnalysis.VaryFactorData)
             Else 'it has vary factors and the analysis is nothing
-                InitializeConstantFactorData(Nothing)
+                InitializeVaryFactorData(Nothing)
             End If
         End If
 
