@@ -351,7 +351,7 @@ Partial Public Class AnalysisFrm
         If Not (IsNothing(dgvResponse.CurrentCell)) Then
             If (dgvResponse.CurrentCell.RowIndex >= 0) AndAlso (dgvResponse.CurrentCell.ColumnIndex >= 0) Then
                 Dim cb As ComboBox = TryCast(sender, ComboBox)
-                If Not (IsNothing(cb)) Then
+                If Not (IsNothing(cb)) AndAlso Not (IsNothing(cb.SelectedItem)) Then
                     ' This runs as soon as the user picks an item, before the cell commits. The
                     ' name list therefore switches at once, while CellValueChanged only reacts
                     ' after the commit.
