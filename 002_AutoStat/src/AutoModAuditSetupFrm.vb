@@ -14,13 +14,6 @@ Public Class AutoModAuditSetupFrm
     ''' reloaded from AuditContainer.
     ''' </summary>
     Private Shared m_Instance As AutoModAuditSetupFrm = Nothing
-    ''' <summary>
-    ''' This is keyed by grid row index and maps each entity type's display text to its AMString. It
-    ''' is filled by InitializeEntityTypeForSystem and read wherever the Entity Type cell text is
-    ''' turned back into an AMString.
-    ''' </summary>
-    Private m_EntTypes As Dictionary(Of Integer, Dictionary(Of String, AMString)) = _
-                        New Dictionary(Of Integer, Dictionary(Of String, AMString))
 #End Region
 
 #Region " Constructor "
@@ -426,19 +419,23 @@ Public Class AutoModAuditSetupFrm
         End If
 
         If Not IsNothing(theSystem) Then
-            If m_EntTypes.ContainsKey(theRow) Then
-                m_EntTypes.Item(theRow).Clear()
-            Else
-                m_EntTypes.Add(theRow, New Dictionary(Of String, AMString))
-            End If
-
             For Each et As AMString In ASModel.AutoModModel.Definition.ResponseEntityTypesForSystem(theSystem)
-                ' Dictionary.Add throws if two entity types give the same ToString text.
-                m_EntTypes.Item(theRow).Add(et.ToString, et)
                 theEntTypeCell.Items.Add(et.ToString)
             Next et
         End If
     End Sub
+
+    ''' <summary>
+    ''' Turns the Entity Type cell text back into the system's entity type, or Nothing. It is
+    ''' looked up from the row's own system each time, so rows inserted, copied or deleted above
+    ''' do not matter.
+    ''' </summary>
+    Private Function EntityTypeFor(ByVal theSystem As ASEntity, ByVal theText As String) As AMString
+        For Each et As AMString In ASModel.AutoModModel.Definition.ResponseEntityTypesForSystem(theSystem)
+            If et.ToString = theText Then Return et
+        Next et
+        Return Nothing
+    End Function
 
     Private Sub InitializeStatisticsForEntityType(ByVal theRow As Integer)
         Dim theStatisticCell As DataGridViewComboBoxCell = DirectCast(dgvAudits.Rows(theRow).Cells(2), DataGridViewComboBoxCell)
@@ -452,10 +449,10 @@ Public Class AutoModAuditSetupFrm
 
         Dim theEntityType As AMString = Nothing
         If Not IsNothing(dgvAudits.Rows(theRow).Cells(1).Value) Then
-            ' A row with no dictionary, or text with no matching key, throws here. The entity type
-            ' then stays Nothing, and the Statistic list is left empty.
+            ' A row with no system, or text that is none of its entity types, leaves the entity
+            ' type Nothing, and the Statistic list is left empty.
             Try
-                theEntityType = m_EntTypes.Item(theRow).Item(dgvAudits.Rows(theRow).Cells(1).Value.ToString)
+                theEntityType = EntityTypeFor(theSystem, dgvAudits.Rows(theRow).Cells(1).Value.ToString)
             Catch ex As Exception
                 theEntityType = Nothing
             End Try
@@ -495,7 +492,8 @@ Public Class AutoModAuditSetupFrm
         Try
             ' If the text cannot be resolved, this returns False with no message and leaves the
             ' cell unchanged.
-            theEntityType = m_EntTypes.Item(e.RowIndex).Item(theEntityTypeCell.Value.ToString)
+            theEntityType = EntityTypeFor(theSystem, theEntityTypeCell.Value.ToString)
+            If IsNothing(theEntityType) Then Return False
         Catch ex As Exception
             theEntityType = Nothing
             Return False
@@ -515,11 +513,12 @@ Public Class AutoModAuditSetupFrm
             loc = Me.dgvAudits.PointToScreen(loc)
             Dim currentSelections As String = String.Empty
             If Not IsNothing(cell.Value) Then currentSelections = cell.Value.ToString
-            Dim theEntityListForm As New EntityListFrm(theResponseEntities, currentSelections, loc)
-            If theEntityListForm.ShowDialog = DialogResult.OK Then
-                NewValue = theEntityListForm.SelectedEntitiesAsString
-                Return True
-            End If
+            Using theEntityListForm As New EntityListFrm(theResponseEntities, currentSelections, loc)
+                If theEntityListForm.ShowDialog = DialogResult.OK Then
+                    NewValue = theEntityListForm.SelectedEntitiesAsString
+                    Return True
+                End If
+            End Using
         Else
             ' If the system and entity type have no entities, a notice is shown and the cell keeps
             ' its old value.
