@@ -293,11 +293,10 @@ Public Class AutoModFactorFrm
         If lstEntity.SelectedItems.Count > 1 Then
             Dim found As Boolean = False
             For Each ent As ASEntity In lstEntity.SelectedItems
-                If ent IsNot m_EditFactor.Entity Then
+                If ent Is m_EditFactor.Entity Then
+                    found = True
                     Exit For
                 End If
-                found = True
-                Exit For
             Next
             If Not found Then
                 Return True
@@ -331,6 +330,7 @@ Public Class AutoModFactorFrm
                 If liDeps.Count > 0 Then
                     frmDlg = New ConfirmDeleteFrm(liDeps)
                     dlgRes = frmDlg.ShowDialog()
+                    frmDlg.Dispose()
 
                     If dlgRes <> Windows.Forms.DialogResult.Yes Then
                         Return False
