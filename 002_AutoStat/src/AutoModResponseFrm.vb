@@ -380,6 +380,7 @@ Public Class AutoModResponseFrm
                     'Present the user with a basic dependency report
                     Dim DepReport As ConfirmDeleteFrm = DirectCast(New ConfirmDeleteFrm(DependentList), ConfirmDeleteFrm)
                     DependencyDeleted = (DepReport.ShowDialog() = System.Windows.Forms.DialogResult.Yes)
+                    DepReport.Dispose()
                 End If
                 If DependencyDeleted OrElse DependentList.Count = 0 Then
                     ChangesOK = True
