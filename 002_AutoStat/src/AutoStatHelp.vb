@@ -372,8 +372,8 @@ Public NotInheritable Class AutoStatHelp
     ''' </summary>
     Public Shared Sub DEBUG_Display_All_AutoMod_TOPICS()
         If Not IsNothing(AMHelpProvider) Then
-            For i As Integer = 0 To 144
-                ' Keys 0 to 144 must all be present, because the Dictionary indexer throws
+            For i As Integer = 0 To 145
+                ' Keys 0 to 145 must all be present, because the Dictionary indexer throws
                 ' KeyNotFoundException for a missing key.
                 Dim theTopic As HelpTopic = m_AllHelpTopics(i)
                 Dim aTopic As String = theTopic.AMTopic
@@ -399,8 +399,8 @@ Public NotInheritable Class AutoStatHelp
     ''' </summary>
     Public Shared Sub DEBUG_Display_All_ZalvaNexAP_TOPICS()
         If Not IsNothing(APHelpProvider) Then
-            ' As above, keys 0 to 144 must exist, or the indexer throws.
-            For i As Integer = 0 To 144
+            ' As above, keys 0 to 145 must exist, or the indexer throws.
+            For i As Integer = 0 To 145
                 Dim theTopic As HelpTopic = m_AllHelpTopics(i)
                 Dim aTopic As String = theTopic.APTopic
                 If aTopic <> String.Empty Then
@@ -437,7 +437,10 @@ Public NotInheritable Class AutoStatHelp
 
 
     Public Shared Sub DisplayHelp(ByVal theHelpTopic As Integer, ByVal ForAutoMod As Boolean)
-        Dim aTopic As String = GetHelpTopic(theHelpTopic)
+        Dim aTopic As String = String.Empty
+        If m_AllHelpTopics.ContainsKey(theHelpTopic) Then
+            aTopic = If(ForAutoMod, m_AllHelpTopics(theHelpTopic).AMTopic, m_AllHelpTopics(theHelpTopic).APTopic)
+        End If
         ' Unlike the single-argument overload, this never falls back to the other manual. If the
         ' requested manual was not found, nothing is shown.
         Dim theProvider As HelpProvider = AMHelpProvider
