@@ -336,9 +336,13 @@ Public Partial Class BarGraphFrm
   End Sub
 
   Private Sub OnAnalysisNameChanged(theAnalysis As Analysis, theOrginalName As String)
-    If Not IsNothing(m_Analysis) Then
-      Me.Text = String.Format("Graph for {0}", theAnalysis.Name)
-      CType(Me.Chart1.Titles(0), ChartFX.WinForms.Title).Text = m_Analysis.Name
+    If Not IsNothing(m_Analysis) AndAlso theAnalysis Is m_Analysis Then
+      Dim strForTitle As String = m_Analysis.Name
+      If m_ScenarioIndex >= 0 Then
+        strForTitle += " (Scenario " + Me.GetScenarioLabel + ")"
+      End If
+      Me.Text = String.Format("Graph for {0}", strForTitle)
+      CType(Me.Chart1.Titles(0), ChartFX.WinForms.Title).Text = strForTitle
 
       InitializeMenuItemText()
     End If
@@ -387,6 +391,7 @@ Public Partial Class BarGraphFrm
         m_ResponseValues.Remove(theResponse.Name)
       Next
 
+      m_CheckedCount = lstViewResponses.CheckedItems.Count
       If lOrgCount <> lstViewResponses.CheckedItems.Count Then
         UpdateChartDisplay()
       End If
@@ -759,7 +764,6 @@ Public Partial Class BarGraphFrm
         'Set to -1 so that if it is vebose, no image will be provided. Instead
         'the image will change as we change verbose setting.
         displayForScen.ImageIndex = -1
-        Me.Chart1.Commands.Add(displayForScen)
 
         'Add the user command to the graph list.
         Me.Chart1.Commands.Add(displayForScen)
