@@ -75,7 +75,7 @@ Public Class BestPopulation
             Dim allChildren As XmlNodeList = theNode.SelectNodes(GetType(Samples).ToString)
             For Each childNode In allChildren
                 Dim newSamples As Samples = Samples.ReadXML(childNode)
-                If Not IsNothing(m_Samples) Then
+                If Not IsNothing(newSamples) Then
                     m_Samples.Add(newSamples)
                 Else
                     Messages.RaiseOnError(Messages.InvalidXMLFormat("Optimization Analysis"), MsgType.eERROR)
@@ -412,7 +412,8 @@ Public Class BestPopulation
                     If NextPtsStats.Count > 0 Then
                         Dim resp As Response
                         For Each resp In ResponseContainer.AllResponses
-                            Dim _Stats As SummaryStatistics = NextPtsStats(resp)
+                            Dim _Stats As SummaryStatistics = Nothing
+                            NextPtsStats.TryGetValue(resp, _Stats)
                             If Not IsNothing(_Stats) Then
                                 _Stats.Samples = theNewSamples(resp)
                             End If
