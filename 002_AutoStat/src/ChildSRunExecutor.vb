@@ -71,6 +71,8 @@ Public MustInherit Class ChildSRunExecutor
             ' Runs inside the same lock as ApplyFactors, so no other executor changes the
             ' applied factors between the two steps.
             If Not PrepareToRun() Then
+                ResetFactors_X(thisRun, thisRun.FVals)
+                If String.IsNullOrEmpty(LastError) Then LastError = "Couldn't prepare Run" & thisRun.Id.ToString
                 _ChildProc = Nothing
                 Return False
             End If
