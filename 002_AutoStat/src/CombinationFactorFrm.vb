@@ -238,12 +238,13 @@ Public Class CombinationFactorFrm
                 'Count all current factors that are dependent on this factor.
                 Dim cnt As List(Of Object) = FactorContainer.Dependencies(m_EditFactor, False)
                 If cnt.Count > 0 Then
-                    Dim frm As New ConfirmDeleteFrm(cnt)
-                    ' Any result other than Yes, including closing the confirmation, cancels the
-                    ' change.
-                    If frm.ShowDialog <> Windows.Forms.DialogResult.Yes Then
-                        Return False
-                    End If
+                    Using frm As New ConfirmDeleteFrm(cnt)
+                        ' Any result other than Yes, including closing the confirmation, cancels the
+                        ' change.
+                        If frm.ShowDialog <> Windows.Forms.DialogResult.Yes Then
+                            Return False
+                        End If
+                    End Using
                 End If
             End If
             Return True 'The user chose to go ahead.
