@@ -262,7 +262,7 @@ Public Class CombinationResponse
                 If tempVals(iRow).Length > numAvailable Then numAvailable = tempVals(iRow).Length
             Next
             For iResp As Integer = 0 To m_Responses.Count - 1
-                For iRep As Integer = 0 To numAvailable - 1
+                For iRep As Integer = 0 To tempVals(iResp).Length - 1
                     ' The first term appends entries and later terms add to them. Entries already
                     ' present in result are added onto.
                     If iRep < result.Count Then
