@@ -380,6 +380,7 @@ Public Class CombinationResponseFrm
                 Dim CmbCell As DataGridViewCell = dgvResponse.CurrentCell
                 Dim CmbBox As ComboBox = TryCast(sender, ComboBox)
                 If Not IsNothing(CmbBox) Then
+                    If IsNothing(CmbBox.SelectedItem) Then Exit Sub
                     TheSelectedItem = CmbBox.SelectedItem.ToString
                     If dgvResponse.CurrentCell.ColumnIndex = 0 Then
                         If TheSelectedItem = "Response" Then
@@ -646,6 +647,7 @@ Public Class CombinationResponseFrm
                 'confirm deletion of those entities...
                 Dim theConfirmDeleteFrm As New ConfirmDeleteFrm(theDependencies)
                 Dim result As DialogResult = theConfirmDeleteFrm.ShowDialog()
+                theConfirmDeleteFrm.Dispose()
                 If result = Windows.Forms.DialogResult.Yes Then
                     Return True
                 Else
