@@ -68,6 +68,8 @@ Public Class CompareAllToAllTable
             ASConst.Messages.RaiseOnError("The Confidence level must be between 0 and 1", ASConst.MsgType.eERROR)
         End If
         v = New DoubleValue(m_CiType, dlevel)
+        ConfId = dlevel
+        Me.NeedResponseRowUpdate = True
     End Sub
 
 
