@@ -95,11 +95,14 @@ Public Class CompositeValue
         For i As Integer = 0 To m_Values.Count - 1
             SB.Append(theType.getMemberName(i))
             SB.Append(" = ")
-            SB.Append(m_Values.Item(i).ToUserString())
+            SB.Append(m_Values.Item(i).ToUserString(Maxlen))
             If (i <> m_Values.Count - 1) Then
                 SB.Append(", ")
             End If
         Next
+        If (Maxlen >= 0) AndAlso (SB.Length > Maxlen) Then
+            Return (SB.ToString(0, Maxlen))
+        End If
         Return (SB.ToString())
     End Function
 
@@ -159,7 +162,7 @@ Public Class CompositeValue
     End Function
 
     Public Overrides Function Equals(obj As Object) As Boolean
-        If (obj Is Nothing) Then
+        If (obj Is Nothing) OrElse (Not TypeOf obj Is CompositeValue) Then
             Return (False)
         End If
         If (Not m_ASType.GetType().ToString().Equals(TryCast(obj, ASValue).Type.ToString())) Then
