@@ -52,8 +52,8 @@ Public Class ConfidenceIntervalTable
         ThisAnalysis = aAnalysis
         ThisOutput = aAnalysis.GetSummaryStatsOutput
 
-        ' When the analysis has no summary output, init is skipped and the previous sizes and
-        ' titles stay in place.
+        ' When the analysis has no summary output, init is skipped and the sizes are cleared so
+        ' only the name and label columns remain.
         If (Not ThisOutput Is Nothing) Then
             init()
             ' if there are no responses display a nice message
@@ -63,7 +63,11 @@ Public Class ConfidenceIntervalTable
                       "A response can be defined by selecting the New Response button.", _
                       MsgBoxStyle.Information, "Notice")
             End If
-
+        Else
+            NumSumStats = 0
+            NumDescRows = 0
+            NumDescHeaderCols = 0
+            NumHeaderCols = 2
         End If
 
     End Sub
@@ -78,14 +82,18 @@ Public Class ConfidenceIntervalTable
         Try
             ConfidenceLevel = _Args(0)
         Catch e As Exception
-            ASConst.Messages.RaiseOnError(CStr(_Args(0)) + " is not a Confidence level", ASConst.MsgType.eERROR)
+            ASConst.Messages.RaiseOnError("No Confidence level was given", ASConst.MsgType.eERROR)
+            Return
         End Try
-        ' The accepted range is [0, 1): 0 is allowed, 1 is not.
+        ' The accepted range is [0, 1): 0 is allowed, 1 is not. A level refused here leaves the
+        ' current one in place.
         If ConfidenceLevel < 0 OrElse ConfidenceLevel >= 1 Then
             ASConst.Messages.RaiseOnError("The Confidence level must be between 0 and 1", ASConst.MsgType.eERROR)
+            Return
         End If
 
         dv = New DoubleValue(ciType, ConfidenceLevel)
+        CurCILevel = ConfidenceLevel
 
     End Sub
 
@@ -228,7 +236,8 @@ Public Class ConfidenceIntervalTable
         End If
         ' Now the two Desc stat columns have been taken care of
         ' adjust col by the extra columns
-        col = col - 2
+        If col < NumHeaderCols Then Return String.Empty
+        col = col - NumHeaderCols
 
         Dim st As SummaryStatistics
         st = ThisOutput.GetStats(col, CurResponse)
@@ -272,7 +281,7 @@ Public Class ConfidenceIntervalTable
                 Return String.Empty
             End If
 
-        ElseIf st.NumberOfSamples = 1 Then
+        ElseIf Not st Is Nothing AndAlso st.NumberOfSamples = 1 Then
             ' Replication Deletion
             Dim value As Double = Double.NaN
 
