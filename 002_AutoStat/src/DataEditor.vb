@@ -315,15 +315,15 @@ Public Class DataEditor
                 ' CDbl throws on text that is neither empty nor a number. A NaN result is
                 ' stored as 0.
                 Dim num As Double = CDbl(theEData.Value3)
-                Me.numArg1.Value = CDbl(IIf(Double.IsNaN(num), 0, num))
+                Me.numArg1.Value = CDec(IIf(Double.IsNaN(num), 0, num))
             End If
             If theEData.Value4 <> String.Empty Then
                 Dim num As Double = CDbl(theEData.Value4)
-                Me.numArg2.Value = CDbl(IIf(Double.IsNaN(num), 0, num))
+                Me.numArg2.Value = CDec(IIf(Double.IsNaN(num), 0, num))
             End If
             If theEData.Value5 <> String.Empty Then
                 Dim num As Double = CDbl(theEData.Value5)
-                Me.numArg3.Value = CDbl(IIf(Double.IsNaN(num), 0, num))
+                Me.numArg3.Value = CDec(IIf(Double.IsNaN(num), 0, num))
             End If
         Else
             If (IsPrimaryDataEditor) Then
@@ -719,6 +719,7 @@ Public Class DataEditor
             theControl.SelectedIndex = 0
             theControl.EndUpdate()
         End If
+        theEditor.Dispose()
 
     End Sub
 
