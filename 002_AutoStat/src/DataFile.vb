@@ -41,10 +41,10 @@ Public Class DataFile
         Dim theFileName As String = theRawFileName.Replace(Path.AltDirectorySeparatorChar, Path.DirectorySeparatorChar)
         Select Case theFileType
             Case DataFile.Type.AM_Input, DataFile.Type.AM_Report
-                Dim theBasePath As String = ASModel.Model.PathInfo.BasePath.ToLower.Replace(Path.AltDirectorySeparatorChar, Path.DirectorySeparatorChar)
+                Dim theBasePath As String = ASModel.Model.PathInfo.BasePath.ToLower.Replace(Path.AltDirectorySeparatorChar, Path.DirectorySeparatorChar).TrimEnd(Path.DirectorySeparatorChar)
                 Dim lowerFileName = theFileName.ToLower
-                If lowerFileName.StartsWith(theBasePath) Then
-                    m_FileName = theFileName.Substring(ASModel.Model.PathInfo.BasePath.Length + 1)
+                If lowerFileName.StartsWith(theBasePath & Path.DirectorySeparatorChar) Then
+                    m_FileName = theFileName.Substring(theBasePath.Length + 1)
                 Else
                     m_FileName = theFileName
                 End If
