@@ -179,7 +179,8 @@ Public Class DataFileCellFactor
         Set(ByVal value As String)
             m_CellDataType = value
             DataType = ASEnvironment.GetASType(m_CellDataType)
-            Me.DefaultValue = New FactorValuePair(Me, Me.DataType.StringToValue(m_CellContents, False))
+            If Not IsNothing(DataType) Then _
+                    Me.DefaultValue = New FactorValuePair(Me, Me.DataType.StringToValue(m_CellContents, False))
         End Set
     End Property
 
