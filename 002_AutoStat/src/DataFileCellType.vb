@@ -60,9 +60,9 @@ Public Class DataFileCellType
                 Dim T2 As DataFileCellType = TryCast(C2.Type, DataFileCellType)
                 If (Not IsNothing(T1)) AndAlso (Not IsNothing(T2)) Then
                     If (m_CellDataType = "Integer") AndAlso (T1.CellDataType = "Integer") AndAlso (T2.CellDataType = "Integer") Then
-                        ' Returns the raw difference, not -1/0/1, so callers may rely only on its
+                        ' Returns the result of CompareTo, so callers may rely only on its
                         ' sign.
-                        Return (C1.ValueAsInteger - C2.ValueAsInteger)
+                        Return (C1.ValueAsInteger.CompareTo(C2.ValueAsInteger))
                     ElseIf (m_CellDataType = "Real") AndAlso (T1.CellDataType = "Real") AndAlso (T2.CellDataType = "Real") Then
                         Dim V1 As Double = C1.ValueAsDouble
                         Dim V2 As Double = C2.ValueAsDouble
