@@ -284,12 +284,12 @@ Public Class DataFileCellValue
 
     ''' <summary>
     ''' Comparison is on the raw text, ordinal and case-sensitive, so "5" and "5.0" differ
-    ''' although ValueAsDouble is equal. Any other object, including Nothing, raises an error
-    ''' through the catch and returns False.
+    ''' although ValueAsDouble is equal. Any other object, including Nothing, returns False.
     ''' </summary>
     Public Overrides Function Equals(ByVal Obj As Object) As Boolean
         Try
-            Dim NewObj As DataFileCellValue = CType(Obj, DataFileCellValue)
+            Dim NewObj As DataFileCellValue = TryCast(Obj, DataFileCellValue)
+            If IsNothing(NewObj) Then Return False
             Return (Value.Equals(NewObj.Value))
         Catch ex As Exception
             ASConst.Messages.RaiseOnError_Exception(ex, True, ASConst.MsgType.eERROR)
