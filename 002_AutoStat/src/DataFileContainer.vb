@@ -354,6 +354,7 @@ Public NotInheritable Class DataFileContainer
 
                ' Notify interested parties that a new datafile has been added
                RaiseEvent OnDataFileCreated(theDataFile)
+               Return True
             End If
 
          Case Else 'case DataFile.Type.AM_Report
@@ -362,6 +363,7 @@ Public NotInheritable Class DataFileContainer
 
                ' Notify interested parties that a new report file has been added
                RaiseEvent OnReportFileCreated(theDataFile)
+               Return True
             End If
       End Select
    End Function
@@ -383,6 +385,7 @@ Public NotInheritable Class DataFileContainer
 
                ' Notify interested parties that a new datafile has been removed
                RaiseEvent OnDataFileDeleted(theDataFile)
+               Return True
             End If
 
          Case Else 'case DataFile.Type.AM_Report 
@@ -391,6 +394,7 @@ Public NotInheritable Class DataFileContainer
 
                ' Notify interested parties that a new datafile has been removed
                RaiseEvent OnReportFileDeleted(theDataFile)
+               Return True
             End If
       End Select
    End Function
@@ -413,6 +417,7 @@ Public NotInheritable Class DataFileContainer
       ' Lower-casing and unifying separators make the prefix test below ignore case and accept '/'
       ' paths. For example, "C:/Model" becomes "c:\model", and "C:\Model\in.txt" then matches.
       Dim theBasePath As String = ASModel.Model.PathInfo.BasePath.ToLower.Replace(Path.AltDirectorySeparatorChar, Path.DirectorySeparatorChar)
+      If Not theBasePath.EndsWith(Path.DirectorySeparatorChar) Then theBasePath &= Path.DirectorySeparatorChar
       Try
          Select Case theType
             Case DataFile.Type.AM_Input, DataFile.Type.AP_Input
