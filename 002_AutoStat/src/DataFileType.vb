@@ -139,7 +139,7 @@ Public Class DataFileType
     ''' </remarks>
     Public Overrides Function GetValueType() As Type
 
-        Return (GetType(DataFileType))
+        Return (GetType(DataFileValue))
 
     End Function
 
