@@ -338,7 +338,7 @@ Public Class DisplayRunsFrm
     End Sub
 
     Private Sub OnAnalysisNameChanged(ByVal theAnalysis As Analysis, ByVal theOrginalName As String)
-        If Not IsNothing(m_Analysis) Then
+        If Not IsNothing(m_Analysis) AndAlso theAnalysis Is m_Analysis Then
             Me.Text = String.Format("Runs Used By {0}.", theAnalysis.Name)
         End If
     End Sub
