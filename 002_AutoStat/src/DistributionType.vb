@@ -359,6 +359,11 @@ Public Class DistributionType
                             ASEnvironment.Msg("The distribution type is unknown.", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, "Invalid Value")
             Return False
         End If
+        If Not _IsDefaultAllowed AndAlso val2.DistType = GetDistType("Default") Then
+            If WarnIfFalse Then _
+                            ASEnvironment.Msg("The default distribution is not allowed.", MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, "Invalid Value")
+            Return False
+        End If
         '-----
         ' Check values.
         '-----
