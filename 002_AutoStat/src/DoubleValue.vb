@@ -52,7 +52,7 @@ Public Class DoubleValue
         If Val1 = Val2 Then Return True
         If Val1 * Val2 < 0 Then
             Return (Math.Abs(Val1) < 0.000000000001 And Math.Abs(Val2) < 0.000000000001)
-        ElseIf Val1 > 1.0 AndAlso Val1 > 1.0 Then
+        ElseIf Val1 > 1.0 AndAlso Val2 > 1.0 Then
             Return (Math.Abs(Val1 - Val2) / Math.Min(Val1, Val2)) < 0.000000000001
         Else
             Return Math.Abs(Val1 - Val2) < 0.000000000001
@@ -127,7 +127,8 @@ Public Class DoubleValue
 
 
     Public Overrides Function GetHashCode() As Integer
-        Return m_Value.GetHashCode
+        ' Equals uses a tolerance, so every value shares one hash code.
+        Return 0
     End Function
 
 
