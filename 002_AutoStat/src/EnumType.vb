@@ -142,10 +142,11 @@ Public Class EnumType
             If Not contained AndAlso WarnIfFalse Then
                 ASEnvironment.Msg(Messages.InvalidEnumValue(tempv.Value.DisplayAs), MsgBoxStyle.Exclamation, "Invalid Value")
             End If
+            Return contained
         ElseIf WarnIfFalse Then
             ASEnvironment.Msg("Can't convert the value to an valid enumerated type.", MsgBoxStyle.Exclamation, "Invalid Value")
         End If
-        Return True
+        Return False
 
     End Function
 
@@ -194,8 +195,12 @@ Public Class EnumType
         Dim intCheck As Boolean = False
         Dim theInt As Integer = Integer.MinValue
         If IsNumeric(theVal) Then
-            theInt = CInt(theVal)
-            intCheck = True
+            Try
+                theInt = CInt(theVal)
+                intCheck = True
+            Catch ex As OverflowException
+                intCheck = False
+            End Try
         End If
         For Each aVal As EnumEntry In m_Values
             If aVal.DisplayAs = theVal Then
