@@ -38,7 +38,7 @@ Public Class EnumValue
             End If
             Dim tNode As XmlNode = aNode.SelectSingleNode(Me.Type.GetType.ToString)
             If Not IsNothing(tNode) Then
-                success = Me.Type.ReadXML(tNode)
+                success = Me.Type.ReadXML(tNode) AndAlso success
             Else
                 ' A missing type element fails the read even when the entry was read.
                 Return False
@@ -97,7 +97,7 @@ Public Class EnumValue
         Get
             ' Value1 holds the entry text, and EditorDataToASValue on the type parses it back
             ' through GetEnumEntry.
-            Return New EditorData(m_Value.ToString, String.Empty, String.Empty, String.Empty, String.Empty, False, GetType(EnumType).ToString)
+            Return New EditorData(Me.ToString, String.Empty, String.Empty, String.Empty, String.Empty, False, GetType(EnumType).ToString)
         End Get
     End Property
 
