@@ -198,9 +198,9 @@ Public MustInherit Class Factor
 
     Public Overridable Function ConvertDefaultValueToFactorEditorData() As IFactorEditorData
         Dim theFEData As New FactorEditorData(Me, FactorEditorData.EditorType.OneEntry)
-        ' Assumes Value is set whenever DefaultValue is. With no default value, the editor data
+        ' With no default value, or a default value with no Value, the editor data
         ' has no entry.
-        If Not IsNothing(DefaultValue) Then theFEData.AddEditorData(DefaultValue.Value.ASValueToEditorData)
+        If Not IsNothing(DefaultValue) AndAlso Not IsNothing(DefaultValue.Value) Then theFEData.AddEditorData(DefaultValue.Value.ASValueToEditorData)
         Return theFEData
     End Function
 End Class
