@@ -275,8 +275,8 @@ Public NotInheritable Class FactorContainer
     Public Shared Function Dependencies(ByVal theFactor As Factor, Optional ByVal IncludeFactor As Boolean = True) As List(Of Object)
         Dim theDepList As New List(Of Object)
 
-        ' When included, the factor itself is also searched for combination responses below. The
-        ' analysis search checks it either way.
+        ' The factor itself is searched for combination responses below, and the analysis search
+        ' checks it, whether or not it is included.
         If IncludeFactor Then theDepList.Add(theFactor)
 
         'combo factors
@@ -307,6 +307,9 @@ Public NotInheritable Class FactorContainer
 
         'combination response factors
         Dim theCombinationResponseList As New List(Of CombinationResponse)
+        For Each theCombinationResponse As CombinationResponse In ResponseContainer.Dependencies(theFactor)
+            If Not theCombinationResponseList.Contains(theCombinationResponse) Then theCombinationResponseList.Add(theCombinationResponse)
+        Next
         For Each theDepFac As Factor In theDepList
             ' Responses are collected for the factor and its combinations only, before any
             ' analysis is added.
