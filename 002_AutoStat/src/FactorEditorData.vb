@@ -490,8 +490,9 @@ Public Class ComboFactorEditorData
         ' The values
         For Each theNode As System.Xml.XmlNode In aNode.ChildNodes
             Dim newEditorData As New FactorEditorData
-            newEditorData.ReadXML(theNode)
-            AddFactorEditorData(newEditorData)
+            If newEditorData.ReadXML(theNode) Then
+                AddFactorEditorData(newEditorData)
+            End If
         Next
         Return True
     End Function
