@@ -201,6 +201,7 @@ Public Class DatafileFactorImplementor
                 dataLine = sReader.ReadLine()
                 curRow += 1
             End While
+            If row <> Integer.MaxValue Then theList.Insert(0, cell)
             ' Cells left over are rows past the end of the file. The rest of the file has still
             ' been written. For example, rows 4, 7, 9 are listed as "4, 7 and 9", and rows 4, 7 as
             ' "4 and 7".
@@ -244,6 +245,7 @@ Public Class DatafileFactorImplementor
                 File.Copy(tempFilePath, m_Datafile.FullFileName, True)
             Catch ex As Exception
                 _LastError = "Failed to apply the Data file cell factor(s).  " & ex.Message
+                errOccurred = True
             End Try
         End If
         ' The side file is removed whether or not the copy worked.
@@ -254,7 +256,7 @@ Public Class DatafileFactorImplementor
         Catch ex As Exception
         End Try
 
-        Return True
+        Return Not errOccurred
     End Function
 
     ''' <summary>
