@@ -225,7 +225,7 @@ Public Class FactorValueRange : Implements IComparable
         If _HaveList = False Then
             ' All three pairs must match in the range form. The list form below compares item
             ' by item, so the same values in another order are unequal.
-            If _StartFactor.Equals(fvr.StartFactor) = False OrElse _EndFactor.Equals(fvr.EndFactor) = False OrElse _IncrementFactor.Equals(fvr.IncrementFactor) = False Then
+            If _StartFactor.Equals(fvr.StartFactor) = False OrElse _EndFactor.Equals(fvr.EndFactor) = False OrElse Object.Equals(_IncrementFactor, fvr.IncrementFactor) = False Then
                 Return False
             End If
             Return True
