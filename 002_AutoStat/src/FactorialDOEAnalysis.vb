@@ -244,7 +244,7 @@ Public Class FactorialDOEAnalysis
         ' collect all runs from the used runs of all of the samples
         Dim sampRuns As New List(Of Run)
         SyncLock SamplesMutex
-            For Each s In m_SamplesList
+            For Each s In SamplesList
                 For Each r As Run In s.FitRuns
                     sampRuns.Add(r)
                 Next
@@ -496,7 +496,7 @@ Public Class FactorialDOEAnalysis
 
                 If ConstFactorValuePairs Is Nothing Then ConstFactorValuePairs = New FactorValuePairList()
                 Dim fvpl As FactorValuePairList = ConstFactorValuePairs.Clone
-                fvpl.AddFactorValuePair(runVals(i).Item(0))
+                fvpl.AddFactorValuePairList(myVals(i))
 
                 numRps = ANumRunsNeeded(numRps, fvpl, i, m, doneruns, setup_runs)
 
@@ -545,6 +545,7 @@ Public Class FactorialDOEAnalysis
         Dim qualifiedSamples As New List(Of RunList)
 
         SyncLock SamplesMutex
+            If m_SamplesList Is Nothing Then Return -1
             For i As Integer = 0 To runVals.Count - 1
                 Dim fvps As FactorValuePairList
 
@@ -772,6 +773,7 @@ Public Class FactorialDOEAnalysis
         ' may need to expand to check all properties of Samples, SampleMethod, Run, Response,  and Model... for now, just Response, Model, and Factor
         If ConstFactorValuePairs.UsesObject(obj) Then Return True
         Dim Count As Integer
+        If m_Factors Is Nothing Then Return False
         For Count = 0 To m_Factors.Count - 1
             If m_Factors(Count).UsesObject(obj) Then Return True
         Next Count
