@@ -89,6 +89,11 @@ Public Class FileReciever
       End If
       Thread.Sleep(300)
     Next
+    If (len < 0) Then
+      m_ErrorString = "Didn't get file length"
+      SendError()
+      Return False
+    End If
     ' make the directory path if necessary
     ' careful: on Windows, DirectorySeparatorChar is \ but AltDirectorySeparatorChar is /
     ' which will do the right thing?  So we take the later of the two occurences
