@@ -78,6 +78,10 @@ Public Class FileSender
           Return False
         End Try
 
+        If (numDid <= 0) Then
+          m_ErrorString = "The file " & m_FName & " ended before its expected length"
+          Return False
+        End If
         Try
           DataOut.Write(buff, 0, numDid)
         Catch ioe As IOException
