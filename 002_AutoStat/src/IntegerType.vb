@@ -71,7 +71,7 @@ Public Class IntegerType
         Try
             Dim v1 As IntegerValue = CType(Val1, IntegerValue)
             Dim v2 As IntegerValue = CType(Val2, IntegerValue)
-            Return v1.Value - v2.Value
+            Return v1.Value.CompareTo(v2.Value)
         Catch ex As Exception
             ' if we got here we are not trying to compare like objects, so return positive
             ' to indicate that we think val1 > val2
