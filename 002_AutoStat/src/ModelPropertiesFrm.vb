@@ -193,8 +193,8 @@ Public Class ModelPropertiesFrm
         ' The dialog refuses a name that does not match an existing file.
         OpenFileDialog1.CheckFileExists = True
         If (OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK) Then
-            ' Only the file name is kept. The folder chosen in the dialog is dropped.
-            Me.txtRptViewer.Text = IO.Path.GetFileName(OpenFileDialog1.FileName)
+            ' The full path is kept, including the folder chosen in the dialog.
+            Me.txtRptViewer.Text = OpenFileDialog1.FileName
         End If
     End Sub
 
