@@ -377,7 +377,10 @@ Public Class MultFactorAnalysis
     Public Overrides Function GetNeededRuns(ByRef neededRuns As RunList, ByVal doneruns As RunList, ByVal setupruns As RunList) As Integer
         If ranges Is Nothing OrElse Replications < 0 Then
             Return -1 ' Optimize later
+        ElseIf runVals Is Nothing Then
+            Return 0
         End If
+        If setupruns Is Nothing Then setupruns = New RunList
 
         Dim sets_as_doneruns As Boolean = False
         Dim runs As Integer = 0
@@ -481,11 +484,15 @@ Public Class MultFactorAnalysis
         Dim runsListData As New RunList  'runs are not added to the samples directly, but instead to this list
         ' Generate new runs list in order and put it aside.
         Dim runs As Integer = 0
-        ' One extra run is requested per combination. Unlike the needed-run paths, this loop takes
-        ' no lock and returns 0 rather than -1 when it cannot count.
-        For i As Integer = 0 To runVals.Count - 1
-            runs = runs + AGetNeededRuns(1, runVals(i), i, samplemethod, runsListData)
-        Next i
+        ' One extra run is requested per combination. Like the needed-run paths, this loop holds
+        ' the samples lock; it returns 0 rather than -1 when it cannot count.
+        SyncLock SamplesMutex
+            If runVals IsNot Nothing Then
+                For i As Integer = 0 To runVals.Count - 1
+                    runs = runs + AGetNeededRuns(1, runVals(i), i, samplemethod, runsListData)
+                Next i
+            End If
+        End SyncLock
         If Me.CRN = ASEnvironment.RunGen.CRN_ACROSS Then 'Adjust all new rngids to be the same rngid set
             runsListData.AdjustCRN()
         End If
@@ -752,6 +759,9 @@ Public Class MultFactorAnalysis
             Dim ret As New List(Of SummaryStatistics)
 
             SyncLock _Analysis.SamplesMutex
+                If _Analysis.m_SamplesList Is Nothing Then
+                    Return ret
+                End If
                 ' When no order exists yet, sorting the qualified runs builds _RunListOrder, which
                 ' the CRN across branch below walks.
                 If _Analysis._RunListOrder Is Nothing Then
