@@ -265,6 +265,7 @@ Public Class MultipleFactorGraphFrm
             Next
 
             'Update chart if a response was removed...
+            m_CheckedRespCount = lstViewResponses.CheckedItems.Count
             If cnt <> lstViewResponses.CheckedItems.Count Then UpdateChartDisplay()
         End If
     End Sub
