@@ -87,7 +87,7 @@ Public Class MultipleFactorImplementor : Inherits FactorImplementor
         Dim mfi As MultipleFactorImplementor
 
         mfi = TryCast(obj, MultipleFactorImplementor)
-        If mfi Is Nothing Then
+        If mfi Is Nothing OrElse _FVals Is Nothing Then
             Return False
         End If
 
