@@ -71,7 +71,15 @@ Public Class NumUpDownControl
                 End If
             Else
                 Dim decValue As Decimal
-                decValue = txtValue
+                Try
+                    decValue = txtValue
+                Catch ex As OverflowException
+                    If CDbl(txtValue) > 0 Then
+                        decValue = Decimal.MaxValue
+                    Else
+                        decValue = Decimal.MinValue
+                    End If
+                End Try
                 dblNewValue = decValue
             End If
             RaiseEvent ValueChanged(Me, dblNewValue)
