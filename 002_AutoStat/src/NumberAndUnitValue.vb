@@ -155,6 +155,7 @@ Public Class NumberAndUnitValue
     Public Overrides Function GetHashCode() As Integer
         Dim sumInt As Double = 0.0
         sumInt += Value.GetHashCode
+        If NumUnits = 0 Then Return sumInt.GetHashCode
         ' Each slot has a different weight so swapped units hash apart. Units 1, 2, -1 add 10
         ' + 40 - 30 = 20, while units 2, 1, -1 add 20 + 20 - 30 = 10.
         sumInt += 10.0 * Unit1
@@ -174,6 +175,7 @@ Public Class NumberAndUnitValue
         If v Is Nothing Then Return False
         If Not Me.Type.Equals(v.Type) Then Return False
         If UnitType <> v.UnitType Then Return False
+        If UnitIsEnum <> v.UnitIsEnum OrElse Not Object.Equals(EnumValue, v.EnumValue) Then Return False
         ' Values of a unit type with no units compare by number only, and the unit fields are
         ' ignored.
         If NumUnits = 0 Then Return Value.Equals(v.Value)
@@ -320,7 +322,7 @@ Public Class NumberAndUnitValue
         Dim ov As NumberAndUnitValue
         For i As Integer = 0 To theList.Count - 1
             ov = TryCast(theList(i), NumberAndUnitValue)
-            If ov Is Nothing OrElse Not firstValue.Type.Equals(Me.Type) Then
+            If ov Is Nothing OrElse Not ov.Type.Equals(Me.Type) Then
                 Return Nothing
             End If
             ' Every element is converted into this value's own units, so the numbers can be
@@ -376,11 +378,11 @@ Public Class NumberAndUnitValue
         ' with e or E that holds a power of ten, then one token per unit. For example, 5
         ' followed by e3 gives 5000.
         Dim Vsplit() As String = Split(Value, " ")
-        If Vsplit.Length < 4 AndAlso Vsplit.Length > 5 Then Return Nothing
+        If Vsplit.Length < 2 OrElse Vsplit.Length > 5 Then Return Nothing
         Try
-            ' Convert.ToInt32 throws FormatException for text that is not a whole number, and
+            ' Convert.ToDouble throws FormatException for text that is not a number, and
             ' that returns Nothing.
-            num = Convert.ToInt32(Vsplit(index))
+            num = Convert.ToDouble(Vsplit(index), ASEnvironment.EnUSCI.NumberFormat)
             index += 1
             If Vsplit(index).Substring(0, 1).ToLower = "e" Then
                 Dim e As Double = Double.NaN
