@@ -120,10 +120,10 @@ Public Class NumbersAndUnitValue
         ' Create an expandable hash function
         ' to avoid repeating a previous value
         '----------------------------------------------------------
-        Dim hash As Double = Me.Value1.GetHashCode()
+        ' The numbers are left out because Equals compares them within a tolerance.
+        Dim hash As Double = 0.0
         ' Units are weighted 10, 20 and 30 so swapping slots changes the hash: Unit1 1 with Unit2
         ' 2 adds 50, the reverse adds 40. An unused slot of -1 subtracts its weight.
-        hash += 2.0 * Me.Value2.GetHashCode()
         hash += 10.0 * Me.Unit1
         hash += 20.0 * Me.Unit2
         hash += 30.0 * Me.Unit3
@@ -266,6 +266,7 @@ Public Class NumbersAndUnitValue
                 Return Nothing
             Else
                 theArr(0) = FirstVal.Value1
+                Return theArr
             End If
         End If
 
