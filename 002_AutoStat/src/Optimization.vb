@@ -349,7 +349,7 @@ Public Class OptVariable
   End Function
 
   Overrides Function ToString() As String
-    ToString = "Variable for " & ThisFactor.Name & " low " & Low.ToString & " high " & High.ToString
+    ToString = "Variable for " & ThisFactor.Name & " low " & Convert.ToString(Low) & " high " & Convert.ToString(High)
   End Function
 
 
