@@ -245,7 +245,8 @@ Public Class OptimizationAnalysis
     ''' it is assumed that all information will be entered by the user through the new editor.
     ''' </summary>
     Public Overrides Sub UpdateLegacyCoreObjectsAfterConvert()
-        SetVariables(GetOptVariableValues)
+        Dim vars As List(Of OptVariable) = GetOptVariableValues()
+        If vars IsNot Nothing Then SetVariables(vars)
     End Sub
 
     Public ReadOnly Property HistoryMgr() As HistoryMgr
@@ -676,10 +677,10 @@ Public Class OptimizationAnalysis
             If m_Variables(Index).UsesObject(obj) Then
                 Return True
             End If
-            If Response.UsesObject(obj) Then
-                Return True
-            End If
         Next
+        If Response IsNot Nothing AndAlso Response.UsesObject(obj) Then
+            Return True
+        End If
         Return False
     End Function
 
@@ -713,8 +714,13 @@ Public Class OptimizationAnalysis
 
     Protected Overrides Sub UseCRNChanged()
         ' Remove the children
-        For Index As Integer = 1 To (m_Population.Size - 1)
-            m_Population.GetSamples(Index).RemoveAllRuns()
+        Dim parents As New List(Of Solution)
+        For Index As Integer = 0 To (Math.Min(NumParentsInGen, m_Population.Size) - 1)
+            parents.Add(m_Population.GetSolution(Index))
+        Next
+        m_Population.RemoveAllSolutions()
+        For Each sol As Solution In parents
+            m_Population.AddSolution(sol)
         Next
         ' Create some child again from those currently in the population
         ' Note that when AddSolution() is called, the Needed numbers of runs is set here. So, vecNumRuns is already set for the updated number of children. 
@@ -927,7 +933,7 @@ Public Class OptimizationAnalysis
                 m_HistoryMgr.AddHistory("Terminating.")
                 m_HistoryMgr.AddHistory("Best from generation " & subStartInd & " is " & (sub1 * dir))
                 m_HistoryMgr.AddHistory("Best from generation " & subEndInd & " is " & (sub2 * dir))
-                m_HistoryMgr.AddHistory("Improvement " & subEndInd & " is " & (sub2 * dir))
+                m_HistoryMgr.AddHistory("Improvement " & subEndInd & " is " & subImprov)
                 m_HistoryMgr.AddHistory("Pct improvement " & subPctImprov)
                 Return False
             End If
@@ -1433,6 +1439,7 @@ Public Class OptimizationAnalysis
         ClearRunListOrder()
         SortRunList(allSampsSameRuns)
 
+        Dim FirstUsableIDtoCheck As Integer = 0
         For pop_ind = NumParentsInGen To m_Population.Size - 1
             samps = m_Population.GetSamples(pop_ind)
             n_vals = samps.NumValsForResponse(Response)
@@ -1457,7 +1464,6 @@ Public Class OptimizationAnalysis
             Else
 
                 Dim FirstUsableRunInLists As Integer = 0
-                Dim FirstUsableIDtoCheck As Integer = 0
                 ' Under common random numbers (CRN = 2), RunListOrder keeps run ids in the
                 ' order they were first used. When it is empty, the first entry takes
                 ' FirstRun, FirstRun + 1 and so on, and records them. Later entries reuse the
