@@ -154,10 +154,10 @@ Public Class OptimizationResponse
         Dim fitness As Double = Double.NaN
         If s.NumVals = 0 Then Return fitness
         Dim sample As List(Of Double) = s(Me)
-        ' This is the same as sample.Count = 0. Single.MaxValue is assigned before the direction
-        ' sign is applied.
+        ' This is the same as sample.Count = 0. Single.MaxValue is returned without the direction
+        ' sign, so missing data is always the worst score.
         If sample Is Nothing OrElse Not (sample.Count <> 0) Then
-            fitness = Single.MaxValue
+            Return Single.MaxValue
         Else
             fitness = StatUtil.GetAverage(sample, sample.Count)
         End If
