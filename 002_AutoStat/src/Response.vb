@@ -193,7 +193,7 @@ Public MustInherit Class Response
 
 #Region " Cache Results "
 
-    Private _CacheResults As Boolean
+    Private _CacheResults As Boolean = True
     ''' <summary>
     ''' Whether cache the result or not.  Setting this to false frees up all of the memory so that you will have to
     ''' recalculate the result in the future.  Setting this to true just allows the result to be cached, but if you
@@ -205,6 +205,7 @@ Public MustInherit Class Response
         End Get
         Set(ByVal Value As Boolean)
             _CacheResults = Value
+            If (Not Value AndAlso Not IsNothing(_RespCacheDict)) Then ClearCache()
         End Set
     End Property
 
@@ -277,7 +278,7 @@ Public MustInherit Class Response
         ' NaN, NaN. A longer list is returned unpadded.
         If (retval <> num) Then GoTo GiveAnswer
         'If there's no cache for this, add it.
-        If (SearchCache(thisRun, sm) Is Nothing) Then AddToCache(thisRun, sm, num, result)
+        If (_CacheResults AndAlso SearchCache(thisRun, sm) Is Nothing) Then AddToCache(thisRun, sm, num, result)
         Return result.ToArray
 GiveAnswer:
         While (result.Count < num)
@@ -289,7 +290,7 @@ GiveAnswer:
     Public Function GetAllSamples(ByVal runs As RunList, ByVal sm As SampleMethod) As Double()
         If (runs Is Nothing) Then Return Nothing
         Dim num As Integer = GetNumSamples(runs, sm)
-        Dim result(num) As Double
+        Dim result(num - 1) As Double
         Dim curIndex As Integer = 0
         For i As Integer = 0 To runs.Count() - 1
             Dim tempResult As Double() = Nothing
@@ -308,6 +309,7 @@ GiveAnswer:
                 Next
             End If
         Next
+        If (curIndex < result.Length) Then ReDim Preserve result(curIndex - 1)
         Return result
     End Function
     Public Overridable Function GetAllSamples(ByVal runs As RunList) As List(Of Double)
@@ -423,7 +425,8 @@ GiveAnswer:
         If (results.Count <> rc.NumSamples) Then
 
         End If
-        results = rc.Samples
+        results.Clear()
+        results.AddRange(rc.Samples)
 
 
         Return True
