@@ -81,7 +81,7 @@ Public Class ResponseAuditSetupFrm
         For Each theResponse As Response In theResponses
             For Each theRow As DataGridViewRow In dgvResponseAudits.Rows
                 theComboBoxCell = DirectCast(theRow.Cells(0), DataGridViewComboBoxCell)
-                If theComboBoxCell.Value.ToString = theResponse.Name Then
+                If Not IsNothing(theComboBoxCell.Value) AndAlso theComboBoxCell.Value.ToString = theResponse.Name Then
                     rowIndexes.Add(theRow.Index)
                 Else
                     theComboBoxCell.Items.Remove(theResponse.Name)
@@ -103,7 +103,7 @@ Public Class ResponseAuditSetupFrm
         For Each theRow As DataGridViewRow In dgvResponseAudits.Rows
             theComboBoxCell = DirectCast(theRow.Cells(0), DataGridViewComboBoxCell)
             resetCurrentValue = False
-            If theComboBoxCell.Value.ToString = theOrginalName Then
+            If Not IsNothing(theComboBoxCell.Value) AndAlso theComboBoxCell.Value.ToString = theOrginalName Then
                 resetCurrentValue = True
             End If
             ' The old name is removed and the new one added before the value is reassigned, so the
