@@ -322,7 +322,7 @@ Public NotInheritable Class ResponseContainer
                 If m_AllResponses.ContainsKey(theResponse.KeyID) Then
                     'remove response from dictionary
                     m_AllResponses.Remove(theResponse.KeyID)          'remove response from master list
-                    If m_AllResponsesLegacy.ContainsKey(theResponse.Name) Then m_AllResponsesLegacy.Remove(theResponse.Name)
+                    If m_AllResponsesLegacy.ContainsKey(theResponse.Name) AndAlso m_AllResponsesLegacy.Item(theResponse.Name) Is theResponse Then m_AllResponsesLegacy.Remove(theResponse.Name)
 
                     'remove from appropiate list
                     If TypeOf theResponse Is AMResponse Then
@@ -445,20 +445,22 @@ Public NotInheritable Class ResponseContainer
         Dim theseDependendencies As New List(Of Object)
         Dim theseResponses As New List(Of UserResponse)
 
-        'find User Responses based on DataFile
-        For Each userResp As UserResponse In m_UserResponses
-            If userResp.DataFile.Equals(theDataFile) Then 'use override for equality testing
-                theseResponses.Add(userResp)
-            End If
-        Next
-
-        'find all combination responses that are based on the user responses
-        For Each userResp As UserResponse In theseResponses
-            If Not theseDependendencies.Contains(userResp) Then theseDependendencies.Add(userResp)
-            For Each combResp As CombinationResponse In m_CombinationResponses
-                If combResp.ContainsResponse(userResp) AndAlso Not theseDependendencies.Contains(combResp) Then theseDependendencies.Add(combResp)
+        SyncLock RespMutex
+            'find User Responses based on DataFile
+            For Each userResp As UserResponse In m_UserResponses
+                If userResp.DataFile.Equals(theDataFile) Then 'use override for equality testing
+                    theseResponses.Add(userResp)
+                End If
             Next
-        Next
+
+            'find all combination responses that are based on the user responses
+            For Each userResp As UserResponse In theseResponses
+                If Not theseDependendencies.Contains(userResp) Then theseDependendencies.Add(userResp)
+                For Each combResp As CombinationResponse In m_CombinationResponses
+                    If combResp.ContainsResponse(userResp) AndAlso Not theseDependendencies.Contains(combResp) Then theseDependendencies.Add(combResp)
+                Next
+            Next
+        End SyncLock
         Return theseDependendencies
     End Function
 
