@@ -58,10 +58,12 @@ Public NotInheritable Class RunContainer ' Static Class
       r.WriteXML(OutFile)
     Next
 
-    For Each er As Run In m_ErrorRuns
-      er.IsErrorRun = True
-      er.WriteXML(OutFile)
-    Next
+    SyncLock m_ErrorRuns
+      For Each er As Run In m_ErrorRuns
+        er.IsErrorRun = True
+        er.WriteXML(OutFile)
+      Next
+    End SyncLock
 
     OutFile.WriteEndElement()
     Return True
@@ -284,11 +286,12 @@ Public NotInheritable Class RunContainer ' Static Class
 
   Public Shared Sub MakeErrorRun(ByVal theRuns As List(Of Run))
     ' Reports are kept and IDs are not reset because the same runs are re-added as error runs.
-    DeleteRuns(theRuns, True, True, False)
+    DeleteRuns(theRuns, True, False, False)
     For Each aRun As Run In theRuns
       aRun.SetErrorReasons("Identified as Error Run by User")
       AddErrorRun(aRun)
     Next
+    ASModel.SaveModelRuns()
   End Sub
 
 
@@ -299,7 +302,11 @@ Public NotInheritable Class RunContainer ' Static Class
     Dim aUnusedRuns As New List(Of Run)
     Dim bFound As Boolean = False
     ' Only completed runs that no analysis uses. Error runs are never returned.
-    For Each aRun As Run In m_CompletedRuns
+    Dim aRuns As New List(Of Run)
+    SyncLock m_CompletedRuns
+      aRuns.AddRange(m_CompletedRuns)
+    End SyncLock
+    For Each aRun As Run In aRuns
       bFound = False
       For Each aAnalysis As Analysis In AnalysisContainer.AllAnalyses
         If aAnalysis.UsedRuns.Contains(aRun) Then
@@ -348,15 +355,19 @@ Public NotInheritable Class RunContainer ' Static Class
   ''' deleting reports or saving.
   ''' </summary>
   Private Shared Sub ResetContainer()
-    For Each aRun As Run In m_CompletedRuns
-      aRun.ClearAllRefs()
-    Next
-    m_CompletedRuns.Clear()
+    SyncLock m_CompletedRuns
+      For Each aRun As Run In m_CompletedRuns
+        aRun.ClearAllRefs()
+      Next
+      m_CompletedRuns.Clear()
+    End SyncLock
 
-    For Each aRun As Run In m_ErrorRuns
-      aRun.ClearAllRefs()
-    Next
-    m_ErrorRuns.Clear()
+    SyncLock m_ErrorRuns
+      For Each aRun As Run In m_ErrorRuns
+        aRun.ClearAllRefs()
+      Next
+      m_ErrorRuns.Clear()
+    End SyncLock
 
     Run.IDManager.HardReset()
   End Sub
