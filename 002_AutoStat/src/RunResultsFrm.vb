@@ -335,6 +335,7 @@ Public Class RunResultsFrm
                 If m_Contents.ContainsKey(AvgKey) = True Then m_Contents.Remove(AvgKey)
             End If
         Next
+        If m_Contents.ContainsKey(AvgKey) = True Then m_Contents.Remove(AvgKey)
 
         If lstUsedRuns.CheckedItems.Count > 0 OrElse chkAverage.Checked = True Then UpdateDataGridView()
 
@@ -671,7 +672,11 @@ Public Class RunResultsFrm
 
         ' A blank row separates blocks, but none is added before the first block.
         If theTable.Rows.Count > 0 Then theTable.Rows.Add()
-        theTable.LoadDataRow(theRunContents.Header.ToArray, True)
+        Try
+            theTable.LoadDataRow(theRunContents.Header.ToArray, True)
+        Catch anEx As Exception
+            ASConst.Messages.RaiseOnError_Exception(anEx, True, ASConst.MsgType.eERROR)
+        End Try
 
         Dim aList As New ArrayList
         For Each aResponse As Response In ResponseContainer.AllResponses
