@@ -198,6 +198,8 @@ Public Class RunMachine
   End Sub
 #End Region
   Public Sub Reset()
+    _x.Clear()
+    _y.Clear()
     _RunCount = 0
   End Sub
 #Region " Add, Recalc and GetEstimate "
@@ -400,6 +402,7 @@ Public MustInherit Class RunExecutor
     FixMultipleFactorImplementors(oldvals)
     Dim ImplList As List(Of FactorImplementor) = GetFactorImplementors(oldvals)
     For Each implF As FactorImplementor In ImplList
+      If implF Is Nothing Then Continue For
       implF.ResetFactors()
     Next
     Return True
