@@ -294,12 +294,11 @@ Public Class SampleMethod
     End Function
     Public Overrides Function GetHashCode() As Int32
         ' Summed as Double so that large component hashes cannot overflow Int32. Example:
-        ' Batch with ExactWarmup starts at 20000 + 50 before the Time hashes are added.
+        ' Batch starts at 20000 before the Time hashes are added.
         Dim Sum As Double = 10000 * _Method
 
-        If Warmup IsNot Nothing Then Sum = Sum + Warmup.GetHashCode
-        If SampLen IsNot Nothing Then Sum = Sum + (100 * SampLen.GetHashCode)
-        If ExactWarmup Then Sum = Sum + 50
+        If Warmup IsNot Nothing AndAlso Not Warmup.IsZero Then Sum = Sum + Warmup.GetHashCode
+        If SampLen IsNot Nothing AndAlso Not SampLen.IsZero Then Sum = Sum + (100.0 * SampLen.GetHashCode)
 
         Return Sum.GetHashCode
     End Function
