@@ -149,12 +149,12 @@ Public Class Samples
                 Exit Sub
             Else
                 m_FitRuns.Add(theRun)
+                ' Only responses already cached get the new run's value here. A response not yet
+                ' cached picks the run up from m_FitRuns when it is first built.
+                AddValuesForRun(theRun)
             End If
         End SyncLock
 
-        ' Only responses already cached get the new run's value here. A response not yet
-        ' cached picks the run up from m_FitRuns when it is first built.
-        AddValuesForRun(theRun)
         RaiseEvent OnSamplesRunsChanged(Me)
 
     End Sub
@@ -209,8 +209,8 @@ Public Class Samples
             If m_Cache.Count > 0 Then
                 m_Cache.Clear()
             End If
+            If m_FitRuns.Count > 0 Then m_FitRuns.Clear()
         End SyncLock
-        If m_FitRuns.Count > 0 Then m_FitRuns.Clear()
     End Sub
     Public Sub DebugPrint()
         Dim trun As Run
