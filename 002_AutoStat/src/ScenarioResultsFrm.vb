@@ -51,6 +51,9 @@ Public Class ScenarioResultsFrm
         AddHandler ResponseContainer.OnResponseNameChanged, AddressOf OnResponseNameChanged_Handler
         AddHandler RunContainer.OnUsedRunAdded, AddressOf OnUsedRunAdded_Handler
         AddHandler RunContainer.OnUsedRunRemoved, AddressOf OnUsedRunRemoved_Handler
+
+        ' The first fill also waits for the handle, so the refresh thread can marshal to the UI thread.
+        UpdateDataGridView()
     End Sub
     ''' <summary>Handles FormClosing event of the form.</summary>
     ''' <param name="sender">The source of the event.</param>
@@ -246,8 +249,7 @@ Public Class ScenarioResultsFrm
         Me.Text = String.Format("Scenario Results for {0}", m_Analysis.Name)
         Me.Initialized = True
 
-        ' Initialize Form.
-        UpdateDataGridView()
+        ' The grid is first filled from HandleCreated.
     End Sub
 #End Region
 #Region " Update Form"
@@ -289,11 +291,19 @@ Public Class ScenarioResultsFrm
     ''' <summary>Updates the thread callback.</summary>
     ''' <param name="theResults">The results.</param>
     Private Sub UpdateThreadcallback(ByVal theResults As DataTable)
+        ' A closed form has no handle and no grid to update.
+        If (Me.IsHandleCreated = False) Then Exit Sub
         If (Me.InvokeRequired() = True) Then
             Static aCallBack As New UpdateThreadCallbackDelegate(AddressOf UpdateThreadcallback)
             ' BeginInvoke does not block, so the background thread ends without waiting for the
             ' grid to rebind.
-            Me.BeginInvoke(aCallBack, New Object() {theResults})
+            Try
+                Me.BeginInvoke(aCallBack, New Object() {theResults})
+            Catch ex As ObjectDisposedException
+                ' The form was closed during the build, so there is no grid to update.
+            Catch ex As InvalidOperationException
+                ' The form's handle is gone, so there is no grid to update.
+            End Try
         Else
             ' The first column's width is kept across refreshes, so a width set by the user
             ' survives rebinding.
