@@ -427,6 +427,7 @@ Public NotInheritable Class ServerContainer
         m_AllRemoteServers.Clear()
         ' Restores the same local server the field initializer creates.
         m_LocalServer = New RunServer(True, 1)
+        GenerateLegacyMachineList()
     End Sub
 
     ''' <summary>
