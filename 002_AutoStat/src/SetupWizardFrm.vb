@@ -414,10 +414,10 @@ Public Class SetupWizardFrm
                 WizardRadioButtonsControl1.RadioButton1.Text = "Yes"
                 WizardRadioButtonsControl1.RadioButton2.Text = "No"
                 If m_Initialized(theState) = True Then
-                    ' This page's radio buttons are filled from Warmup, while leaving the page
+                    ' This page's radio buttons are filled from MakeWarmupRuns, and leaving the page
                     ' saves into MakeWarmupRuns.
-                    WizardRadioButtonsControl1.RadioButton1.Checked = Warmup
-                    WizardRadioButtonsControl1.RadioButton2.Checked = Not (Warmup)
+                    WizardRadioButtonsControl1.RadioButton1.Checked = MakeWarmupRuns
+                    WizardRadioButtonsControl1.RadioButton2.Checked = Not (MakeWarmupRuns)
                 Else
                     WizardRadioButtonsControl1.RadioButton1.Checked = False
                     WizardRadioButtonsControl1.RadioButton2.Checked = False
