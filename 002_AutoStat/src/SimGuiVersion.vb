@@ -73,20 +73,21 @@ Public Class SimGuiVersion
         aPList.UseShellExecute = False
         aPList.RedirectStandardOutput = True
         aPList.CreateNoWindow = True
-        Dim aProcess As Process = Process.Start(aPList)
-        ' ReadToEnd blocks until the program closes its output.
-        Dim aPString As String = aProcess.StandardOutput.ReadToEnd
-        ' IndexOf gives -1 when not found, so aSt is 3 and fails the test below; when found, aSt
-        ' is the first character after "AP v".
-        Dim aSt As Integer = aPString.IndexOf("AP v") + 4
-        If aSt < 4 Then
-          Return String.Empty
-        Else
-          ' This is the length up to the next space; with no later space it goes negative,
-          ' Substring throws, and the catch returns an empty string.
-          Dim anEnd As Integer = aPString.IndexOf(" "c, aSt) - aSt
-          Return aPString.Substring(aSt, anEnd)
-        End If
+        Using aProcess As Process = Process.Start(aPList)
+          ' ReadToEnd blocks until the program closes its output.
+          Dim aPString As String = aProcess.StandardOutput.ReadToEnd
+          ' IndexOf gives -1 when not found, so aSt is 3 and fails the test below; when found, aSt
+          ' is the first character after "AP v".
+          Dim aSt As Integer = aPString.IndexOf("AP v") + 4
+          If aSt < 4 Then
+            Return String.Empty
+          Else
+            ' This is the length up to the next space; with no later space it goes negative,
+            ' Substring throws, and the catch returns an empty string.
+            Dim anEnd As Integer = aPString.IndexOf(" "c, aSt) - aSt
+            Return aPString.Substring(aSt, anEnd)
+          End If
+        End Using
 
       Catch ex As Exception
 
