@@ -811,6 +811,12 @@ Public Class SingleFactorAnalysis
       'Clear previous stats.
       m_Stats.Clear()
 
+      ' With no range there are no samples and no x values.
+      If _Analysis.Range Is Nothing OrElse _Analysis.m_SamplesList Is Nothing Then
+        _xval = Nothing
+        Return
+      End If
+
       ' The statistics for every known response are computed here, not only when they are
       ' requested.
       For Each resp As Response In ResponseContainer.AllResponses
