@@ -135,9 +135,10 @@ Public Class StringValue
         Return Value
     End Function
     Public Overrides Function Equals(ByVal Obj As Object) As Boolean
+        If Not TypeOf Obj Is StringValue Then Return False
         Try
-            ' Ordinal and case-sensitive. An Obj that is not a StringValue, or is Nothing, raises
-            ' the error report and returns False.
+            ' Ordinal and case-sensitive. An Obj that is not a StringValue, or is Nothing, returns
+            ' False.
             Return Me.Value.Equals((CType(Obj, StringValue).Value))
         Catch ex As Exception
             ASConst.Messages.RaiseOnError_Exception(ex, True, ASConst.MsgType.eERROR)
