@@ -259,6 +259,12 @@ Public Class Units
 
                 End If
 
+                If (isrelative) Then
+                    Return ConvTime(val, oldunit1, newunit1)
+                ElseIf (IsDistanceUnit(oldunit1) AndAlso IsDistanceUnit(newunit1)) Then
+                    Return ConvDis(val, oldunit1, newunit1)
+                End If
+
         End Select
 
         Return Double.NaN
