@@ -160,8 +160,9 @@ Public Partial Class UserResponseFrm
             Dim Dependent As List(Of Object) = DataFileContainer.Dependencies(CurDataFile, True)
 
             If Dependent.Count > 0 Then
-                Dim ConfirmDlg As New ConfirmDeleteFrm(Dependent)
-                ConfirmDlg.ShowDialog()
+                Using ConfirmDlg As New ConfirmDeleteFrm(Dependent)
+                    ConfirmDlg.ShowDialog()
+                End Using
             End If
         Else
             Beep()
@@ -373,8 +374,9 @@ Public Partial Class UserResponseFrm
             ' Response being edited, definition changed
             Dim Dependents As List(Of Object) = ResponseContainer.Dependencies(m_EditResponse, False)
             If Dependents.Count > 0 Then
-                Dim Dlg As New ConfirmDeleteFrm(Dependents)
-                If Dlg.ShowDialog <> Windows.Forms.DialogResult.Yes Then Return False
+                Using Dlg As New ConfirmDeleteFrm(Dependents)
+                    If Dlg.ShowDialog <> Windows.Forms.DialogResult.Yes Then Return False
+                End Using
             End If
 
             Return True
