@@ -173,11 +173,15 @@ Public Class ValueFactorEditor
         Dim aPrevFactor As Factor
         aPrevFactor = m_FactorInfo.PrevFactor
         If Not IsNothing(aPrevFactor) Then
-            If aPrevFactor Is theFactor Then Return
+            If aPrevFactor Is theFactor Then
+                m_CurrentChangeType = FactorChangeType.None
+                Return
+            End If
             ' The factor being left must pass validation first. Otherwise selection goes back to
             ' it, and PrevFactor is not advanced.
             If Not ValidateAndUpdateCurrentData(aPrevFactor) Then
                 m_FactorInfo.SelectFactor(aPrevFactor)
+                m_CurrentChangeType = FactorChangeType.None
                 Return
             End If
         End If
@@ -193,6 +197,7 @@ Public Class ValueFactorEditor
     Private Sub OnFactorEditorDataSet_Handler()
         If Not IsActiveEditor Then Return
         Dim aFactor As Factor = m_FactorInfo.SelectedFactor
+        Dim aRangeLoaded As Boolean = False
         DataEditorValue.DataType = Nothing
         If IsNothing(aFactor) Then
             lstValues.Items.Clear()
@@ -268,8 +273,10 @@ Public Class ValueFactorEditor
                     ' the editor, and the list stays empty.
                     If afed.Type = FactorEditorData.EditorType.HighLow Then
                         DataEditorValue.SetEditorData(afelist(0))
+                        aRangeLoaded = True
                     ElseIf afed.Type = FactorEditorData.EditorType.BeginEndIncrement Then
                         DataEditorValue.SetEditorData(afelist(0))
+                        aRangeLoaded = True
                     Else
                         For Each ed As EditorData In afelist
                             lstValues.Items.Add(ed)
@@ -279,9 +286,9 @@ Public Class ValueFactorEditor
                 lstValues.Visible = True
             End If
         End If
-        ' Shows the remembered value or the default for the selected factor, without warning when
-        ' neither exists.
-        DataEditorValue.SetEditorData(GetEditorDataForFactor(aFactor, False))
+        ' Unless a range entry was loaded, shows the remembered value or the default for the
+        ' selected factor, without warning when neither exists.
+        If Not aRangeLoaded Then DataEditorValue.SetEditorData(GetEditorDataForFactor(aFactor, False))
     End Sub
 
     Private Property Initialized() As Boolean
@@ -416,7 +423,7 @@ Public Class ValueFactorEditor
             MsgBox(ASConst.Messages.NoValues(m_PrevComboFactor.Name), MsgBoxStyle.Exclamation, "Invalid Value")
             Return False
         End If
-        Dim aCF As CombinationFactor = TryCast(m_FactorInfo.GetFactor(), CombinationFactor)
+        Dim aCF As CombinationFactor = TryCast(m_PrevComboFactor, CombinationFactor)
         If IsNothing(aCF) Then Return False
         For Each aFactor As Factor In aCF.Factors
             Dim aDVColumn As System.Windows.Forms.DataGridViewColumn = dgvValues.Columns(aFactor.Name)
