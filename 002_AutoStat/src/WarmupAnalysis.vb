@@ -243,11 +243,11 @@ Public Class WarmupAnalysis
         Dim aNumNeeded As Integer = Me.NumberOfRunsNeeded(doneruns, setupruns)
         Dim aRunControl As RunControl = Me.GetRunControl
 
-        ' FirstRun is read before the loop, and each run then takes its own NextRngID.
+        ' FirstRun is read before the loop and given to the first run; each later run takes its own NextRngID.
         FirstRun = Run.IDManager.NextRngID
         ' With 0 needed, nothing is added.
         For i As Integer = 0 To aNumNeeded - 1
-            neededRuns.Add(ASModel.Model.CreateRun(ConstFactorValuePairs, aRunControl, Run.IDManager.NextRngID))
+            neededRuns.Add(ASModel.Model.CreateRun(ConstFactorValuePairs, aRunControl, If(i = 0, FirstRun, Run.IDManager.NextRngID)))
         Next
 
         Return aNumNeeded
