@@ -549,6 +549,7 @@ Public Class WarmupGraphFrm
 
         ' Clear what we have
         Chart1.Data.Clear()
+        m_CheckedCount = lstViewResponses.CheckedItems.Count
 
         ' No runs no display
         If m_Analysis.UsedRuns.Count = 0 Then Exit Sub
