@@ -163,7 +163,7 @@ Public Class ZalvaNexAPParallelExecutionSetupFrm
             AndAlso dgvServers.CurrentCell.ColumnIndex = Use_Col Then
             Dim theCombo As ComboBox
             theCombo = TryCast(sender, ComboBox)
-            If Not IsNothing(theCombo) Then
+            If Not IsNothing(theCombo) AndAlso Not IsNothing(theCombo.SelectedItem) Then
                 sb = theCombo.SelectedItem.ToString
                 ValidateDefinedServerVersions(dgvServers.CurrentCell.RowIndex, sb)
             End If
@@ -279,8 +279,8 @@ Public Class ZalvaNexAPParallelExecutionSetupFrm
         If IsNumeric(Me.txtPort.Text) AndAlso Not Me.txtPort.Text.Contains(".") Then
             Try
                 PortNum = CInt(Me.txtPort.Text)
-                ' Values below 1024 or above 65536 are rejected.
-                If PortNum < 1024 OrElse PortNum > 65536 Then PortNum = 0
+                ' Values below 1024 or above 65535 are rejected.
+                If PortNum < 1024 OrElse PortNum > 65535 Then PortNum = 0
             Catch ex As Exception
                 PortNum = 0
             End Try
