@@ -142,7 +142,7 @@ Public Class AnalysisTabUserControl
     Private Sub NewButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles NewButton.Click
         Try
             ' Cases must match the display strings in AllAnalysisTypes exactly. An unmatched
-            ' string opens nothing, and errors are swallowed.
+            ' string opens nothing.
             Select Case AnalysisTypeComboBox.SelectedItem.ToString
                 Case "Factorial DOE" : AnalysisFrm.Display(GetType(FactorialDOEAnalysis))
                 Case "Optimization" : AnalysisFrm.Display(GetType(OptimizationAnalysis))
@@ -153,6 +153,7 @@ Public Class AnalysisTabUserControl
                 Case "Warmup" : AnalysisFrm.Display(GetType(WarmupAnalysis))
             End Select
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
 
     End Sub
@@ -165,6 +166,7 @@ Public Class AnalysisTabUserControl
             Try
                 AnalysisFrm.Display(anA)
             Catch ex As Exception
+                MessageBox.Show(ex.Message)
             End Try
         End If
     End Sub
@@ -178,8 +180,9 @@ Public Class AnalysisTabUserControl
             ' The confirm dialog is shown only when at least one dependency is returned.
             Dim deps As List(Of Object) = AnalysisContainer.Dependencies(anA, True)
             If deps.Count > 0 Then
-                Dim deleteDialog As New ConfirmDeleteFrm(deps)
-                deleteDialog.ShowDialog()
+                Using deleteDialog As New ConfirmDeleteFrm(deps)
+                    deleteDialog.ShowDialog()
+                End Using
             End If
             ' Call the after select to fix command button.
             If IsNothing(tvAnalysis.SelectedNode) Then
