@@ -139,8 +139,9 @@ Public Class ResponsesTabUserControl
             If theDependencyList.Count > 0 Then
 
                 'Get confirmation
-                Dim theConfirmDeleteForm As New ConfirmDeleteFrm(theDependencyList)
-                theConfirmDeleteForm.ShowDialog()
+                Using theConfirmDeleteForm As New ConfirmDeleteFrm(theDependencyList)
+                    theConfirmDeleteForm.ShowDialog()
+                End Using
             End If
         End If
 
