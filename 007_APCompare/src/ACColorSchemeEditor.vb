@@ -1311,10 +1311,12 @@ Public Class ACColorSchemeEditor
                 MyColorScheme.NumColorChanged Then
 
                 If MsgBox("Do you want to save the changes to " & MyColorScheme.Name & "?",
-                      MsgBoxStyle.Question Or MsgBoxStyle.YesNo Or MsgBoxStyle.Critical, "Applied SimCompare") = MsgBoxResult.Yes Then
+                      MsgBoxStyle.Question Or MsgBoxStyle.YesNo, "Applied SimCompare") = MsgBoxResult.Yes Then
                     MyColorScheme.ApplyColorChanges(False)
                 Else
                     MyColorScheme.RestorePreviousColors(ACColorScheme.ColorOptions.All, False)
+                    MyColorScheme.ResetChanged()
+                    cmdApply.Enabled = False
                 End If
             End If
         End If
