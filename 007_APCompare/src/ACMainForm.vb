@@ -755,6 +755,7 @@ Public Class ACMainForm
     Private Sub ShowColorSchemeEditor(ByVal theCS As ACColorScheme)
         Dim cse As New ACColorSchemeEditor(Me, theCS)
         cse.ShowDialog()
+        cse.Dispose()
         ' The drop list is rebuilt after the modal editor closes, keeping the current selection.
         Me.PopulateColorSchemeDropList()
     End Sub
@@ -987,7 +988,7 @@ Public Class ACMainForm
     Private Sub SetCloseTabControlsEnabled()
         ' The close button and menu are available only while at least one tab exists.
         Me.cmdCloseTab.Visible = (Me.ACTabMain.TabCount > 0)
-        Me.mnuCloseCompare.Enabled = Me.cmdCloseTab.Visible
+        Me.mnuCloseCompare.Enabled = (Me.ACTabMain.TabCount > 0)
     End Sub
 
     '--------------------------------------------------------------------------------
@@ -997,6 +998,7 @@ Public Class ACMainForm
         myFSE.ShowDialog()
         ' Removed after the modal editor closes so the editor no longer holds this form's handler.
         RemoveHandler myFSE.APFileSchemaChanged, AddressOf APFileSchemaChanged_Handler
+        myFSE.Dispose()
     End Sub
 
     '--------------------------------------------------------------------------------
