@@ -448,13 +448,16 @@ Public Class APCompareConfig
             MsgBox(APMessages.CantWriteFile(aConfigFile) + ControlChars.CrLf + anExc.Message, _
                     MsgBoxStyle.Critical, "Applied SimCompare")
         Finally
-            ' If the XmlTextWriter constructor threw, anXMLWriter is still Nothing here. The
-            ' resulting exception is caught and discarded by this inner Try, so only the first
-            ' message box is shown.
+            ' If the XmlTextWriter constructor threw, anXMLWriter is still Nothing here and
+            ' nothing is closed, so only the first message box is shown.
             Try
-                anXMLWriter.Flush()
-                anXMLWriter.Close()
+                If Not IsNothing(anXMLWriter) Then
+                    anXMLWriter.Flush()
+                    anXMLWriter.Close()
+                End If
             Catch anErr As Exception
+                MsgBox(APMessages.CantWriteFile(aConfigFile) + ControlChars.CrLf + anErr.Message, _
+                        MsgBoxStyle.Critical, "Applied SimCompare")
             End Try
         End Try
     End Sub
