@@ -157,6 +157,7 @@ Public Class AMODAmo
             If sw IsNot Nothing Then
                 sw.Close()
             End If
+            Throw
         End Try
 
 
@@ -202,7 +203,10 @@ Public Class AMODAmo
             Get
                 ' Any lookup failure returns Nothing instead of raising.
                 Try
-                    Item = mcol.Item([object])
+                    Item = Nothing
+                    For Each sys As System In mcol
+                        If sys Is [object] Then Return sys
+                    Next
                 Catch
                     Item = Nothing
                 End Try
@@ -294,7 +298,10 @@ Public Class AMODAmo
         Default ReadOnly Property Item(ByVal [object] As RunControl) As RunControl
             Get
                 Try
-                    Item = mcol.Item([object])
+                    Item = Nothing
+                    For Each run As RunControl In mcol
+                        If run Is [object] Then Return run
+                    Next
                 Catch
                     Item = Nothing
                 End Try
