@@ -648,10 +648,10 @@ Public Class AMODSYSConveyor
         Public Sub AddStaion(ByVal Station As Station, ByVal Distance As Double, ByVal Align As AmodAlignLoad)
             'check our distance against the lenth of the section
 
-            If Station.Distance > Me.Length Or Station.Distance < 0 Then
+            If Distance > Me.Length Or Distance < 0 Then
                 Err.Raise(mINVALID_VALUE, Me)
             Else
-                StationsCollection.Add(Me.Name, Distance, Align)
+                StationsCollection.Add(Station.Name, Distance, Align)
             End If
 
         End Sub 'addstation
@@ -1286,7 +1286,7 @@ Public Class AMODSYSConveyor
                 Case AmodOtherUseTransfer.Time
                     command = command & " movemethod " & msAmodOtherUseTransfer(currentTransfer.OtherUseTransfer) & " " & currentTransfer.OtherTransferTime.Value & " " & ConvertUnit2String(currentTransfer.OtherTransferTime.Time)
                 Case AmodOtherUseTransfer.VelocityAndMotor
-                    If currentTransfer.Motor IsNot Nothing Then motorName = currentTransfer.Motor.Name
+                    If currentTransfer.Motor IsNot Nothing Then motorName = currentTransfer.Motor.Name Else motorName = Motors(0).Name
                     command = command & " movemethod " & msAmodOtherUseTransfer(currentTransfer.OtherUseTransfer) & " " & currentTransfer.OtherTransferVelocity.Value & " " & ConvertUnit2String(currentTransfer.OtherTransferVelocity.Distance) & " " & ConvertUnit2String(currentTransfer.OtherTransferVelocity.Time) & " driver " & motorName
             End Select
 
@@ -1425,6 +1425,7 @@ Public Class AMODSYSConveyor
             amodOutput.Close()
         Catch
             If amodOutput IsNot Nothing Then amodOutput.Close()
+            Throw
 
         End Try
     End Sub
@@ -1470,7 +1471,7 @@ Public Class AMODSYSConveyor
         End Get
         Set(ByVal Value As Integer)
             If (Value >= miMinTransferAngle And Value > 0 And Value <= 180) Then
-                MaxTransferAngle = Value
+                miMaxTransferAngle = Value
             Else
                 Err.Raise(mINVALID_VALUE, Me)
             End If
@@ -1481,8 +1482,8 @@ Public Class AMODSYSConveyor
             MinTransferAngle = miMinTransferAngle
         End Get
         Set(ByVal Value As Integer)
-            If (Value > miMinTransferAngle And Value > 0 And Value <= 180) Then
-                MinTransferAngle = Value
+            If (Value <= miMaxTransferAngle And Value > 0 And Value <= 180) Then
+                miMinTransferAngle = Value
             Else
                 Err.Raise(mINVALID_VALUE, Me)
             End If
