@@ -310,7 +310,7 @@ Public Class AMODSYSPathMover
         asystem.Append(vbTab & "Text Red Paths GTemplate Purple PathNames Red Direction Purple ControlPoints Blue ControlPointNames Red" & vbCrLf)
         asystem.Append(vbTab & "Transfers Brown Vehicles NoColor" & vbCrLf)
         Select Case ControlPointReleaseUnit
-            Case AmodControlPointReleaseOption.Inches, AmodControlPointReleaseOption.Feet, AmodControlPointReleaseOption.Miles, AmodControlPointReleaseOption.Centimeters, AmodControlPointReleaseOption.Meters, AmodControlPointReleaseOption.Kilometers
+            Case AmodControlPointReleaseOption.Inches, AmodControlPointReleaseOption.Feet, AmodControlPointReleaseOption.Miles, AmodControlPointReleaseOption.Millimeters, AmodControlPointReleaseOption.Centimeters, AmodControlPointReleaseOption.Meters, AmodControlPointReleaseOption.Kilometers
                 sUnits = " distance "
             ' Seconds To Days relies on those four members holding the contiguous values 2 to 5.
             ' Reordering AmodControlPointReleaseOption would change what this range catches.
@@ -381,12 +381,12 @@ Public Class AMODSYSPathMover
                             sUnits = sUnits & " release AtEnd"
                         Case AmodControlPointReleaseOption.TrailingEdge
                             sUnits = sUnits & " release TRAILING"
-                        Case AmodControlPointReleaseOption.Inches, AmodControlPointReleaseOption.Feet, AmodControlPointReleaseOption.Millimeters, AmodControlPointReleaseOption.Centimeters, AmodControlPointReleaseOption.Meters, AmodControlPointReleaseOption.Kilometers
-                            sUnits = " release distance " & .ControlPointReleaseValue & " " & ConvertUnit2String(.ControlPointReleaseOption)
+                        Case AmodControlPointReleaseOption.Inches, AmodControlPointReleaseOption.Feet, AmodControlPointReleaseOption.Miles, AmodControlPointReleaseOption.Millimeters, AmodControlPointReleaseOption.Centimeters, AmodControlPointReleaseOption.Meters, AmodControlPointReleaseOption.Kilometers
+                            sUnits = sUnits & " release distance " & .ControlPointReleaseValue & " " & ConvertUnit2String(.ControlPointReleaseOption)
                         ' As in the system header, this range depends on Seconds to Days being 2
                         ' to 5.
                         Case AmodControlPointReleaseOption.Seconds To AmodControlPointReleaseOption.Days
-                            sUnits = " release time " & .ControlPointReleaseValue & " " & ConvertUnit2String(.ControlPointReleaseOption)
+                            sUnits = sUnits & " release time " & .ControlPointReleaseValue & " " & ConvertUnit2String(.ControlPointReleaseOption)
                     End Select
                     asystem.Append("CPOINT name " & .Name & sUnits & " at " & .Path.Name & " " & .Distance & vbCrLf)
                 End With
@@ -452,11 +452,11 @@ Public Class AMODSYSPathMover
                     vbTab & vbTab & vbTab & vbTab & " accel " & vehiclespec.Acceleration.XAccelerationDefault & " " & vehiclespec.Acceleration.PlusAcceleration.Value & " " & ConvertUnit2String(vehiclespec.Acceleration.PlusAcceleration.Distance) & " " & ConvertUnit2String(vehiclespec.Acceleration.PlusAcceleration.Time1) & " " & ConvertUnit2String(vehiclespec.Acceleration.PlusAcceleration.Time2) & vbCrLf & _
                     vbTab & vbTab & vbTab & vbTab & " decel " & vehiclespec.Deceleration.XAccelerationDefault & " " & vehiclespec.Deceleration.PlusAcceleration.Value & " " & ConvertUnit2String(vehiclespec.Deceleration.PlusAcceleration.Distance) & " " & ConvertUnit2String(vehiclespec.Deceleration.PlusAcceleration.Time1) & " " & ConvertUnit2String(vehiclespec.Deceleration.PlusAcceleration.Time2) & vbCrLf & _
                     vbTab & vbTab & vbTab & vbTab & " vel " & vehiclespec.ForwardVelocity.XVelocityDefault & " " & vehiclespec.ForwardVelocity.PlusVelocity.Value & " " & ConvertUnit2String(vehiclespec.ForwardVelocity.PlusVelocity.Distance) & " " & ConvertUnit2String(vehiclespec.ForwardVelocity.PlusVelocity.Time) & vbCrLf & _
-                    vbTab & vbTab & vbTab & vbTab & " crvvel " & vehiclespec.ForwardCurveVelocity.XVelocityDefault & " " & vehiclespec.ForwardCurveVelocity.PlusVelocity.Value & " " & ConvertUnit2String(vehiclespec.ForwardCurveVelocity.PlusVelocity.Distance) & " " & ConvertUnit2String(vehiclespec.ForwardVelocity.PlusVelocity.Time) & vbCrLf & _
-                    vbTab & vbTab & vbTab & vbTab & " sprvel " & vehiclespec.ForwardSpurVelocity.XVelocityDefault & " " & vehiclespec.ForwardSpurVelocity.PlusVelocity.Value & " " & ConvertUnit2String(vehiclespec.ForwardSpurVelocity.PlusVelocity.Distance) & " " & ConvertUnit2String(vehiclespec.ForwardVelocity.PlusVelocity.Time) & vbCrLf & _
+                    vbTab & vbTab & vbTab & vbTab & " crvvel " & vehiclespec.ForwardCurveVelocity.XVelocityDefault & " " & vehiclespec.ForwardCurveVelocity.PlusVelocity.Value & " " & ConvertUnit2String(vehiclespec.ForwardCurveVelocity.PlusVelocity.Distance) & " " & ConvertUnit2String(vehiclespec.ForwardCurveVelocity.PlusVelocity.Time) & vbCrLf & _
+                    vbTab & vbTab & vbTab & vbTab & " sprvel " & vehiclespec.ForwardSpurVelocity.XVelocityDefault & " " & vehiclespec.ForwardSpurVelocity.PlusVelocity.Value & " " & ConvertUnit2String(vehiclespec.ForwardSpurVelocity.PlusVelocity.Distance) & " " & ConvertUnit2String(vehiclespec.ForwardSpurVelocity.PlusVelocity.Time) & vbCrLf & _
                     vbTab & vbTab & vbTab & vbTab & " rvel " & vehiclespec.ReverseVelocity.XVelocityDefault & " " & vehiclespec.ReverseVelocity.PlusVelocity.Value & " " & ConvertUnit2String(vehiclespec.ReverseVelocity.PlusVelocity.Distance) & " " & ConvertUnit2String(vehiclespec.ReverseVelocity.PlusVelocity.Time) & vbCrLf & _
-                    vbTab & vbTab & vbTab & vbTab & " rcrvvel " & vehiclespec.ReverseCurveVelocity.XVelocityDefault & " " & vehiclespec.ReverseVelocity.PlusVelocity.Value & " " & ConvertUnit2String(vehiclespec.ReverseVelocity.PlusVelocity.Distance) & " " & ConvertUnit2String(vehiclespec.ReverseVelocity.PlusVelocity.Time) & vbCrLf & _
-                    vbTab & vbTab & vbTab & vbTab & " rsprvel " & vehiclespec.ReverseSpurVelocity.XVelocityDefault & " " & vehiclespec.ReverseVelocity.PlusVelocity.Value & " " & ConvertUnit2String(vehiclespec.ReverseVelocity.PlusVelocity.Distance) & " " & ConvertUnit2String(vehiclespec.ReverseVelocity.PlusVelocity.Time) & vbCrLf & _
+                    vbTab & vbTab & vbTab & vbTab & " rcrvvel " & vehiclespec.ReverseCurveVelocity.XVelocityDefault & " " & vehiclespec.ReverseCurveVelocity.PlusVelocity.Value & " " & ConvertUnit2String(vehiclespec.ReverseCurveVelocity.PlusVelocity.Distance) & " " & ConvertUnit2String(vehiclespec.ReverseCurveVelocity.PlusVelocity.Time) & vbCrLf & _
+                    vbTab & vbTab & vbTab & vbTab & " rsprvel " & vehiclespec.ReverseSpurVelocity.XVelocityDefault & " " & vehiclespec.ReverseSpurVelocity.PlusVelocity.Value & " " & ConvertUnit2String(vehiclespec.ReverseSpurVelocity.PlusVelocity.Distance) & " " & ConvertUnit2String(vehiclespec.ReverseSpurVelocity.PlusVelocity.Time) & vbCrLf & _
                     vbTab & vbTab & vbTab & vbTab & " crabvel " & vehiclespec.CrabVelocity.XVelocityDefault & " " & vehiclespec.CrabVelocity.PlusVelocity.Value & " " & ConvertUnit2String(vehiclespec.CrabVelocity.PlusVelocity.Distance) & " " & ConvertUnit2String(vehiclespec.CrabVelocity.PlusVelocity.Time) & vbCrLf & _
                     vbTab & vbTab & vbTab & vbTab & " rotate " & vehiclespec.RotationVelocity.XVelocityDefault & " " & vehiclespec.RotationVelocity.PlusVelocity.Value & " " & ConvertUnit2String(vehiclespec.RotationVelocity.PlusVelocity.Time) & vbCrLf & _
                     vbTab & vbTab & vbTab & vbTab & " brakedist " & vehiclespec.BrakeDistance.XLength & " " & vehiclespec.BrakeDistance.PlusDistance & " " & ConvertUnit2String(vehiclespec.BrakeDistance.PlusDistanceUnit) & vbCrLf & _
@@ -473,8 +473,9 @@ Public Class AMODSYSPathMover
             asy.Write(asystem)
             asy.Close()
         Catch
-            ' Any error while opening or writing ends here and is not passed on to the caller.
+            ' Any error while opening or writing closes the file and is passed on to the caller.
             If asy IsNot Nothing Then asy.Close()
+            Throw
         End Try
 
     End Sub
@@ -567,6 +568,8 @@ Public Class AMODSYSPathMover
                 ConvertString2Unit = AmodDistance.Kilometers
             Case "METERS"
                 ConvertString2Unit = AmodDistance.Meters
+            Case "MILES"
+                ConvertString2Unit = AmodDistance.Miles
             Case "MILLIMETERS"
                 ConvertString2Unit = AmodDistance.Millimeters
             Case "DAY"
