@@ -347,7 +347,7 @@ Partial Public Class BuildS8
                                     + CStr(dXMLValue(1)) + "," + CStr(dXMLValue(2)) + "," + CStr(dXMLValue(3)) + ",null)" + vbCrLf
                         ElseIf iCode = 7 Then
 
-                            CreateLabelActions += sIndent + "set " + sLoadRef + mcolS8Labels(CStr(iLabel)).AmodName + " = " + mcolS8Labels(CStr(iLabel)).AmodName + " + Fdistribution(" + GetDistributionConstant(iDist) + "," + CStr(dXMLValue(0)) + "," _
+                            CreateLabelActions += sIndent + "set " + sLoadRef + mcolS8Labels(CStr(iLabel)).AmodName + " = " + sLoadRef + mcolS8Labels(CStr(iLabel)).AmodName + " + Fdistribution(" + GetDistributionConstant(iDist) + "," + CStr(dXMLValue(0)) + "," _
                                     + CStr(dXMLValue(1)) + "," + CStr(dXMLValue(2)) + "," + CStr(dXMLValue(3)) + ",null)" + vbCrLf
 
                         End If
@@ -361,7 +361,7 @@ Partial Public Class BuildS8
                     Case 5 ' multiply
                         CreateLabelActions += sIndent + "set " + sLoadRef + mcolS8Labels(CStr(iLabel)).AmodName + " = ac" + vbCrLf
                     Case 8 'toggle
-                        CreateLabelActions += sIndent + "set " + sLoadRef + mcolS8Labels(CStr(iLabel)).AmodName + " = " + mcolS8Labels(CStr(iLabel)).AmodName.GetHashCode.ToString + vbCrLf
+                        CreateLabelActions += sIndent + "if (" + sLoadRef + mcolS8Labels(CStr(iLabel)).AmodName + " = 0) then set " + sLoadRef + mcolS8Labels(CStr(iLabel)).AmodName + " = 1 else set " + sLoadRef + mcolS8Labels(CStr(iLabel)).AmodName + " = 0" + vbCrLf
                     Case 4 'reset timer handled in labeltimers
                     Case Else 'do nothing
                 End Select
