@@ -266,7 +266,7 @@ Partial Public Class BuildS8
     Public Function MakeProbablityProfile(ByVal xmlElement As XmlElement, ByVal discrete As Boolean) As String
         Dim intID As Integer = xmlElement.GetAttribute("ID")
         Dim sPrev As Integer
-        Dim sValue2 As Integer
+        Dim sValue2 As Long
         Dim sProb2 As Integer
         Dim strCode As String = vbTab & "else if (theDistribType = " & intID & " ) then begin" & vbCrLf
         If discrete Then
@@ -279,7 +279,7 @@ Partial Public Class BuildS8
 
         xmlNodeList = xmlElement.SelectNodes("descendant::ProfileCells/ProfileItem")
         For Each xmlNode In xmlNodeList
-            ' Values are scaled by 100000 and stored as Integer, so each is rounded to five
+            ' Values are scaled by 100000 and stored as whole numbers, so each is rounded to five
             ' decimal places: 0.123456 becomes 12346, which prints as 0.12346.
             sValue2 = GetXMLNumber(xmlNode, "Samplevalue") * 100000
             sProb2 = GetXMLNumber(xmlNode, "CProbability") * 100000
@@ -345,7 +345,7 @@ Partial Public Class BuildS8
         strCode &= vbTab & vbTab & vbTab & vbTab & vbTab & "set VrTemp = theParam2 /* if upper rescan is false */" & vbCrLf
         strCode &= vbTab & vbTab & vbTab & vbTab & vbTab & "break" & vbCrLf
         strCode &= vbTab & vbTab & vbTab & vbTab & "end" & vbCrLf
-        strCode &= vbTab & vbTab & vbTab & vbTab & "else begin" & vbCrLf
+        strCode &= vbTab & vbTab & vbTab & vbTab & "else if (VrTemp>=theParam1 and VrTemp<=theParam2) then begin" & vbCrLf
         strCode &= vbTab & vbTab & vbTab & vbTab & vbTab & "break" & vbCrLf
         strCode &= vbTab & vbTab & vbTab & vbTab & "end" & vbCrLf
         strCode &= vbTab & vbTab & "end" & vbCrLf
