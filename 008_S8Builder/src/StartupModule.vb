@@ -62,14 +62,14 @@ Module StartupModule
                 blc = InStrRev(dest, "\")
                 ' InStrRev gives the 1-based position of the last backslash, so for
                 ' "C:\out\mod.xml" blc is 7, root is "C:\out" and the name is "mod.xml".
-                root = dest.Substring(0, CInt(blc - 1))
+                root = If(blc > 0, dest.Substring(0, CInt(blc - 1)), System.IO.Directory.GetCurrentDirectory())
                 filename = dest.Substring(blc)
                 temp = filename.Split(New Char() {"."c})
                 ' Only the text before the first dot is kept, so "a.b.xml" becomes "a".
                 filename = temp(0)
             Else
                 blc = InStrRev(source, "\")
-                root = source.Substring(0, CInt(blc - 1))
+                root = If(blc > 0, source.Substring(0, CInt(blc - 1)), System.IO.Directory.GetCurrentDirectory())
                 filename = source.Substring(blc)
                 temp = filename.Split(New Char() {"."c})
                 filename = temp(0)
