@@ -246,9 +246,10 @@ Public Class frmS8
             Else
                 rtfMsg.Text = "Complete"
             End If
-        Catch
+        Catch ex As Exception
             Select Case ErrorCode
                 Case [Error].None
+                    rtfMsg.Text = ex.Message
                 Case [Error].FileFormat
                     rtfMsg.Text = "Error reading SIMUL8 xml file"
                     WriteErrorFile(txtAutoMod.Text.Substring(0, _
@@ -263,6 +264,9 @@ Public Class frmS8
                      "source file"
                     WriteErrorFile(txtAutoMod.Text.Substring(0, _
                             iDir - 1) & "\SIMUL8.err", rtfMsg.Text)
+                Case [Error].Destination
+                    rtfMsg.Text = "Error with location of AutoMod " & _
+                     "destination folder"
             End Select
         End Try
         ' Placed after the Try so the cursor is restored on both the success and failure
