@@ -116,10 +116,10 @@ Public Class SimGUIAbout
     Public Shared Sub GetRegisteredInfo(ByRef User As String, ByRef Company As String)
 
         Try
-            Dim rk As RegistryKey
-            rk = Registry.LocalMachine.OpenSubKey(REGKEY_CURRENTVERSION)
-            User = rk.GetValue(REGKEY_REG_OWNER, String.Empty).ToString
-            Company = rk.GetValue(REGKEY_REG_ORGANIZATION, String.Empty).ToString
+            Using rk As RegistryKey = Registry.LocalMachine.OpenSubKey(REGKEY_CURRENTVERSION)
+                User = rk.GetValue(REGKEY_REG_OWNER, String.Empty).ToString
+                Company = rk.GetValue(REGKEY_REG_ORGANIZATION, String.Empty).ToString
+            End Using
         Catch ex As Exception
             User = String.Empty
             Company = String.Empty
