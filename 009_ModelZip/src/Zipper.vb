@@ -18,6 +18,7 @@ Public Class Zipper
         ' Finish writes the zip central directory. Without it the archive cannot be read.
         m_OutZipFile.Finish()
         m_OutZipFile.Close()
+        m_OutZipFile = Nothing
         Return True
       End If
       Return False
@@ -64,10 +65,12 @@ Public Class Zipper
   Public Function AddEntry(ByVal file As String) As Boolean
     Dim full As String = Path.GetFullPath(file)
     ' The entry name is made relative to the base folder, e.g. base C:\Models and file
-    ' C:\Models\a\b.mod give a\b.mod. The +1 drops the separator. Files outside the base keep
-    ' their full path.
-    If full.StartsWith(m_BaseDir) Then
-      full = full.Substring(m_BaseDir.Length + 1)
+    ' C:\Models\a\b.mod give a\b.mod. The separator after the base is dropped. Files outside the
+    ' base keep their full path.
+    Dim baseWithSep As String = m_BaseDir
+    If Not baseWithSep.EndsWith(Path.DirectorySeparatorChar) Then baseWithSep += Path.DirectorySeparatorChar
+    If full.StartsWith(baseWithSep) Then
+      full = full.Substring(baseWithSep.Length)
     End If
     Return AddEntry(file, full)
   End Function
@@ -161,7 +164,8 @@ Public Class Zipper
         i += 1
       Next
     Catch ex As Exception
-
+      m_ErrorString = "Error creating zip file: " + ex.Message
+      Save = False
     Finally
       ' Runs for every exit from Try, including early Returns. Success means no error text was
       ' recorded.
