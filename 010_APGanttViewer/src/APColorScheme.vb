@@ -656,7 +656,6 @@ Public Class APColorScheme
             myGanttColors(9) = GetColorAttribute(aRoot, "StartDueMarkers", Color.Red)
 
             For Each aColorNode In aRoot.ChildNodes
-                aModeName = aColorNode.Attributes("ModeName").Value
                 aModeName = GetStringAttribute(aColorNode, "ModeName", "")
                 If aModeName <> String.Empty Then
                     aModeColors = New APGanttModeColors(aModeName)
