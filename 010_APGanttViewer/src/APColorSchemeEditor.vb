@@ -131,7 +131,8 @@ Public Class APColorSchemeEditor
     End Sub
 
     Private Sub cboColorScheme_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboColorScheme.SelectedIndexChanged
-        If Not Me.myIgnoreSelectionChangeFlag Then
+        ' Removing the selected scheme (RemoveColorScheme) leaves no selection for a moment.
+        If Not Me.myIgnoreSelectionChangeFlag AndAlso Not IsNothing(Me.cboColorScheme.SelectedItem) Then
             If Not IsNothing(Me.m_EditedColorScheme) Then
                 If Me.ColorSchemeChanged Then
                     ' The pending edits belong to the scheme being left, so they are offered for
@@ -807,7 +808,7 @@ Public Class APColorSchemeEditor
             Dim CSEditing As APColorScheme = CType(Me.cboColorScheme.SelectedItem, APColorScheme)
 
             ' Can't close the last Global Color Scheme.  It Must exist.
-            If CSEditing.IsGlobalColorScheme AndAlso (myMainForm.GlobalColorSchemeCount > 1) Then
+            If Not CSEditing.IsGlobalColorScheme OrElse (myMainForm.GlobalColorSchemeCount > 1) Then
                 EnableControls = True
             End If
         End If
