@@ -190,9 +190,12 @@ Public Class APContinuousHiLoEditor
     End Sub
 
     Private Sub CheckBox1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CheckBox1.CheckedChanged
-        ' Toggling only enables Apply; the plot is rescaled when Apply redraws with recalculated
-        ' hits.
-        cmdApply.Enabled = True
+        ' Toggling rechecks the entries and enables Apply only when they are valid; the plot is
+        ' rescaled when Apply redraws with recalculated hits.
+        txtLowHigh_TextChanged(sender, e)
+        If Not lblError.Visible Then
+            cmdApply.Enabled = True
+        End If
     End Sub
 
     Private Sub cboColorScheme_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboColorScheme.SelectedIndexChanged
@@ -335,6 +338,7 @@ Public Class APContinuousHiLoEditor
 
                     ' Draw the line
                     gr(j).DrawLine(aPen, aCenterPoint, anEndPoint)
+                    aPen.Dispose()
                 End If
             Next
         Next
@@ -361,6 +365,7 @@ Public Class APContinuousHiLoEditor
         anEndPoint = New Point(aLeft, CInt(MaxY1 - ((myLowHits * 100) / myMaxHitCount)))
         gr(1).DrawLine(aPen, aCenterPoint, anEndPoint)
 
+        aPen.Dispose()
         ' High gets its own colour and is drawn as plot 1's right edge and plot 2's left edge.
         aValue = myMode.High
         aPen = New Pen(CreateContinuousColor(myMode, myModeColors, aValue))
@@ -459,6 +464,9 @@ Public Class APContinuousHiLoEditor
                 End If
             Next
         Next
+        If myMaxHitCount = 0 Then
+            myMaxHitCount = 1
+        End If
 
     End Sub
 
