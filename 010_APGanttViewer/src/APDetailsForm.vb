@@ -161,7 +161,7 @@ Public Class APDetailsForm
             'Check to see if the beginning of the event state matches
             If theItem.SubItems(4).Text.ToLower.StartsWith(txtFind.Text.Trim.ToLower) Then
                 isFound = True
-            ElseIf theItem.SubItems(5).Text.ToLower.LastIndexOf(txtFind.Text.Trim.ToLower) > -1 Then
+            ElseIf theItem.SubItems.Count > 5 AndAlso theItem.SubItems(5).Text.ToLower.LastIndexOf(txtFind.Text.Trim.ToLower) > -1 Then
                 isFound = True
             End If
 
