@@ -158,7 +158,7 @@ Public Class APGanttConfig
                         Case "UserGrid"
                             ' A missing or unreadable UserGridLine comes back as Date.MinValue.
                             Dim theUserGridLine As Date = GetDateTimeAttribute(CType(theNode, XmlElement), "UserGridLine", Date.MinValue)
-                            If (Not (IsNothing(theUserGridLine))) Then
+                            If (theUserGridLine <> Date.MinValue) Then
                                 theEnv.AddUserGridLine(theUserGridLine)
                             End If
                         Case Else
