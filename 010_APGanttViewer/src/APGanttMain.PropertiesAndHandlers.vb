@@ -268,7 +268,7 @@ Partial Public Class APGanttMain
 			' last global scheme chosen, if one has been chosen.
 			If Not IsNothing(myGC.ColorScheme) Then
 				cboColorScheme.SelectedItem = CType(myGC.ColorScheme, APColorScheme)
-			ElseIf CType(cboColorScheme.SelectedItem, APColorScheme).IsGlobalColorScheme = False AndAlso m_LastGlobalCSID > 0 Then
+			ElseIf Not IsNothing(cboColorScheme.SelectedItem) AndAlso CType(cboColorScheme.SelectedItem, APColorScheme).IsGlobalColorScheme = False AndAlso m_LastGlobalCSID > 0 Then
 				' The Hashtable key is the Int64 ID; a boxed Int32 of the same number is a
 				' different key, so schemes must be stored under Int64 keys for this lookup to
 				' hit.
@@ -387,6 +387,7 @@ Partial Public Class APGanttMain
 	Private Sub mnuSaveGanttDetails_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSaveGanttDetails.Click
 		Dim saveDetailsForm As APWriteGanttDetails = New APWriteGanttDetails(ActiveGC)
 		saveDetailsForm.ShowDialog()
+		saveDetailsForm.Dispose()
 	End Sub
 
 	Private Sub mnuAPGantt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAPGantt.Click
