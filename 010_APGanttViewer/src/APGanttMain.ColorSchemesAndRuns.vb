@@ -20,10 +20,10 @@ Partial Public Class APGanttMain
             If Not IsNothing(theColorScheme) Then
                 l_tempColorSchemeList.Add(New APColorScheme(theColorScheme))
             End If
-            If theColorScheme.FileName = String.Empty Then
+            If Not IsNothing(theColorScheme) AndAlso theColorScheme.FileName = String.Empty Then
                 MsgBox("<DBG> 1 Filename is null...not expected, debug this")
             End If
-            theColorScheme.DynamicChangeOccurred = False
+            If Not IsNothing(theColorScheme) Then theColorScheme.DynamicChangeOccurred = False
         Next
         ' The thread pool gets new APColorScheme objects built from each scheme, not the live
         ' ones. DynamicChangeOccurred is cleared when the write is queued, not when it finishes.
