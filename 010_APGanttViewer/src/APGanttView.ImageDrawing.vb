@@ -215,7 +215,9 @@ Partial Public Class APGanttView
                                     ' the key into the discrete colour table.
                                     theGraphics.FillRectangle(CType(currentColorTable(CStr(theMode.ModeEntries(CLng(mynode.ModeEntry(theMode.Name))))), APDiscreteColor).Brush, theRect)
                                 Else
-                                    theGraphics.FillRectangle(New SolidBrush(APColorScheme.CreateContinuousColor(theMode, myColorScheme.GetGanttModeColors(theMode.Name), mynode.ModeEntry(theMode.Name))), theRect)
+                                    Using contBrush As New SolidBrush(APColorScheme.CreateContinuousColor(theMode, myColorScheme.GetGanttModeColors(theMode.Name), mynode.ModeEntry(theMode.Name)))
+                                        theGraphics.FillRectangle(contBrush, theRect)
+                                    End Using
                                 End If
                             Else
                                 If theMode.IsDiscrete Then
@@ -238,6 +240,7 @@ Partial Public Class APGanttView
                                 currentBrush = New LinearGradientBrush(theRect, endcolor, newcolor, LinearGradientMode.Vertical)
                                 currentBrush.WrapMode = WrapMode.TileFlipX
                                 theGraphics.FillRectangle(currentBrush, theRect)
+                                currentBrush.Dispose()
 
                             End If
                             ' The separator is drawn only on the left edge of bars wider than
@@ -304,7 +307,9 @@ Partial Public Class APGanttView
                     If theMode.IsDiscrete Then
                         theGraphics.FillRectangle(CType(currentColorTable(CStr(theMode.ModeEntries(CLng(mynode.ModeEntry(theMode.Name))))), APDiscreteColor).Brush, theRect)
                     Else
-                        theGraphics.FillRectangle(New SolidBrush(APColorScheme.CreateContinuousColor(theMode, myColorScheme.GetGanttModeColors(theMode.Name), mynode.ModeEntry(theMode.Name))), theRect)
+                        Using contBrush As New SolidBrush(APColorScheme.CreateContinuousColor(theMode, myColorScheme.GetGanttModeColors(theMode.Name), mynode.ModeEntry(theMode.Name)))
+                            theGraphics.FillRectangle(contBrush, theRect)
+                        End Using
                     End If
                 Else
                     If theMode.IsDiscrete Then
@@ -322,6 +327,7 @@ Partial Public Class APGanttView
                     currentBrush = New LinearGradientBrush(theRect, endcolor, newcolor, LinearGradientMode.Vertical)
                     currentBrush.WrapMode = WrapMode.TileFlipX
                     theGraphics.FillRectangle(currentBrush, theRect)
+                    currentBrush.Dispose()
 
                 End If
                 If drawSeparators AndAlso theRect.Width > MinRectLengthForBar Then theGraphics.DrawLine(thePen, theRect.X, theRect.Y, theRect.X, theRect.Y + theRect.Height - 1)
@@ -338,7 +344,7 @@ Partial Public Class APGanttView
             ' The axis lines in GanttColors(4) go last so neither the bars nor the grid cover
             ' them.
             pen2 = New Pen(ColorScheme.GanttColors(4))
-            theGraphics.DrawLine(pen2, .GanttMargins(2), .GanttMargins(0), .GanttMargins(0), Me.picGantt.Height - .GanttMargins(1))
+            theGraphics.DrawLine(pen2, .GanttMargins(2), .GanttMargins(0), .GanttMargins(2), Me.picGantt.Height - .GanttMargins(1))
 
             ' The baseline sits GanttMargins(1) above the bottom and runs from GanttMargins(2) to
             ' the width minus GanttMargins(3) minus 1.
@@ -528,6 +534,7 @@ Partial Public Class APGanttView
                                 currentBrush = New LinearGradientBrush(theRect, endcolor, newcolor, LinearGradientMode.Vertical)
                                 currentBrush.WrapMode = WrapMode.TileFlipX
                                 theGraphics.FillRectangle(currentBrush, theRect)
+                                currentBrush.Dispose()
 
                             End If
                             If DrawSeparatorBars AndAlso theRect.Width > MinRectLengthForBar Then theGraphics.DrawLine(thePen, theRect.X, theRect.Y, theRect.X, theRect.Y + theRect.Height - 1)
@@ -601,6 +608,7 @@ Partial Public Class APGanttView
                         currentBrush = New LinearGradientBrush(theRect, endcolor, newcolor, LinearGradientMode.Vertical)
                         currentBrush.WrapMode = WrapMode.TileFlipX
                         theGraphics.FillRectangle(currentBrush, theRect)
+                        currentBrush.Dispose()
 
                     End If
                     If DrawSeparatorBars AndAlso theRect.Width > MinRectLengthForBar Then theGraphics.DrawLine(thePen, theRect.X, theRect.Y, theRect.X, theRect.Y + theRect.Height - 1)
@@ -615,7 +623,7 @@ Partial Public Class APGanttView
 
         With GanttEnvironment
             pen2 = New Pen(ColorScheme.GanttColors(4))
-            theGraphics.DrawLine(pen2, .GanttMargins(2), .GanttMargins(0), .GanttMargins(0), Me.picGantt.Height - .GanttMargins(1))
+            theGraphics.DrawLine(pen2, .GanttMargins(2), .GanttMargins(0), .GanttMargins(2), Me.picGantt.Height - .GanttMargins(1))
 
             theGraphics.DrawLine(pen2, .GanttMargins(2), Me.picGantt.Height - .GanttMargins(1), Me.picGantt.Width - .GanttMargins(3) - 1, Me.picGantt.Height - .GanttMargins(1))
         End With
@@ -724,6 +732,7 @@ Partial Public Class APGanttView
 
             theGraphics.Dispose()
             theSolidBrush.Dispose()
+            theFont.Dispose()
             Me.SetPictureBoxImage(theimage, False)
 
             ' The horizontal scroll is initialised only when it is not already visible, so an
