@@ -105,7 +105,9 @@ Partial Public Class APGanttView
     Private Sub DrawGanttBackGround(ByRef g As Graphics)
         With GanttEnvironment
             'Draw the inserted rectangle
-            g.FillRectangle(New SolidBrush(ColorScheme.GanttColors(0)), New Rectangle(.GanttMargins(2), .GanttMargins(0), picGantt.Width - (.GanttMargins(2) + .GanttMargins(3)), picGantt.Height - (.GanttMargins(0) + .GanttMargins(1))))
+            Using bgBrush As New SolidBrush(ColorScheme.GanttColors(0))
+                g.FillRectangle(bgBrush, New Rectangle(.GanttMargins(2), .GanttMargins(0), picGantt.Width - (.GanttMargins(2) + .GanttMargins(3)), picGantt.Height - (.GanttMargins(0) + .GanttMargins(1))))
+            End Using
 
             DrawGridLines(g, picGantt.Width - (.GanttMargins(2) + .GanttMargins(3)))
         End With
@@ -236,8 +238,8 @@ Partial Public Class APGanttView
                 Return
             End If
             HScrollEntity.Maximum = theMax + HScrollEntity.LargeChange - 1
-            ' The bar starts at Maximum, and the name offset takes the same value.
-            HScrollEntity.Value = HScrollEntity.Maximum
+            ' The bar starts at Minimum, and the name offset takes the same value.
+            HScrollEntity.Value = HScrollEntity.Minimum
             HScrollEntity.Visible = True
             myEntityNameOffset = HScrollEntity.Value
             EntityViewChanged = True
@@ -379,7 +381,10 @@ Partial Public Class APGanttView
     Private Sub ShowAPGanttOptionsDialog(Optional ByVal SelTab As String = "")
         Dim frmOptions As APGanttOptions = New APGanttOptions(GanttEnvironment, False, SelTab)
         frmOptions.Text = "Local Options " & Me.Text 'Set the caption
-        If frmOptions.ShowDialog <> Windows.Forms.DialogResult.OK Then Return
+        If frmOptions.ShowDialog <> Windows.Forms.DialogResult.OK Then
+            frmOptions.Dispose()
+            Return
+        End If
 
         'Set the previous Gantt Environment
         Dim prevEnvironment As APGanttEnvironment = myGanttEnvironment
@@ -439,6 +444,7 @@ Partial Public Class APGanttView
             ' and bottom margins.
             DisplayCount = myGanttEnvironment.CalculateRecordCount(picGantt.Height, myGanttEnvironment.GanttMargins(0), myGanttEnvironment.GanttMargins(1))
         End If
+        frmOptions.Dispose()
 
         'Check for a new redraw
         If GanttViewChanged OrElse GanttColorChanged OrElse GanttGridChanged Then
