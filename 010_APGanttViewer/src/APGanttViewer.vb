@@ -94,6 +94,7 @@ Partial Public Class APGanttView
                 cr.Location = currPoint
                 Dim aBrush As SolidBrush = New SolidBrush(CType(gmc.ColorTable(colorList(i)), APDiscreteColor).Color)
                 g.FillRectangle(aBrush, cr)
+                aBrush.Dispose()
                 g.DrawRectangle(Pens.Black, cr)
                 ' Each label is drawn 2 pixels below its swatch and 2 pixels in from its left
                 ' edge.
@@ -101,6 +102,7 @@ Partial Public Class APGanttView
                 currPoint.X = currPoint.X + 2
                 g.DrawString(CStr(colorList(i)), DEFAULT_FONT, Brushes.Black, currPoint.X, currPoint.Y)
             Next
+            g.Dispose()
         Else
             Dim currYLevel As Int32 = 1
             Dim textSize As SizeF = g1.MeasureString("Low", DEFAULT_FONT)
@@ -127,6 +129,7 @@ Partial Public Class APGanttView
                                                                                     System.Drawing.Drawing2D.LinearGradientMode.Horizontal)
             g.FillRectangle(lgb, cr)
             g.DrawRectangle(Pens.Black, cr)
+            lgb.Dispose()
             cr = New Rectangle(1 + colorBoxWidth, currYLevel, colorBoxWidth, colorBoxHeight)
             lgb = New System.Drawing.Drawing2D.LinearGradientBrush(cr,
                                                                    gmc.LowColor,
@@ -134,6 +137,7 @@ Partial Public Class APGanttView
                                                                    System.Drawing.Drawing2D.LinearGradientMode.Horizontal)
             g.FillRectangle(lgb, cr)
             g.DrawRectangle(Pens.Black, cr)
+            lgb.Dispose()
             cr = New Rectangle(1 + (colorBoxWidth * 2), currYLevel, colorBoxWidth, colorBoxHeight)
             lgb = New System.Drawing.Drawing2D.LinearGradientBrush(cr,
                                                                     gmc.HighColor,
@@ -141,6 +145,7 @@ Partial Public Class APGanttView
                                                                     System.Drawing.Drawing2D.LinearGradientMode.Horizontal)
             g.FillRectangle(lgb, cr)
             g.DrawRectangle(Pens.Black, cr)
+            lgb.Dispose()
             currYLevel += (colorBoxHeight + 10)
             Dim nameWidth As Int32 = 0
             ' The Run column appears only when more than one container has the mode. It is
@@ -172,6 +177,7 @@ Partial Public Class APGanttView
                     g.DrawString(aMode.Max.ToString, DEFAULT_FONT, Brushes.Black, nameWidth + 1 + (labelSpace * 3), currYLevel)
                 End If
             Next
+            g.Dispose()
         End If
     End Sub
 
@@ -410,6 +416,7 @@ Partial Public Class APGanttView
             End If
         Next
         g.Dispose()
+        f1.Dispose()
         ' If there are no names, or all names are empty, the current width is kept. Otherwise
         ' 10 pixels of padding are added.
         If newWidth > 0 Then
