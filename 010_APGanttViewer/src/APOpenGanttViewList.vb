@@ -30,13 +30,23 @@ Public Class APOpenGanttViewList
     Private Sub cmdActivate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdActivate.Click
         Dim aGanttView As APGanttView
         Dim selectedName As String = CStr(lstGanttViews.SelectedItem)
+        Dim precedingMatches As Integer = 0
+        Dim i As Integer
+
+        For i = 0 To lstGanttViews.SelectedIndex - 1
+            If CStr(lstGanttViews.Items(i)) = selectedName Then precedingMatches += 1
+        Next
 
         For Each aGanttView In myOpenGanttViews
-            ' Views are matched by title, and the first view with a matching title is used.
+            ' Views are matched by title, skipping as many matching views as there are
+            ' same-titled items above the selected one in the list.
             If aGanttView.Text = selectedName Then
-                GanttViewToActivate = aGanttView
-                Me.DialogResult = System.Windows.Forms.DialogResult.OK
-                Exit For
+                If precedingMatches = 0 Then
+                    GanttViewToActivate = aGanttView
+                    Me.DialogResult = System.Windows.Forms.DialogResult.OK
+                    Exit For
+                End If
+                precedingMatches -= 1
             End If
         Next
 
