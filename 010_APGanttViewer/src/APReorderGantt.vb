@@ -197,6 +197,7 @@ Public Class APReorderGantt
         Next
 
         If checkedItems.Count > 0 Then
+            lstEntities.Sorting = System.Windows.Forms.SortOrder.None
             For Each oneListItem In checkedItems
                 oneListItem.Remove()
                 lstEntities.Items.Insert(reorderLocation, oneListItem)
