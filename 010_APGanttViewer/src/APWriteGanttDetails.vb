@@ -224,6 +224,10 @@ Public Class APWriteGanttDetails
             End If
         Catch ex As Exception
             MsgBox(APMessages.CantOpenFile(theFileName) & vbCrLf & ex.Message, MsgBoxStyle.Critical, "SimGanttViewer")
+            ShowFinished(False)
+            SyncLock Mutex
+                m_Thread = Nothing
+            End SyncLock
             Exit Sub
         End Try
 
@@ -276,6 +280,10 @@ Public Class APWriteGanttDetails
                 F.Flush()
                 F.Close()
             Catch ex As Exception
+                If OK Then
+                    MsgBox(APMessages.ErrorDuringWrite(theFileName) & vbCrLf & ex.Message, MsgBoxStyle.Critical, "SimGanttViewer")
+                End If
+                OK = False
             End Try
         End Try
 
