@@ -222,7 +222,7 @@ Public Class AMExeSearch
             End If
             ' Both am2.exe and am264.exe may be found in the same folder, and each is added as its
             ' own entry.
-            If theSubDir.EndsWith("bin") Then
+            If theSubDir.ToLower.EndsWith("bin") Then
                 If (System.IO.File.Exists(System.IO.Path.Combine(theSubDir, "am2.exe"))) Then
                     MySearchList.Add(New AMExecutable(System.IO.Path.Combine(theSubDir, "am2.exe")))
                 End If
@@ -326,7 +326,10 @@ Public Class AMExeSearch
             Static theDelegate As New UpdateSearchProgressDelegate(AddressOf UpdateSearchProgress)
             Me.BeginInvoke(theDelegate, New Object() {theSubDir})
         Else
-            txtSearch.Text = SearchText + theSubDir
+            ' Updates still queued when the search is cancelled are ignored.
+            If btnCancel.Enabled Then
+                txtSearch.Text = SearchText + theSubDir
+            End If
         End If
     End Sub
 
