@@ -59,6 +59,20 @@ Public Class APExtProjFile
         ' Hide Default constructor
     End Sub
 
+    Private Shared Function GetDeclaredEncoding(ByVal theFileName As String) As System.Text.Encoding
+        Dim firstLine As String
+        Using declReader As New IO.StreamReader(theFileName, System.Text.Encoding.ASCII, False)
+            firstLine = declReader.ReadLine
+        End Using
+        Dim encodingPos As Integer = If(firstLine Is Nothing, -1, firstLine.IndexOf("encoding="""))
+        If encodingPos < 0 Then Return New System.Text.UTF8Encoding(False)
+        encodingPos += "encoding=""".Length
+        Dim declared As System.Text.Encoding = System.Text.Encoding.GetEncoding(firstLine.Substring(encodingPos, firstLine.IndexOf(""""c, encodingPos) - encodingPos))
+        ' A byte-order mark is written back only where the file has one, which the reader detects.
+        If declared.CodePage = 65001 Then Return New System.Text.UTF8Encoding(False)
+        Return declared
+    End Function
+
     ''' <summary>
     ''' Returns a message describing the outcome, and any exception comes back as its message text
     ''' instead of being thrown. The file is rewritten only when it mentions asap, stlutil and APWIN
@@ -66,11 +80,12 @@ Public Class APExtProjFile
     ''' </summary>
     Public Shared Function UpgradeAPExtensionProjectFile(ByVal theFileName As String) As String
         Dim theMsg As String = String.Empty
+        Dim readFile As IO.StreamReader = Nothing
         Try
             Dim hasASAP As Boolean, hasSTLUTIL As Boolean, hasAPWIN As Boolean, madeChanges As Boolean
-            Dim readFile As IO.StreamReader, writeFile As IO.StreamWriter
+            Dim writeFile As IO.StreamWriter
             Dim savedProjFile As ArrayList = New ArrayList
-            readFile = New IO.StreamReader(theFileName)
+            readFile = New IO.StreamReader(theFileName, GetDeclaredEncoding(theFileName), True)
             Dim curDataLine As String = String.Empty
             hasASAP = False
             hasSTLUTIL = False
@@ -198,7 +213,9 @@ Public Class APExtProjFile
                         curConfig = Configurations.RELEASE AndAlso _
                         curDataLine.IndexOf(INLINEFUNC_OPTION) < 0 Then
                         ' Ensure that the release configuration has the proper settings in the compiler options
-                        curDataLine = curDataLine.Substring(0, curDataLine.IndexOf(INLINEFUNC)) & INLINEFUNC_OPTION
+                        Dim inlineStart As Integer = curDataLine.IndexOf(INLINEFUNC)
+                        Dim inlineEnd As Integer = curDataLine.IndexOf(""""c, curDataLine.IndexOf(""""c, inlineStart) + 1)
+                        curDataLine = curDataLine.Substring(0, inlineStart) & INLINEFUNC_OPTION & curDataLine.Substring(inlineEnd + 1)
                         madeChanges = True
                     End If
                 End If
@@ -210,6 +227,8 @@ Public Class APExtProjFile
                 ' Read the next line of the project file
                 curDataLine = readFile.ReadLine
             End While
+            ' Taken before Close, which clears it.
+            Dim fileEncoding As System.Text.Encoding = readFile.CurrentEncoding
             readFile.Close()
 
             If hasASAP Then
@@ -218,7 +237,7 @@ Public Class APExtProjFile
                         If madeChanges Then
                             Try
                                 ' False truncates the file and overwrites it in place.
-                                writeFile = New System.IO.StreamWriter(theFileName, False)
+                                writeFile = New System.IO.StreamWriter(theFileName, False, fileEncoding)
                                 For Each curDataLine In savedProjFile
                                     writeFile.WriteLine(curDataLine)
                                 Next
@@ -244,6 +263,7 @@ Public Class APExtProjFile
                 theMsg = Messages.NOTAPEXT
             End If
         Catch ex As Exception
+            If readFile IsNot Nothing Then readFile.Close()
             theMsg = ex.Message
         End Try
 
