@@ -105,15 +105,15 @@ Public Class APFileFolderNode
                     ' renamed, so unchanged folders skip the reload. itsLastRefreshTime starts
                     ' at Date.MinValue, so the first check always passes.
                     If modTime > itsLastRefreshTime Then
-                        ' Child nodes may only be changed on the tree's thread. Invoke is
-                        ' synchronous, so the reload finishes while the lock is still held.
+                        ' Child nodes may only be changed on the tree's thread. BeginInvoke is
+                        ' asynchronous, so the reload may finish after the lock is released.
                         If Not Me.TreeView.InvokeRequired Then
                             LoadSubNodes(itsPath)
                         ElseIf Not IsNothing(TreeView) Then
                             ' A Static local in an instance method keeps one delegate per
                             ' node, bound to this node.
                             Static ThreadSafe_RefreshDelegate As RefreshDelegate = New RefreshDelegate(AddressOf LoadSubNodes)
-                            Me.TreeView.Invoke(ThreadSafe_RefreshDelegate, New Object() {itsPath})
+                            Me.TreeView.BeginInvoke(ThreadSafe_RefreshDelegate, New Object() {itsPath})
                         End If
                     End If
                 Else
