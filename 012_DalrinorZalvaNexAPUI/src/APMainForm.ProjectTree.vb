@@ -338,7 +338,7 @@ Partial Public Class APMainForm
     Private Sub MainTreeView_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles MainTreeView.DragDrop
         Dim ProjectPath As String
         Dim InvalidDataDrop As Boolean = True
-        ALTKeyDown = (e.KeyState And -1) <> 0
+        ALTKeyDown = (e.KeyState And 32) <> 0
         ' Only a sender whose runtime type name is exactly "TreeView" takes the node-move
         ' branch.
         Dim dropTarget As Boolean = "TreeView" = sender.GetType().Name
