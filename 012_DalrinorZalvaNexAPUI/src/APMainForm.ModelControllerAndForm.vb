@@ -368,11 +368,12 @@ Partial Public Class APMainForm
 
 
         Catch e As Exception
+            Return False
 
         End Try
 
-        ' Any exception is caught above and ends up here, so the controls stay as far as they were
-        ' set and the result is True.
+        ' Any exception is caught above and returns False, so the controls stay as far as they were
+        ' set.
         Return True
     End Function
 
