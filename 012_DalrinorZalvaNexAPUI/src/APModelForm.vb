@@ -193,6 +193,7 @@ Public Class APModelForm
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
         Me.itsGraphEditor.Options = ZalvaNexAP.GraphOptions
         Me.itsGraphEditor.Model = Me.modelNode.model
+        MyBase.OnLoad(e)
     End Sub
 
 #Region "RunOptions Tab"
