@@ -193,7 +193,7 @@ Partial Public Class APModelNode : Inherits APTreeNode
                     ' characters. For "C:\Models\Line.asd" (18 characters), LastIndexOf gives 14,
                     ' which equals 18 - 4.
                     fileSuffix = .txtModelPath.Text.ToLower.LastIndexOf(".asd")
-                    If fileSuffix <> .txtModelPath.Text.Length - 4 Then
+                    If fileSuffix < 0 OrElse fileSuffix <> .txtModelPath.Text.Length - 4 Then
                         MsgBox("The specified path '" & .txtModelPath.Text & _
                             "' is not valid." & ControlChars.Cr & _
                             "The model will not be added to the project.", MsgBoxStyle.OkOnly, "Invalid Model Path")
@@ -261,6 +261,8 @@ Partial Public Class APModelNode : Inherits APTreeNode
             End With
         Catch ex As Exception
             issueMessage(ex.Message, MsgBoxStyle.Information, "SimController", 0)
+        Finally
+            theCreateModelDlg.Dispose()
         End Try
     End Sub
 
@@ -372,6 +374,7 @@ Partial Public Class APModelNode : Inherits APTreeNode
                         asdPath = tempPath.Substring(0, tempPath.Length - ".xmdx".Length)
                     Else
                         MsgBox("The Selected file is not a valid model.  Unable to complete update.", MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, "SimController")
+                        ALM.Dispose()
                         Exit Sub
                     End If
                 End If
