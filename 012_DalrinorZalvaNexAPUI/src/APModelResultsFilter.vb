@@ -471,7 +471,7 @@ Return itsBasePath
             result = DirectCast(res, Boolean)
             If (Not result) Then
               Select Case ext
-                Case ".lts", ".gvr"
+                Case ".gnt", ".gvr"
                   result = itsOptionsDef.GanttTraceOn
               End Select
             End If
