@@ -523,6 +523,8 @@ Public Class APModelResultsTreeView
 					prospectiveNode = node.GetNodeFor(value)
 					If Not IsNothing(prospectiveNode) Then Exit For
 				Next
+			Else
+				prospectiveNode = SelectedNode
 			End If
 			' When nothing matches, the first root node is selected, or nothing if the tree is
 			' empty.
@@ -694,8 +696,8 @@ Public Class APModelResultsTreeView
 			For Each newNode In Nodes
 				newNode.LoadOrRefresh()
 			Next newNode
+			m_IgnoreSelectionChange = False
 		End Try
-		m_IgnoreSelectionChange = False
 	End Sub
 
 
