@@ -297,6 +297,7 @@ Public Class APOptionsForm
         curOpt.txtProject.Text = APEnvironment.defaultProjectDirectory
         curOpt.txtAPModel.Text = APEnvironment.DefaultAPModelDirectory
         curOpt.txtAMModel.Text = AMEnvironment.DefaultAMModelDirectory
+        curOpt.chkAMBackup.Checked = AMEnvironment.AutoModBackup
         ZalvaNexAP.refreshServerSettings()  'refresh servers string from the command line
         curOpt.cboOutFormat.SelectedItem = APEnvironment.EncodingFormat
         curOpt.AutoSaveProjects = APEnvironment.AutoSaveProjects
@@ -305,6 +306,8 @@ Public Class APOptionsForm
         curOpt.SetVisibleTabs()   'After Visual Resource Change
 
         curOpt.ShowDialog(ZalvaNexAP.mainForm)  'dialog is set modal with mainform as owner
+        curOpt.addServerList.Clear()
+        curOpt.removeServersList.Clear()
         curOpt = Nothing
     End Sub
 
