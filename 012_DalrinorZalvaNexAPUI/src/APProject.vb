@@ -323,7 +323,7 @@ Public Class APProjectNode
 
     If IsNothing(theNode) OrElse Not TypeOf theNode Is APProjectNode Then Exit Sub
 
-    Dim theXMLWriter As XmlTextWriter
+    Dim theXMLWriter As XmlTextWriter = Nothing
     Dim theProjNode As APProjectNode = CType(theNode, APProjectNode)
 
     Try
@@ -354,6 +354,8 @@ Public Class APProjectNode
       theProjNode.project.isOldFormat = False
 
     Catch ex As Exception
+      If theXMLWriter IsNot Nothing Then theXMLWriter.Close()
+      Throw
     End Try
   End Sub
 
