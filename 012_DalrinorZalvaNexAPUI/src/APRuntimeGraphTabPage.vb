@@ -110,7 +110,7 @@ Public Class APRuntimeGraphTabPage
     End With
     ' Moves to the newest run only when the last run was on view. Viewing index 2 of 3, adding a
     ' fourth moves to index 3, and the first add goes from -1 to 0.
-    If itsRunNumber = theSender.Count - 2 Then
+    If e.ListChangedType = ListChangedType.ItemAdded AndAlso itsRunNumber = theSender.Count - 2 Then
       RunNumber = theSender.Count - 1
     End If
   End Sub
