@@ -52,6 +52,7 @@ Public Class APSimulation
 	Private servDataIn As APBinaryReader = Nothing
 	Private servDataOut As APBinaryWriter = Nothing
 	Private sendingData As Boolean
+	Private sendLock As New Object()
 	Private itsSimThread As Thread
 	Private itsModelThread As Thread
 	Private procServDataIn As APBinaryReader = Nothing
@@ -390,6 +391,10 @@ Public Class APSimulation
 			modelThread.Abort()
 		Catch ex As Exception
 
+		End Try
+		Try
+			server.Stop()
+		Catch ex As Exception
 		End Try
 		Try
 			simThread.IsBackground = True
@@ -1013,7 +1018,10 @@ Public Class APSimulation
 			newServer.Stop()
 			Thread.Sleep(0)
 		Catch ex As Exception
-			issueMessage("Unable to start socket: " + Chr(13) + ex.Message, MsgBoxStyle.Critical, "Can't Establish Connection", 1006)
+			If Not abort Then
+				issueMessage("Unable to start socket: " + Chr(13) + ex.Message, MsgBoxStyle.Critical, "Can't Establish Connection", 1006)
+				killSimulation()
+			End If
 		End Try
 	End Sub
 
@@ -1034,6 +1042,7 @@ Public Class APSimulation
 		Dim fileWriteError As Boolean
 		Dim modelName As String
 
+		If IsNothing(Me.serverSocket) Then Exit Sub
 		objStream = New NetworkStream(Me.serverSocket, System.IO.FileAccess.ReadWrite, True)
 		Me.servDataIn = New APBinaryReader(objStream)
 		Me.servDataOut = New APBinaryWriter(objStream)
@@ -1225,9 +1234,7 @@ Public Class APSimulation
 
 						End If
 
-						While Me.sendingData 'wait until I'm not sending data
-						End While
-						Me.sendingData = True
+						waitAndSetSending()
 						' write out the command set, file found and the temp handle in case the file didn't open
 						Me.servDataOut.WriteInt(20)
 						Me.servDataOut.WriteInt(1)
@@ -1265,9 +1272,7 @@ Public Class APSimulation
 						'  this error will happen when the .nrd file already exists, a previous run of the same confidence interval
 						'  was stopped without being deleted then re-run
 						If tempHandle < 1 Then
-							While Me.sendingData 'wait until I'm not sending data
-							End While
-							Me.sendingData = True
+							waitAndSetSending()
 							' write out the command set, file found and the temp handle in case the file didn't open
 							Me.servDataOut.WriteInt(0)
 							Me.servDataOut.WriteInt(0)
@@ -1276,9 +1281,7 @@ Public Class APSimulation
 							Dim errMess As String = "processSimulationIO() - Invalid Request received, file already open " + cmd.ToString + "." + Chr(13)
 							APRun.updateUI(runWindow, errMess, APRun.Control.OutputAndWarning)
 						Else
-							While Me.sendingData 'wait until I'm not sending data
-							End While
-							Me.sendingData = True
+							waitAndSetSending()
 							' write out the command set, file found and the temp handle in case the file didn't open
 							Me.servDataOut.WriteInt(20)
 							Me.servDataOut.WriteInt(1)
@@ -1303,9 +1306,7 @@ Public Class APSimulation
 
 						' notify SimController
 						' set it now so that we can turn it off no matter what.
-						While Me.sendingData 'wait until I'm not sending data
-						End While
-						Me.sendingData = True
+						waitAndSetSending()
 
 						If Not IsNothing(inputFile) AndAlso inputFile.CanRead Then
 
@@ -1357,9 +1358,7 @@ Public Class APSimulation
 							End If
 							outputFile.Write(ba, 0, ba.Length) ' write the bytes to the file
 						Catch ex As Exception
-							While Me.sendingData 'wait until I'm not sending data
-							End While
-							Me.sendingData = True
+							waitAndSetSending()
 							Me.servDataOut.WriteInt(0)
 							Me.servDataOut.WriteInt(0)
 							Me.servDataOut.Flush()
@@ -1384,9 +1383,7 @@ Public Class APSimulation
 								Throw New NotSupportedException
 							End If
 						Catch ex As Exception
-							While Me.sendingData 'wait until I'm not sending data
-							End While
-							Me.sendingData = True
+							waitAndSetSending()
 							Me.servDataOut.WriteInt(0)
 							Me.servDataOut.WriteInt(0)
 							Me.servDataOut.Flush()
@@ -1449,9 +1446,7 @@ Public Class APSimulation
 
 						' notify SimController
 						' set it now so that we can turn it off no matter what.
-						While Me.sendingData 'wait until I'm not sending data
-						End While
-						Me.sendingData = True
+						waitAndSetSending()
 
 						servDataOut.WriteInt(37)
 						Me.servDataOut.WriteInt(1)
@@ -1478,6 +1473,19 @@ Public Class APSimulation
 			End If
 			Me.halt = True
 		End Try
+	End Sub
+
+	Private Sub waitAndSetSending()
+		' wait until I'm not sending data, then claim the stream
+		Do
+			SyncLock sendLock
+				If Not Me.sendingData Then
+					Me.sendingData = True
+					Exit Sub
+				End If
+			End SyncLock
+			Thread.Sleep(0)
+		Loop
 	End Sub
 
 	Private Sub closeCommunication()
@@ -1565,9 +1573,7 @@ Public Class APSimulation
 			If Me.paused = False Then Exit Sub
 
 			' wait until I'm not sending data
-			While Me.sendingData = True
-
-			End While
+			waitAndSetSending()
 
 			Try
 
@@ -1591,9 +1597,7 @@ Public Class APSimulation
 		If Not IsNothing(Me.servDataOut) Then
 			If Me.paused = True Then Exit Sub
 
-			While Me.sendingData = True 'wait until I'm not sending data
-
-			End While
+			waitAndSetSending() 'wait until I'm not sending data
 
 			Me.paused = True
 
@@ -1620,9 +1624,7 @@ Public Class APSimulation
 				Me.resumeRun() 'continue execution so we can properly exit
 			End If
 
-			While Me.sendingData = True '  wait until I'm not sending data
-
-			End While
+			waitAndSetSending() '  wait until I'm not sending data
 
 			Try
 				Me.sendingData = True
