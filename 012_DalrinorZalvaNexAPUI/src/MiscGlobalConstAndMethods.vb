@@ -265,7 +265,7 @@ Module MiscGlobalConstAndMethods
         thePathName = convertForwardToBackSlashes(thePathName)
         Dim iLast As Integer
         Dim iFirst As Integer = 0
-        Dim iNext As Integer = 0
+        Dim iNext As Integer = -1
         theModel = modelNameFromPath(thePathName)
         iLast = thePathName.LastIndexOf("\"c)
         ' Walks forward to the start of the last folder segment. For "C:\models\plant\plant.asd",
@@ -487,7 +487,7 @@ Module MiscGlobalConstAndMethods
         ' Must stay equal to CFG_DIR & CFG_EXT, the directory checked above, and the path
         ' readConfigurationFile opens.
         Dim path As String = APEnvironment.ASIEnvVar + "\bin\asap.cfg"
-        Dim xWrite As XmlTextWriter
+        Dim xWrite As XmlTextWriter = Nothing
         Dim serializer As XmlSerializer
         Try
 
@@ -579,7 +579,10 @@ Module MiscGlobalConstAndMethods
 
             End With
         Catch ex As Exception
-
+            ZalvaNexAP.mainForm.closeMainProgressBar("")
+            MsgBox("Unable to write the configuration file """ & path & """." & vbCrLf & vbCrLf & ex.Message, MsgBoxStyle.Critical, AP)
+        Finally
+            If xWrite IsNot Nothing Then xWrite.Close()
         End Try
     End Sub
 
@@ -806,11 +809,18 @@ Module MiscGlobalConstAndMethods
                     ' Any earlier unpacked copy is overwritten.
                     If File.Exists(theTargetFile) Then File.Delete(theTargetFile)
                     Dim theFileOutStream As FileStream = File.Create(theTargetFile)
-                    StreamUtils.Copy(theGZStream, theFileOutStream, aBuffer)
-                    ' Both streams are closed before the .gz is deleted, since an open handle
-                    ' would block the delete. The source is removed only after a full copy.
-                    theFileOutStream.Close()
-                    theFileInStream.Close()
+                    Try
+                        StreamUtils.Copy(theGZStream, theFileOutStream, aBuffer)
+                    Catch
+                        theFileOutStream.Close()
+                        File.Delete(theTargetFile)
+                        Throw
+                    Finally
+                        ' Both streams are closed before the .gz is deleted, since an open handle
+                        ' would block the delete. The source is removed only after a full copy.
+                        theFileOutStream.Close()
+                        theFileInStream.Close()
+                    End Try
                     If File.Exists(zippedFile) Then File.Delete(zippedFile)
                 End If
             Catch ex As Exception
