@@ -149,7 +149,7 @@ Public Class ModelSearch
         ElseIf rdoAutoMod.Checked Then
             DefaultSearchType = ModelSearchType.AutoMod
         End If
-        Call EnableSearch()
+        If IsNothing(MySearchThread) Then Call EnableSearch()
     End Sub
 
     Private Sub tvmodels_ItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles tvModels.ItemDrag
