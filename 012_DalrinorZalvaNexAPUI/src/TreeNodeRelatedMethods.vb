@@ -228,7 +228,7 @@ Module TreeNodeRelatedMethods
             ' Rejects dropping a folder onto its own descendant folder, or onto a model held by
             ' the folder or by one of its descendants.
             If TypeOf destNode Is APFolderNode AndAlso moveNode.theNodeIsMyChild(destNode) Then Return False
-            If TypeOf destNode Is APModelNode Then
+            If TypeOf destNode Is APModelNode OrElse TypeOf destNode Is AMModelNode Then
                 If destNode.Parent Is moveNode Then Return False
                 If moveNode.theNodeIsMyChild(CType(destNode.Parent, APTreeNode)) Then Return False
             End If
