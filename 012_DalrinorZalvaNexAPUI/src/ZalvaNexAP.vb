@@ -273,7 +273,6 @@ Public Class ZalvaNexAP
       For Each theForm In mainForm.MdiChildren
         If TypeOf (theForm) Is APModelForm Then
           CType(theForm, APModelForm).populateServerList()
-          Return
         End If
       Next
     Catch anException As Exception
@@ -379,9 +378,10 @@ Public Class ZalvaNexAP
           theArgs = "CPE-1704-TKS " & Global.ZalvaNexAP.Applications.Compare.RemoteLib.APRemoteConst.GetPortNumber
         End If
 
-        Dim theProcess As New Process
-        theProcess.StartInfo = New ProcessStartInfo(SimCompare, theArgs)
-        theProcess.Start()
+        Using theProcess As New Process
+          theProcess.StartInfo = New ProcessStartInfo(SimCompare, theArgs)
+          theProcess.Start()
+        End Using
       Catch ex As Exception
         MsgBox("Unable to Launch Applied SimCompare." & ControlChars.NewLine & ex.Message)
       End Try
@@ -465,6 +465,7 @@ Public Class ZalvaNexAP
         theServerFormatter.TypeFilterLevel = Runtime.Serialization.Formatters.TypeFilterLevel.Low
         theProperties.Item("port") = thePort
         theProperties.Item("name") = "ZalvaNexAPController"
+        theProperties.Item("rejectRemoteRequests") = True
         Dim theChannel As Channels.IChannel = New Runtime.Remoting.Channels.Tcp.TcpChannel(theProperties, theFormatterProvider, theServerFormatter)
 
         Channels.ChannelServices.RegisterChannel(theChannel, False)
