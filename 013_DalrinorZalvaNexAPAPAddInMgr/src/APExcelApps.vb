@@ -127,9 +127,8 @@ Public Class APExcelApps
         For Each XLVersion In XLVersions
             XLVersion = 0
         Next
-        Dim WorkBookName As String
-        For Each WorkBookName In WorkBookNames
-            WorkBookName = String.Empty
+        For i As Integer = 0 To WorkBookNames.Length - 1
+            WorkBookNames(i) = String.Empty
         Next
 
     End Sub
