@@ -8,6 +8,7 @@ Public Class APExcelMgr
 
     ' Create and object that we can sync 
     Private Shared itsAPExcelList As New ArrayList
+    Private Shared accessCodeLock As New Object
 
     ' *******************************************************************************
     ' * getAPExcelForModel()
@@ -199,12 +200,14 @@ Public Class APExcelMgr
         ' The counter wraps: a value of 1000000 returns 1000001, and the call after that resets to
         ' 0 and returns 1. Codes run 1 to 1000001 and are never 0, but they repeat after 1000001
         ' calls.
-        If accessCode > 1000000 Then
-            accessCode = 0
-        End If
-        accessCode += 1
+        SyncLock accessCodeLock
+            If accessCode > 1000000 Then
+                accessCode = 0
+            End If
+            accessCode += 1
 
-        Return accessCode
+            Return accessCode
+        End SyncLock
     End Function
 
     ' *******************************************************************************
