@@ -297,20 +297,28 @@ Public Class GraphViewer
                 End If
             End SyncLock
             If Not finished Then
-                SetText(itsStatusBar, subProcess.Name)
-                subProcess.Start()
-                SyncLock itsQueuedProcesses.SyncRoot
-                    ' The item is removed only after it has run. If it were removed before
-                    ' Start, a QueueProcess call made meanwhile could see a count of 1 and
-                    ' start a second, concurrent worker.
-                    itsQueuedProcesses.Dequeue()
-                End SyncLock
+                Try
+                    SetText(itsStatusBar, subProcess.Name)
+                    subProcess.Start()
+                Catch ex As Exception
+                    ' An item that throws is dropped so the queue carries on with the next one.
+                Finally
+                    SyncLock itsQueuedProcesses.SyncRoot
+                        ' The item is removed only after it has run. If it were removed before
+                        ' Start, a QueueProcess call made meanwhile could see a count of 1 and
+                        ' start a second, concurrent worker.
+                        itsQueuedProcesses.Dequeue()
+                    End SyncLock
+                End Try
             End If
         Loop Until finished
         ' Runs on the worker once the queue is empty. SetText and SetCursor marshal it to the
-        ' UI thread.
-        SetText(itsStatusBar, ResourceFactory.GetString("Application.Ready"))
-        SetCursor(Me, Cursors.Default)
+        ' UI thread, which fails once the window has closed.
+        Try
+            SetText(itsStatusBar, ResourceFactory.GetString("Application.Ready"))
+            SetCursor(Me, Cursors.Default)
+        Catch ex As Exception
+        End Try
     End Sub
 
     Private Delegate Sub SetTextHandler(ByVal control As Control, ByVal text As String)
