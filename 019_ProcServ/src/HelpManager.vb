@@ -21,10 +21,18 @@ Public Class HelpManager
 
 
     Public Shared Sub showHelp(ByVal topic As Integer)
+        If HelpManager.Instance Is Nothing Then
+            MessageBox.Show("The help system is not set up.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return
+        End If
         HelpManager.Instance.doit(HelpNavigator.Topic, topic)
     End Sub
 
     Public Shared Sub ShowHelpContents()
+        If HelpManager.Instance Is Nothing Then
+            MessageBox.Show("The help system is not set up.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return
+        End If
         HelpManager.Instance.doit(HelpNavigator.TableOfContents)
     End Sub
 
