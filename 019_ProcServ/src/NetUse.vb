@@ -90,6 +90,17 @@ Public Class FileReceive
 nextSizeTry:
             fileSizeRetryCount += 1
         Loop While fileSizeRetryCount <= 19
+        If fileSizeRetryCount = retryCount Then
+            sendError("Didn't get file size")
+            Throw New System.Exception("Didn't get file size")
+        End If
+
+        Dim baseDirFull As String = System.IO.Path.GetFullPath(Me._baseDir).TrimEnd(System.IO.Path.DirectorySeparatorChar) & System.IO.Path.DirectorySeparatorChar
+        Dim targetFull As String = System.IO.Path.GetFullPath(Me._baseDir & System.IO.Path.DirectorySeparatorChar & theFileName)
+        If Not targetFull.StartsWith(baseDirFull, StringComparison.OrdinalIgnoreCase) Then
+            sendError("The file name " & theFileName & " is outside the base directory")
+            Throw New System.Exception("The file name " & theFileName & " is outside the base directory")
+        End If
 
         ' Next step is to create the output file.  But we may need to create a directory
         ' before we can create the file.
@@ -132,8 +143,9 @@ nextSizeTry:
             m_DataIO.Flush()
         Catch e As System.IO.IOException
             ' what to do?  Report failure to the file server and hope it tries again
+            fsOut.Close()
             sendError("Exception while writing succeded ")
-            sendError("Exception while writing succeded ")
+            Throw New System.Exception("Exception while writing succeded " & e.Message)
         End Try
 
         Dim bufsize As Integer = 4096
@@ -166,11 +178,13 @@ nextSizeTry:
         End While
 
         If readRetryCount = retryCount Then
+            fsOut.Close()
             sendError("Too many failures getting file from sender")
             Throw New System.Exception("Too many failures getting file from sender")
         End If
 
         If readExceptionOccured Then
+            fsOut.Close()
             sendError("IOException(s) writing file: " & readExceptionMessage)
             Throw New System.Exception("IOException(s) writing file: " & readExceptionMessage)
         End If
@@ -266,7 +280,7 @@ Public Class FileSender
         Dim errString As String = String.Empty
         ' The file may be anywhere
         Dim theFile As New System.IO.FileInfo(Me._baseDir & System.IO.Path.DirectorySeparatorChar & Me._fileName)
-        If Not System.IO.File.Exists(theFile.FullName) Then
+        If Not System.IO.File.Exists(theFile.FullName) AndAlso Not System.IO.Directory.Exists(theFile.FullName) Then
             errString = "The file " & theFile.FullName & " does not exist"
             sendError(errString)
             Throw New System.Exception(errString)
@@ -306,10 +320,21 @@ Public Class FileSender
             m_DataIO.Flush()
         Catch e As System.IO.IOException
             errString = "IOException writing file info " & Convert.ToString(e)
+            log(0, errString)
+            inputFile.Close()
+            Return False
         End Try
 
         ' Check result from server
-        If Not (getResult("initial result from client")) Then Return False
+        Try
+            If Not (getResult("initial result from client")) Then
+                inputFile.Close()
+                Return False
+            End If
+        Catch
+            inputFile.Close()
+            Throw
+        End Try
 
         ' Send file
         Dim bytesToSend As Long = fileLen
@@ -323,12 +348,14 @@ Public Class FileSender
                 bytesread = inputFile.Read(buf, 0, CInt(readSize))
             Catch e As System.IO.IOException
                 errString = "IOException reading file " & Convert.ToString(e)
+                inputFile.Close()
                 Return False
             End Try
             Try
                 m_DataIO.Write(buf, 0, bytesread)
             Catch e As System.IO.IOException
                 errString = "IOException writing file data to socket " & Convert.ToString(e)
+                inputFile.Close()
                 Return False
             End Try
             bytesToSend -= bytesread
