@@ -32,7 +32,7 @@ Public Class SimGuiVersion
     End Sub
 
     Private Shared Sub ParseAutoModVersion(ByVal theAMVersion As String, ByRef theVersion As String, ByRef theBuild As String)
-        If theVersion = "<Unknown>" Then
+        If theAMVersion = "<Unknown>" Then
             Exit Sub
         End If
 
