@@ -75,7 +75,7 @@ Namespace Dalrinor.ZalvaNexAP.Collections
                 SyncLock SyncRoot
                     impactedGraph = CType(itsGraphs.GetValueList()(index), APGraph)
                     OnSet(index, impactedGraph, Value)
-                    itsGraphs.GetValueList()(index) = Value
+                    itsGraphs.SetByIndex(index, Value)
                 End SyncLock
                 OnSetComplete(index, impactedGraph, Value)
             End Set
