@@ -478,7 +478,8 @@ Namespace Dalrinor.ZalvaNexAP.Collections
     '********************************************************************
     Protected Overridable Sub EnsureFileRemoved(ByVal index As Integer, ByVal fileName As String, ByVal dir As String)
       ' Is the data being saved for this graphs file?
-      If String.Compare(dir, IO.Path.GetDirectoryName(fileName)) <> 0 Then Return
+      If String.Compare(dir.TrimEnd(IO.Path.DirectorySeparatorChar, IO.Path.AltDirectorySeparatorChar), _
+                        IO.Path.GetDirectoryName(fileName).TrimEnd(IO.Path.DirectorySeparatorChar, IO.Path.AltDirectorySeparatorChar), True) <> 0 Then Return
       If IO.File.Exists(fileName) Then IO.File.Delete(fileName)
     End Sub
 
@@ -820,7 +821,33 @@ Namespace Dalrinor.ZalvaNexAP.Collections
 
     Private Shared Sub OnRaiseEvent(ByVal handler As [Delegate], ByVal args As Object())
       Dim cbArgs As Object() = New Object() {handler, args}
-      ThreadPool.QueueUserWorkItem(New WaitCallback(AddressOf OnRaiseEventCallback), cbArgs)
+      SyncLock itsEventQueue
+        itsEventQueue.Enqueue(cbArgs)
+        If itsEventPumping Then Return
+        itsEventPumping = True
+      End SyncLock
+      ThreadPool.QueueUserWorkItem(New WaitCallback(AddressOf OnRaiseEventPump))
+    End Sub
+
+    Private Shared Sub OnRaiseEventPump(ByVal state As Object)
+      Do
+        Dim details As Object
+        SyncLock itsEventQueue
+          If itsEventQueue.Count = 0 Then
+            itsEventPumping = False
+            Return
+          End If
+          details = itsEventQueue.Dequeue()
+        End SyncLock
+        Try
+          OnRaiseEventCallback(details)
+        Catch
+          SyncLock itsEventQueue
+            itsEventPumping = False
+          End SyncLock
+          Throw
+        End Try
+      Loop
     End Sub
 
     Private Shared Sub OnRaiseEventCallback(ByVal details As Object)
@@ -888,6 +915,8 @@ Namespace Dalrinor.ZalvaNexAP.Collections
     Private itsLastSyncTime As DateTime = DateTime.MinValue
     Private itsGraphFiles As String()
     Private itsGraphNames As String()
+    Private Shared ReadOnly itsEventQueue As New Queue
+    Private Shared itsEventPumping As Boolean = False
   End Class
 
 End Namespace
