@@ -118,7 +118,7 @@ Public Class AMEnvironment
             End SyncLock
         End Get
         Set(ByVal Value As AMExecutable)
-            SyncLock MySelectedAutoMod
+            SyncLock MyAutoModList
                 If IsNothing(Value) = False AndAlso IsNothing(MySelectedAutoMod) Then
                     '(value is nothing and myselectedautomod is nothing is just a startup condition
                 ElseIf Value.FileName = MySelectedAutoMod.FileName Then
@@ -336,9 +336,9 @@ Public Class AMEnvironment
         ' without a WorkingDirectory, so it runs in the model's folder.
         Environment.CurrentDirectory = Path.GetDirectoryName(theModel.PathName)
 
-        ' Only Edit, Import, AutoStat and interactive runs start the script here. NewModel, Build,
-        ' windowless runs and runs without interaction only get the script written, yet still
-        ' return True.
+        ' Only Edit, Import, AutoStat and interactive runs start the script here. For NewModel,
+        ' Build, windowless runs and runs without interaction the script is only written: the
+        ' caller starts it itself and waits for it to end.
         If aWindowStyle Then
             Dim aProcessInfo As New ProcessStartInfo(aCmdFile)
             aProcessInfo.WindowStyle = ProcessWindowStyle.Hidden
