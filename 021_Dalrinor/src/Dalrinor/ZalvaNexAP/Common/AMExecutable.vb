@@ -484,7 +484,7 @@ Namespace Dalrinor.ZalvaNexAP.Common
         ''' platform, the result is negative when theModelVersion is lower than this executable's
         ''' version.
         ''' </summary>
-        Public Function CompareVersion(ByVal theModelVersion As String, ByVal theIsX64Flag As Boolean) As Integer
+        Public Function CompareVersion(ByVal theModelVersion As String, ByVal theIsX64Flag As Boolean, Optional ByVal theOrderFlag As Boolean = False) As Integer
 
             If (Not Me.IsX64 = theIsX64Flag) Then
                 If Me.IsX64 Then
@@ -508,21 +508,23 @@ Namespace Dalrinor.ZalvaNexAP.Common
             If (IsNothing(myModelVerFlds)) Then
                 Return (1)
             End If
-            Dim myResult As Integer = CompareVersionFields(myModelVerFlds, MyVerFlds)
+            Dim myResult As Integer = CompareVersionFields(myModelVerFlds, MyVerFlds, theOrderFlag)
             If (myResult <> 0) Then
                 Return (myResult)
             End If
-            Return (CompareVersionFields(myModelBldFlds, MyBldFlds))
+            Return (CompareVersionFields(myModelBldFlds, MyBldFlds, theOrderFlag))
 
         End Function
 
         ''' <summary>
         ''' Compares field by field. The shorter array is padded with "0", so "12.5" equals
         ''' "12.5.0". Fields are trimmed first. When a differing field is not numeric on either
-        ''' side, the result is 1 whichever side it is on. CInt throws OverflowException for numbers
-        ''' beyond Int32, and that exception is not caught here.
+        ''' side, the result is 1 whichever side it is on; with theOrderFlag (for sorting) a
+        ''' non-numeric field ranks above a numeric one, and two non-numeric fields compare
+        ''' ordinally. CInt throws OverflowException for numbers beyond Int32, and that exception is
+        ''' not caught here.
         ''' </summary>
-        Private Shared Function CompareVersionFields(ByVal Flds1() As String, ByVal Flds2() As String) As Integer
+        Private Shared Function CompareVersionFields(ByVal Flds1() As String, ByVal Flds2() As String, ByVal theOrderFlag As Boolean) As Integer
 
             Dim myEndIndex As Integer = CInt(IIf(Flds1.Length > Flds2.Length, Flds1.Length, Flds2.Length))
             Dim myFld1 As String
@@ -545,8 +547,12 @@ Namespace Dalrinor.ZalvaNexAP.Common
                         Else
                             Return (1)
                         End If
-                    Else
+                    ElseIf (Not theOrderFlag) OrElse (IsNumeric(myFld2)) Then
                         Return (1)
+                    ElseIf (IsNumeric(myFld1)) Then
+                        Return (-1)
+                    Else
+                        Return (Math.Sign(String.CompareOrdinal(myFld1, myFld2)))
                     End If
                 End If
 
@@ -580,7 +586,7 @@ Namespace Dalrinor.ZalvaNexAP.Common
         ''' </summary>
         Public Function CompareTo(ByVal obj As Object) As Integer Implements System.IComparable.CompareTo
             Dim amexec1 As AMExecutable = CType(obj, AMExecutable)
-            CompareTo = CompareVersion(amexec1.Version, amexec1.IsX64) * -1
+            CompareTo = CompareVersion(amexec1.Version, amexec1.IsX64, True) * -1
         End Function
 
     End Class
