@@ -49,7 +49,7 @@ Namespace Dalrinor.ZalvaNexAP.Common
       ' per-model parent, so the result does not nest them twice.
       If (IsDIRPath(aModelPath) OrElse IsARCPath(aModelPath)) AndAlso (Path.GetFileNameWithoutExtension(aModelPath).ToLower() = aModelName.ToLower()) Then
         aModelPath = Path.GetDirectoryName(aModelPath)
-        If aModelPath.ToLower.EndsWith(aModelName.ToLower) Then
+        If Path.GetFileName(aModelPath).ToLower() = aModelName.ToLower() Then
           aModelPath = Path.GetDirectoryName(aModelPath)
         End If
       End If
