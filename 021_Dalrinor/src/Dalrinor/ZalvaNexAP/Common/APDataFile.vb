@@ -312,13 +312,13 @@ Public Class APDataFile
         ByVal columnName As String, _
         ByVal conditionColumnName As String, _
         Optional ByVal uniqueItems As Boolean = True) As IEnumerator
-        Return GetExpandingEnumerator(columnName, conditionColumnName, AddressOf ExpandValueCount, True)
+        Return GetExpandingEnumerator(columnName, conditionColumnName, AddressOf ExpandValueCount, uniqueItems)
     End Function
     Public Overloads Function GetExpandingEnumerator( _
         ByVal columnIndex As Integer, _
         ByVal conditionColumnIndex As Integer, _
         Optional ByVal uniqueItems As Boolean = True) As IEnumerator
-        Return GetExpandingEnumerator(GetColumnName(columnIndex), GetColumnName(conditionColumnIndex), AddressOf ExpandValueCount, True)
+        Return GetExpandingEnumerator(GetColumnName(columnIndex), GetColumnName(conditionColumnIndex), AddressOf ExpandValueCount, uniqueItems)
     End Function
     Public Overloads Function GetExpandingEnumerator( _
         ByVal columnName As String, _
@@ -337,7 +337,7 @@ Public Class APDataFile
         ByVal columnIndex As Integer, _
         ByVal conditionColumnIndex As Integer, _
         Optional ByVal uniqueItems As Boolean = True) As IEnumerator
-        Return GetConditionalEnumerator(GetColumnName(columnIndex), GetColumnName(conditionColumnIndex), True)
+        Return GetConditionalEnumerator(GetColumnName(columnIndex), GetColumnName(conditionColumnIndex), uniqueItems)
     End Function
 
     ''' <summary>
@@ -877,14 +877,12 @@ Public Class APDataFile
                     validMoveNext = (Not IsNothing(value))
                     tryAgain = False
 
-                    If (validMoveNext) AndAlso (Me.UniqueItems) Then
-                        itsUniqueItemList.Add(value)
-                    End If
-
                     If (validMoveNext) Then
                         If (checkHelper) AndAlso (Not itsHelper.ValidMoveNext()) Then
                             value = Nothing
                             tryAgain = True
+                        ElseIf (Me.UniqueItems) Then
+                            itsUniqueItemList.Add(value)
                         End If
                     End If
                 Loop While tryAgain
