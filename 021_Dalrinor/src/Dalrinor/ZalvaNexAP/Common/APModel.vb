@@ -391,7 +391,7 @@ Public Class APModel
 
         Public Overrides Sub Clear()
             Dim i As Integer
-            For i = 0 To Names.Count - 1
+            For i = Names.Count - 1 To 0 Step -1
                 ExcludedGraphs.Add(GetName(i))
             Next
         End Sub
