@@ -100,7 +100,7 @@ Namespace Dalrinor.ZalvaNexAP.Common
                 ' Looked up by object, not path. Items not found in the global list are only
                 ' removed locally.
                 globalIndex = globalFiles.InnerList.IndexOf(value)
-                itsFileLookup.Remove(GetPath(value))
+                RemoveLookup(index, value)
                 If globalIndex <> -1 Then
                     globalFiles.InnerList.RemoveAt(globalIndex)
                     GlobalList.OnRemoveComplete(globalIndex, value)
@@ -114,12 +114,24 @@ Namespace Dalrinor.ZalvaNexAP.Common
                 Dim globalIndex As Integer
                 Dim globalFiles As FileCollection = GlobalList
                 globalIndex = globalFiles.InnerList.IndexOf(oldValue)
-                itsFileLookup.Remove(GetPath(oldValue))
+                RemoveLookup(index, oldValue)
                 itsFileLookup(GetPath(newValue)) = newValue
                 If globalIndex <> -1 Then
                     globalFiles.InnerList(globalIndex) = newValue
                     GlobalList.OnSetComplete(globalIndex, oldValue, newValue)
                 End If
+            End Sub
+
+            Private Sub RemoveLookup(ByVal index As Integer, ByVal value As Object)
+                ' Drops the path key, then points it at any other item that still has that path.
+                Dim path As String = GetPath(value)
+                Dim i As Integer
+                itsFileLookup.Remove(path)
+                For i = 0 To InnerList.Count - 1
+                    If i <> index AndAlso String.Equals(GetPath(InnerList(i)), path) Then
+                        itsFileLookup(path) = InnerList(i)
+                    End If
+                Next i
             End Sub
 
             Protected Overrides Sub OnClear()
