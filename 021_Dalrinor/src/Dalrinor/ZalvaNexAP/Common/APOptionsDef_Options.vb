@@ -339,7 +339,7 @@ Partial Public Class APOptionsDef
         End If
 
         ' Check for any "extension" pathing options
-        If Me.FileName.ToLower().IndexOf("options.def") > 0 Then
+        If Me.FileName.ToLower().IndexOf("options.def") >= 0 Then
             ' Runs for every row, including continuation rows and rows of ignored options.
             CheckForExtensionName(fields)
         End If
@@ -648,9 +648,10 @@ Partial Public Class APOptionsDef
                 End If
             Catch ex As Exception
                 'Property value not defined
+                Return
             End Try
 
-            ' Runs even when parsing failed, in which case 0 days is stored.
+            ' Runs only when parsing succeeded. On failure the earlier value stays.
             optionsDef.SetValue(aOption, ConvertToDays(value, units))
         End If
     End Sub
