@@ -114,12 +114,12 @@ Public NotInheritable Class APExtensionWriter_v1003
 
 #Region "Private methods"
   ''' <summary>
-  ''' Only the VS2010 project, filters and make writers create the project folder. If neither
-  ''' project option is chosen, the folder must already exist or every later writer fails. Each
+  ''' The project folder is created first, since every writer opens its file in it. Each
   ''' writer reports its own failure with a message box and returns False; that value is ignored
   ''' here, so the remaining files are still attempted.
   ''' </summary>
   Private Shared Sub WriteAllFiles()
+    Directory.CreateDirectory(Path.Combine(ProjectPath, ProjectName))
     ' First do special files -- these are the VS 2010 Project and filter files...
     If CreateVCProjectFile Then WriteVS2010ProjectFile()
     If CreateVCProjectFile Then writeVS2010FiltersFile()
@@ -650,7 +650,7 @@ Public NotInheritable Class APExtensionWriter_v1003
       If theVS2010Command <> String.Empty Then
         Dim ApExtProc As New Process
         ApExtProc.StartInfo = New ProcessStartInfo(theVS2010Command)
-        ApExtProc.StartInfo.Arguments = GetFileName(WizardConst.FileType.ProjectFile)
+        ApExtProc.StartInfo.Arguments = """" & GetFileName(WizardConst.FileType.ProjectFile) & """"
         ApExtProc.StartInfo.UseShellExecute = False
         ApExtProc.Start()
       Else
