@@ -130,6 +130,8 @@ Public Class APExtProjFile_v93
                             myLine = myLine.Replace(STLUTIL, AP + STLUTIL)
                             hasConfigurationChange = True
                         End If
+                        ' A library named with forward slashes is matched in its backslash form.
+                        myLine = myLine.Replace("$(ASI)/lib/ap_stlport_vc71", "$(ASI)\lib\ap_stlport_vc71")
                         'change stlport from vs2003 to vs2005
                         If thisConfiguration = Configurations.DEBUGCHK Then
                             ' With no stlport library listed, the VS2005 one goes just before the
