@@ -49,6 +49,8 @@ Public Class APConvertProj_v93
         InitializeComponent()
 
         'Add any initialization after the InitializeComponent() call
+        ' The handle is created here so the search thread can marshal its calls to the UI thread.
+        Dim formHandle As IntPtr = Me.Handle
         Me.fbdPath.Description = "Select the ZalvaNex AP Extension Project Path."
         ' Assigning Text raises TextChanged, so a search starts as soon as the form is built.
         Me.txtPath.Text = Dalrinor.ZalvaNexAP.Common.APEnvironment.ASIEnvVar
@@ -130,6 +132,7 @@ Public Class APConvertProj_v93
         Catch ex As Exception
             'DON'T CARE IF WE CAUSE AN EXCEPTION HERE...
         End Try
+        MySearchThread = Nothing
         'DISABLE THE UPGRADE ALL BUTTON
         btnUpgradeAll.Enabled = False
         'RESET LIST CONTENT
@@ -165,7 +168,7 @@ Public Class APConvertProj_v93
             GetProjectFilesFromPath(SearchPath, ProjectFiles, DirCount, _
                 IncludeAllSubDirs, IncludeCustExt, IncludeUserExt, IncludeASIExt)
             'CALL - the finish assynchronously, so the UI is updated
-            FinishSearch(ProjectFiles)
+            FinishSearchIfCurrent(ProjectFiles, System.Threading.Thread.CurrentThread)
         Catch ex As Exception
             ' An abort from a newer search ends up here and is ignored. Other errors are shown
             ' from this background thread.
@@ -308,6 +311,15 @@ Public Class APConvertProj_v93
             End If
             'RESET SEARCH THREAD VARIABLE
             MySearchThread = Nothing
+        End If
+    End Sub
+
+    Private Delegate Sub FinishSearchIfCurrentDelegate(ByVal theList As ArrayList, ByVal theThread As System.Threading.Thread)
+    Private Sub FinishSearchIfCurrent(ByVal theList As ArrayList, ByVal theThread As System.Threading.Thread)
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New FinishSearchIfCurrentDelegate(AddressOf FinishSearchIfCurrent), New Object() {theList, theThread})
+        ElseIf theThread Is MySearchThread Then
+            FinishSearch(theList)
         End If
     End Sub
 
