@@ -46,6 +46,8 @@ Public Class APUpgradeVCProj_v1001
 #Region "Constructor"
     Public Sub New()
         InitializeComponent()
+        ' The handle is created here so the search thread can marshal its calls to the UI thread.
+        Dim formHandle As IntPtr = Me.Handle
         fbdPath.Description = "Select the ZalvaNex AP Extension Project Path."
         ' Setting Text raises TextChanged, which starts the first search.
         txtPath.Text = APEnvironment.ASIEnvVar
@@ -162,7 +164,7 @@ Public Class APUpgradeVCProj_v1001
             Dim DirCount As Long = 0
             Dim theList As New ArrayList
             GetProjectFilesFromPath(SearchPath, theList, DirCount, IncludeAllSubDirs, IncludeCustExt, IncludeUserExt, IncludeASIExt)
-            FinishSearch(theList)
+            FinishSearchIfCurrent(theList, Threading.Thread.CurrentThread)
         Catch ex As Exception
             If Not TypeOf (ex) Is Threading.ThreadAbortException Then
                 MsgBox(ex.Message, MsgBoxStyle.Critical, "AP Extension Upgrade Wizard")
@@ -254,6 +256,14 @@ Public Class APUpgradeVCProj_v1001
 
             'Reset search thread
             MySearchThread = Nothing
+        End If
+    End Sub
+    Private Delegate Sub FinishSearchIfCurrentDelegate(ByVal theList As ArrayList, ByVal theThread As Threading.Thread)
+    Private Sub FinishSearchIfCurrent(ByVal theList As ArrayList, ByVal theThread As Threading.Thread)
+        If Me.InvokeRequired Then
+            Me.BeginInvoke(New FinishSearchIfCurrentDelegate(AddressOf FinishSearchIfCurrent), New Object() {theList, theThread})
+        ElseIf theThread Is MySearchThread Then
+            FinishSearch(theList)
         End If
     End Sub
     Private Delegate Function GetString() As String
