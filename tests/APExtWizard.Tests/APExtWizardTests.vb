@@ -110,6 +110,9 @@ Public Class APExtWizardTests
             name.Text = "Taken"
             Assert.Equal("The Project already exists, please select a different name or location.", Status(frm))
             Assert.False(Ctl(frm, "cmdOK").Enabled)
+            Ctl(frm, "chkExpandASI").Checked = False
+            Assert.StartsWith("$ASI", Ctl(frm, "txtLocation").Text)
+            Assert.False(Ctl(frm, "cmdOK").Enabled)
             name.Text = "ABCDEFGHIJKLMNOPQRSTUVWXYZ"
             Assert.Equal("ABCDEFGHIJKLMNOPQRSTU", name.Text)
             Assert.Equal("The Extension name may not exceed 21 characters.", Status(frm))
@@ -228,6 +231,9 @@ Public Class APExtWizardTests
         Assert.Contains("asapx64.lib apstlutilx64.lib $(ASI)\lib\ap_stlport_vc8_x64.5.2.lib", text)
         Assert.Contains("ap_stlport_vc8_x86.5.2.lib", text)
         Assert.Contains("OutputDirectory="".\$(PlatformName)\$(ConfigurationName)/""", text)
+        Dim slashed As String = MakeProject("Slashed.vcproj", VCPROJ.Replace("$(ASI)\lib\", "$(ASI)/lib/"))
+        Assert.Equal("Upgrade Successful", APExtensionUpgradeMgr_v1001.UpgradeAPExtensionProjectFile(slashed))
+        Assert.DoesNotContain("vc71", File.ReadAllText(slashed))
         Dim old As String = MakeProject("Old.vcproj", VCPROJ.Replace("8.00", "7.10"))
         Assert.Equal("Can't upgrade, this is not Visual Studio 2005 project file.", APExtensionUpgradeMgr_v1001.UpgradeAPExtensionProjectFile(old))
     End Sub
@@ -241,6 +247,9 @@ Public Class APExtWizardTests
         Assert.Contains("""WIN32;APWIN;_CRT_SECURE_NO_DEPRECATE""", text)
         Assert.Contains("AdditionalLibraryDirectories=""""", text)
         Assert.Equal("No Changes Required", APExtProjFile_v93.UpgradeAPExtensionProjectFile(proj))
+        Dim slashed As String = MakeProject("Slashed93.vcproj", VCPROJ.Replace("8.00", "7.10").Replace("$(ASI)\lib\", "$(ASI)/lib/"))
+        APExtProjFile_v93.UpgradeAPExtensionProjectFile(slashed)
+        Assert.Contains("$(ASI)\lib\ap_stlport_vc8.5.0.lib", File.ReadAllText(slashed))
         Dim other As String = MakeProject("Other.vcproj", VCPROJ.Replace("APWIN", "OTHER"))
         Assert.Equal("Can't Upgrade, unable to verify that this is an ZalvaNex AP Extension Project", APExtProjFile_v93.UpgradeAPExtensionProjectFile(other))
     End Sub
