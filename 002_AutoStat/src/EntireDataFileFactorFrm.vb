@@ -241,6 +241,7 @@ Public Class EntireDataFileFactorFrm
             ' Both paths are lowercased and given the same separator so the prefix test is
             ' case-insensitive. Example: "C:/Model/a.txt" becomes "c:\model\a.txt".
             BasePath = ASModel.Model.PathInfo.BasePath.ToLower.Replace(System.IO.Path.AltDirectorySeparatorChar, System.IO.Path.DirectorySeparatorChar)
+            If Not BasePath.EndsWith(System.IO.Path.DirectorySeparatorChar) Then BasePath &= System.IO.Path.DirectorySeparatorChar
 
             OpenFileDialog1.Filter = "Text files (*.txt)|*.txt|Data files (*.dat)|*.dat|All files (*.*)|*.*"
             OpenFileDialog1.FilterIndex = 1
