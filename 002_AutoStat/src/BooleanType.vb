@@ -76,7 +76,7 @@ Public Class BooleanType
     End Function
 
     Public Overrides Function GetValueType() As System.Type
-        Return GetType(BooleanType)
+        Return GetType(BooleanValue)
     End Function
 
     Public Overrides ReadOnly Property IsAddable() As Boolean

@@ -89,7 +89,7 @@ Public Class DataFileCellType
         Return (1)
     End Function
     Public Overrides Function GetValueType() As System.Type
-        Return (GetType(DataFileCellType))
+        Return (GetType(DataFileCellValue))
     End Function
 
     Public Overrides ReadOnly Property IsAddable() As Boolean

@@ -81,7 +81,7 @@ Public Class IntegerType
     End Function
 
     Public Overrides Function GetValueType() As System.Type
-        Return GetType(IntegerType)
+        Return GetType(IntegerValue)
     End Function
 
     Public Overrides ReadOnly Property IsAddable As Boolean
