@@ -198,9 +198,10 @@ Public Class BooleanValue
 
     ''' <summary>
     ''' Compares Value only, not the type, matching GetHashCode. A Nothing or non-boolean argument
-    ''' is reported as an error and gives False.
+    ''' gives False.
     ''' </summary>
     Public Overrides Function Equals(ByVal Obj As Object) As Boolean
+        If Not TypeOf Obj Is BooleanValue Then Return False
         Try
             Return Me.Value.Equals(CType(Obj, BooleanValue).Value)
         Catch ex As Exception

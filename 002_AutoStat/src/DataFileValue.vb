@@ -261,10 +261,11 @@ Public Class DataFileValue
     End Function
 
     Public Overrides Function Equals(ByVal Obj As Object) As Boolean
+        If Not TypeOf Obj Is DataFileValue Then Return False
         Try
             Dim NewObj As DataFileValue = CType(Obj, DataFileValue)
             ' Equality is whatever DataFile.Equals defines, and Value must be set on this
-            ' instance. Any other object raises an error and returns False.
+            ' instance. Any other object, or Nothing, returns False.
             Return (Value.Equals(NewObj.Value))
         Catch ex As Exception
             ASConst.Messages.RaiseOnError_Exception(ex, True, ASConst.MsgType.eERROR)

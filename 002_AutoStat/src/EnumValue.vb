@@ -136,9 +136,10 @@ Public Class EnumValue
     End Function
 
     Public Overrides Function Equals(ByVal Obj As Object) As Boolean
+        If Not TypeOf Obj Is EnumValue Then Return False
         Try
-            ' A non-EnumValue argument or an unset entry raises an exception, which is reported
-            ' and turned into False.
+            ' A non-EnumValue argument, or Nothing, gives False. An unset entry raises an
+            ' exception, which is reported and turned into False.
             Return Me.Value.Equals(DirectCast(Obj, EnumValue).Value)
         Catch ex As Exception
             Messages.RaiseOnError_Exception(ex, True)
