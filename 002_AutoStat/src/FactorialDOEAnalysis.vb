@@ -521,6 +521,7 @@ Public Class FactorialDOEAnalysis
     ''' </summary>
     Public Overrides Function GetNeededRuns(ByRef neededRuns As RunList, ByVal doneruns As RunList, ByVal setupruns As RunList) As Integer
         If runVals Is Nothing Then Return -1
+        If setupruns Is Nothing Then setupruns = New RunList
         ' get number of samples at each experimental point
         Dim done_is_used As Boolean = False
         Dim NumRunsNeeded As Integer = 0
