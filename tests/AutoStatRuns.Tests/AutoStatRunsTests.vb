@@ -229,6 +229,32 @@ Public Class AutoStatRunsTests
             CloseModel(model)
         End Try
     End Sub
+    ''' <summary>
+    ''' Data-file cell factors as a run applies them to its file: the value goes into its row, and a
+    ''' factor on a row that the file no longer has (the file cut short since) is reported.
+    ''' </summary>
+    <Fact>
+    Public Sub DataFileCellFactorsGoIntoTheirRowsAndAMissingRowIsReported()
+        Dim model As AMModel = OpenAutoModModel()
+        Dim messages As New List(Of String)
+        Dim onError As ASConst.Messages.OnErrorDelegate = Sub(m, t) messages.Add(m)
+        AddHandler ASConst.Messages.OnError, onError
+        Try
+            Directory.CreateDirectory(model.PathInfo.AStatPath)
+            Dim orders As String = Path.Combine(model.PathInfo.BasePath, "orders.txt")
+            File.WriteAllText(orders, "Order" & vbTab & "Qty" & vbNewLine & "A1" & vbTab & "10" & vbNewLine)
+            Dim df As New DataFile(orders, DataFile.Type.AM_Input)
+            Dim vals As New FactorValuePairList
+            vals.AddFactorValuePair(New FactorValuePair(New DataFileCellFactor("Qty A1", df, 1, 1, "10", "Integer"), New IntegerValue(New IntegerType(), 12)))
+            vals.AddFactorValuePair(New FactorValuePair(New DataFileCellFactor("Qty A3", df, 3, 1, "30", "Integer"), New IntegerValue(New IntegerType(), 32)))
+            Assert.True(df.Implementor.DoFactors(vals))
+            Assert.Equal("A1" & vbTab & "12", File.ReadAllLines(orders)(1))
+            Assert.Contains(messages, Function(m) m.EndsWith("is missing row 3"))
+        Finally
+            RemoveHandler ASConst.Messages.OnError, onError
+            CloseModel(model)
+        End Try
+    End Sub
     ''' <summary>A ZalvaNex model made in a new folder: two stations, thirty lots, a daily report.</summary>
     Private Shared Function OpenZalvaNexModel() As APModel
         Dim dir As String = Path.Combine(Path.GetTempPath(), "AutoStatRuns_" & Guid.NewGuid.ToString("N"), "Fab.asd")
