@@ -217,6 +217,33 @@ Public Class AutoStatGUITests
         Assert.Equal("Integer", factor.CellDataType)
     End Sub
 
+    ''' <summary>
+    ''' The data file dialog takes a file of the model's folder by its name there, and refuses one
+    ''' from a folder beside it whose name begins the same.
+    ''' </summary>
+    <Fact>
+    Public Sub DataFileDialogRefusesAFileBesideTheModelsFolder()
+        OpenModel()
+        Dim beside As String = Directory.CreateDirectory(m_Dir & "_old").FullName
+        File.WriteAllText(Path.Combine(beside, "orders.txt"), "Order" & vbTab & "Qty" & vbNewLine)
+        Dim inside As String = Path.Combine(m_Dir, "Plant.asd", "orders.txt")
+        Try
+            Dim dialog As OpenFileDialog = CType(GetType(DataFileContainer).GetField("m_OpenFileDialog", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), OpenFileDialog)
+            Dim part As Func(Of String, Object) = Function(n) GetType(FileDialog).GetField(n, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog)
+            Dim picks As New Queue(Of String)(New String() {Path.Combine(beside, "orders.txt"), inside})
+            m_Dialog = Sub(f As Form)
+                           CType(part("fileNameComboBox"), ComboBox).Text = picks.Dequeue()
+                           CType(part("openSaveButton"), Button).PerformClick()
+                       End Sub
+            Assert.Equal(inside, DataFileContainer.OpenModelDataFile(DataFile.Type.AM_Input))
+            Assert.Equal(New String() {Path.Combine(beside, "orders.txt") & " is not a AM_Input file of this model."}, m_Messages.ToArray)
+            Assert.Equal(Path.Combine("Plant.asd", "orders.txt"), DataFileContainer.AllDataFiles.Single.FileName)
+        Finally
+            m_Dialog = Nothing
+            Directory.Delete(beside, True)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub CombinationFactorGoesWithTheFactorItCombines()
         OpenModel()
