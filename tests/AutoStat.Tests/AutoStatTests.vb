@@ -247,6 +247,51 @@ Public Class AutoStatTests
         End Try
     End Sub
 
+    ''' <summary>A run marked as an error run is in the runs file as one, without a later save.</summary>
+    <Fact>
+    Public Sub RunMarkedAsErrorRunIsSavedAsOne()
+        Dim model As APModel = OpenModel()
+        Try
+            Dim r As Run = model.CreateRun(New FactorValuePairList, New RunControl(1, New Time(8, "Hours")), 1)
+            RunContainer.ParseReports(r)
+            Assert.Equal(1, RunContainer.DoneRunsCount)
+            RunContainer.MakeErrorRun(r)
+            Dim runsFile As New Xml.XmlDocument
+            runsFile.Load(model.PathInfo.AStatRunsXMLFileName)
+            ASModel.RaiseOnModelClosedEvent()
+            Assert.True(RunContainer.ReadXML(runsFile))
+            Assert.Equal(0, RunContainer.DoneRunsCount)
+            Assert.Equal(1, RunContainer.ErrorRuns.Count)
+            Assert.Equal(r.Id, RunContainer.ErrorRuns(0).Id)
+        Finally
+            CloseModel(model)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The optimisation's score of a solution whose run gave no value is the worst one, also when
+    ''' higher scores are better: it is never taken for the best.
+    ''' </summary>
+    <Fact>
+    Public Sub OptimizationScoresASolutionWithoutValuesWorst()
+        Dim model As APModel = OpenModel()
+        Try
+            Dim parts As New UserResponse("Parts")
+            parts.StatisticType = "Average"
+            ASReportParser.AddParsingRequest(parts)
+            Dim score As New OptimizationResponse("Most parts", New List(Of ComboRespRowDef) From {New OptRespRowDef("Response", parts.Name, 1, "Maximize")}, "Higher Fitness Scores are Better")
+            Dim method As SampleMethod = model.Properties.SampleMethod
+            Dim r As Run = model.CreateRun(New FactorValuePairList, method.GetRunControl, 1)
+            ' The run's report held no number for the response.
+            r.SetResponseData(parts, New List(Of Double) From {Double.NaN})
+            Dim solution As New Samples(method, New FactorValuePairList)
+            solution.AddRun(r)
+            Assert.Equal(CDbl(Single.MaxValue), score.Evaluate(solution))
+        Finally
+            CloseModel(model)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub UserResponseReadsEachSnapOfTheRunReport()
         Dim model As APModel = OpenModel()
