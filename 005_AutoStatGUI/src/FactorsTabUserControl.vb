@@ -104,8 +104,9 @@ Public Class FactorsTabUserControl
             ' Dependencies are gathered for the whole selection in one call.
             Dim dep As List(Of Object) = FactorContainer.Dependencies(check)
             If dep.Count > 0 Then
-                Dim a As New ConfirmDeleteFrm(dep)
-                a.ShowDialog()
+                Using a As New ConfirmDeleteFrm(dep)
+                    a.ShowDialog()
+                End Using
             End If
 
         End If
