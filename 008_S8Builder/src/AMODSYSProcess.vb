@@ -253,6 +253,7 @@ Public Class AMODSYSProcess
             objWriter.Close()
         Catch
             If objWriter IsNot Nothing Then objWriter.Close()
+            Throw
         End Try
 
 
@@ -348,6 +349,8 @@ Public Class AMODSYSProcess
                 ConvertString2Unit = AmodDistance.Kilometers
             Case "METERS"
                 ConvertString2Unit = AmodDistance.Meters
+            Case "MILES"
+                ConvertString2Unit = AmodDistance.Miles
             Case "MILLIMETERS"
                 ConvertString2Unit = AmodDistance.Millimeters
             Case "DAY"
