@@ -1556,7 +1556,7 @@ Public Class AMODSYSConveyor
     ''' <summary>
     ''' The result is an Object holding either an AmodDistance or an AmodTime, so callers must check
     ''' which enum came back. Matching ignores case. Distances use full words and times use short
-    ''' forms (DAY, HR, MIN, SEC). Any other text, including "MILES", returns Nothing.
+    ''' forms (DAY, HR, MIN, SEC). Any other text returns Nothing.
     ''' </summary>
     Shared Function ConvertString2Unit(ByVal unit As String)
         Dim unitDistance As AmodDistance : unitDistance = New AmodDistance
@@ -1572,6 +1572,8 @@ Public Class AMODSYSConveyor
                 ConvertString2Unit = AmodDistance.Kilometers
             Case "METERS"
                 ConvertString2Unit = AmodDistance.Meters
+            Case "MILES"
+                ConvertString2Unit = AmodDistance.Miles
             Case "MILLIMETERS"
                 ConvertString2Unit = AmodDistance.Millimeters
             Case "DAY"
