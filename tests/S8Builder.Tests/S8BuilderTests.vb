@@ -52,6 +52,7 @@ Public Class S8BuilderTests
         Dim exe As String = GetType(frmS8).Assembly.Location
         Dim info As New ProcessStartInfo("mono", """" & exe & """ """ & String.Join(""" """, args) & """")
         info.UseShellExecute = False
+        info.WorkingDirectory = m_Dir
         Using p As Process = Process.Start(info)
             p.WaitForExit(60000)
             Return p.ExitCode
@@ -138,6 +139,40 @@ Public Class S8BuilderTests
     Public Sub CommandLineConvertsAndExitsZero()
         Assert.Equal(0, RunProgram("-s", m_Model, "-d", Win(Path.Combine(m_Dir, "line.x"))))
         AssertModelFolder(Path.Combine(m_Dir, "line.sdxarc"))
+    End Sub
+
+    <Fact>
+    Public Sub CommandLineTakesADestinationInTheCurrentFolder()
+        Assert.Equal(0, RunProgram("-s", m_Model, "-d", "line.x"))
+        AssertModelFolder(Path.Combine(m_Dir, "line.sdxarc"))
+    End Sub
+
+    <Fact>
+    Public Sub ConvertKeepsProfileAndBoundedSamplesAndLabelActions()
+        ' a profile of long times, a bounded sample that rescans both ends, and the arrivals'
+        ' toggle and add-a-sample actions on the Weight label
+        Dim doc As New XmlDocument()
+        doc.Load(m_Model)
+        Dim dists As XmlNode = doc.SelectSingleNode("//Distributions")
+        dists.InnerXml &= "<Distribution ID='102' Name='Long jobs'><DistrbutionType>2</DistrbutionType><Submode1>4</Submode1><ProfileCells>" &
+            "<ProfileItem><Samplevalue>30000</Samplevalue><CProbability>0.25</CProbability></ProfileItem>" &
+            "<ProfileItem><Samplevalue>45000.5</Samplevalue><CProbability>1</CProbability></ProfileItem></ProfileCells></Distribution>" &
+            "<Distribution ID='103' Name='Kept in range'><DistrbutionType>9</DistrbutionType><Submode2>3</Submode2><LowerBound>1</LowerBound><UpperBound>9</UpperBound>" &
+            "<SampleData><DistribType>3</DistribType><DistParam1>5</DistParam1><DistParam2>4</DistParam2><DistParam3>0</DistParam3><DistParam4>0</DistParam4></SampleData></Distribution>"
+        Dim actions As XmlNode = doc.SelectSingleNode("//SimulationObject[@ID='1']/LabelActions")
+        actions.InnerXml &= "<LabelAction><ActionCode>8</ActionCode><Label>1</Label></LabelAction>" &
+            "<LabelAction><ActionCode>7</ActionCode><Label>1</Label><LabelActionSampleData><DistribType>2</DistribType><DistParam1>1</DistParam1><DistParam2>0</DistParam2><DistParam3>0</DistParam3><DistParam4>0</DistParam4></LabelActionSampleData></LabelAction>"
+        Dim model As String = Path.Combine(m_Dir, "more.xml")
+        doc.Save(model)
+        m_Form = New frmS8()
+        Assert.Equal(frmS8.Error.None, m_Form.Convert2Amod(model, Win(m_Dir), "more", "sdxarc"))
+        Dim logic As String = File.ReadAllText(Path.Combine(m_Dir, "more.sdxarc", "SIMUL8.arc", "model~.asy"))
+        Assert.Contains("return oneof(0.25:30000,0.75:45000.5)", logic)
+        ' an in-range sample ends the loop; one outside a rescanned bound is drawn again
+        Assert.Contains("else if (VrTemp>=theParam1 and VrTemp<=theParam2) then begin", logic)
+        Dim weight As String = "AloadPtrRelease Weight"
+        Assert.Contains("if (" & weight & " = 0) then set " & weight & " = 1 else set " & weight & " = 0", logic)
+        Assert.Contains("set " & weight & " = " & weight & " + Fdistribution(FIXED,1,0,0,0,null)", logic)
     End Sub
 
     <Fact>
