@@ -14,10 +14,11 @@ Public Class APVersion
             aPList.UseShellExecute = False
             aPList.RedirectStandardOutput = True
             aPList.CreateNoWindow = True
-            Dim aProcess As Process = Process.Start(aPList)
-            Dim aPString As String = aProcess.StandardOutput.ReadToEnd
-            Dim aSt As Integer = aPString.IndexOf("AP v") + 4
-            If aSt >= 4 Then Return aPString.Substring(aSt, aPString.IndexOf(" "c, aSt) - aSt)
+            Using aProcess As Process = Process.Start(aPList)
+                Dim aPString As String = aProcess.StandardOutput.ReadToEnd
+                Dim aSt As Integer = aPString.IndexOf("AP v") + 4
+                If aSt >= 4 Then Return aPString.Substring(aSt, aPString.IndexOf(" "c, aSt) - aSt)
+            End Using
         Catch ex As Exception
         End Try
         Return String.Empty
