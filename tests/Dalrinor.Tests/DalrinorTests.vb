@@ -172,6 +172,27 @@ Public Class DalrinorTests
     End Sub
 
     <Fact>
+    Public Sub AGraphFolderLoadsAndReplacesItsGraphs()
+        Dim folder As String = Path.Combine(m_Dir, "graphs")
+        Dim saved As New Dalrinor.ZalvaNexAP.Collections.APGraphDirectoryCollection(folder)
+        saved.Add(saved.NewGraph("Flow"))
+        saved.Add(saved.NewGraph("Queue"))
+        Dim files() As String = Directory.GetFiles(folder)
+
+        ' A second view of the folder first lists the graphs by name, then loads them in place.
+        Dim graphs As New Dalrinor.ZalvaNexAP.Collections.APGraphDirectoryCollection(folder)
+        Assert.Equal(2, graphs.Count)
+        graphs.Load()
+        Assert.Equal(New String() {"Flow", "Queue"}, graphs.Graphs.Cast(Of Dalrinor.ZalvaNexAP.Graphs.APGraph).Select(Function(g) g.Name).ToArray())
+        Assert.Equal(files, Directory.GetFiles(folder))
+
+        ' A graph is replaced by another of the same name.
+        Dim flow As Dalrinor.ZalvaNexAP.Graphs.APGraph = graphs.NewGraph("Flow")
+        graphs(0) = flow
+        Assert.Same(flow, graphs("Flow"))
+    End Sub
+
+    <Fact>
     Public Sub FindsFilesUnderTheInstallFolder()
         APEnvironment.ASIEnvVar = m_Dir
         Assert.Equal(Path.Combine(m_Dir, "lib", "apcompare.cfg"), APEnvironment.GetLibFile("apcompare.cfg"))
