@@ -424,10 +424,11 @@ Public Class DataFileCellFactorFrm
             If Me.FactorDefinitionChanging() Then
                 Dim myDependencies As List(Of Object) = FactorContainer.Dependencies(CType(m_EditFactor, Factor), False)
                 If myDependencies.Count > 0 Then
-                    Dim aFrm As New ConfirmDeleteFrm(myDependencies)
-                    If aFrm.ShowDialog() <> Windows.Forms.DialogResult.Yes Then
-                        Return False
-                    End If
+                    Using aFrm As New ConfirmDeleteFrm(myDependencies)
+                        If aFrm.ShowDialog() <> Windows.Forms.DialogResult.Yes Then
+                            Return False
+                        End If
+                    End Using
                 End If
             End If
 
