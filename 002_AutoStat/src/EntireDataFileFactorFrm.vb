@@ -466,10 +466,11 @@ Public Class EntireDataFileFactorFrm
             Dim DependentObjects As List(Of Object) = FactorContainer.Dependencies(m_EditFactor, False)
 
             If DependentObjects.Count > 0 Then
-                Dim DeleteDialog As ConfirmDeleteFrm = New ConfirmDeleteFrm(DependentObjects)
-                If DeleteDialog.ShowDialog <> Windows.Forms.DialogResult.Yes Then
-                    Return False
-                End If
+                Using DeleteDialog As ConfirmDeleteFrm = New ConfirmDeleteFrm(DependentObjects)
+                    If DeleteDialog.ShowDialog <> Windows.Forms.DialogResult.Yes Then
+                        Return False
+                    End If
+                End Using
             End If
 
             Return True
