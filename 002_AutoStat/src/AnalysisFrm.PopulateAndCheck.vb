@@ -571,20 +571,22 @@ Partial Public Class AnalysisFrm
                     ' only from two onward: one dependent object means no prompt, two means a
                     ' prompt.
                     If dependent_objects.Count > 1 Then
-                        Dim frm As ConfirmDeleteFrm = New ConfirmDeleteFrm(dependent_objects)
-                        ' Any result other than Yes, including closing the dialog, cancels the
-                        ' save.
-                        If frm.ShowDialog <> DialogResult.Yes Then
-                            Return False
-                        End If
+                        Using frm As ConfirmDeleteFrm = New ConfirmDeleteFrm(dependent_objects)
+                            ' Any result other than Yes, including closing the dialog, cancels the
+                            ' save.
+                            If frm.ShowDialog <> DialogResult.Yes Then
+                                Return False
+                            End If
+                        End Using
                     End If
                 Else 'not an optimization
                     ' Every other type prompts as soon as one dependent object exists.
                     If dependent_objects.Count > 0 Then
-                        Dim frm As ConfirmDeleteFrm = New ConfirmDeleteFrm(dependent_objects)
-                        If frm.ShowDialog <> DialogResult.Yes Then
-                            Return False
-                        End If
+                        Using frm As ConfirmDeleteFrm = New ConfirmDeleteFrm(dependent_objects)
+                            If frm.ShowDialog <> DialogResult.Yes Then
+                                Return False
+                            End If
+                        End Using
                     End If
                 End If
             End If
