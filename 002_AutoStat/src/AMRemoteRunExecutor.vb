@@ -875,6 +875,7 @@ Public Class AMRemoteRunExecutor
         If Not Client.DoConnect() Then
             LastError = Client.GetError()
             InError = True
+            Client.Dispose()
             Client = Nothing
 
             Return False
