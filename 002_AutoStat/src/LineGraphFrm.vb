@@ -88,6 +88,7 @@ Partial Public Class LineGraphFrm
             For Each lResponse As Response In theResponses
                 m_ResponseValues.Remove(lResponse.Name)
             Next
+            m_CheckedCount = lstViewResponses.CheckedItems.Count
             If lCurrentCheckedCount <> lstViewResponses.CheckedItems.Count Then
                 Call Me.UpdateChartDisplay()
             End If
