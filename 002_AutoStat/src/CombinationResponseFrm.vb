@@ -189,8 +189,8 @@ Public Class CombinationResponseFrm
     End Sub
 
     ''' <summary>
-    ''' A row that used the old name is cleared rather than switched to the new one, so the user has
-    ''' to reselect it. The new name is added at the end of the list.
+    ''' A row that used the old name moves to the new one. The new name is added at the end of the
+    ''' list before the old one is removed, so the row's value is always one of its items.
     ''' </summary>
     Private Sub OnResponseNameChanged_Handler(ByVal theResponse As Response, ByVal theOrginalName As String)
         If TypeOf theResponse Is CombinationResponse Then Exit Sub
@@ -198,11 +198,11 @@ Public Class CombinationResponseFrm
             If IsNothing(row.Cells.Item(0).Value) Then Continue For
             If Not row.Cells.Item(0).Value.ToString = "Response" Then Continue For
             Dim theCell As DataGridViewComboBoxCell = CType(row.Cells.Item(1), DataGridViewComboBoxCell)
+            theCell.Items.Add(theResponse.Name)
             If Not IsNothing(theCell.Value) AndAlso theCell.Value.ToString = theOrginalName Then
-                theCell.Value = Nothing
+                theCell.Value = theResponse.Name
             End If
             theCell.Items.Remove(theOrginalName)
-            theCell.Items.Add(theResponse.Name)
         Next
     End Sub
 
@@ -234,11 +234,11 @@ Public Class CombinationResponseFrm
             If IsNothing(row.Cells.Item(0).Value) Then Continue For
             If Not row.Cells.Item(0).Value.ToString = "Factor" Then Continue For
             Dim theCell As DataGridViewComboBoxCell = CType(row.Cells.Item(1), DataGridViewComboBoxCell)
+            theCell.Items.Add(theFactor.Name)
             If Not IsNothing(theCell.Value) AndAlso theCell.Value.ToString = theOrginalName Then
-                theCell.Value = Nothing
+                theCell.Value = theFactor.Name
             End If
             theCell.Items.Remove(theOrginalName)
-            theCell.Items.Add(theFactor.Name)
         Next
     End Sub
 
