@@ -357,16 +357,14 @@ Partial Public Class AnalysisFrm
                 If Not IsNothing(Row.Cells(0).Value) AndAlso Row.Cells(0).Value.ToString = "Response" Then
                     'need to update the combo box that is in the row for resp var
                     Dim theComboCell As DataGridViewComboBoxCell = Row.Cells(1)
-                    'clear the selection if it holds the original name
-                    If Not IsNothing(theComboCell.Value) AndAlso theComboCell.Value.ToString = theOrginalName Then
-                        ' After a rename the cell is left empty rather than switched to the new
-                        ' name, so the user has to pick the response again.
-                        theComboCell.Value = Nothing
-                    End If
-                    'remove the original name from the ComboBoxCell
-                    theComboCell.Items.Remove(theOrginalName)
-                    'now add the new response name to the combo box
+                    'add the new response name to the combo box
                     theComboCell.Items.Add(theResponse.Name)
+                    'move the selection to the new name if it holds the original name
+                    If Not IsNothing(theComboCell.Value) AndAlso theComboCell.Value.ToString = theOrginalName Then
+                        theComboCell.Value = theResponse.Name
+                    End If
+                    'now remove the original name from the ComboBoxCell
+                    theComboCell.Items.Remove(theOrginalName)
                 End If
             Next
         End If
