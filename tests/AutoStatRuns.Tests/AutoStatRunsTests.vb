@@ -404,6 +404,26 @@ Public Class AutoStatRunsTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A request of more than 255 bytes, as a run folder deep in the server's execution folder makes
+    ''' it, reaches the process server whole; the next request is answered.
+    ''' </summary>
+    <Fact>
+    Public Sub LongRequestReachesTheProcessServerWhole()
+        Dim server As ProcServ.ASAPServer = StartProcessServer()
+        Dim client As New RemoteRunnerClient("127.0.0.1", ProcServ.ProcServConfig.Port, Path.GetTempPath(), Nothing)
+        Try
+            Assert.True(client.DoConnect())
+            Dim deep As String = String.Join("/", Enumerable.Repeat("simulation_runs_of_the_week", 10))
+            Assert.True(client.MakeDirectory(deep))
+            Assert.Equal(ProcServ.ProcServConfig.ExecutionPath, client.GetRemoteBaseDirectory())
+            Assert.True(Directory.Exists(Path.Combine(ProcServ.ProcServConfig.ExecutionPath, deep)))
+        Finally
+            client.Dispose()
+            StopProcessServer(server)
+        End Try
+    End Sub
+
     ''' <summary>Do some runs: of two analyses the user ticks one in the dialog, and only its runs are made.</summary>
     <Fact>
     Public Sub DoSomeRunsMakesTheTickedAnalysisRuns()
