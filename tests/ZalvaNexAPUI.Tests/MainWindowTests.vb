@@ -194,6 +194,31 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub DragAFolderIntoAFolderButNotOntoAnAutoModModelItHolds()
+        Dim project As APProjectNode = OpenProject()
+        Dim lines As APTreeNode = CType(project.Nodes(0), APTreeNode)
+        Dim spare As New APFolderNode("Spare")
+        project.Nodes.Add(spare)
+        ' Key state 1 is the left mouse button, held through every drag; ALT is not down.
+        Dim dropOn As Action(Of TreeNode, TreeNode) = Sub(moving, target)
+                                                          Dim at As Drawing.Point = Tree.PointToScreen(New Drawing.Point(target.Bounds.X + 2, target.Bounds.Y + 2))
+                                                          Raise("MainTreeView_DragDrop", New DragEventArgs(New DataObject(moving), 1, at.X, at.Y, DragDropEffects.Move, DragDropEffects.Move))
+                                                      End Sub
+        dropOn(spare, lines)
+        Assert.Same(lines, spare.Parent)
+
+        Dim modelDir As String = Path.Combine(Work, "models", "Conv.dir")
+        Directory.CreateDirectory(modelDir)
+        File.WriteAllText(Path.Combine(modelDir, "Conv.mod"), "")
+        AMModelNode.CreateDefaultModelNode(Path.Combine(modelDir, "Conv.mod"), lines, True)
+        Dim conv As AMModelNode = lines.Nodes.OfType(Of AMModelNode)().Single()
+        lines.ExpandAll()
+        dropOn(lines, conv)
+        Assert.Same(project, lines.Parent)
+        Assert.Same(lines, conv.Parent)
+    End Sub
+
+    <Fact>
     Public Sub DropAProjectFileOnTheTreeOpensIt()
         Dim file As String = WriteProject()
         Raise("MainTreeView_DragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {file}), 0, 0, 0, DragDropEffects.Move, DragDropEffects.Move))
