@@ -370,6 +370,34 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub OptionsKeepTheBackupSettingAndForgetARemovalLeftByClosingTheWindow()
+        Dim alpha As New APServer("alpha", 5000)
+        Program.servers.Add(alpha)
+        AMEnvironment.AutoModBackup = False
+        Dim ctl As Func(Of String, Control) = Function(name) Program.options.Controls.Find(name, True)(0)
+        m_Form.BeginInvoke(New MethodInvoker(Sub()
+                                                 Dim servers As ListView = CType(ctl("lstServers"), ListView)
+                                                 CType(servers.Parent.Parent, TabControl).SelectedTab = CType(servers.Parent, TabPage)
+                                                 servers.Items(0).Selected = True
+                                                 CType(ctl("cmdRemove"), Button).PerformClick()
+                                                 Program.options.Close()
+                                             End Sub))
+        Click("mnuToolsOptions")
+        m_Form.BeginInvoke(New MethodInvoker(Sub()
+                                                 ctl("txtProject").Text = Work
+                                                 ctl("txtAPModel").Text = Work
+                                                 ctl("txtAMModel").Text = Work
+                                                 CType(ctl("cmdOK"), Button).PerformClick()
+                                             End Sub))
+        Click("mnuToolsOptions")
+        Assert.False(Program.options.Visible)
+        Assert.True(Program.servers.Contains(alpha))
+        Assert.False(AMEnvironment.AutoModBackup)
+        Program.servers.Remove(alpha)
+        AMEnvironment.AutoModBackup = True
+    End Sub
+
+    <Fact>
     Public Sub ModelEditOpensAModelDefinitionFileInTheModelEditor()
         Dim xmdx As String = Path.Combine(Work, "models", "Line.xmdx")
         Dim runs As New IO.StringWriter
