@@ -1018,6 +1018,7 @@ Public Class ACMainForm
                 myChannelServer.TypeFilterLevel = System.Runtime.Serialization.Formatters.TypeFilterLevel.Low
                 ' Port 0 lets the system pick any free local port for this channel.
                 myProperties("port") = 0
+                myProperties("rejectRemoteRequests") = True
 
                 Dim myTcpChannel As New System.Runtime.Remoting.Channels.Tcp.TcpChannel(myProperties, _
                                                                                         myChannelClient, _
