@@ -117,9 +117,8 @@ Partial Public Class APGanttMain
         If Not IsNothing(cboColorScheme.SelectedItem) Then
             Dim aCS As APColorScheme = DirectCast(cboColorScheme.SelectedItem, APColorScheme)
 
-            ' Close is offered only for a global scheme while another global one exists, so this
-            ' menu cannot close the last global scheme.
-            If aCS.IsGlobalColorScheme AndAlso GlobalColorSchemeCount > 1 Then
+            ' Close is offered for any scheme but the last global one, which must stay open.
+            If Not aCS.IsGlobalColorScheme OrElse GlobalColorSchemeCount > 1 Then
                 bEnabled = True
             End If
         End If
