@@ -261,4 +261,56 @@ Public Class GanttViewerTests
         view.Close()
     End Sub
 
+    <Fact>
+    Public Sub ColorSchemeFileKeepsTheModesThatFollowOneWithoutAName()
+        Dim fileName As String = Write("unnamed.gvs", "<ColorScheme>", "<Mode MinColor=""-65536"" />",
+                                       "<Mode ModeName=""Status""><DiscreteColor Name=""Busy"" Color=""-16776961"" /></Mode>", "</ColorScheme>")
+
+        AnswerNextMessageBox()
+        m_Main.OpenColorScheme(fileName, True)
+        WaitFor(Function() m_Main.AllColorSchemes.Count = 1)
+
+        Dim cs As APColorScheme = m_Main.AllColorSchemes.Values.Cast(Of APColorScheme)().First()
+        Assert.Contains("Status", cs.AllGanttModeColors.Keys.Cast(Of String)())
+        Assert.Equal(Color.Blue.ToArgb(), CType(cs.GetGanttModeColors("Status").ColorTable("Busy"), APDiscreteColor).Color.ToArgb())
+    End Sub
+
+    <Fact>
+    Public Sub HiLoEditorDrawsAContinuousModeThatNoEventUses()
+        Write("idle.gve", "Machine" & vbTab & "M1" & vbTab & "1")
+        Write("idle.gvm", "<MODE>" & vbTab & "Status", "Status" & vbTab & "Busy" & vbTab & "1",
+              "<MODE>" & vbTab & "Load" & vbTab & "0" & vbTab & "20" & vbTab & "80" & vbTab & "100")
+        Read(Write("idle.gvr", "<SIMSTART>" & vbTab & SimStart & vbTab & "<SIMEND>" & vbTab & SimEnd,
+                   "1" & vbTab & "0" & vbTab & "3600" & vbTab & "<Status>" & vbTab & "1"))
+        m_Main.OpenColorScheme(Path.Combine(m_Dir, "hilo.gvs"), False)
+        WaitFor(Function() m_Main.AllColorSchemes.Count = 1)
+
+        Using editor As New APContinuousHiLoEditor(m_Main)
+            Dim plot As PictureBox = CType(editor.Controls.Find("picPlot2", True)(0), PictureBox)
+            editor.Show()
+
+            Assert.NotNull(plot.Image)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReorderAfterSortMovesTheCheckedRowsToTheTop()
+        Dim gc As APGanttContainer = Read(OldFormatRun())
+        Dim entities As New APGanttViewEntityList()
+        For Each entity As APEntity In New Object() {CType(gc.EntityTypes("Stn"), ArrayList)(1), CType(gc.EntityTypes("Lot"), ArrayList)(0), CType(gc.EntityTypes("Stn"), ArrayList)(0)}
+            entities.AddUnlockedGanttNodeList(gc.GetNodeList(entity))
+        Next
+        Using dialog As New APReorderGantt(entities)
+            Dim list As ListView = CType(dialog.Controls.Find("lstEntities", True)(0), ListView)
+            dialog.Show()
+
+            CallPrivate(dialog, "mnuSort_Click", Nothing, EventArgs.Empty)
+            Assert.Equal(New String() {"Lot1", "Stn1", "Stn2"}, list.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray())
+            list.Items(2).Checked = True
+            CallPrivate(dialog, "cmdUpdate_Click", Nothing, EventArgs.Empty)
+
+            Assert.Equal(New String() {"Stn2", "Lot1", "Stn1"}, list.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray())
+        End Using
+    End Sub
+
 End Class
