@@ -276,6 +276,31 @@ Public Class GanttViewerTests
     End Sub
 
     <Fact>
+    Public Sub ColorSchemeEditorClosesTheRunsOwnScheme()
+        m_Main.OpenColorScheme(Path.Combine(m_Dir, "global.gvs"), False)
+        WaitFor(Function() m_Main.AllColorSchemes.Count = 1)
+        Write("own.gve", "Machine" & vbTab & "M1" & vbTab & "1")
+        Write("own.gvm", "<MODE>" & vbTab & "Status", "Status" & vbTab & "Busy" & vbTab & "1")
+        Dim ownScheme As String = Write("own.gvs", "<ColorScheme />")
+        Read(Write("own.gvr", "<SIMSTART>" & vbTab & SimStart & vbTab & "<SIMEND>" & vbTab & SimEnd,
+                   "1" & vbTab & "0" & vbTab & "3600" & vbTab & "<Status>" & vbTab & "1"))
+        WaitFor(Function() m_Main.AllColorSchemes.Count = 2)
+        Dim own As APColorScheme = m_Main.AllColorSchemes.Values.Cast(Of APColorScheme)().First(Function(s) s.FileName = ownScheme)
+
+        Using editor As New APColorSchemeEditor(m_Main, own)
+            ' As Edit > Color Scheme opens it, so that closing a scheme reaches the editor too.
+            m_Main.GetType().GetField("myColorSchemeEditor", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(m_Main, editor)
+            editor.Show()
+            Dim closeItem As MenuItem = CType(editor.GetType().GetProperty("mnuClose", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(editor), MenuItem)
+            Assert.True(closeItem.Enabled)
+            closeItem.PerformClick()
+
+            Assert.False(m_Main.AllColorSchemes.ContainsKey(own.ID))
+            Assert.Equal(1, CType(editor.Controls.Find("cboColorScheme", True)(0), ComboBox).Items.Count)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub HiLoEditorDrawsAContinuousModeThatNoEventUses()
         Write("idle.gve", "Machine" & vbTab & "M1" & vbTab & "1")
         Write("idle.gvm", "<MODE>" & vbTab & "Status", "Status" & vbTab & "Busy" & vbTab & "1",
