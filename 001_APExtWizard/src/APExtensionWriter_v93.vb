@@ -194,9 +194,7 @@ Public NotInheritable Class APExtensionWriter_v93
     Public Shared Function WriteProjectMakeFiles() As Boolean
         Dim destfilename As String
         Dim sourcefilename As String
-        If System.IO.Directory.Exists(System.IO.Path.Combine(ProjectPath, ProjectName)) = False Then
-            System.IO.Directory.CreateDirectory(System.IO.Path.Combine(ProjectPath, ProjectName))
-        End If
+        System.IO.Directory.CreateDirectory(System.IO.Path.Combine(ProjectPath, ProjectName))
         ' Pass 0 handles the Visual Studio project and pass 1 the Sun make file. A failure on pass
         ' 0 returns before pass 1 is tried.
         For mystyle As Integer = 0 To 1

@@ -128,10 +128,7 @@ Public Class APWizardMain_v1001
 
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
 
-        Dim destLocation As String = Trim(txtLocation.Text)
-        If destLocation.StartsWith("$ASI") Then
-            destLocation = myASI & destLocation.Substring(4)
-        End If
+        Dim destLocation As String = Trim(ExtensionPath)
         Dim destName As String = Trim(txtName.Text)
         ' The project file goes in a folder named after the extension, e.g. location "C:\ext" and
         ' name "Foo" give "C:\ext\Foo\Foo.vcproj".

@@ -201,11 +201,7 @@ Public Class APWizardMain_v93
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         Dim ExtLocation As String
         ' Example: location "C:\AP\custext" and name "Foo" give "C:\AP\custext\Foo\Foo.vcproj".
-        ' A location shown with the $ASI prefix is expanded before the project path is built.
-        ExtLocation = Trim(txtLocation.Text)
-        If myASI.Length > 0 AndAlso ExtLocation.StartsWith("$ASI") Then
-            ExtLocation = myASI & ExtLocation.Substring(4)
-        End If
+        ExtLocation = Path.Combine(Path.Combine(Trim(ExtensionPath), Trim(txtName.Text)), Trim(txtName.Text) & ".vcproj")
 
         If txtName.Text.IndexOfAny("`~!@#$%^&*()_+|-=[]{};':,.\/<>?""".ToCharArray()) >= 0 Then
             MsgBox("The Name is not valid.  The name can't contain any of the following characters: " & vbCrLf & _
@@ -218,7 +214,7 @@ Public Class APWizardMain_v93
         ElseIf txtLocation.Text.IndexOfAny(":".ToCharArray()) >= 0 AndAlso txtLocation.Text.IndexOfAny(":".ToCharArray()) <> 1 Then
             MsgBox("The Location is not valid.  The location can't contain the charater ':' at position " & txtLocation.Text.IndexOfAny(":".ToCharArray()).ToString & ".", MsgBoxStyle.OkOnly)
             Exit Sub
-        ElseIf IO.File.Exists(Path.Combine(Path.Combine(ExtLocation, Trim(txtName.Text)), Trim(txtName.Text) & ".vcproj")) Then
+        ElseIf IO.File.Exists(ExtLocation) Then
             MsgBox("The Project already exists, please select a different name or location.", MsgBoxStyle.OkOnly)
             Exit Sub
         End If
