@@ -68,7 +68,7 @@ Public NotInheritable Class APPath
     Public Shared Function GetModelName(ByVal thePath As String) As String
         ' Get the model name
         Dim result As String = Path.GetFileNameWithoutExtension(GetBasePath(thePath))
-        If result.Length > 1 Then
+        If result.Length > 0 Then
             ' Force first character of model name to be upper case.
             result = result.Substring(0, 1).ToUpper() & result.Substring(1)
         End If
