@@ -42,7 +42,7 @@ Public Class AutoModBackup
                 Next
             End If
         Catch ex As Exception
-
+            Throw
         Finally
             ' The form closes whether or not the copy succeeded.
             Me.Close()
