@@ -317,8 +317,12 @@ Public Class APStatisticGroup
     Return (isTracking)
   End Function  ' IsTrackingMultipleEntities
 
-  Public Overloads Function Equals(ByVal obj As Object) As Boolean
-    Return (Equals(DirectCast(obj, APStatisticGroup)))
+  Public Overloads Overrides Function Equals(ByVal obj As Object) As Boolean
+    Dim otherGroup As APStatisticGroup = TryCast(obj, APStatisticGroup)
+    If otherGroup Is Nothing Then
+      Return False
+    End If
+    Return (Equals(otherGroup))
   End Function
 
   Public Overloads Function Equals(ByVal statGroup As APStatisticGroup) As Boolean
