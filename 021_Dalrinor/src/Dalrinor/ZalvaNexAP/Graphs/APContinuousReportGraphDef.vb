@@ -427,7 +427,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
             emptyAttr.XmlIgnore = True
 
             If (graphOnly) Then
-                [overrides].Add(graphClass, "Statistics", emptyAttr)
+                [overrides].Add(graphClass, "StatisticGroups", emptyAttr)
                 [overrides].Add(graphClass, "RuntimeGraph", emptyAttr)
                 [overrides].Add(graphClass, "RuntimeRefresh", emptyAttr)
                 [overrides].Add(graphClass, "Sampling", emptyAttr)
