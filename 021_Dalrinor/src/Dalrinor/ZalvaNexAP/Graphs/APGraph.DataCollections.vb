@@ -158,8 +158,8 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
                 ' The target must be an InternalGraphData array; any other array type fails this
                 ' cast with InvalidCastException.
                 internalArray = CType(array, InternalGraphData())
-                For i As Integer = index To Rows.Count - 1
-                    internalArray(i) = GetInternalDataAt(Rows(i))
+                For i As Integer = 0 To Rows.Count - 1
+                    internalArray(index + i) = GetInternalDataAt(Rows(i))
                 Next
 
             End Sub
@@ -385,12 +385,12 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
                 Dim eDR As DataRow
                 Dim result As EntityStatistic
 
-                ' The primary-key lookup matches on ID, and a hit returns the argument itself, not
-                ' a wrapper over the found row.
+                ' The primary-key lookup matches on ID, and a hit returns a wrapper over the found
+                ' row of this table.
                 eDR = Table.Rows.Find(value.ID)
                 result = Nothing
                 If Not IsNothing(eDR) Then
-                    result = value
+                    result = New EntityStatistic(itsGraph, eDR)
                 ElseIf Table.Rows.Count > 0 Then
                     ' EStats from different APGraphs with the same TYPE compare equal.
                     Dim Compare As New EntityStatistic(itsGraph, Table.Rows(0))
