@@ -979,7 +979,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
 
             ''' <summary>
             ''' Reading maps DBNull to Nothing. Writing reports a change to the graph only while
-            ''' AutoFlush is on and the row is in a table, so values set on a row from NewSample or
+            ''' the row is in a table, so values set on a row from NewSample or
             ''' NewEntityStatistic before it is added cause no redraw.
             ''' </summary>
             Protected Default Property InternalValue(ByVal name As String) As Object
@@ -995,7 +995,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
                 Set(ByVal Value As Object)
                     itsDataRow(name) = Value
 
-                    If AutoFlush AndAlso itsDataRow.RowState <> DataRowState.Detached Then
+                    If itsDataRow.RowState <> DataRowState.Detached Then
                         itsGraph.OnDataUpdate()
                     End If
                 End Set
@@ -1544,7 +1544,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
                             Else
                                 result = index
                             End If
-                        Loop While result = -1 AndAlso top > bottom
+                        Loop While result = -1 AndAlso top >= bottom
                         If result = -1 Then
                             result = top + 1
                         End If
@@ -1809,14 +1809,14 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
 
                     If clockTime >= 0 Then
                         mask = New StringBuilder()
-                        ' The mask allows as many integer digits as the default string has
-                        ' characters, plus SAMPLE_TIME_PRECISION decimals to match the rounding in
-                        ' Sample.ClockTime. For 2.5 the mask is "###.##########" and the filter is
-                        ' "ClockTime = 2.5".
+                        ' The mask allows at least one integer digit, plus SAMPLE_TIME_PRECISION
+                        ' decimals to match the rounding in Sample.ClockTime. For 2.5 the mask is
+                        ' "###0.##########" and the filter is "ClockTime = 2.5".
                         mask.Append("#"c, clockTime.ToString().Length)
+                        mask.Append("0"c)
                         mask.Append("."c)
                         mask.Append("#"c, SAMPLE_TIME_PRECISION)
-                        filter = String.Format("{0} {1} {2}", column, comparison, clockTime.ToString(mask.ToString()))
+                        filter = String.Format("{0} {1} {2}", column, comparison, clockTime.ToString(mask.ToString(), System.Globalization.CultureInfo.InvariantCulture))
                     End If
 
                     Return filter
@@ -2124,7 +2124,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
                         targetChart.EndUpdate()
                     Else
                         Dim method As EventHandler = AddressOf OnLblStepAmountChange
-                        itsGraph.Details.ChartData.Invoke(method)
+                        itsGraph.Details.ChartData.Invoke(method, New Object() {sender, e})
                     End If
                 End If
             End Sub
@@ -2148,7 +2148,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
                         targetChart.EndUpdate()
                     Else
                         Dim method As EventHandler = AddressOf OnLblStepUnitChange
-                        itsGraph.Details.ChartData.Invoke(method)
+                        itsGraph.Details.ChartData.Invoke(method, New Object() {sender, e})
                     End If
                 End If
             End Sub
@@ -2168,7 +2168,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
                         targetChart.EndUpdate()
                     Else
                         Dim method As EventHandler = AddressOf OnTimeLblFormatChange
-                        itsGraph.Details.ChartData.Invoke(method)
+                        itsGraph.Details.ChartData.Invoke(method, New Object() {sender, e})
                     End If
                 End If
             End Sub
@@ -2292,7 +2292,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
                         chart.EndUpdate()
                     Else
                         Dim method As EventHandler = AddressOf OnTimeLblFormatChange
-                        itsGraph.Details.ChartData.Invoke(method)
+                        itsGraph.Details.ChartData.Invoke(method, New Object() {sender, e})
                     End If
                 End If
             End Sub
