@@ -815,6 +815,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs.UI
 				End If
 			End If
 
+			restoreDlg.Dispose()
 			Me.Cursor = Cursors.Default
 		End Sub
 
