@@ -124,13 +124,14 @@ Namespace Dalrinor.ZalvaNexAP.Graphs.UI
       ' Yes is returned when no dialog is needed.
       Dim rc As DialogResult = DialogResult.Yes
       If graphT.StatisticGroups.ContainsSpecificEntity AndAlso PromptOnNonGenericCannedGraph Then
-        Dim nonGenericMsgBox As New NonGenericGlobalGraphMessageBox
-        rc = nonGenericMsgBox.ShowDialog()
-        ' Cancel leaves the show-again preference as it was. Any other answer stores the checkbox
-        ' state.
-        If rc <> DialogResult.Cancel Then
-          PromptOnNonGenericCannedGraph = nonGenericMsgBox.ShowAgain
-        End If
+        Using nonGenericMsgBox As New NonGenericGlobalGraphMessageBox
+          rc = nonGenericMsgBox.ShowDialog()
+          ' Cancel leaves the show-again preference as it was. Any other answer stores the checkbox
+          ' state.
+          If rc <> DialogResult.Cancel Then
+            PromptOnNonGenericCannedGraph = nonGenericMsgBox.ShowAgain
+          End If
+        End Using
       End If
 
       Return rc
