@@ -361,6 +361,7 @@ Partial Public Class APGraphProperties
    ''' without a check.
    ''' </summary>
    Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+      MyBase.OnLoad(e)
 
       itsChart.ToolBar = True
       itsChart.Graph.Backup()
@@ -409,6 +410,7 @@ Partial Public Class APGraphProperties
          End If
       ElseIf e.ListChangedType = ListChangedType.ItemDeleted OrElse e.ListChangedType = ListChangedType.Reset Then
          If sgc.Count > 0 Then
+            radSamplingEvent.Enabled = True
             newType = sgc.Item(0).AbsoluteEntityType
             If lbxSamplingEventNotification.EntityType IsNot newType Then
                lbxSamplingEventNotification.EntityType = newType
