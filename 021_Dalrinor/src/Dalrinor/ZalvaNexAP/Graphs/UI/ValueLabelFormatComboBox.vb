@@ -103,16 +103,20 @@ Public Class ValueLabelFormatComboBox
     Protected Overrides Sub OnSelectedIndexChanged(ByVal e As System.EventArgs)
 
         Dim mask As String = Me.SelectedMask
-        If (mask.Equals(CUSTOM_FORMAT)) Then
+        If (CUSTOM_FORMAT.Equals(mask)) Then
             Dim dlg As New ValueLabelFormatDialog()
 
             ' Either branch re-enters this handler with a real mask, which then raises the base
             ' event. Listeners never see the custom entry itself.
-            If (dlg.ShowDialog = DialogResult.OK) Then
-                Me.SelectedMask = dlg.FormatMask
-            Else
-                MyBase.SelectedItem = itsLastSelectedItem
-            End If
+            Try
+                If (dlg.ShowDialog = DialogResult.OK) Then
+                    Me.SelectedMask = dlg.FormatMask
+                Else
+                    MyBase.SelectedItem = itsLastSelectedItem
+                End If
+            Finally
+                dlg.Dispose()
+            End Try
         Else
             ' Only real masks are remembered, so a cancelled custom dialog restores the last real
             ' mask.
