@@ -73,6 +73,9 @@ Namespace Dalrinor.ZalvaNexAP.Graphs.UI
 				' disables OK, so an empty format cannot be accepted.
 				itsFormatMask = Value
 
+				' Keep the text box showing the mask.
+				If txtFormatMask.Text <> Value Then txtFormatMask.Text = Value
+
 				' Update preview list.
 				Dim hshStatInfo As Hashtable
 				' The preview is rebuilt on every keystroke, with one line per sample in
