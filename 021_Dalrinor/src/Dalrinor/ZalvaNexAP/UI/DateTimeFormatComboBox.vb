@@ -194,6 +194,7 @@ Public Class DateTimeFormatComboBox
             Else
                 SelectedItem = itsLastSelectedItem
             End If
+            dlg.Dispose()
 
         Else
 
