@@ -113,9 +113,9 @@ Public Class FlatToolBar
                         Dim aDropDownArrow As Point()
 
                         iCenter = oDropDownRectangle.X + 2
-                        ' Example: a 20-pixel-high area gives a row of 8. The triangle then spans
-                        ' X+4 to X+12 and is 4 pixels tall.
-                        iMiddle = (oDropDownRectangle.Height - 4) \ 2
+                        ' Example: a 20-pixel-high area gives a row 8 below its top. The triangle
+                        ' then spans X+4 to X+12 and is 4 pixels tall.
+                        iMiddle = oDropDownRectangle.Y + (oDropDownRectangle.Height - 4) \ 2
 
                         aDropDownArrow = New Point() {New Point(iCenter + 2, iMiddle), New Point(iCenter + 10, iMiddle), New Point(iCenter + 6, iMiddle + 4)}
 
