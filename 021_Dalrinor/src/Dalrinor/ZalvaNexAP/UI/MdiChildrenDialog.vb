@@ -139,6 +139,7 @@ Public Class MdiChildrenDialog
         Set(ByVal Value As Form)
             itsForm = Value
 
+            ReleaseItems()
             itsWindowsListView.Items.Clear()
 
             If Not (IsNothing(itsForm)) Then
@@ -213,6 +214,17 @@ Public Class MdiChildrenDialog
         Return itsFormListViewItem
     End Function
 
+    Private Sub ReleaseItems()
+        For Each itsItem As FormListViewItem In itsWindowsListView.Items
+            itsItem.Form = Nothing
+        Next
+    End Sub
+
+    Protected Overrides Sub OnHandleDestroyed(ByVal e As System.EventArgs)
+        If Not RecreatingHandle Then ReleaseItems()
+        MyBase.OnHandleDestroyed(e)
+    End Sub
+
 #End Region 'Properties
 
 #Region "ListView changes"
@@ -238,7 +250,7 @@ Public Class MdiChildrenDialog
     End Sub
 
     Private Sub UpdateNameColumnSizeIfNeeded()
-        If (itsShowDetailsFlag) Then
+        If (Not itsShowDetailsFlag) Then
             itsWindowsListView.BeginUpdate()
 
             itsHiddenNameColumn.Width = -2
@@ -276,11 +288,12 @@ Public Class MdiChildrenDialog
     End Sub
 
     ''' <summary>
-    ''' Only the first selected window is saved.
+    ''' Every selected window is saved.
     ''' </summary>
     Private Sub btnSave_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSave.Click
-        Dim itsFirstSelectedItem As FormListViewItem = GetFirstSelectedItem()
-        If Not IsNothing(itsFirstSelectedItem) Then itsFirstSelectedItem.Save()
+        For Each itsFormListViewItem As FormListViewItem In itsWindowsListView.SelectedItems
+            itsFormListViewItem.Save()
+        Next
     End Sub
 
 #End Region 'Event handlers
