@@ -117,12 +117,12 @@ Namespace Dalrinor.ZalvaNexAP.UI
                     ' uncommitted until Enter or Leave.
                     value = CType(text, Decimal)
 
-                    ' Example: with Maximum 100 and DecimalPlaces 2 the format is "###.##". The
+                    ' Example: with Maximum 100 and DecimalPlaces 2 the format is "###.00". The
                     ' value is committed only when the text round-trips, so partial input such as
                     ' "1." or "05" is not committed while typing.
                     format.Append("#"c, nud.Maximum.ToString.Length)
                     format.Append("."c)
-                    format.Append("#"c, nud.DecimalPlaces)
+                    format.Append("0"c, nud.DecimalPlaces)
 
                     'Make sure the value is in the range and that the format
                     'matches what is set in our nud control.
