@@ -21,6 +21,7 @@ Namespace Dalrinor.ZalvaNexAP.UI
 
             ' Add any initialization after the InitializeComponent() call.
             UpdateUserInformation()
+            HookChildClicks(Me)
             Title() = "ZalvaNex AP"
             SetVersionInformation()
             AutoHide() = False
@@ -33,6 +34,7 @@ Namespace Dalrinor.ZalvaNexAP.UI
 
             ' Add any initialization after the InitializeComponent() call.
             UpdateUserInformation()
+            HookChildClicks(Me)
             Title() = theProductTitle
             ' System.Version reports -1 for an unset Build or Revision, so New Version(2, 1) shows
             ' as "V2.1.-1" with build "-1". Pass all four parts. A Nothing version throws here.
@@ -74,6 +76,14 @@ Namespace Dalrinor.ZalvaNexAP.UI
             APEnvironment.GetRegisteredInfo(aUser, aOrg)
             lblUser.Text = aUser
             lblCompany.Text = aOrg
+        End Sub
+
+        Private Sub HookChildClicks(ByVal theParent As System.Windows.Forms.Control)
+            For Each aChild As System.Windows.Forms.Control In theParent.Controls
+                AddHandler aChild.Click, AddressOf SimGUISplash_Click
+                AddHandler aChild.DoubleClick, AddressOf SimGUISplash_Click
+                HookChildClicks(aChild)
+            Next
         End Sub
 
 #End Region 'Methods
