@@ -21,10 +21,10 @@ Namespace ZalvaNexAP.Applications.Compare
 		End Sub
 		
 		Public Sub Add(ByVal theItem As Object)
-			MyDataArray.Add(theItem)
 			If MyUniqueDataFlag = True Then
 				MyDataTable.Add(theItem.ToString, theItem)
 			End If
+			MyDataArray.Add(theItem)
 		End Sub
 		
 		''' <summary>
