@@ -876,9 +876,9 @@ Namespace ZalvaNexAP.Applications.Compare
                         ' Goes through SetBrushColor, so change flags are set but no event fires
                         ' until ApplyColorChanges is called.
                         SetBrushColor(i, DefaultBrushColors(i))
-                    Else
+                    ElseIf Not PreviousBrushColors(i).IsEmpty Then
                         ' Before any ApplyColorChanges call the Previous arrays still hold
-                        ' Color.Empty.
+                        ' Color.Empty, and the color is then kept as it is.
                         SetBrushColor(i, PreviousBrushColors(i))
                     End If
                 Next
@@ -887,14 +887,14 @@ Namespace ZalvaNexAP.Applications.Compare
                 For i As BrushIndex = BrushIndex.LeftSameBackColor To BrushIndex.DirectoryBackColor - 1
                     If DefaultColors Then
                         SetBrushColor(i, DefaultBrushColors(i))
-                    Else
+                    ElseIf Not PreviousBrushColors(i).IsEmpty Then
                         SetBrushColor(i, PreviousBrushColors(i))
                     End If
                 Next
                 For i As PenIndex = 0 To PenIndex.COLORCOUNT - 1
                     If DefaultColors Then
                         SetPenColor(i, DefaultPenColors(i))
-                    Else
+                    ElseIf Not PreviousPenColors(i).IsEmpty Then
                         SetPenColor(i, PreviousPenColors(i))
                     End If
                 Next
@@ -902,9 +902,9 @@ Namespace ZalvaNexAP.Applications.Compare
             If Which = ColorOptions.Numeric OrElse Which = ColorOptions.All Then
                 If DefaultColors Then
                     ValidateNumericThresholds(True)
-                Else
+                ElseIf PreviousNumericThresholds.Count > 0 Then
                     ' Before any ApplyColorChanges call the shared snapshot is empty, and this
-                    ' list is left empty too. Neither numeric branch sets NumColorChanged.
+                    ' list is then kept as it is. Neither numeric branch sets NumColorChanged.
                     MyAllNumericThresholds.Clear()
                     For Each aNumericThreshold As NumericThreshold In PreviousNumericThresholds
                         MyAllNumericThresholds.Add(New NumericThreshold(aNumericThreshold))
