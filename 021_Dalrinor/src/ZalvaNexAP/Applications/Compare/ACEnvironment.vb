@@ -369,7 +369,7 @@ Partial Public Class ACEnvironment
 				File.Copy(theFileName, apzUnzippedFileName, True)
 				
 				Dim parameters As String = String.Format("-d -f ""{0}""", apzUnzippedFileName)
-				Dim aProcess As New System.Diagnostics.Process()
+				Using aProcess As New System.Diagnostics.Process()
 				With aProcess
 					.StartInfo = New System.Diagnostics.ProcessStartInfo("gunzip.exe", parameters)
 					.StartInfo.CreateNoWindow = True
@@ -379,6 +379,7 @@ Partial Public Class ACEnvironment
 						
 					success = (.ExitCode = 0)
 				End With
+				End Using
 				' The move runs even when gunzip returned a nonzero exit code. If the move throws,
 				' the result becomes False and nothing is recorded.
 				File.Move(unzippedFileName, realFileName)
