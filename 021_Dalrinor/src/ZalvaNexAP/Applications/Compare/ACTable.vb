@@ -265,6 +265,11 @@ Public Class ACTable
 
         If MyFileType = "OPTIONSDEF_FILETYPE" Then
             ' SPECIAL COMPARE FOR OPTIONS FILES
+            MyOKToToggleNormalized = False
+            If MyFinalKeyFieldIndexes(0).Count = 0 Then
+                MyFinalKeyFieldIndexes(0).Add(2)
+                MyFinalKeyFieldIndexes(1).Add(2)
+            End If
             AddRowsForOptions(ACEnvironment.GetOptionsFile(MyFileNames(0)), ACEnvironment.GetOptionsFile(MyFileNames(1)))
             MeasureDataTable()
         Else
@@ -791,7 +796,7 @@ Public Class ACTable
             theRect = New System.Drawing.Rectangle(_X, _Y, aCol.ColWidth(Side.L) + aCol.ColWidth(Side.R), HeaderHeight)
             g.FillRectangle(aCol.BackColorBrush(theCS, Side.L, SingleHeader), theRect)
             g.DrawRectangle(theCS.GetPen(ACColorScheme.PenIndex.CellGridLine), theRect)
-            g.DrawString(aCol.Text(Side.L), aCol.Font(), aCol.ForeColorBrush(theCS, Side.L, SingleHeader), CSng(_X + 2 + (aCol.ColWidth(Side.L) * 2 - aCol.TextWidth(Side.L)) / 2), CSng(_Y + 2))
+            g.DrawString(aCol.Text(Side.L), aCol.Font(), aCol.ForeColorBrush(theCS, Side.L, SingleHeader), CSng(_X + 2 + (aCol.ColWidth(Side.L) + aCol.ColWidth(Side.R) - aCol.TextWidth(Side.L)) / 2), CSng(_Y + 2))
             _X += aCol.ColWidth(Side.L) + aCol.ColWidth(Side.R)
         Else
             If DType = ACDrawing.Combined OrElse DType = ACDrawing.LeftSide Then
