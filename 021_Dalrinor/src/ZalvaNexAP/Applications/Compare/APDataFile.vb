@@ -27,13 +27,13 @@ Namespace ZalvaNexAP.Applications.Compare
             ' missing name, file or options file leaves that side untranslated.
             If LName <> String.Empty AndAlso IO.File.Exists(LName) Then
                 theOFile = ACEnvironment.GetOptionsFile(ACEnvironment.GetCompareInfoFileName(IO.Path.GetDirectoryName(LName)))
-                If Not IsNothing(theOFile) Then
+                If Not IsNothing(theOFile) AndAlso Not IsNothing(theFileSchema) Then
                     MyFieldTrans(0) = theOFile.GetFieldTranslations(theFileSchema.FileType)
                 End If
             End If
             If RName <> String.Empty AndAlso IO.File.Exists(RName) Then
                 theOFile = ACEnvironment.GetOptionsFile(ACEnvironment.GetCompareInfoFileName(IO.Path.GetDirectoryName(RName)))
-                If Not IsNothing(theOFile) Then
+                If Not IsNothing(theOFile) AndAlso Not IsNothing(theFileSchema) Then
                     MyFieldTrans(1) = theOFile.GetFieldTranslations(theFileSchema.FileType)
                 End If
             End If
