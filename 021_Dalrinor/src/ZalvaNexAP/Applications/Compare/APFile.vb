@@ -93,6 +93,7 @@ Namespace ZalvaNexAP.Applications.Compare
           ' Both files must exist. The key field is matched against raw header names, not mapped
           ' standard names.
           If Not File.Exists(aFileData.FileName(CType(S, Side))) Then Return False
+          If Not IsNothing(aSR) Then aSR.Close()
           aSR = New StreamReader(aFileData.FileName(CType(S, Side)), True)
           GotFirstLine = False
           ' Only the first line not starting with "~" is examined, and here a blank line counts as
@@ -196,12 +197,12 @@ Namespace ZalvaNexAP.Applications.Compare
         MatchedToRec = False
         For Kx = 0 To aFileData.FileSchema.KeyCount
           If Not MatchedToRec AndAlso Not IsNothing(PrevEntities(Kx)) Then
-            If Not (aFileData.FileSchema.Key(Kx).Unique AndAlso _
-                    theFlds(PrevKeyMap(Kx)) <> String.Empty AndAlso _
-                    theFlds(PrevKeyMap(Kx)) <> PrevEntities(Kx).Name) Then
+            If Not (aFileData.FileSchema.UniqueKey(Kx) AndAlso _
+                    FieldData(PrevKeyMap(Kx)) <> String.Empty AndAlso _
+                    FieldData(PrevKeyMap(Kx)) <> PrevEntities(Kx).Name) Then
               'keep the previous entity for an unchanged or empty unique field
               'and for an empty nonunique field
-              If aFileData.FileSchema.Key(Kx).Unique OrElse theFlds(PrevKeyMap(Kx)) = String.Empty Then
+              If aFileData.FileSchema.UniqueKey(Kx) OrElse FieldData(PrevKeyMap(Kx)) = String.Empty Then
                 Continue For
               End If
             End If
@@ -588,7 +589,8 @@ Namespace ZalvaNexAP.Applications.Compare
       ' Equality is exact, while ordering compares lower-cased names.
       If ToString() = obj.ToString() Then
         Return 0
-      ElseIf ToString().ToLower() < obj.ToString().ToLower() Then
+      ElseIf ToString().ToLower() < obj.ToString().ToLower() OrElse _
+             (ToString().ToLower() = obj.ToString().ToLower() AndAlso ToString() < obj.ToString()) Then
         Return -1
       Else
         Return 1
