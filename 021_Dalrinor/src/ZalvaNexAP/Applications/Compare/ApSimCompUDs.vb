@@ -80,10 +80,10 @@ Namespace ZalvaNexAP.Applications.Compare
         Sub New(ByVal theNumericThreshold As NumericThreshold)
             MyContinuousFlag = theNumericThreshold.Continuous
             MyLTColor = theNumericThreshold.LTColor
-            ' This goes through the GTColor property rather than the field. When the source is
-            ' continuous, the copy stores the source's LTColor as its own GTColor. The source's
-            ' hidden GT colour is not carried over.
-            MyGTColor = theNumericThreshold.GTColor
+            ' This reads the field rather than the GTColor property. When the source is
+            ' continuous, the copy still keeps the source's stored GT colour. The source's
+            ' hidden GT colour is carried over.
+            MyGTColor = theNumericThreshold.MyGTColor
             Percent = theNumericThreshold.Percent
         End Sub
 
