@@ -417,6 +417,7 @@ Public Class ACDirCompare
         MyFileInfos(1).Clear()
         Me.InitScroll = True
         MyMaxHeight = 0
+        MyDrawIndex = 0
     End Sub
 
     Private Sub SetTabText()
