@@ -26,6 +26,8 @@ Namespace ZalvaNexAP.Applications.Compare.Controls
         Private MyScrollWheelOKFlag As Boolean
         Private MyWaitForBothFileNamesFlag As Boolean
         Private MyDisplayingCompareFlag As Boolean
+        Private MyThreadLeftFileName As String
+        Private MyThreadRightFileName As String
 
         Private MyOverviewChangedFlag As Boolean
         Private MyColorScheme As ACColorScheme
@@ -1198,6 +1200,7 @@ Namespace ZalvaNexAP.Applications.Compare.Controls
                 If Not (TypeOf ex Is System.Threading.ThreadAbortException) Then
                     MsgBox("An error occurred attempting to toggle the compare view." & vbCrLf & ex.Message, _
                            MsgBoxStyle.Critical, "Applied SimCompare")
+                    ThreadFinished()
                 End If
             End Try
         End Sub
@@ -1324,6 +1327,8 @@ Namespace ZalvaNexAP.Applications.Compare.Controls
                                 MyTabPage.ShowProgressDisplayControl()
                             End If
 
+                            MyThreadLeftFileName = LeftFileName
+                            MyThreadRightFileName = RightFileName
                             MyTabPage.Thread = New System.Threading.Thread(AddressOf RecompareForFileChangeThread)
                             MyTabPage.Thread.IsBackground = True
                             MyTabPage.Thread.Start()
@@ -1352,8 +1357,8 @@ Namespace ZalvaNexAP.Applications.Compare.Controls
         Private Sub RecompareForFileChangeThread()
             Try
                 Dim BuildProgressDisplay As Boolean = (GetFileType(Side.L) <> "OPTIONSDEF_FILETYPE")
-                Dim LeftFileName As String = GetFileName(Side.L)
-                Dim RightFileName As String = GetFileName(Side.R)
+                Dim LeftFileName As String = MyThreadLeftFileName
+                Dim RightFileName As String = MyThreadRightFileName
 
                 If IsNothing(MyCompareTable) Then
                     ' The first compare builds the table. Later compares reuse it with the current
@@ -1373,6 +1378,7 @@ Namespace ZalvaNexAP.Applications.Compare.Controls
                 If Not (TypeOf ex Is System.Threading.ThreadAbortException) Then
                     MsgBox("An error occurred attempting to create the file compare." & vbCrLf & ex.Message, _
                         MsgBoxStyle.Critical, "Applied SimCompare")
+                    ThreadFinished()
                 End If
             End Try
         End Sub
@@ -1387,6 +1393,7 @@ Namespace ZalvaNexAP.Applications.Compare.Controls
             If TheNamesForm.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 DefaultActionString = TheNamesForm.FileNameTypes(0).FileType
             End If
+            TheNamesForm.Dispose()
 
             Return DefaultActionString
         End Function
@@ -1551,6 +1558,7 @@ Namespace ZalvaNexAP.Applications.Compare.Controls
                     StartFileRecompare()
                 End If
             End If
+            TheNamesForm.Dispose()
         End Sub
 
         Public Sub HidePopup()
