@@ -34,10 +34,7 @@ Public Class ACPathBox
         ' The shared dialogs, arrow bitmap, list and popup are set up only once, by the first
         ' instance. The arrow's size and colours come from that instance. HidePopup still runs for
         ' every new box.
-        Static Dummy As Boolean = False
-        If Not Dummy Then
-            Dummy = True
-
+        If IsNothing(MyPopup) Then
             MyOpenFile.CheckFileExists = True
             MyOpenFile.CheckPathExists = True
             MyOpenFile.Multiselect = False
@@ -219,7 +216,13 @@ Public Class ACPathBox
             If sPath.EndsWith(Path.DirectorySeparatorChar) Then
                 ' Lists contents only when the text ends with a separator. An existing folder
                 ' typed without a trailing separator hides the popup.
-                Dim Dirs() As String = Directory.GetDirectories(sPath)
+                Dim Dirs() As String = Nothing
+                Try
+                    Dirs = Directory.GetDirectories(sPath)
+                Catch ex As UnauthorizedAccessException
+                    HidePopup()
+                    Return
+                End Try
                 If WithFiles Then
                     Dim Files() As String = Directory.GetFiles(sPath)
                     ' When both exist, folders are listed before files.
@@ -272,7 +275,12 @@ Public Class ACPathBox
             End Try
             If Directory.Exists(sDir) Then
                 Dim Dirs() As String
-                Dirs = Directory.GetDirectories(sDir)
+                Try
+                    Dirs = Directory.GetDirectories(sDir)
+                Catch ex As UnauthorizedAccessException
+                    HidePopup()
+                    Return
+                End Try
                 ' Case-insensitive prefix match, so "C:\pro" suggests "C:\Program Files".
                 Dim Substring As String = Path.GetFileName(sPath).ToLower
 
