@@ -136,11 +136,13 @@ Namespace ZalvaNexAP.Applications.Compare.Controls
             Protected Overrides Sub OnPaintBackground(ByVal e As System.Windows.Forms.PaintEventArgs)
                 ' The width and height are reduced by 1 because DrawRectangle covers one pixel
                 ' more than the size given.
-                e.Graphics.DrawRectangle(New Pen(Me.MyPopup.MyBorderColor),
-                    0, _
-                    0, _
-                    Me.Width - 1, _
-                    Me.Height - 1)
+                Using borderPen As New Pen(Me.MyPopup.MyBorderColor)
+                    e.Graphics.DrawRectangle(borderPen,
+                        0, _
+                        0, _
+                        Me.Width - 1, _
+                        Me.Height - 1)
+                End Using
 
             End Sub
 
