@@ -176,13 +176,13 @@ Public Class ACProgressDisplay
             If MyProgressBuffers(CInt(Type)) >= INCREMENT_BUFFER Then
                 Select Case Type
                     Case ProgressType.Read1
-                        ReadProgress1.Value += MyProgressBuffers(CInt(Type))
+                        Progress(Type, ReadProgress1.Value + MyProgressBuffers(CInt(Type)))
                     Case ProgressType.Read2
-                        ReadProgress2.Value += MyProgressBuffers(CInt(Type))
+                        Progress(Type, ReadProgress2.Value + MyProgressBuffers(CInt(Type)))
                     Case ProgressType.Generate
-                        GenerateProgress.Value += MyProgressBuffers(CInt(Type))
+                        Progress(Type, GenerateProgress.Value + MyProgressBuffers(CInt(Type)))
                     Case ProgressType.Build
-                        BuildProgress.Value += MyProgressBuffers(CInt(Type))
+                        Progress(Type, BuildProgress.Value + MyProgressBuffers(CInt(Type)))
                 End Select
                 MyProgressBuffers(CInt(Type)) = 0
             End If
