@@ -68,12 +68,14 @@ Namespace ZalvaNexAP.Applications.Compare.Forms
 		  Handles lstFileTypes.SelectedIndexChanged
 			' Writes to the file shown in the combo box. Files were added in array order, so the
 			' indexes match.
+			If lstFileTypes.SelectedItem Is Nothing Then Return
 			MyFiles(cboFileName.SelectedIndex).FileType = lstFileTypes.SelectedItem.ToString()
 		End Sub
 
 		Private Sub lstFileTypes_DoubleClick(ByVal sender As System.Object, _
 		  ByVal e As System.EventArgs) Handles lstFileTypes.DoubleClick
 			Dim i As Integer
+			If lstFileTypes.SelectedItem Is Nothing Then Return
 			'set all file types to the same one...
 			For i = 0 To MyFiles.Length - 1
 				MyFiles(i).FileType = lstFileTypes.SelectedItem.ToString()
