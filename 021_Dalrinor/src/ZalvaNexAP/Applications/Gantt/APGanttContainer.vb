@@ -103,7 +103,7 @@ Public Class APGanttContainer : Implements IComparable
     Public ReadOnly Property GanttSpecificColorSchemeFileName() As String
         Get
             Try
-                If IsAP81Format AndAlso FileName.EndsWith(".gvr") Then
+                If IsAP81Format AndAlso FileName.EndsWith(".gvr", StringComparison.OrdinalIgnoreCase) Then
                     ' The scheme file sits beside the run file, e.g. run1.gvr gives run1.gvs. Any
                     ' path error returns an empty string.
                     Dim aFileName As String = Path.Combine(Path.GetDirectoryName(FileName), Path.GetFileNameWithoutExtension(FileName) & ".gvs")
