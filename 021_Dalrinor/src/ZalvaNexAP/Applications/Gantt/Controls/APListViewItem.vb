@@ -53,7 +53,10 @@ Namespace ZalvaNexAP.Applications.Gantt.Controls
         End Property
 
         Public Overrides Function ToString() As String
-            ' Needs an item built from an APEntity, because myEntity is Nothing otherwise.
+            ' Uses whichever entity was passed to the constructor.
+            If myEntity Is Nothing Then
+                Return mySchedEntity.ToString()
+            End If
             Return myEntity.ToString()
         End Function
 
