@@ -45,14 +45,14 @@ Namespace ZalvaNexAP.Applications.Gantt.Controls
         End Function
 
         ''' <summary>
-        ''' Orders by the date-time text, not by Seconds, so the order is by string. For example
-        ''' "10:00" sorts before "9:00". obj must be an APListViewSubItem.
+        ''' Orders by the Seconds value, so the order is chronological.
+        ''' obj must be an APListViewSubItem.
         ''' </summary>
         Public Function CompareTo(ByVal obj As Object) As Integer Implements System.IComparable.CompareTo
-            If Me.ToString() = CType(obj, APListViewSubItem).ToString() Then
+            If Long.Parse(mySeconds) = Long.Parse(CType(obj, APListViewSubItem).Seconds) Then
                 Return 0
             End If
-            If Me.ToString() < CType(obj, APListViewSubItem).ToString() Then
+            If Long.Parse(mySeconds) < Long.Parse(CType(obj, APListViewSubItem).Seconds) Then
                 Return -1
             End If
             Return 1
