@@ -174,7 +174,7 @@ Public Class APSchedContainer
             ' The .err file is opened on the first error and overwritten, not appended to.
             myErrorFile = New StreamWriter(myErrorFileName, False)
         End If
-        myErrorFile.WriteLine(Path.GetFileNameWithoutExtension(myFileName) & ".err" _
+        myErrorFile.WriteLine(Path.GetFileName(Path.ChangeExtension(myFileName, theFileExt)) _
                                     & vbTab & theMessage _
                                     & vbTab & theRecord)
     End Sub
