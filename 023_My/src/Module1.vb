@@ -284,7 +284,7 @@ Module Module1
                 ReDim Preserve casted.m_template.bbox(i).squares(casted.m_template.bbox(i).m_count)
                 casted.m_template.bbox(i).squares(casted.m_template.bbox(i).m_count) = New elem.square
                 casted.m_template.bbox(i).squares(casted.m_template.bbox(i).m_count).w(0) = casted.m_template.bbox(i).m_movew - casted.m_template.bbox(i).m_offsetw / 2 - (tmp_width - casted.m_path.a(0).w) / 2
-                casted.m_template.bbox(i).squares(casted.m_template.bbox(i).m_count).l(0) = casted.m_path.a(0).l - tmp_offsetx - casted.m_template.bbox(i).m_movel - casted.m_template.bbox(i).m_l_leg_roller / 2
+                casted.m_template.bbox(i).squares(casted.m_template.bbox(i).m_count).l(0) = casted.m_path.a(0).l - tmp_offsetx + casted.m_template.bbox(i).m_movel - casted.m_template.bbox(i).m_l_leg_roller / 2
                 casted.m_template.bbox(i).squares(casted.m_template.bbox(i).m_count).h(0) = tmp_posx - casted.m_template.bbox(i).m_offseth - casted.m_template.bbox(i).m_moveh
                 casted.m_template.bbox(i).squares(casted.m_template.bbox(i).m_count).w(1) = tmp_width + casted.m_template.bbox(i).m_offsetw
                 casted.m_template.bbox(i).squares(casted.m_template.bbox(i).m_count).l(1) = casted.m_template.bbox(i).m_l_leg_roller
@@ -540,6 +540,7 @@ Module Module1
                 End If
         End Select
 
+        mypen.Dispose()
     End Sub
 
 
@@ -550,7 +551,6 @@ Module Module1
         mysave.InitialDirectory = My.Settings.dtrSaveDirectory
 
         If mysave.ShowDialog = Windows.Forms.DialogResult.OK Then
-            casted.m_template.changed = False
             ' The folder is everything before the last path separator, and the name drops that
             ' separator and the 4-character extension. For C:\a\b.gtx, of length 10 with the
             ' backslash at 4, the folder is C:\a and the name is b.
@@ -560,14 +560,18 @@ Module Module1
             casted.m_template.url = My.Settings.dtrSaveDirectory
             casted.m_template.name = mysave.FileName.Substring(CInt(tmp + 1), CInt(m_size - tmp - 5))
             ' Only .gtx files are written; choosing .dtr still renames the tab and title but
-            ' writes nothing.
+            ' writes nothing, so the template stays marked changed.
             If mysave.FileName.EndsWith(".gtx") Then
 
+                OutputXMLWriter = Nothing
                 write_gtx(My.Settings.dtrSaveDirectory + "\", casted.m_template.name, False)
+                If OutputXMLWriter IsNot Nothing Then
+                    casted.m_template.changed = False
+                    frm_main.SaveToolStripMenuItem.Enabled = False
+                End If
             End If
-            frm_main.TabControl1.TabPages(frm_main.TabControl1.SelectedIndex).Text = mysave.FileName.Substring(CInt(tmp + 1), CInt(m_size - tmp - 5))
+            frm_main.TabControl1.TabPages(frm_main.TabControl1.SelectedIndex).Text = mysave.FileName.Substring(CInt(tmp + 1), CInt(m_size - tmp - 5)) + If(casted.m_template.changed, "*", "")
             frm_main.Text = appname + " - '" + mysave.FileName.Substring(CInt(tmp + 1), CInt(m_size - tmp - 5)) + "'"
-            frm_main.SaveToolStripMenuItem.Enabled = False
         End If
     End Sub
     ''' <summary>
@@ -834,12 +838,6 @@ Module Module1
                     Case "FLATTEN"
                         casted.m_template.bbox(casted.m_template.count).m_grounded = True
                     Case "WIDTH"
-                        Select Case tmp_xmlnode.Name
-                            Case "SOLID", "SOLID_SHADOW", "ROLLER", "ROLLER_SHADOW"
-                                casted.m_template.bbox(casted.m_template.count).m_width = unit_conv(tmp_valuesearch, tmp_unitsearch)
-                            Case Else
-                                casted.m_template.bbox(casted.m_template.count).m_w_leg_curb = unit_conv(tmp_valuesearch, tmp_unitsearch)
-                        End Select
                         casted.m_template.bbox(casted.m_template.count).m_width = unit_conv(tmp_valuesearch, tmp_unitsearch)
                         casted.m_template.bbox(casted.m_template.count).m_wloose = True
                     Case Else
