@@ -309,7 +309,7 @@ Public Class UC_Panel
         If e.Button = System.Windows.Forms.MouseButtons.Left Then
             ' Drawing the last dashed frame once more erases it. In zoom mode the rectangle stays
             ' empty, so a Default cursor then clears the selection.
-            If bZoom = False Then
+            If bZoom = False And (Me.Cursor = Cursors.Default Or bKeycontrol) Then
                 selectrectangle.X = m_mousednx
                 selectrectangle.Y = m_mousedny
                 selectrectangle.Width = m_pmousednx - m_mousednx
@@ -359,6 +359,7 @@ Public Class UC_Panel
                     floorp(3).Y = Height + roofy
                     m_gfx.FillPolygon(floorbrush, floorp)
                 Else
+                    If m_fpen IsNot Nothing Then m_fpen.Dispose()
                     m_fpen = New Pen(Color.Black)
                     m_gfx.DrawLine(m_fpen, 0, roofy, Width, roofy)
                 End If
@@ -379,11 +380,13 @@ Public Class UC_Panel
                     floorp(3).Y = Height + roofy
                     m_gfx.FillPolygon(floorbrush, floorp)
                 Else
+                    If m_fpen IsNot Nothing Then m_fpen.Dispose()
                     m_fpen = New Pen(Color.Black)
                     m_gfx.DrawLine(m_fpen, 0, roofy, Width, roofy)
                 End If
 
         End Select
+        floorbrush.Dispose()
     End Sub
     Sub find_elements()
         Dim r, s, t As Rectangle
@@ -489,6 +492,8 @@ Public Class UC_Panel
         If Not Width = 0 And Not Height = 0 Then
             HScrollBar1.Maximum = Width
             VScrollBar1.Maximum = Height
+            If m_gfx IsNot Nothing Then m_gfx.Dispose()
+            If m_backBuffer IsNot Nothing Then m_backBuffer.Dispose()
             m_backBuffer = New Bitmap(Width, Height)
             m_gfx = Graphics.FromImage(m_backBuffer) ' create graphics from image 
             Refresh()
@@ -526,6 +531,7 @@ Public Class UC_Panel
     Protected Overrides Sub OnPaintBackground(ByVal pevent As PaintEventArgs) ' Paint the control by drawing a rectangle on the graphic object
         Dim backBrush = New SolidBrush(m_backcolor)
         m_gfx.FillRectangle(backBrush, pevent.ClipRectangle)
+        backBrush.Dispose()
     End Sub
     Private Sub ScrollBars_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles HScrollBar1.Scroll, VScrollBar1.Scroll
         Me.Refresh()
@@ -543,13 +549,23 @@ Public Class UC_Panel
                 Case ("0")
                     m_path.a(0).w = Val(sender.text)
                     ' The box can be scrolled until its far edge reaches the top or left. w=4 at
-                    ' zoom 15 gives -60. A height change leaves the ranges alone.
-                    VScrollBar1.Minimum = m_path.a(0).w * m_zoomfactor * -1
+                    ' zoom 15 gives -60. Each bar follows the size drawn along it, as in
+                    ' fitinwindow: top l and w, right l and h, front w and h.
+                    If cb_views.SelectedItem.ToString = "front" Then
+                        HScrollBar1.Minimum = m_path.a(0).w * m_zoomfactor * -1
+                    ElseIf cb_views.SelectedItem.ToString = "top" Then
+                        VScrollBar1.Minimum = m_path.a(0).w * m_zoomfactor * -1
+                    End If
                 Case ("1")
                     m_path.a(0).l = Val(sender.text)
-                    HScrollBar1.Minimum = m_path.a(0).l * m_zoomfactor * -1
+                    If cb_views.SelectedItem.ToString <> "front" Then
+                        HScrollBar1.Minimum = m_path.a(0).l * m_zoomfactor * -1
+                    End If
                 Case ("2")
                     m_path.a(0).h = Val(sender.text)
+                    If cb_views.SelectedItem.ToString <> "top" Then
+                        VScrollBar1.Minimum = m_path.a(0).h * m_zoomfactor * -1
+                    End If
             End Select
 
 
