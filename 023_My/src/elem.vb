@@ -1098,13 +1098,13 @@ Public Class elem
                 top_scaled = ele.w(1) * casted.m_zoomfactor
                 front_l1 = ele.l(1) * casted.m_zoomfactor
                 front_h1 = ele.h(1) * casted.m_zoomfactor
-                ' The size is negative here, so the start and size are swapped to keep the
+                ' The size is negative here, so the start moves to position plus size to keep the
                 ' rectangle height positive. For example, at zoom 10 with h(0)=2 and h(1)=-3, the
-                ' start becomes -30 and the height becomes |-30-20| = 50.
+                ' start becomes 20-30 = -10 and the height becomes |-30| = 30.
                 If front_h1 < 0 Then
                     temp = height_scaled
-                    height_scaled = front_h1
-                    front_h1 = Math.Abs(height_scaled - temp)
+                    height_scaled = temp + front_h1
+                    front_h1 = Math.Abs(front_h1)
                 End If
 
                 ' When offs_front is 1, each square is drawn twice: first shifted by one scaled
@@ -1150,6 +1150,8 @@ Public Class elem
 
                 Next
             Next
+            brush_bel.Dispose()
+            pen_wire.Dispose()
         End Sub
 
     End Class
