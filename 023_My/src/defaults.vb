@@ -80,9 +80,11 @@ Structure dleg
     Public defleg As dleg
     Public defform As dform
     Public Sub New()
-        ' Only movewire starts True; the other flags start False and the position and size fields
-        ' start at zero.
+        ' movewire, savewh and loadlastfile start True; the floor flags start False and the
+        ' position and size fields start at zero.
         defform.movewire = True
+        defform.savewh = True
+        defform.loadlastfile = True
         def_cpp(0).w = 4
         def_cpp(0).l = 15
         def_cpp(0).h = 5

@@ -438,7 +438,7 @@ Public Class frm_preferences
         'make a new defaults structure
         defs = New Defaults
         'fill in the values to show on the screen
-        fill_values(ComboBox1.SelectedIndex)
+        fill_values(whichindex(ComboBox1.SelectedItem.ToString))
     End Sub
 
     ''' <summary>
@@ -509,16 +509,11 @@ Public Class frm_preferences
         LI_3.Value = CType(defs.defleg.m_interval, Decimal) 'leg interval
         btn_color_legs.BackColor = get_color(255, defs.defleg.color) 'color
 
-        ' These four flags are always reset here, so they override what Load read from dtrace.def.
-        chk_drawfloor.Checked = False 'drawfloor
-        chk_makefloorsolid.Checked = False 'solidfloor
-        chk_retainwindow.Checked = True 'savewh
-        chk_loadlastfile.Checked = True 'loadlastfile
-
-        defs.defform.drawfloor = False
-        defs.defform.solidfloor = False
-        defs.defform.savewh = True
-        defs.defform.loadlastfile = True
+        ' These four flags are shown from defs, so they keep what Load read from dtrace.def.
+        chk_drawfloor.Checked = defs.defform.drawfloor 'drawfloor
+        chk_makefloorsolid.Checked = defs.defform.solidfloor 'solidfloor
+        chk_retainwindow.Checked = defs.defform.savewh 'savewh
+        chk_loadlastfile.Checked = defs.defform.loadlastfile 'loadlastfile
     End Sub
 
 #End Region 'End path event handlers
