@@ -134,6 +134,21 @@ Public Class SimCompareTests
     End Sub
 
     <Fact>
+    Public Sub OptionsFileRowsPairByFileNameOnEveryCompare()
+        Write("left/model.asd/options.def", "STATION_FILES" & T & "file" & T & "stn.txt", T & "file" & T & "a.txt", T & "file" & T & "b.txt")
+        Write("right/model.asd/options.def", "STATION_FILES" & T & "file" & T & "stn.txt", T & "file" & T & "c.txt", T & "file" & T & "a.txt", T & "file" & T & "b.txt")
+        Dim expected() As String = {"|c.txt", "a.txt|a.txt", "b.txt|b.txt", "stn.txt|stn.txt"}
+        Dim table As ACTable = Compare("options.def", "OPTIONSDEF_FILETYPE", True)
+        Assert.Equal(expected, RowsByKey(table, 2).Keys.OrderBy(Function(k) k).ToArray())
+        ' A second compare of the same files, and a recompare as the Recompare button does.
+        Assert.Equal(expected, RowsByKey(Compare("options.def", "OPTIONSDEF_FILETYPE", True), 2).Keys.OrderBy(Function(k) k).ToArray())
+        table.ResetCompareTable()
+        table.RecompareForFileChange("OPTIONSDEF_FILETYPE", False)
+        Assert.Equal(expected, RowsByKey(table, 2).Keys.OrderBy(Function(k) k).ToArray())
+        Assert.False(table.OKToToggleNormalized)
+    End Sub
+
+    <Fact>
     Public Sub ColourSchemeFileKeepsItsColours()
         Dim file As String = Path.Combine(m_Dir, "Mine.apcs")
         Dim cs As New ACColorScheme(file)
