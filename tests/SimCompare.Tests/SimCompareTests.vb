@@ -149,6 +149,22 @@ Public Class SimCompareTests
     End Sub
 
     <Fact>
+    Public Sub CancelBeforeAnyApplyKeepsTheColours()
+        Dim cs As New ACColorScheme(Path.Combine(m_Dir, "Mine.apcs"))
+        ' As when the colour scheme editor is first opened: nothing was applied yet.
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static
+        For Each name As String In {"MyPreviousBrushColors", "MyPreviousPenColors"}
+            Dim colours As Array = CType(GetType(ACColorScheme).GetField(name, flags).GetValue(Nothing), Array)
+            Array.Clear(colours, 0, colours.Length)
+        Next
+        CType(GetType(ACColorScheme).GetField("MyPreviousNumericThresholds", flags).GetValue(Nothing), ArrayList).Clear()
+        cs.RestorePreviousColors(ACColorScheme.ColorOptions.All, False)
+        Assert.Equal(Color.White.ToArgb(), cs.GetThresholdColor(0).ToArgb())
+        Assert.Equal(ACColorScheme.DefaultBrushColor(ACColorScheme.BrushIndex.Stn1ChangedBack).ToArgb(), cs.GetBrushColor(ACColorScheme.BrushIndex.Stn1ChangedBack).ToArgb())
+        Assert.Equal(Color.Black.ToArgb(), cs.GetPenColor(ACColorScheme.PenIndex.CellGridLine).ToArgb())
+    End Sub
+
+    <Fact>
     Public Sub ColourSchemeFileKeepsItsColours()
         Dim file As String = Path.Combine(m_Dir, "Mine.apcs")
         Dim cs As New ACColorScheme(file)
