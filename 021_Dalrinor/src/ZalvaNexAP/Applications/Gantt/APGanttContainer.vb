@@ -339,7 +339,7 @@ Public Class APGanttContainer : Implements IComparable
             ' any older one is overwritten (append is False).
             myErrorFile = New StreamWriter(myErrorFileName, False)
         End If
-        myErrorFile.WriteLine(Path.GetFileNameWithoutExtension(myFileName) & ".err" & vbTab & theMessage & vbTab & theRecord)
+        myErrorFile.WriteLine(Path.GetFileName(Path.ChangeExtension(myFileName, theFileExt)) & vbTab & theMessage & vbTab & theRecord)
     End Sub
     Public Sub CloseErrorFile(ByVal NotifyUser As Boolean)
         ' Nothing was written, so there is nothing to close and the user is not told.
