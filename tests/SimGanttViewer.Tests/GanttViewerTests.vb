@@ -301,6 +301,18 @@ Public Class GanttViewerTests
     End Sub
 
     <Fact>
+    Public Sub RunWithAnUpperCaseExtensionOpensItsOwnScheme()
+        Write("CAPS.gve", "Machine" & vbTab & "M1" & vbTab & "1")
+        Write("CAPS.gvm", "<MODE>" & vbTab & "Status", "Status" & vbTab & "Busy" & vbTab & "1")
+        Dim ownScheme As String = Write("CAPS.gvs", "<ColorScheme />")
+        Read(Write("CAPS.GVR", "<SIMSTART>" & vbTab & SimStart & vbTab & "<SIMEND>" & vbTab & SimEnd,
+                   "1" & vbTab & "0" & vbTab & "3600" & vbTab & "<Status>" & vbTab & "1"))
+
+        WaitFor(Function() m_Main.AllColorSchemes.Count = 1)
+        Assert.Equal(ownScheme, m_Main.AllColorSchemes.Values.Cast(Of APColorScheme)().First().FileName)
+    End Sub
+
+    <Fact>
     Public Sub HiLoEditorDrawsAContinuousModeThatNoEventUses()
         Write("idle.gve", "Machine" & vbTab & "M1" & vbTab & "1")
         Write("idle.gvm", "<MODE>" & vbTab & "Status", "Status" & vbTab & "Busy" & vbTab & "1",
