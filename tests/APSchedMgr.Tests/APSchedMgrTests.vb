@@ -146,6 +146,15 @@ Public Class APSchedMgrTests
     End Sub
 
     <Fact>
+    Public Sub ErrorFileNamesTheFileOfEachBadRecord()
+        File.AppendAllText(Path.Combine(m_Dir, "plant.lts"), "L2" & vbTab & "O100" & vbCrLf)
+
+        Assert.Equal(0, RunBatch("plant.schedule"))
+
+        Assert.StartsWith("plant.lts" & vbTab, Lines("plant.err").Single())
+    End Sub
+
+    <Fact>
     Public Sub BatchExitsOneOnAMissingOrInvalidFile()
         File.WriteAllText(Path.Combine(m_Dir, "notes.schedule"), "no dates here" & vbCrLf)
         File.Copy(Path.Combine(m_Dir, "plant.lts"), Path.Combine(m_Dir, "notes.lts"))
