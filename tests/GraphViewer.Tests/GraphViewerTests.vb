@@ -166,6 +166,44 @@ Public Class GraphViewerTests
     End Sub
 
     <Fact>
+    Public Sub WindowListSavesEverySelectedWindow()
+        Dim folder As String = Directory.CreateDirectory(Path.Combine(m_Dir, "gv")).FullName
+        Dim viewer As New GraphViewer
+        m_Forms.Add(viewer)
+        viewer.Show()
+        For Each name As String In New String() {"Queues.apg", "Utilization.apg"}
+            File.Copy(Path.Combine(m_Dir, name), Path.Combine(folder, name))
+            viewer.Open(Path.Combine(folder, name))
+        Next
+        Dim until As Date = Now.AddSeconds(20)
+        While viewer.MdiChildren.Length < 2 AndAlso Now < until
+            Application.DoEvents()
+        End While
+        For Each view As GraphView In viewer.MdiChildren
+            view.Show3D = True
+        Next
+        OnNextDialog(Of Dalrinor.ZalvaNexAP.UI.MdiChildrenDialog)(Function(dialog)
+                                                                       Dim list As ListView = dialog.Controls.OfType(Of ListView)().Single()
+                                                                       For Each item As ListViewItem In list.Items
+                                                                           item.Selected = True
+                                                                       Next
+                                                                       CType(FindButton(dialog, "&Save"), Button).PerformClick()
+                                                                       CType(FindButton(dialog, "Close"), Button).PerformClick()
+                                                                       Return True
+                                                                   End Function)
+
+        Dim windowMenu As MenuItem = viewer.Menu.MenuItems.Cast(Of MenuItem)().Single(Function(item) item.Text = "&Window")
+        windowMenu.MenuItems.Cast(Of MenuItem)().Single(Function(item) item.Text = "&Windows...").PerformClick()
+        While viewer.MdiChildren.Cast(Of GraphView)().Any(Function(view) view.Dirty) AndAlso Now < until
+            Application.DoEvents()
+        End While
+
+        For Each name As String In New String() {"Queues.apg", "Utilization.apg"}
+            Assert.True(OpenView(Path.Combine("gv", name)).Show3D, name)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub SaveAsTextAndBitmapWriteCopiesAndKeepTheWindowsFile()
         Dim view As GraphView = OpenView("Queues.apg")
         view.Smooth = Not view.Smooth
