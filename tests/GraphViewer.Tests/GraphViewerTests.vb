@@ -310,6 +310,31 @@ Public Class GraphViewerTests
     End Sub
 
     <Fact>
+    Public Sub ViewingOneTimeShowsTheSamplesAtTimeZero()
+        Dim graph As New Dalrinor.ZalvaNexAP.Graphs.APContinuousReportGraph
+        graph.Name = "Lathe queue"
+        Dim stat As Integer = graph.CreateEntityStatistic("~FACTORY:AVGBLOCKED").ID
+        graph.Samples(0, stat) = 3
+        graph.Samples(1, stat) = 4
+        Dim view As New GraphView
+        m_Forms.Add(view)
+        view.Open(Path.Combine(m_Dir, "Lathe queue.apg"), graph)
+        view.Show()
+        view.Graph.ViewIndividualTimes = True
+        Application.DoEvents()
+
+        ' The first sample time, 0, is one the time scroll bar reaches.
+        view.Graph.ChartData.ClockTime = 0
+        Application.DoEvents()
+
+        Assert.Equal(0.0, view.Graph.ChartData.ClockTime)
+        view.CopyData()
+        Dim text As String = Clipboard.GetText()
+        Assert.Contains("0:0:0:0" & vbTab & "3", text)
+        Assert.DoesNotContain(vbTab & "4", text)
+    End Sub
+
+    <Fact>
     Public Sub ModeMenuTurnsTheGraphIntoStatistics()
         Dim view As GraphView = OpenView("Utilization.apg")
         Dim charts As New List(Of Control) From {view}
