@@ -82,6 +82,39 @@ Public Class SimCompareTests
     End Sub
 
     <Fact>
+    Public Sub DirectoryCompareOfOtherFoldersStartsAtTheirFirstRow()
+        ' Forty more files make the first pair long enough to scroll; the second pair has two rows.
+        For i As Integer = 0 To 39
+            Write("left/model.asd/z" & i.ToString("00") & ".txt", "X" & T & "Y", i & T & "1")
+            Write("right/model.asd/z" & i.ToString("00") & ".txt", "X" & T & "Y", i & T & "2")
+        Next
+        For Each side As String In {"left2", "right2"}
+            Write(side & "/model.asd/options.def", "CALENDAR_FILES" & T & "file" & T & "cal.txt")
+            Write(side & "/model.asd/cal.txt", "CALNAME" & T & "UNITS", "C1" & T & "10")
+        Next
+        Using owner As New Form
+            Dim tab As New ACTabPage("New Directory Compare", ACTabPage.TabType.DirectoryCompare, owner, New ACColorScheme())
+            Dim dc As ACDirCompare = tab.DirCompare
+            Dim opened As String = Nothing
+            AddHandler dc.CreateOrActivateFileCompare, Sub(ByRef l As ACFileInfo, ByRef r As ACFileInfo) opened = l.FileName
+            Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+            dc.SetInitialDirectories(Path.Combine(m_Dir, "left", "model.asd"), Path.Combine(m_Dir, "right", "model.asd"))
+            dc.DoDirectoryCompare()
+            ' The user drags the scroll bar down to row 25, then compares two other folders.
+            GetType(ACDirCompare).GetMethod("VScrollBar1_Scroll", flags).Invoke(dc, {Nothing, New ScrollEventArgs(ScrollEventType.ThumbPosition, 25)})
+            dc.SetInitialDirectories(Path.Combine(m_Dir, "left2", "model.asd"), Path.Combine(m_Dir, "right2", "model.asd"))
+            dc.DoDirectoryCompare()
+
+            ' A click on the top row opens that row's pair.
+            Dim names As Control = CType(GetType(ACDirCompare).GetProperty("picLFileNames", flags).GetValue(dc), Control)
+            Dim click As New MouseEventArgs(MouseButtons.Left, 1, 20, 4, 0)
+            GetType(Control).GetMethod("OnMouseDown", flags).Invoke(names, {click})
+            GetType(Control).GetMethod("OnMouseUp", flags).Invoke(names, {click})
+            Assert.Equal("cal.txt", opened)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FileCompareMatchesRowsByKeyAndColoursDifferingCells()
         Dim cs As New ACColorScheme()
         Dim rows As Dictionary(Of String, ACTableRow) = RowsByKey(Compare("stn.txt", "STATION_FILES", True), 1)
