@@ -1066,6 +1066,7 @@ Public Class ACMainForm
                         Else
                             Me.Close()
                         End If
+                        myForm.Dispose()
                     End If
                 End If
             Catch ex As Exception
