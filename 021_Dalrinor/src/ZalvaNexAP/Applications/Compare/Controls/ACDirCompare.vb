@@ -219,7 +219,12 @@ Public Class ACDirCompare
         Dim fName As String = thePath
         Dim f As ACPathCompareInfo
         Dim pd As String = Nothing
-        f = ACEnvironment.GetPathCompareInformation(fName, pd)
+        Try
+            f = ACEnvironment.GetPathCompareInformation(fName, pd)
+        Catch ex As UnauthorizedAccessException
+            f = New ACPathCompareInfo(fName)
+            f.ErrorMsg = ex.Message
+        End Try
         Me.MyCompareType(Which) = f.Type
         Me.StatusMessage = f.ErrorMsg
         f = Nothing
