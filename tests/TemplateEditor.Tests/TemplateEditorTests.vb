@@ -159,6 +159,17 @@ Public Class TemplateEditorTests
     End Sub
 
     <Fact>
+    Public Sub WidthOfALegIsReadAsItsOwnWidthBesideTheLegWidth()
+        ' write_gtx writes a set width as WIDTH next to LEG_WIDTH.
+        Open("conv.gtx", Template.Replace("<SIDES value=""LEFT""/>", "<WIDTH value=""6"" unit=""Feet""/><SIDES value=""LEFT""/>"))
+
+        Dim legs As elem.trace = casted.m_template.bbox(3)
+        Assert.Equal(0.25, legs.m_w_leg_curb, 9)
+        Assert.True(legs.m_wloose)
+        Assert.Equal(6.0, legs.m_width)
+    End Sub
+
+    <Fact>
     Public Sub PathWidthAndPathStyleSetThePath()
         Open("conv.gtx", Template)
 
