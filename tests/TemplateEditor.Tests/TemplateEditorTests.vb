@@ -211,4 +211,38 @@ Public Class TemplateEditorTests
         Start()
         Assert.Equal(0.75, defs.defsolid.h)
     End Sub
+
+    <Fact>
+    Public Sub FloorOptionsSavedWithOkAreShownAgain()
+        Dim prefs As New frm_preferences
+        prefs.Show()
+        Application.DoEvents()
+        prefs.chk_drawfloor.Checked = True
+        prefs.chk_loadlastfile.Checked = False
+        prefs.btn_oksave.PerformClick()
+        prefs.Close()
+
+        prefs = New frm_preferences
+        prefs.Show()
+        Application.DoEvents()
+        Assert.True(prefs.chk_drawfloor.Checked)
+        Assert.False(prefs.chk_loadlastfile.Checked)
+        Assert.True(defs.defform.drawfloor)
+        prefs.Close()
+    End Sub
+
+    <Fact>
+    Public Sub RestoreDefaultsShowsTheSelectedPathType()
+        Dim prefs As New frm_preferences
+        prefs.Show()
+        Application.DoEvents()
+        prefs.ComboBox1.SelectedItem = "Bridge Crane"
+
+        prefs.Button8.PerformClick()
+
+        Assert.Equal(10D, prefs.PathW_1.Value)
+        Assert.Equal(10.0, defs.def_cpp(4).w)
+        Assert.True(prefs.chk_loadlastfile.Checked)
+        prefs.Close()
+    End Sub
 End Class
