@@ -842,11 +842,18 @@ Namespace Dalrinor.ZalvaNexAP.Graphs.UI
 				itsProgressDisplay.Progress = 0
 				itsProgressDisplay.Message = ResourceFactory.GetString("RestoreProgress.PreparingLoad")
 
-				ThreadPool.QueueUserWorkItem(AddressOf LoadGraphs)
+				' The loading starts once the dialog is shown, so its completion cannot close the
+				' dialog before ShowDialog has shown it.
+				AddHandler itsProgressDisplay.Shown, AddressOf OnDialogShown
 				result = itsProgressDisplay.ShowDialog(itsGraphEditor)
 
 				Return (DialogResult.OK = result)
 			End Function
+
+			' Starts the loading
+			Private Sub OnDialogShown(ByVal sender As Object, ByVal e As EventArgs)
+				ThreadPool.QueueUserWorkItem(AddressOf LoadGraphs)
+			End Sub
 
 			' Actually load the graphs
 			Private Sub LoadGraphs(ByVal state As Object)
@@ -879,8 +886,12 @@ Namespace Dalrinor.ZalvaNexAP.Graphs.UI
 			' Handles the loading finishing
 			Public Sub OnLoadingComplete(ByVal sender As Object, ByVal e As EventArgs)
 				' Setting DialogResult ends ShowDialog. It is left alone after a cancel, so Load
-				' returns False and the restore is skipped.
-				If (itsProgressDisplay.DialogResult <> DialogResult.Cancel) Then
+				' returns False and the restore is skipped. Like progress, this is marshalled to the
+				' dialog's thread.
+				If itsProgressDisplay.InvokeRequired Then
+					Dim handler As EventHandler = AddressOf OnLoadingComplete
+					itsProgressDisplay.Invoke(handler, New Object() {sender, e})
+				ElseIf (itsProgressDisplay.DialogResult <> DialogResult.Cancel) Then
 					itsProgressDisplay.DialogResult = DialogResult.OK
 					itsProgressDisplay.Close()
 				End If
