@@ -2,6 +2,7 @@ Imports System.Reflection
 Imports System.Runtime.Serialization
 Imports System.Xml
 Imports Dalrinor.ZalvaNexAP.Common
+Imports Dalrinor.ZalvaNexAP.Graphs.UI
 Imports Dalrinor.ZalvaNexAP.UI
 Imports Dalrinor.ZalvaNexAP.APAddInMgr
 Imports Program = Dalrinor.ZalvaNexAP.UI.ZalvaNexAP
@@ -281,6 +282,30 @@ Public Class MainWindowTests
         show("tabGraphs")
         Assert.True(graphs.Visible)
         Assert.Equal(New String() {"Flow"}, graphs.Items.Cast(Of ListViewItem).Select(Function(item) item.Text).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub RestoreGraphsInGlobalGraphsBringsBackADefaultGraph()
+        ' A default graph, written through the defaults collection. Loading the defaults for the
+        ' restore then ends almost at once, as a rule before the loading dialog has shown.
+        APEnvironment.GraphDefaults.Add(APEnvironment.GraphDefaults.NewGraph("Flow"))
+        Click("mnuGraphEditor")
+        Dim window As Form = Array.Find(m_Form.MdiChildren, Function(f) TypeOf f Is APCannedGraphEditor)
+        Dim editor As Control = window.Controls.Find("itsGraphEditor", True)(0)
+        ' The restore dialog is answered once it shows: every graph selected, then Restore.
+        Dim answer As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler answer.Tick, Sub()
+                                    Dim dialog As Form = Application.OpenForms.OfType(Of RestoreDefaultGraphs)().FirstOrDefault()
+                                    If dialog Is Nothing Then Return
+                                    answer.Stop()
+                                    CType(dialog.Controls.Find("btnSelectAll", True)(0), Button).PerformClick()
+                                    CType(dialog.Controls.Find("Button1", True)(0), Button).PerformClick()
+                                End Sub
+        answer.Start()
+        CType(GetType(APGraphEditor).GetProperty("mnuGraphRestore", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(editor, Nothing), MenuItem).PerformClick()
+        answer.Dispose()
+        Assert.True(APEnvironment.Graphs.Contains("Flow"))
+        Assert.False(window.IsDisposed)
     End Sub
 
     <Fact>
