@@ -96,18 +96,15 @@ Public Class ACOrderedDualList
             ' differ. RemoveAt takes them out of the entities' own AllItems lists while the rest is
             ' paired, and they are put back at the end.
             Dim LFirst As Object = Nothing, RFirst As Object = Nothing
-            Dim LTaken As Boolean = False, RTaken As Boolean = False
             If LEntity.AutoAlign = False Then
                 If LEntity.AllItems.Count > 0 Then
                     AllItems(0) = LEntity.AllItems(0)
                     LFirst = AllItems(0)
-                    LTaken = True
                     LEntity.AllItems.RemoveAt(0)
                 End If
                 If REntity.AllItems.Count > 0 Then
                     AllItems(1) = REntity.AllItems(0)
                     RFirst = AllItems(1)
-                    RTaken = True
                     REntity.AllItems.RemoveAt(0)
                 End If
                 ' A side that was empty leaves its cell in this row as Nothing. If both sides were
@@ -174,8 +171,8 @@ Public Class ACOrderedDualList
                 Next
                 If ShowProgress Then aPD.ProgressFinished(ACProgressDisplay.ProgressType.Generate)
             End If
-            If RTaken Then REntity.AllItems.Insert(0, RFirst)
-            If LTaken Then LEntity.AllItems.Insert(0, LFirst)
+            If Not IsNothing(RFirst) Then REntity.AllItems.Insert(0, RFirst)
+            If Not IsNothing(LFirst) Then LEntity.AllItems.Insert(0, LFirst)
         End If
     End Sub
 
