@@ -41,8 +41,6 @@ Public Class AutoModBackup
                     End Try
                 Next
             End If
-        Catch ex As Exception
-            Throw
         Finally
             ' The form closes whether or not the copy succeeded.
             Me.Close()
