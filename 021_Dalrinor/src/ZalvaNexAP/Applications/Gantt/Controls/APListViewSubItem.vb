@@ -49,13 +49,7 @@ Namespace ZalvaNexAP.Applications.Gantt.Controls
         ''' obj must be an APListViewSubItem.
         ''' </summary>
         Public Function CompareTo(ByVal obj As Object) As Integer Implements System.IComparable.CompareTo
-            If Long.Parse(mySeconds) = Long.Parse(CType(obj, APListViewSubItem).Seconds) Then
-                Return 0
-            End If
-            If Long.Parse(mySeconds) < Long.Parse(CType(obj, APListViewSubItem).Seconds) Then
-                Return -1
-            End If
-            Return 1
+            Return Long.Parse(mySeconds).CompareTo(Long.Parse(CType(obj, APListViewSubItem).Seconds))
         End Function
     End Class
 
