@@ -891,6 +891,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs.UI
 				If itsProgressDisplay.InvokeRequired Then
 					Dim handler As EventHandler = AddressOf OnLoadingComplete
 					itsProgressDisplay.Invoke(handler, New Object() {sender, e})
+					Return
 				ElseIf (itsProgressDisplay.DialogResult <> DialogResult.Cancel) Then
 					itsProgressDisplay.DialogResult = DialogResult.OK
 					itsProgressDisplay.Close()
