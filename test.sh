@@ -17,8 +17,10 @@ passed=0; failed=0; rc=0
 for dll in build/tests/*/*.Tests.dll; do
   name=$(basename "$dll" .dll)
   run() { timeout 1200 mono "$runner" "$dll" -noappdomain -parallel none -xml "build/results/$name.xml"; }
-  # Now and then a test process finds the X server refusing it; that assembly runs once more.
-  run || { grep -q "Could not open display" "build/results/$name.xml" 2>/dev/null && echo "$name: no display, once more" && sleep 2 && run; } || rc=1
+  # Now and then a test process finds the X server refusing it, or dies of a signal in libgdiplus,
+  # whose Pango text layout is not safe while two threads lay out text (mono/libgdiplus#722);
+  # that assembly runs once more.
+  run || { r=$?; { [ $r -gt 128 ] || grep -q "Could not open display" "build/results/$name.xml" 2>/dev/null; } && echo "$name: exit $r, once more" && sleep 2 && run; } || rc=1
   if [ -f "build/results/$name.xml" ]; then
     read -r p f < <(python3 - "build/results/$name.xml" <<'PY'
 import sys, xml.etree.ElementTree as ET
