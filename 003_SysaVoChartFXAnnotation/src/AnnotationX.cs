@@ -674,7 +674,7 @@ public class AnnotationX : MarshalByRefObject, Extensions.IExtensionX, Extension
 		return( false );
 	}	
 
-	void SysaVo.ChartFX.Base.IPersistable.Serialize( bool restoring, SysaVo.ChartFX.Base.IPersistBase ar )
+	void SysaVo.ChartFX.Base.IPersistable.Serialize( bool saving, SysaVo.ChartFX.Base.IPersistBase ar )
 	{
 		int ver = 1;
 		int oldver = ar.FileVersion;
@@ -693,15 +693,15 @@ public class AnnotationX : MarshalByRefObject, Extensions.IExtensionX, Extension
 		ar.Serialize( "DefaultBorderColor", ref AnnotationItems.defaultBorderColor, Color.Black );
 		ar.Serialize( "Enabled", ref AnnotationItems.enabled, false );
 
-		Controller.SerializeToolBar( restoring, ar );
+		Controller.SerializeToolBar( saving, ar );
 
 		// Toolbar visibility is kept only in the defaults set; there it is applied back to the
-		// toolbar when not restoring.
+		// toolbar when not saving.
 		if( 0 != (ar.Flags & SaveFlags.SetDefault) )
 		{
 			bool viz = Controller.CommandToolBar.Visible;
 			ar.Serialize( "ToolBar", ref viz, false );
-			if( ! restoring )
+			if( ! saving )
 				Controller.CommandToolBar.Visible = viz;
 		}
 		ar.FileVersion = oldver;

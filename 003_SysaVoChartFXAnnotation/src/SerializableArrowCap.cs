@@ -25,7 +25,7 @@ namespace SysaVo.ChartFX.Annotation
         /// properties cannot be passed by ref; the same code therefore saves and restores.
         /// AdjustableCap must be set before this runs.
         /// </summary>
-        void IPersistable.Serialize( bool restoring,
+        void IPersistable.Serialize( bool saving,
             IPersistBase ar )
         {
             // The third argument of each call is the default value, used when the entry is absent.

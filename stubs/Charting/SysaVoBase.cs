@@ -108,7 +108,7 @@ namespace SysaVo.ChartFX.Base
     /// <summary>An object that saves and restores itself through a persistence archive.</summary>
     public interface IPersistable
     {
-        void Serialize(bool restoring, IPersistBase persist);
+        void Serialize(bool saving, IPersistBase persist);
     }
 
     /// <summary>
