@@ -581,13 +581,13 @@ public class AnnotationX : MarshalByRefObject, Extensions.IExtensionX, Extension
 	///
 	/// Handles a key down event by a Chart client.
 	///
-	bool SysaVo.ChartFX.Extensions.IKeyboardX.KeyDown(KeyEventArgs reply)
+	bool SysaVo.ChartFX.Extensions.IKeyboardX.KeyDown(KeyEventArgs e)
 	{
 		if(AnnotationItems.enabled == false)
 			return(false);
 
-		Keys        keys   = reply.KeyData;
-		Keys		key    = reply.KeyCode;
+		Keys        keys   = e.KeyData;
+		Keys		key    = e.KeyCode;
 		bool		shift  = false;
 		AnnotationObject	annObj  = null;
 		Point       ptPos  = Point.Empty;
@@ -661,7 +661,7 @@ public class AnnotationX : MarshalByRefObject, Extensions.IExtensionX, Extension
 	///
 	/// Handles a key up event by a Chart client.
 	///
-	bool SysaVo.ChartFX.Extensions.IKeyboardX.KeyUp(KeyEventArgs reply)
+	bool SysaVo.ChartFX.Extensions.IKeyboardX.KeyUp(KeyEventArgs e)
 	{
 		return(false);
 	}
