@@ -38,14 +38,14 @@ namespace SysaVo.ChartFX.Annotation
 			Control		parent = (Control) _chart.Window;
 			Color		contColor;
 			Rectangle	pRect, rect;
-			Point		tmp1, tmp2;
+			Point		ptStart, ptEnd;
 			contColor = parent.BackColor;
 			pRect = parent.RectangleToScreen(parent.ClientRectangle);
 			rect = _rect;
-			tmp1 = parent.PointToScreen(new Point (rect.Left, rect.Top));
-			tmp2 = parent.PointToScreen(new Point (rect.Right, rect.Bottom));
-			if (Util.IntersectLineRect (ref tmp1, ref tmp2, ref pRect))
-				ControlPaint.DrawReversibleLine(tmp1, tmp2, contColor);
+			ptStart = parent.PointToScreen(new Point (rect.Left, rect.Top));
+			ptEnd = parent.PointToScreen(new Point (rect.Right, rect.Bottom));
+			if (Util.IntersectLineRect (ref ptStart, ref ptEnd, ref pRect))
+				ControlPaint.DrawReversibleLine(ptStart, ptEnd, contColor);
 		}
 
 		public AdjustableArrowCap StartCap
