@@ -124,13 +124,13 @@ namespace SysaVo.ChartFX.Annotation
             }
         }
 
-        internal void Resize( int dx, int dy, bool N, HitFlag hitCode )
+        internal void Resize( int dx, int dy, bool final, HitFlag hitCode )
         {
             IEnumerator e = GetEnumerator();
             while( e.MoveNext() )
             {
                 AnnotationObject o = (AnnotationObject)e.Current;
-                o.Resize( dx, dy, N, hitCode );
+                o.Resize( dx, dy, final, hitCode );
             }
         }
 
