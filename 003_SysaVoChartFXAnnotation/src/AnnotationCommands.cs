@@ -430,9 +430,9 @@ namespace SysaVo.ChartFX.Annotation {
          int nID;
          // The index into AnnotationTypes is also the offset from FirstCommand, so the type of the
          // next new shape checks its matching button. For example, AnnotationCircle sits at index
-         // 2, which gives 25856 + 2 = 25858 (NewCircle). A null objNew matches index 0, which
+         // 2, which gives 25856 + 2 = 25858 (NewCircle). A null newObjectType matches index 0, which
          // checks Selector.
-         int nIdx = Array.IndexOf(AnnotationTypes, Owner.AnnotationItems.objNew);
+         int nIdx = Array.IndexOf(AnnotationTypes, Owner.AnnotationItems.newObjectType);
          if (nIdx >= 0)
             Commands[(int)AnnCommandID.FirstCommand + nIdx].Checked = true;
 
@@ -441,7 +441,7 @@ namespace SysaVo.ChartFX.Annotation {
          bAll = Owner.AnnotationItems.IsAll();
          if (bAll) {
             SelectionFlags aflags;
-            foreach (AnnotationObject item in Owner.AnnotationItems.dblAnn) {
+            foreach (AnnotationObject item in Owner.AnnotationItems.selectionList) {
                aflags = (SelectionFlags)item.GetStdAttr(StdAttr.Enable, 0);
                stat &= aflags;
                if ((aflags & SelectionFlags.Editable) == 0)
@@ -481,13 +481,13 @@ namespace SysaVo.ChartFX.Annotation {
          // palette leaves the list selection unchanged.
          if (!bAll || !bAnyGrp) {
             if (bAll) {
-               ao = Owner.AnnotationItems.dblAnn[0];
+               ao = Owner.AnnotationItems.selectionList[0];
                clr = ao.Color;
                clrBorder = ao.Border.Color;
             }
             else {
-               clr = Owner.AnnotationItems.clrFill;
-               clrBorder = Owner.AnnotationItems.clrBorder;
+               clr = Owner.AnnotationItems.defaultFillColor;
+               clrBorder = Owner.AnnotationItems.defaultBorderColor;
             }
             Color [] palette = Container.GetPaletteColors();
             int i = Array.IndexOf(palette, clr);
@@ -518,7 +518,7 @@ namespace SysaVo.ChartFX.Annotation {
          // The per-object states are read only when the selection has no group, and they come from
          // the first selected object.
          if (!bAnyGrp) {
-            ao1 = Owner.AnnotationItems.dblAnn[0];
+            ao1 = Owner.AnnotationItems.selectionList[0];
             nIdx = (int)ao1.AttachedPosition;
             // AttachPosition None, Center and Elastic map to Detach (25879), AttachCenter (25880)
             // and AttachElastic (25881), so those three must stay adjacent and in this order.

@@ -78,14 +78,14 @@ namespace SysaVo.ChartFX.Annotation {
 				Rectangle r = items.SelectionBounds();
 				bool vertical = nID == AnnCommandID.FlipVertical;
 				// One object flips in place; several mirror about the middle of the selection.
-				int axis = items.dblAnn.Count == 1 ? -1 : vertical ? (r.Top + r.Bottom) / 2 : (r.Left + r.Right) / 2;
+				int axis = items.selectionList.Count == 1 ? -1 : vertical ? (r.Top + r.Bottom) / 2 : (r.Left + r.Right) / 2;
 				items.ForSelection(o => o.Flip(vertical, axis));
 				break;
 			}
 			case AnnCommandID.RotateRight:
 			case AnnCommandID.RotateLeft: {
 				Rectangle r = items.SelectionBounds();
-				Point center = items.dblAnn.Count == 1 ? Point.Empty : new Point((r.Left + r.Right + 1) / 2, (r.Top + r.Bottom + 1) / 2);
+				Point center = items.selectionList.Count == 1 ? Point.Empty : new Point((r.Left + r.Right + 1) / 2, (r.Top + r.Bottom + 1) / 2);
 				items.ForSelection(o => o.Rotate(nID == AnnCommandID.RotateRight, center));
 				break;
 			}
@@ -100,7 +100,7 @@ namespace SysaVo.ChartFX.Annotation {
 					locked ? (SelectionFlags)o.GetStdAttr(StdAttr.Enable, 0) | SelectionFlags.Unlocked : (SelectionFlags)o.GetStdAttr(StdAttr.Enable, 0) & ~SelectionFlags.Unlocked));
 				break;
 			case AnnCommandID.ChangeFont:
-				AnnotationText text = items.IsAll() ? items.dblAnn[0] as AnnotationText : null;
+				AnnotationText text = items.IsAll() ? items.selectionList[0] as AnnotationText : null;
 				if (text != null) {
 					using (FontDialog dlg = new FontDialog()) {
 						dlg.Font = text.Font;
@@ -110,7 +110,7 @@ namespace SysaVo.ChartFX.Annotation {
 				}
 				break;
 			case AnnCommandID.LoadPicture:
-				AnnotationPicture picture = items.IsAll() ? items.dblAnn[0] as AnnotationPicture : null;
+				AnnotationPicture picture = items.IsAll() ? items.selectionList[0] as AnnotationPicture : null;
 				if (picture != null) {
 					using (OpenFileDialog dlg = new OpenFileDialog()) {
 						dlg.Filter = "Pictures (*.bmp;*.png;*.gif;*.jpg)|*.bmp;*.png;*.gif;*.jpg";

@@ -101,13 +101,6 @@ namespace SysaVo.ChartFX.Annotation
 		bool dragging;
 		static AnnotationClipboardData clipboard;
 
-		/// <summary>The type of the next object the mouse creates (newObjectType).</summary>
-		internal Type objNew { get { return newObjectType; } }
-		/// <summary>The selected objects (selectionList).</summary>
-		internal AnnotationListBase dblAnn { get { return selectionList; } }
-		internal Color clrFill { get { return defaultFillColor; } }
-		internal Color clrBorder { get { return defaultBorderColor; } }
-
 		/// <summary>Creates an object of type at (x, y) with the default colours, adds it on top and selects it alone.</summary>
 		internal AnnotationObject Create(Type type, int x, int y, int width, int height)
 		{
