@@ -148,7 +148,7 @@ namespace EvmeLix.Windows.Forms {
 			// folder before this swap.
 			if(folder.Title == "Desktop") {
 				Shell shell = new Shell32.ShellClass();
-				folder = ((Shell32.IShellDispatch)shell).NameSpace(Win32API.ShellFolder.Desktop);
+				folder = shell.NameSpace(Win32API.ShellFolder.Desktop);
 			}
 
 			FolderItems folderItems = folder.Items();
@@ -213,7 +213,7 @@ namespace EvmeLix.Windows.Forms {
 						}
 					} else {
 						Shell32.Shell shell = new Shell32.ShellClass();
-						Folder desktopFolder = ((Shell32.IShellDispatch)shell).NameSpace(Win32API.ShellFolder.DesktopDirectory);
+						Folder desktopFolder = shell.NameSpace(Win32API.ShellFolder.DesktopDirectory);
 
 						FolderItems folderItems = desktopFolder.ParentFolder.Items();
 
@@ -300,7 +300,7 @@ namespace EvmeLix.Windows.Forms {
 					SystemImageListHelper.SetListViewImageList(this, _smallImageList, false);
 
 					Shell shell = new Shell32.ShellClass();
-					Folder folder = ((Shell32.IShellDispatch)shell).NameSpace(value);
+					Folder folder = shell.NameSpace(value);
 
 					FolderItem item = GetFolderItem(folder);
 
@@ -394,8 +394,8 @@ namespace EvmeLix.Windows.Forms {
 			SystemImageListHelper.SetListViewImageList(this, _smallImageList, false);
 
 			Shell shell = new Shell32.ShellClass();
-			Folder myComputerFolder = ((Shell32.IShellDispatch)shell).NameSpace(Win32API.ShellFolder.Desktop);
-			Folder desktopFolder = ((Shell32.IShellDispatch)shell).NameSpace(Win32API.ShellFolder.DesktopDirectory);
+			Folder myComputerFolder = shell.NameSpace(Win32API.ShellFolder.Desktop);
+			Folder desktopFolder = shell.NameSpace(Win32API.ShellFolder.DesktopDirectory);
 
 			// The Desktop namespace is listed, but the current item is the desktop directory, so
 			// Path reports that directory's path.
