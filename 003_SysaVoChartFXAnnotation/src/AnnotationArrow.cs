@@ -35,7 +35,7 @@ namespace SysaVo.ChartFX.Annotation
 		/// </summary>
 		protected internal override void PaintGhost(IGraphicsEx gx)
 		{
-			Control		parent = (Control) _chart.Window;
+			Control		parent = _chart.Window;
 			Color		contColor;
 			Rectangle	pRect, rect;
 			Point		ptStart, ptEnd;

@@ -170,7 +170,7 @@ namespace SysaVo.ChartFX.Annotation
 		/// <summary>The outline of the object drawn reversibly on screen while it is dragged.</summary>
 		protected internal virtual void PaintGhost(IGraphicsEx gx)
 		{
-			Control parent = (Control)_chart.Window;
+			Control parent = _chart.Window;
 			ControlPaint.DrawReversibleFrame(parent.RectangleToScreen(NormalizeRect(_rect)), parent.BackColor, FrameStyle.Dashed);
 		}
 

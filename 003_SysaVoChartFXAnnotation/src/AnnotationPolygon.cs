@@ -234,7 +234,7 @@ namespace SysaVo.ChartFX.Annotation
 		{
 			int maxIndex = _capVertex - 1;
 
-			Control		ctrl = (Control) _chart.Window;
+			Control		ctrl = _chart.Window;
 			Rectangle	clipBounds = ctrl.RectangleToScreen (ctrl.ClientRectangle);
 			Color		contColor = ctrl.BackColor;
 			for (int i = 0; i < maxIndex; ++i)

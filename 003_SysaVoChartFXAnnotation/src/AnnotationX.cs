@@ -600,7 +600,7 @@ public class AnnotationX : MarshalByRefObject, Extensions.IExtensionX, Extension
 			case Keys.Insert:
 				// Insert places a 50 by 50 object at the current mouse position, converted from
 				// screen to chart client coordinates.
-				Control window = (Control)AnnotationItems.container.Window;
+				Control window = AnnotationItems.container.Window;
 				ptPos = window.PointToClient(Control.MousePosition);
 				annObj = AnnotationItems.Create(AnnotationItems.newObjectType,ptPos.X,ptPos.Y,50,50);
 				if(annObj != null)
