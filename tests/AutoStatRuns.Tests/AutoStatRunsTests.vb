@@ -602,7 +602,7 @@ Public Class AutoStatRunsTests
             opt.NumParentsInGen = 2
             opt.MaxGenerations = 3
             opt.Response = New OptimizationResponse("Throughput", New List(Of ComboRespRowDef) From {New OptRespRowDef("Response", total.Name, 1, "Maximize")}, "Higher Fitness Scores are Better")
-            RunContainer.ParseReports(CType(opt.Response, Response))
+            RunContainer.ParseReports(opt.Response)
             opt.ConvertGUIDataToLegacyDataTypes()
             AnalysisContainer.Add(opt)
             Assert.True(opt.IsReadyToRun)
