@@ -65,10 +65,10 @@ namespace PathEditor
         /// </summary>
         public static Hashtable sAllCPoints = new Hashtable();
 
-        public ControlPoint(string[] _name)
+        public ControlPoint(string[] columns)
         {
-            this.name = _name[0];
-            common_init(_name);
+            this.name = columns[0];
+            common_init(columns);
         }
         public ControlPoint(UserSpec _spec, string name, string path,
             string dist)
@@ -78,11 +78,11 @@ namespace PathEditor
             this._name = name;
             this.myPath = path;
             this.distFromStart = dist;
-            string[] s = new string[3];
-            s[0] = name;
-            s[1] = path;
-            s[2] = type;
-            common_init(s);
+            string[] columns = new string[3];
+            columns[0] = name;
+            columns[1] = path;
+            columns[2] = type;
+            common_init(columns);
 
         }
 
@@ -168,11 +168,11 @@ namespace PathEditor
             }
 
 
-            string[] _name = new string[3];
-            _name[0] = this._name;
-            _name[1] = this.myPath;
-            _name[2] = this._type;
-            common_init(_name);
+            string[] columns = new string[3];
+            columns[0] = this._name;
+            columns[1] = this.myPath;
+            columns[2] = this._type;
+            common_init(columns);
 
            
         }
@@ -206,12 +206,12 @@ namespace PathEditor
         /// <summary>
         /// Entry 0 is the name, 1 the path and 2 the type; all three become list item columns.
         /// </summary>
-        private void common_init(String [] _name)
+        private void common_init(String [] columns)
         {
             this.mId = Support.UtilLibrary.NewId();
-            this.mLvitem.Text = _name[0];
-            this.mLvitem.SubItems.Add(_name[1]);
-            this.mLvitem.SubItems.Add(_name[2]);
+            this.mLvitem.Text = columns[0];
+            this.mLvitem.SubItems.Add(columns[1]);
+            this.mLvitem.SubItems.Add(columns[2]);
             set_jig();
             sAllCPoints[this.name] = this;
         }
