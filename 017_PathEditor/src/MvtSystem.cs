@@ -183,8 +183,8 @@ namespace PathEditor
 
                 while (workingDist >=firstPointDist) //place backwards down the path.
                 {
-                    ControlPoint _temp = new ControlPoint(spec, string.Format("{0}_{1}", prefix, nextAutoId++), path.name, workingDist.ToString());
-                    path.addedPoints.Add(_temp);
+                    ControlPoint point = new ControlPoint(spec, string.Format("{0}_{1}", prefix, nextAutoId++), path.name, workingDist.ToString());
+                    path.addedPoints.Add(point);
                     pointsPlaced++;
                     workingDist -= distBetweenPoints;
                 }
