@@ -89,8 +89,8 @@ namespace PathEditor
             sw.Write(Owner.asyReader.cpoint);
             foreach (DictionaryEntry path in Owner.gpathsHash)
             {
-                GuidePath temp = (GuidePath)path.Value;
-                foreach (ControlPoint cpoint in temp.addedPoints)
+                GuidePath guidePath = (GuidePath)path.Value;
+                foreach (ControlPoint cpoint in guidePath.addedPoints)
                 {
                     sw.WriteLine(cpoint.ToString());
                 }
