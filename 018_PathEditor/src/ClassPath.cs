@@ -264,7 +264,7 @@ namespace PathEditor
                     foreach (ControlPoint cp in guidepath.existingPoints)
                     {
                         cpoint = cp;
-                        cpointtype = (CPointType)CPointType.sCpointTypes[cp.type];
+                        cpointtype = CPointType.sCpointTypes[cp.type];
 
                         if (UCPanel.SSelectedPointCollection.Contains(cpoint.mId))
                             fillColor = Color.GreenYellow;
@@ -280,7 +280,7 @@ namespace PathEditor
                     foreach (ControlPoint cp in guidepath.addedPoints)
                     {
                         cpoint = cp;
-                        cpointtype = (CPointType)CPointType.sCpointTypes[cp.type];
+                        cpointtype = CPointType.sCpointTypes[cp.type];
 
                         if (UCPanel.SSelectedPointCollection.Contains(cpoint.mId))
                             fillColor = Color.GreenYellow;
@@ -563,7 +563,7 @@ namespace PathEditor
                     {
                         ControlPoint cpoint = cp;
 
-                        CPointType cpointtype = (CPointType)CPointType.sCpointTypes[cp.type];
+                        CPointType cpointtype = CPointType.sCpointTypes[cp.type];
 
                         gpath.Reset();
                         gpath = (System.Drawing.Drawing2D.GraphicsPath)cpoint.mJig.Clone();
@@ -596,7 +596,7 @@ namespace PathEditor
                     {
                         ControlPoint cpoint = cp;
 
-                        CPointType cpointtype = (CPointType)CPointType.sCpointTypes[cp.type];
+                        CPointType cpointtype = CPointType.sCpointTypes[cp.type];
 
                         gpath.Reset();
                         gpath = (System.Drawing.Drawing2D.GraphicsPath)cpoint.mJig.Clone();
@@ -626,7 +626,7 @@ namespace PathEditor
                     {
                         ControlPoint cpoint = cp;
 
-                        CPointType cpointtype = (CPointType)CPointType.sCpointTypes[cp.type];
+                        CPointType cpointtype = CPointType.sCpointTypes[cp.type];
 
                         gpath.Reset();
                         gpath = (System.Drawing.Drawing2D.GraphicsPath)cpoint.mJig.Clone();
@@ -653,7 +653,7 @@ namespace PathEditor
                     {
                         ControlPoint cpoint = cp;
 
-                        CPointType cpointtype = (CPointType)CPointType.sCpointTypes[cp.type];
+                        CPointType cpointtype = CPointType.sCpointTypes[cp.type];
 
                         gpath.Reset();
                         gpath = (System.Drawing.Drawing2D.GraphicsPath)cpoint.mJig.Clone();
