@@ -340,11 +340,11 @@ namespace PathEditor
             rec = new RectangleF();
 
 			float t=0,t2=0;
-            // why do we need to modify the temp radius when it exceeds the width param?
-            float temp;
+            // why do we need to modify bandWidth when it exceeds the width param?
+            float bandWidth;
             // This is the smaller of mRadius and the path width, so mRadius 150 with width 400
             // gives 150. It sets the band between the outer and inner arcs and the arrow's radius.
-            if (mRadius < this.WidthGet()) temp = mRadius; else temp = this.width;
+            if (mRadius < this.WidthGet()) bandWidth = mRadius; else bandWidth = this.width;
             float incr;
 			switch (this.mPathstyle)
 			{
@@ -374,12 +374,12 @@ namespace PathEditor
 
                     angle /= 0.017453292;
 
-                    rec.X = temp / -2;
-                    rec.Y = (float)-Radius - temp / 2;
-                    rec.Width = (float)Radius * 2 + temp;
-                    rec.Height = (float)Radius * 2 + temp;
+                    rec.X = bandWidth / -2;
+                    rec.Y = (float)-Radius - bandWidth / 2;
+                    rec.Width = (float)Radius * 2 + bandWidth;
+                    rec.Height = (float)Radius * 2 + bandWidth;
 
-                    // A non-positive size, as when temp exceeds twice Radius, is clamped to 0.001
+                    // A non-positive size, as when bandWidth exceeds twice Radius, is clamped to 0.001
                     // so AddArc still gets a positive rectangle.
                     if (rec.Width <= 0) { rec.Height = rec.Width = incr = 0.001f; }
                     // GDI+ angles run clockwise from +x because y points down. Starting at 180°
@@ -396,15 +396,15 @@ namespace PathEditor
                     if (rec.Width <= 0) { rec.Height = rec.Width = incr = 0.001f; }
                     Centerline.AddArc(rec.X, rec.Y, rec.Width, rec.Height, 180, (float)angle - 180);
 
-                    rec.X = (float)(temp / 2);
-                    rec.Y = (float)(-Radius + temp / 2);
-                    rec.Width = (float)Radius * 2 - temp;
-                    rec.Height = (float)Radius * 2 - temp;
+                    rec.X = (float)(bandWidth / 2);
+                    rec.Y = (float)(-Radius + bandWidth / 2);
+                    rec.Width = (float)Radius * 2 - bandWidth;
+                    rec.Height = (float)Radius * 2 - bandWidth;
 
                     if (rec.Width <= 0) { rec.Height = rec.Width = incr = 0.001f; }
                     // The inner edge runs back from the end angle to 180°, so CloseFigure joins it
                     // to the outer edge. The outline then encloses the band between radius Radius
-                    // + temp/2 and Radius - temp/2.
+                    // + bandWidth/2 and Radius - bandWidth/2.
                     mOutlinegp.AddArc(rec.X, rec.Y, rec.Width, rec.Height, (float)angle, 180 - (float)angle);
                     mOutlinegp.CloseFigure();
 
@@ -431,7 +431,7 @@ namespace PathEditor
                     LengthSet(cPoint / 100);
 
                     SizeControlPoints();
-                    ArrowOnArc(t, temp, -1);
+                    ArrowOnArc(t, bandWidth, -1);
 
                     break;
                 #endregion
@@ -460,9 +460,9 @@ namespace PathEditor
                     // about -π/2.
                     AngleSweepSet((float)(180 - angle) * -0.017453292f);
 
-                    rec.X = temp / -2 - (float)(Radius * 2);
-                    rec.Y = (float)-Radius - temp / 2;
-                    rec.Width = (float)(Radius * 2 + temp);
+                    rec.X = bandWidth / -2 - (float)(Radius * 2);
+                    rec.Y = (float)-Radius - bandWidth / 2;
+                    rec.Width = (float)(Radius * 2 + bandWidth);
                     rec.Height = rec.Width;
                     if (rec.Width <= 0) { rec.Height = rec.Width = incr = 0.001f; }
                     mOutlinegp.AddArc(rec.X, rec.Y, rec.Width, rec.Height, 0, 180 - (float)angle);
@@ -476,9 +476,9 @@ namespace PathEditor
                     if (rec.Width <= 0) { rec.Height = rec.Width = incr = 0.001f; }
                     Centerline.AddArc(rec.X, rec.Y, rec.Width, rec.Height, 0, 180 - (float)angle);
 
-                    rec.X = (float)(temp / 2 - (float)(Radius * 2));
-                    rec.Y = (float)(-Radius + temp / 2);
-                    rec.Width = (float)Radius * 2 - temp;
+                    rec.X = (float)(bandWidth / 2 - (float)(Radius * 2));
+                    rec.Y = (float)(-Radius + bandWidth / 2);
+                    rec.Width = (float)Radius * 2 - bandWidth;
                     rec.Height = rec.Width;
                     if (rec.Width <= 0) { rec.Height = rec.Width = incr = 0.001f; }
                     mOutlinegp.AddArc(rec.X, rec.Y, rec.Width, rec.Height, -(float)angle + 180, (float)angle - 180);
@@ -498,7 +498,7 @@ namespace PathEditor
                     LengthSet(cPoint / 100);
 
                     SizeControlPoints();
-                    ArrowOnArc(t, temp, 1);
+                    ArrowOnArc(t, bandWidth, 1);
                     break;
                 #endregion
 
@@ -745,7 +745,7 @@ namespace PathEditor
 		}
 
         // draw a directional arrow on the end of an arc
-		public void ArrowOnArc(float temp,float width,int negative)
+		public void ArrowOnArc(float outerRadius,float width,int negative)
 		{
 			PointF[] pt = new PointF[3];
 			GraphicsPath DrawPath = new GraphicsPath();
@@ -758,12 +758,12 @@ namespace PathEditor
 			float distA=0;
 			float propA=0.5f;
 
-			// temp here is the outer radius and width the band, so temp - width/2 is the
+			// width is the band, so outerRadius - width/2 is the
 			// centre-line radius. The point sits at half the sweep (propA 0.5): radius 100 and
 			// negative·sweep of π/2 give about (29.3, -70.7).
-			thispoint.X =  (-temp + (float)(width / 2)) * (float)Math.Cos(negative * sweepAngle * (propA + distA));
-			thispoint.Y =  (-temp + (float)(width / 2)) * (float)Math.Sin(negative * sweepAngle * (propA + distA));
-			thispoint.X += temp - width / 2;
+			thispoint.X =  (-outerRadius + (float)(width / 2)) * (float)Math.Cos(negative * sweepAngle * (propA + distA));
+			thispoint.Y =  (-outerRadius + (float)(width / 2)) * (float)Math.Sin(negative * sweepAngle * (propA + distA));
+			thispoint.X += outerRadius - width / 2;
 
 			// The head size is fixed at 50 scaled by arrowsize, whatever the path width. With
 			// arrowsize 0.5 the head is 50 deep and 100 wide.
