@@ -850,13 +850,13 @@ namespace PathEditor
 		{
 			// Dividing by the zoom brings the mouse back to the scale of the ends, which are in
 			// cm.
-			PointF tmp = new PointF(mouse.X / UCPanel.ZoomLevel, mouse.Y / UCPanel.ZoomLevel);
+			PointF mouseCm = new PointF(mouse.X / UCPanel.ZoomLevel, mouse.Y / UCPanel.ZoomLevel);
 
             float dist1, dist2, dist3;
 
             dist1 = (float)Math.Sqrt(Math.Pow((guidepath.endPoint.getX() - guidepath.begPoint.getX()), 2) + Math.Pow((guidepath.endPoint.getY() - guidepath.begPoint.getY()), 2));
-            dist2 = (float)Math.Sqrt(Math.Pow((tmp.X - guidepath.begPoint.getX()), 2) + Math.Pow((tmp.Y - guidepath.begPoint.getY()), 2));
-            dist3 = (float)Math.Sqrt(Math.Pow((tmp.X - guidepath.endPoint.getX()), 2) + Math.Pow((tmp.Y - guidepath.endPoint.getY()), 2));
+            dist2 = (float)Math.Sqrt(Math.Pow((mouseCm.X - guidepath.begPoint.getX()), 2) + Math.Pow((mouseCm.Y - guidepath.begPoint.getY()), 2));
+            dist3 = (float)Math.Sqrt(Math.Pow((mouseCm.X - guidepath.endPoint.getX()), 2) + Math.Pow((mouseCm.Y - guidepath.endPoint.getY()), 2));
 
             // By the triangle inequality the result is never positive, and it is 0 only on the
             // segment between the ends. Ends (0,0) and (300,400) with the point (300,0) give 500 -
