@@ -707,9 +707,9 @@ namespace PathEditor
 												}
 												
 												pth = (ClassPath) mTwoClosestPathEnds.GetByIndex(mTwoClosestPathEnds.Count - 1);
-												FormMain.WorkerHash.Add(pth.mId, (ClassPath)pth);
+												FormMain.WorkerHash.Add(pth.mId, pth);
 
-												MyMainForm.BackGroundWorkerGenerate.RunWorkerAsync((UserSpec)us);
+												MyMainForm.BackGroundWorkerGenerate.RunWorkerAsync(us);
 											}
 											else if( sSelectedPathCollection.Count > 0 )
 											{
@@ -731,7 +731,7 @@ namespace PathEditor
 													// do not alter the set being processed.
 													FormMain.WorkerHash = (Hashtable)UCPanel.sSelectedPathCollection.Clone();
 
-													MyMainForm.BackGroundWorkerGenerate.RunWorkerAsync((UserSpec)us);
+													MyMainForm.BackGroundWorkerGenerate.RunWorkerAsync(us);
 
 													MyMainForm.lvpaths.EndUpdate();
 													MyMainForm.lvpnts_added.EndUpdate();
@@ -753,7 +753,7 @@ namespace PathEditor
 
 													FormMain.WorkerHash = (Hashtable)ClassPath.sSimObjects.Clone();
 
-													MyMainForm.BackGroundWorkerGenerate.RunWorkerAsync((UserSpec)us);
+													MyMainForm.BackGroundWorkerGenerate.RunWorkerAsync(us);
 
 													MyMainForm.lvpaths.EndUpdate();
 													MyMainForm.lvpnts_added.EndUpdate();
