@@ -240,7 +240,7 @@ namespace PathEditor
             {
                 gpdraw2.Transform(mat);
 
-                if (MyMainForm.ComboBoxArrows.Checked) PathEditor.UCPanel.Gfx.DrawPath(penColor, gpdraw2);
+                if (MyMainForm.CheckBoxArrows.Checked) PathEditor.UCPanel.Gfx.DrawPath(penColor, gpdraw2);
 
 
             }
@@ -259,7 +259,7 @@ namespace PathEditor
                 CPointType cpointtype;
 
                 // draw pre-existing points in DB from XML
-                if (MyMainForm.ComboBoxExisting.Checked)
+                if (MyMainForm.CheckBoxExisting.Checked)
                 {
                     foreach (ControlPoint cp in guidepath.existingPoints)
                     {
@@ -275,7 +275,7 @@ namespace PathEditor
                     }
                 }
 
-                if (MyMainForm.ComboBoxAdded.Checked)
+                if (MyMainForm.CheckBoxAdded.Checked)
                 {
                     foreach (ControlPoint cp in guidepath.addedPoints)
                     {

@@ -17,9 +17,9 @@ namespace PathEditor
         /// </summary>
         public static Hashtable WorkerHash = new Hashtable();
 
-        public CheckBox ComboBoxArrows;
-        public CheckBox ComboBoxExisting;
-        public CheckBox ComboBoxAdded;
+        public CheckBox CheckBoxArrows;
+        public CheckBox CheckBoxExisting;
+        public CheckBox CheckBoxAdded;
         public ToolStripButton ButtonPan;
         public ToolStripButton ButtonZoom;
         public ListView lvpaths;
@@ -478,12 +478,12 @@ namespace PathEditor
             ButtonPan.Click += delegate { SetMouseMode(ButtonPan.Checked ? UCPanel.MouseMode.Edit : UCPanel.MouseMode.Pan); };
             ButtonZoom = new ToolStripButton("Zoom");
             ButtonZoom.Click += delegate { SetMouseMode(ButtonZoom.Checked ? UCPanel.MouseMode.Edit : UCPanel.MouseMode.Zoom); };
-            ComboBoxArrows = NewCheck("Arrows");
-            ComboBoxExisting = NewCheck("Existing points");
-            ComboBoxAdded = NewCheck("Added points");
+            CheckBoxArrows = NewCheck("Arrows");
+            CheckBoxExisting = NewCheck("Existing points");
+            CheckBoxAdded = NewCheck("Added points");
             ToolStrip tools = new ToolStrip();
             tools.Items.AddRange(new ToolStripItem[] { ButtonPan, ButtonZoom, new ToolStripSeparator(),
-                new ToolStripControlHost(ComboBoxArrows), new ToolStripControlHost(ComboBoxExisting), new ToolStripControlHost(ComboBoxAdded) });
+                new ToolStripControlHost(CheckBoxArrows), new ToolStripControlHost(CheckBoxExisting), new ToolStripControlHost(CheckBoxAdded) });
 
             TabControl tabs = new TabControl();
             tabs.Dock = DockStyle.Fill;
