@@ -428,15 +428,15 @@ Module Module1
     ''' </summary>
     Public Function whichtemplate() As Integer
         If frm_main.ConveyorToolStripMenuItem.Checked = True Then
-            Return 0
+            Return e_style.conveyor
         ElseIf frm_main.PathMoverToolStripMenuItem.Checked = True Then
-            Return 1
+            Return e_style.pathmover
         ElseIf frm_main.PowerFreeToolStripMenuItem.Checked = True Then
-            Return 3
+            Return e_style.powerandfree
         ElseIf frm_main.ASRSToolStripMenuItem.Checked = True Then
-            Return 2
+            Return e_style.asrs
         Else
-            Return 4
+            Return e_style.bridgecrane
         End If
     End Function
     Public Sub draw_path()
@@ -476,7 +476,7 @@ Module Module1
                     ' the width times the arrow factor: width 2 with factor 0.5 gives 0.5.
                     If defs.def_cpp(m_whichtemplate).arrow > 0 Then 'draw an arrow
                         Select Case casted.m_path.a(0).style
-                            Case 1, 3
+                            Case e_style.pathmover, e_style.powerandfree
                                 arrow_offset = 0.25
                             Case Else
                                 arrow_offset = casted.m_path.a(0).w / 2 * defs.def_cpp(m_whichtemplate).arrow
@@ -513,7 +513,7 @@ Module Module1
                         Select Case casted.m_path.a(0).style
                             ' Only these styles get end verticals in the side view; the other
                             ' styles show just the top line.
-                            Case 0, 2, 4
+                            Case e_style.conveyor, e_style.asrs, e_style.bridgecrane
                                 casted.m_gfx.DrawLine(mypen, tmp_rect.X, tmp_rect.Y, tmp_rect.X, tmp_rect.Y + tmp_rect.Height)
                                 casted.m_gfx.DrawLine(mypen, tmp_rect.X + tmp_rect.Width, tmp_rect.Y, tmp_rect.X + tmp_rect.Width, tmp_rect.Y + tmp_rect.Height)
 

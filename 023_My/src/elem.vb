@@ -1084,7 +1084,7 @@ Public Class elem
             Dim rect_space As Rectangle
             ' A view must be selected in cb_views. And evaluates both operands, so SelectedItem is
             ' read here even when the style is not 2.
-            If casted.m_path.a(0).style = 2 And Not casted.cb_views.SelectedItem.ToString = "right" Then
+            If casted.m_path.a(0).style = e_style.asrs And Not casted.cb_views.SelectedItem.ToString = "right" Then
                 offs_front = 1
             Else
                 offs_front = 0
