@@ -29,14 +29,14 @@ Module StartupModule
         'hanlde the command line
         If CmdArgs.Length = 0 Then
             Shell.ShowDialog()
-            Return CInt(0)
+            Return 0
         End If
 
         ' Loop through the command line
         Dim i As Integer
         ' A switch takes the following argument; a later repeat overrides an earlier one, and a
         ' switch given last is ignored.
-        For i = CInt(0) To CmdArgs.Length - 1
+        For i = 0 To CmdArgs.Length - 1
             ' Destination switch
             If CmdArgs(i) = "-d" Then
                 ' Destination path
@@ -62,23 +62,22 @@ Module StartupModule
                 blc = InStrRev(dest, "\")
                 ' InStrRev gives the 1-based position of the last backslash, so for
                 ' "C:\out\mod.xml" blc is 7, root is "C:\out" and the name is "mod.xml".
-                root = If(blc > 0, dest.Substring(0, CInt(blc - 1)), System.IO.Directory.GetCurrentDirectory())
+                root = If(blc > 0, dest.Substring(0, blc - 1), System.IO.Directory.GetCurrentDirectory())
                 filename = dest.Substring(blc)
                 temp = filename.Split(New Char() {"."c})
                 ' Only the text before the first dot is kept, so "a.b.xml" becomes "a".
                 filename = temp(0)
             Else
                 blc = InStrRev(source, "\")
-                root = If(blc > 0, source.Substring(0, CInt(blc - 1)), System.IO.Directory.GetCurrentDirectory())
+                root = If(blc > 0, source.Substring(0, blc - 1), System.IO.Directory.GetCurrentDirectory())
                 filename = source.Substring(blc)
                 temp = filename.Split(New Char() {"."c})
                 filename = temp(0)
-                root = CStr(root)
             End If
 
             ' Clearing first makes Err.Number reflect only CreateDirectory.
             Err.Clear()
-            System.IO.Directory.CreateDirectory(CStr(root))
+            System.IO.Directory.CreateDirectory(root)
 
             If Err.Number <> 0 Then
                 Shell.ErrorCode = frmS8.Error.Destination
@@ -93,7 +92,7 @@ Module StartupModule
         'since we ran from the command line, clean up
         Environment.Exit(Shell.CheckForErrors)
 
-        Return CInt(0)
+        Return 0
 
     End Function
 
