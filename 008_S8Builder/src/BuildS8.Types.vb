@@ -131,9 +131,9 @@ Partial Public Class BuildS8
 
     End Function
     Public Sub ReNumberIDs()
-        Dim strID As Integer
+        Dim oldID As Integer
         Dim newID As Integer = 1
-        Dim intID As Integer
+        Dim highestID As Integer
         Dim qtyID As Integer = mXmlS8Document.GetElementsByTagName("SimulationObject").Count()
         Dim xmlSimObject As Xml.XmlElement
         Dim xmlID As Xml.XmlElement
@@ -141,18 +141,18 @@ Partial Public Class BuildS8
         Dim xmlIDList As Xml.XmlNodeList
         For Each xmlSimObject In xmlSimObjectList
             ' Every SimulationObject needs a numeric ID attribute, or CInt raises an error.
-            strID = CInt(xmlSimObject.GetAttribute("ID"))
-            If intID < strID Then intID = strID
+            oldID = CInt(xmlSimObject.GetAttribute("ID"))
+            If highestID < oldID Then highestID = oldID
         Next
         ' Renumbering runs only when IDs have grown sparse. With 5 objects and a highest ID of 300
         ' they become 1 to 5, but a highest ID of 50 leaves them unchanged.
-        If intID > qtyID + 100 Then
+        If highestID > qtyID + 100 Then
             For Each xmlSimObject In xmlSimObjectList
-                strID = CInt(xmlSimObject.GetAttribute("ID"))
+                oldID = CInt(xmlSimObject.GetAttribute("ID"))
                 xmlSimObject.Attributes("ID").InnerXml = newID
                 xmlIDList = mXmlS8Document.SelectNodes("descendant::ObjectID")
                 For Each xmlID In xmlIDList
-                    If CInt(xmlID.InnerText) = strID Then
+                    If CInt(xmlID.InnerText) = oldID Then
                         ' New references are stored negated so that a later pass cannot mistake an
                         ' already renumbered value for an old ID that it still has to match.
                         xmlID.InnerText = "-" & newID
