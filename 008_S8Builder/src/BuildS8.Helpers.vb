@@ -488,7 +488,7 @@ Partial Public Class BuildS8
             intSenderOutrouteMode = GetXMLNumber(xmlNodeLoop, "InRoutemode")
             If blnWorkCenter Then
                 If Not SupportedRouteIn(intSenderOutrouteMode) Then
-                    sSenderName = CType(xmlNodeLoop, XmlElement).GetAttribute("Name")
+                    sSenderName = xmlNodeLoop.GetAttribute("Name")
                     FormS8.rtfMsg.Text = FormS8.rtfMsg.Text & "Unsupported routing " & vbTab & "Route In" & vbTab & sSenderName & vbTab & RouteModeIn(intSenderOutrouteMode) & vbTab & "route behavior will be passive" & vbCrLf
                     xmlNodeInner = CType(xmlNodeLoop.SelectSingleNode("InRoutemode"), XmlElement)
                     xmlNodeInner.InnerXml = "7"
@@ -546,8 +546,8 @@ Partial Public Class BuildS8
                         ' lists the sender's Index. Links are matched by ObjectID against Index,
                         ' not by name.
                         If blnFoundSender And blnFoundReceiver Then
-                            sSenderName = CType(xmlNodeLoop, XmlElement).GetAttribute("Name")
-                            sReceiverName = CType(xmlNodeTrim, XmlElement).GetAttribute("Name")
+                            sSenderName = xmlNodeLoop.GetAttribute("Name")
+                            sReceiverName = xmlNodeTrim.GetAttribute("Name")
                             sOutRoutemode = RouteMode(intSenderOutrouteMode)
                             sInRoutemode = RouteModeIn(intReceiverInRoutemode)
                             FormS8.rtfMsg.Text = FormS8.rtfMsg.Text & "Ambiguous routing " & vbTab & "Route In" & vbTab & sReceiverName & vbTab & sInRoutemode & vbTab & "Route Out" & vbTab & sSenderName & vbTab & sOutRoutemode & vbTab & "changing RouteIn to passive" & vbCrLf
