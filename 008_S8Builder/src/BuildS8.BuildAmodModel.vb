@@ -32,8 +32,8 @@ Partial Public Class BuildS8
 
         Dim I As Integer
         Dim iTemp As Integer
-        Dim iTemp1 As Integer
-        Dim iTemp2 As Integer
+        Dim iAttbat As Integer
+        Dim iChangeOverStyle As Integer
         Dim sTemp As String
         Dim dTemp As Double
         Dim dLength As Double
@@ -647,10 +647,10 @@ Partial Public Class BuildS8
                 Else
                     iTemp = GetXMLNumber(XMLObject, "MaxConts")
                     If iTemp >= 0 Then
-                        iTemp1 = GetXMLNumber(XMLObject, "Attbat")
+                        iAttbat = GetXMLNumber(XMLObject, "Attbat")
                         ' Label batching overrides MaxConts. The capacity is set to BIGNUMBER
                         ' whenever Attbat is set.
-                        If iTemp1 > 0 Then
+                        If iAttbat > 0 Then
                             msObjectInitFunc &= vbTab & "set Centity(" & ObjectID & ") capacity = BIGNUMBER   /* work center capacity " & ObjectName & " */" & vbCrLf
                         Else
                             msObjectInitFunc &= vbTab & "set Centity(" & ObjectID & ") capacity = " & iTemp & "/* work center capacity " & ObjectName & " */" & vbCrLf
@@ -750,8 +750,8 @@ Partial Public Class BuildS8
                     mobjSourceLogic.AddAfter(vbTab & "set VrTimingCO(AiID," & (I + 1) & ") = " & dTemp)
                 Next
                 XMLDimension = XMLObject.SelectSingleNode("descendant::ChangeOverStyle")
-                iTemp2 = CInt(Val(XMLDimension.InnerXml))
-                mobjSourceLogic.AddAfter(vbTab & "set ViCOStyle(AiID) = " & iTemp2)
+                iChangeOverStyle = CInt(Val(XMLDimension.InnerXml))
+                mobjSourceLogic.AddAfter(vbTab & "set ViCOStyle(AiID) = " & iChangeOverStyle)
                 XMLDimension = XMLObject.SelectSingleNode("descendant::Work_time_between_setups")
                 dTemp = Val(XMLDimension.InnerXml)
                 mobjSourceLogic.AddAfter(vbTab & "set VrWork_time_between_CO(AiID) = " & dTemp)
@@ -790,7 +790,7 @@ Partial Public Class BuildS8
                 ' ChangeOverStyle -1 means setups are required. Only then, and only with a
                 ' positive ChangeOverLabel, is AiCo pointed at that label on the released
                 ' load.
-                If iTemp2 = -1 Then ' sets up required 
+                If iChangeOverStyle = -1 Then ' sets up required 
                     XMLDimension = XMLObject.SelectSingleNode("descendant::ChangeOverLabel")
                     If Not XMLDimension Is Nothing Then
                         iTemp = CInt(Val(XMLDimension.InnerXml))
