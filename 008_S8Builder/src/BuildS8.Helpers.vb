@@ -321,10 +321,10 @@ Partial Public Class BuildS8
         Dim xmlNode As XmlElement
         xmlNode = xmlElement.SelectSingleNode("descendant::SampleData")
         Dim intDistrib As Integer = GetXMLNumber(xmlNode, "DistribType")
-        Dim strParam1 As Double = GetXMLNumber(xmlNode, "DistParam1")
-        Dim strParam2 As Double = GetXMLNumber(xmlNode, "DistParam2")
-        Dim strParam3 As Double = GetXMLNumber(xmlNode, "DistParam3")
-        Dim strParam4 As Double = GetXMLNumber(xmlNode, "DistParam4")
+        Dim dblParam1 As Double = GetXMLNumber(xmlNode, "DistParam1")
+        Dim dblParam2 As Double = GetXMLNumber(xmlNode, "DistParam2")
+        Dim dblParam3 As Double = GetXMLNumber(xmlNode, "DistParam3")
+        Dim dblParam4 As Double = GetXMLNumber(xmlNode, "DistParam4")
         Dim dblLowerBound As Double = GetXMLNumber(xmlElement, "LowerBound")
         Dim dblUpperBound As Double = GetXMLNumber(xmlElement, "UpperBound")
 
@@ -335,7 +335,7 @@ Partial Public Class BuildS8
         strCode &= vbTab & vbTab & "set theParam1 = " & dblLowerBound & "    /* rescan lower range */" & vbCrLf
         strCode &= vbTab & vbTab & "set theParam2 = " & dblUpperBound & "    /* rescan upper range */" & vbCrLf
         strCode &= vbTab & vbTab & "while (1=1) begin" & vbCrLf
-        strCode &= vbTab & vbTab & vbTab & "set VrTemp = Fdistribution( " & intDistrib & "," & strParam1 & "," & strParam2 & "," & strParam3 & "," & strParam4 & ",null)" & vbCrLf
+        strCode &= vbTab & vbTab & vbTab & "set VrTemp = Fdistribution( " & intDistrib & "," & dblParam1 & "," & dblParam2 & "," & dblParam3 & "," & dblParam4 & ",null)" & vbCrLf
         ' When a side's flag is false, a sample outside that bound is clamped to the bound.
         strCode &= vbTab & vbTab & vbTab & "if (VrTemp<theParam1 and ViX = false) then begin" & vbCrLf
         strCode &= vbTab & vbTab & vbTab & vbTab & vbTab & "set VrTemp = theParam1 /* if lower rescan is false */" & vbCrLf
@@ -359,11 +359,11 @@ Partial Public Class BuildS8
         Dim xmlNode As XmlElement
         xmlNode = xmlElement.SelectSingleNode("descendant::SampleData")
         Dim intDistrib As Integer = GetXMLNumber(xmlNode, "DistribType")
-        Dim strParam1 As Double = GetXMLNumber(xmlNode, "DistParam1")
-        Dim strParam2 As Double = GetXMLNumber(xmlNode, "DistParam2")
-        Dim strParam3 As Double = GetXMLNumber(xmlNode, "DistParam3")
-        Dim strParam4 As Double = GetXMLNumber(xmlNode, "DistParam4")
-        strCode &= vbTab & vbTab & "return Fdistribution( " & intDistrib & "," & strParam1 & "," & strParam2 & "," & strParam3 & "," & strParam4 & ",null)" & vbCrLf
+        Dim dblParam1 As Double = GetXMLNumber(xmlNode, "DistParam1")
+        Dim dblParam2 As Double = GetXMLNumber(xmlNode, "DistParam2")
+        Dim dblParam3 As Double = GetXMLNumber(xmlNode, "DistParam3")
+        Dim dblParam4 As Double = GetXMLNumber(xmlNode, "DistParam4")
+        strCode &= vbTab & vbTab & "return Fdistribution( " & intDistrib & "," & dblParam1 & "," & dblParam2 & "," & dblParam3 & "," & dblParam4 & ",null)" & vbCrLf
         strCode &= vbTab & "end" & vbCrLf
         MakeNamed = strCode
     End Function
