@@ -24,8 +24,6 @@ Public Class UC_numericupdown
     End Sub
 
     Private Sub N2_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles N2.ValueChanged
-        Dim d As Double
-        d = sender.value
 
         ' Changing N1 runs its handler, which also sets the width and redraws the tab.
         N1.Value = sender.value
@@ -33,8 +31,6 @@ Public Class UC_numericupdown
     End Sub
 
     Private Sub N3_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles N3.ValueChanged
-        Dim d As Double
-        d = sender.value
 
         N1.Value = sender.value
         N2.Value = sender.value
