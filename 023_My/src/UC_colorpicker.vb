@@ -5,13 +5,13 @@ Public Class UC_colorpicker
     Public b As Short
     Public change_listview As Boolean
 
-    Public Sub New(ByVal bUseTransparency As Boolean, ByVal [_bool] As Boolean)
+    Public Sub New(ByVal bUseTransparency As Boolean, ByVal bChangeListview As Boolean)
 
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        change_listview = [_bool]
+        change_listview = bChangeListview
         c_cbuttons.Add(Button1)
         c_cbuttons.Add(Button2)
         c_cbuttons.Add(Button3)
@@ -40,9 +40,9 @@ Public Class UC_colorpicker
     End Sub
 
     'Disables or enables all of the color buttons
-    Public Sub disable(ByVal [_bool] As Boolean, ByVal _sel As Integer)
+    Public Sub disable(ByVal bDisable As Boolean, ByVal _sel As Integer)
 
-        If [_bool] Then 'disable the toolbox controls
+        If bDisable Then 'disable the toolbox controls
 
             ' Greying the swatches and making them flat hides the current colour and its marker
             ' until set_button_color runs again.
