@@ -389,7 +389,7 @@ Public Class UC_Panel
         floorbrush.Dispose()
     End Sub
     Sub find_elements()
-        Dim r, s, t As Rectangle
+        Dim overlap, frameRect, squareRect As Rectangle
 
         ' ListView1 item i must match template part i. Every part is deselected before testing, so
         ' parts the frame misses end up unselected.
@@ -404,32 +404,32 @@ Public Class UC_Panel
                         Case "top"
                             ' Squares map to pixels like the box: offset plus (0)*zoom for the
                             ' position and (1)*zoom for the size.
-                            t.X = HScrollBar1.Value + squ.l(0) * m_zoomfactor
-                            t.Y = VScrollBar1.Value + squ.w(0) * m_zoomfactor
-                            t.Width = (squ.l(1) * m_zoomfactor)
-                            t.Height = (squ.w(1) * m_zoomfactor)
+                            squareRect.X = HScrollBar1.Value + squ.l(0) * m_zoomfactor
+                            squareRect.Y = VScrollBar1.Value + squ.w(0) * m_zoomfactor
+                            squareRect.Width = (squ.l(1) * m_zoomfactor)
+                            squareRect.Height = (squ.w(1) * m_zoomfactor)
 
                         Case "right"
-                            t.X = HScrollBar1.Value + squ.l(0) * m_zoomfactor
-                            t.Y = VScrollBar1.Value + squ.h(0) * m_zoomfactor
-                            t.Width = (squ.l(1) * m_zoomfactor)
-                            t.Height = (squ.h(1) * m_zoomfactor)
+                            squareRect.X = HScrollBar1.Value + squ.l(0) * m_zoomfactor
+                            squareRect.Y = VScrollBar1.Value + squ.h(0) * m_zoomfactor
+                            squareRect.Width = (squ.l(1) * m_zoomfactor)
+                            squareRect.Height = (squ.h(1) * m_zoomfactor)
 
                         Case "front"
-                            t.X = HScrollBar1.Value + squ.w(0) * m_zoomfactor
-                            t.Y = VScrollBar1.Value + squ.h(0) * m_zoomfactor
-                            t.Width = (squ.w(1) * m_zoomfactor)
-                            t.Height = (squ.h(1) * m_zoomfactor)
+                            squareRect.X = HScrollBar1.Value + squ.w(0) * m_zoomfactor
+                            squareRect.Y = VScrollBar1.Value + squ.h(0) * m_zoomfactor
+                            squareRect.Width = (squ.w(1) * m_zoomfactor)
+                            squareRect.Height = (squ.h(1) * m_zoomfactor)
                     End Select
 
 
                     ' A part seen edge-on maps to zero pixels. One pixel lets it pass the non-zero
                     ' intersection test below.
-                    If t.Height = 0 Then
-                        t.Height = 1
+                    If squareRect.Height = 0 Then
+                        squareRect.Height = 1
                     End If
-                    If t.Width = 0 Then
-                        t.Width = 1
+                    If squareRect.Width = 0 Then
+                        squareRect.Width = 1
                     End If
 
 
@@ -437,36 +437,36 @@ Public Class UC_Panel
                     ' inside the frame. Dragging rightward selects on any overlap. Negative sides
                     ' are flipped first, and the first matching square selects the part.
                     If m_banding.Width < 0 Then
-                        s.X = m_banding.X + m_banding.Width
-                        s.Width = -(m_banding.Width)
+                        frameRect.X = m_banding.X + m_banding.Width
+                        frameRect.Width = -(m_banding.Width)
                         If m_banding.Height < 0 Then
-                            s.Y = m_banding.Y + m_banding.Height
-                            s.Height = -(m_banding.Height)
+                            frameRect.Y = m_banding.Y + m_banding.Height
+                            frameRect.Height = -(m_banding.Height)
                         Else
-                            s.Y = m_banding.Y
-                            s.Height = m_banding.Height
+                            frameRect.Y = m_banding.Y
+                            frameRect.Height = m_banding.Height
                         End If
-                        If (s.Contains(t)) Then
+                        If (frameRect.Contains(squareRect)) Then
                             frm_main.ListView1.Focus()
                             frm_main.ListView1.Items.Item(i).Selected = True
                             frm_main.ListView1.EnsureVisible(i)
                             Exit For
                         End If
                     Else
-                        s = m_banding
+                        frameRect = m_banding
                         If m_banding.Height < 0 Then
-                            s.Y = m_banding.Y + m_banding.Height
-                            s.Height = -(m_banding.Height)
+                            frameRect.Y = m_banding.Y + m_banding.Height
+                            frameRect.Height = -(m_banding.Height)
                         End If
                         ' With Ctrl held, a square that wholly contains the frame ends the check
                         ' of this part and leaves it unselected.
-                        If t.Contains(s) Then
+                        If squareRect.Contains(frameRect) Then
                             If bKeycontrol Then
                                 Exit For
                             End If
                         End If
-                        r = Rectangle.Intersect(s, t)
-                        If Not r.Width = 0 And Not r.Height = 0 Then
+                        overlap = Rectangle.Intersect(frameRect, squareRect)
+                        If Not overlap.Width = 0 And Not overlap.Height = 0 Then
                             frm_main.ListView1.Focus()
                             frm_main.ListView1.Items.Item(i).Selected = True
                             frm_main.ListView1.EnsureVisible(i)
