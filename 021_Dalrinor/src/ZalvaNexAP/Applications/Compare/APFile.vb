@@ -102,7 +102,7 @@ Namespace ZalvaNexAP.Applications.Compare
             aLine = aSR.ReadLine
             If aLine.IndexOf("~"c) <> 0 Then
               GotFirstLine = True
-              theFlds = aLine.Split(CChar(Chr(9)))
+              theFlds = aLine.Split(Chr(9))
               For i = 0 To theFlds.Length - 1
                 If theFlds(i) = aFileData.FileSchema.NonNormalizedKeyField Then
                   FoundKeyField(S) = True
@@ -170,7 +170,7 @@ Namespace ZalvaNexAP.Applications.Compare
 
       'get header record first
       aLine = PreviewData.Header(Which, StationData)
-      theFlds = aLine.Split(CChar(Chr(9)))
+      theFlds = aLine.Split(Chr(9))
       For Fx = 0 To theFlds.Length - 1
         ' Preview headers use the raw name as both name and standard name, with no field mapping.
         aHF = New APHeaderField(FieldData(Fx), FieldData(Fx), Fx)
@@ -191,7 +191,7 @@ Namespace ZalvaNexAP.Applications.Compare
         If aLine = String.Empty Then
           Exit Do
         End If
-        theFlds = aLine.Split(CChar(Chr(9)))
+        theFlds = aLine.Split(Chr(9))
 
         'Establish hierarchy
         MatchedToRec = False
@@ -283,7 +283,7 @@ Namespace ZalvaNexAP.Applications.Compare
 
           If aLine.IndexOf("~"c) <> 0 AndAlso aLine.Trim().Length > 0 Then
             GetFinalFields = True
-            theFlds = aLine.Split(CChar(Chr(9)))
+            theFlds = aLine.Split(Chr(9))
 
             For Fx = 0 To theFlds.Length - 1
               If aFileData.FileSchema.IsAutoModReportSchema Then
@@ -330,7 +330,7 @@ Namespace ZalvaNexAP.Applications.Compare
 
           If aLine.IndexOf("~"c) <> 0 AndAlso aLine.Trim().Length > 0 Then
 
-            theFlds = aLine.Split(CChar(Chr(9)))
+            theFlds = aLine.Split(Chr(9))
 
             'Establish hierarchy
             MatchedToRec = False
@@ -469,7 +469,7 @@ Namespace ZalvaNexAP.Applications.Compare
         End If
       End If
 
-      Dim AMR As String() = theLine.Split(CChar(Chr(9)))
+      Dim AMR As String() = theLine.Split(Chr(9))
       If AutoModNameIndex >= 0 AndAlso AutoModNameIndex < AMR.Length Then
         ' Name values starting with "@" or "~Report" mark snapshot lines. The saved time drops
         ' their first character.
@@ -512,7 +512,7 @@ Namespace ZalvaNexAP.Applications.Compare
       MyCompareString = String.Empty
 
       Dim Flds() As String, theIndex As Integer
-      Flds = MyDataDefinitionLine.Split(CChar(Chr(9)))
+      Flds = MyDataDefinitionLine.Split(Chr(9))
       For Each ix As Object In theIndexes
         theIndex = CInt(ix)
         MyCompareString &= "|" & ACTable.GetFieldContents(Flds, theIndex)
