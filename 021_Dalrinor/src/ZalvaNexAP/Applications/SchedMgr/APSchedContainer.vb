@@ -448,8 +448,8 @@ Public Class APSchedNode
         mySeq = GetSequenceNumber(theFlds, theSC)
         myData = theData
         For ISub = 0 To Keys.Length - 1 '
-            RawKey = CType(Keys(ISub), SchedFields)
-            NewEntityType = CType(SubKeys(ISub), String)
+            RawKey = Keys(ISub)
+            NewEntityType = SubKeys(ISub)
             theFld = theSC.GetFieldEntry(theFlds, RawKey)
             ' A key field can name several entities separated by "|", such as "S1|S2", and names
             ' with no matching entity are skipped.
