@@ -557,7 +557,7 @@ Public Class ACDirCompare
     ''' throws.
     ''' </summary>
     Private Function DisplayCount() As Integer
-        Return CInt(Me.picLFileNames.Height \ MyMaxHeight)
+        Return Me.picLFileNames.Height \ MyMaxHeight
     End Function
 
     ''' <summary>
