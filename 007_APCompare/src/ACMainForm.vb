@@ -410,7 +410,7 @@ Public Class ACMainForm
 
                 Dim myFC As New ACFileCompare(GetSelectedColorScheme, theACTable, theTab, False)
                 AddHandler myFC.OverviewChanged, AddressOf OverviewChanged_Handler
-                myFC.Owner = CType(Me, Form)
+                myFC.Owner = Me
                 myFC.Font = APConstants.DEFAULT_FONT
                 myFC.Dock = DockStyle.Fill
                 myFC.TabStop = False
@@ -449,7 +449,7 @@ Public Class ACMainForm
                 Next
 
                 'Create at tab page
-                Dim myDC As New ACTabPage("New Directory Compare", ACTabPage.TabType.DirectoryCompare, CType(Me, Form), GetSelectedColorScheme())
+                Dim myDC As New ACTabPage("New Directory Compare", ACTabPage.TabType.DirectoryCompare, Me, GetSelectedColorScheme())
                 ' Registered before the tab is added and selected, so the selection below already
                 ' refreshes the main form through this handler.
                 AddHandler myDC.ACTabStatusChanged, AddressOf UpdateMainFormForTabPage_Handler
@@ -504,7 +504,7 @@ Public Class ACMainForm
                     End If
                 Next
 
-                Dim myFC As New ACTabPage("New File Compare", ACTabPage.TabType.FileCompare, CType(Me, Form), GetSelectedColorScheme())
+                Dim myFC As New ACTabPage("New File Compare", ACTabPage.TabType.FileCompare, Me, GetSelectedColorScheme())
                 AddHandler myFC.ACTabStatusChanged, AddressOf UpdateMainFormForTabPage_Handler
                 myFC.Font = APConstants.DEFAULT_FONT
                 myFC.Alias = myTabAlias
