@@ -59,7 +59,7 @@ Partial Public Class APGanttView
             ' Each legend cell is two text heights tall, a swatch with its label below, plus
             ' spacing. For example, an 800x600 document with 54x22 cells gives
             ' (600-2+10)\(44+10) = 11 rows and (800-2+10)\(54+10) = 12 columns.
-            Dim VertLegendCount As Int32 = (DocSize.Height - 2 + numSpacePixels) \ ((CInt(cSize.Height) * 2) + numSpacePixels)
+            Dim VertLegendCount As Int32 = (DocSize.Height - 2 + numSpacePixels) \ ((cSize.Height * 2) + numSpacePixels)
             Dim HorzLegendCount As Int32 = (DocSize.Width - 2 + numSpacePixels) \ (cSize.Width + numSpacePixels)
             ' Both counts grow together until the grid holds every color. Because colorList is
             ' not empty here, HorzLegendCount is at least 1 after this loop, so the division
@@ -74,8 +74,8 @@ Partial Public Class APGanttView
             ' side: 12 * 64 - 10 + 2 = 760. The height uses rowCount rather than
             ' VertLegendCount, so 30 colors at 12 per row give 3 rows and 3 * 54 - 10 + 2 =
             ' 154.
-            Dim legendWidth As Int32 = CInt(HorzLegendCount * (cSize.Width + numSpacePixels) - numSpacePixels + 2)
-            Dim legendHeight As Int32 = CInt(rowCount * ((CInt(cSize.Height) * 2) + numSpacePixels) - numSpacePixels + 2)
+            Dim legendWidth As Int32 = HorzLegendCount * (cSize.Width + numSpacePixels) - numSpacePixels + 2
+            Dim legendHeight As Int32 = rowCount * ((cSize.Height * 2) + numSpacePixels) - numSpacePixels + 2
             myLegendImage = New Bitmap(legendWidth, legendHeight)
             Dim g As Graphics = Graphics.FromImage(myLegendImage)
             Dim currPoint As Point = New Point(0, 0)
@@ -89,8 +89,8 @@ Partial Public Class APGanttView
                     rowNum += 1
                     colNum = 1
                 End If
-                currPoint.X = 1 + ((colNum - 1) * (CInt(cSize.Width) + numSpacePixels))
-                currPoint.Y = 1 + ((rowNum - 1) * ((CInt(cSize.Height) * 2) + numSpacePixels))
+                currPoint.X = 1 + ((colNum - 1) * (cSize.Width + numSpacePixels))
+                currPoint.Y = 1 + ((rowNum - 1) * ((cSize.Height * 2) + numSpacePixels))
                 cr.Location = currPoint
                 Dim aBrush As SolidBrush = New SolidBrush(CType(gmc.ColorTable(colorList(i)), APDiscreteColor).Color)
                 g.FillRectangle(aBrush, cr)
@@ -98,7 +98,7 @@ Partial Public Class APGanttView
                 g.DrawRectangle(Pens.Black, cr)
                 ' Each label is drawn 2 pixels below its swatch and 2 pixels in from its left
                 ' edge.
-                currPoint.Y = currPoint.Y + CInt(cSize.Height) + 2
+                currPoint.Y = currPoint.Y + cSize.Height + 2
                 currPoint.X = currPoint.X + 2
                 g.DrawString(CStr(colorList(i)), DEFAULT_FONT, Brushes.Black, currPoint.X, currPoint.Y)
             Next
@@ -361,7 +361,7 @@ Partial Public Class APGanttView
                             tempList = tempNode.GanttContainer.GetNodeList(theEntity)
                             addNode = False
                             ' The scan of this list stops as soon as NodesCross sets addNode.
-                            For Each aNode In CType(tempList, ArrayList)
+                            For Each aNode In tempList
                                 If APNode.NodesCross(theNode, aNode, addNode) Then
                                     If Not aNode.NodeSelected(Me) AndAlso
                                         Not rElist.Contains(aNode) Then
