@@ -274,11 +274,11 @@ Partial Public Class APGanttMain
 				' hit.
 				Dim myCS As APColorScheme = CType(m_AllColorSchemes.Item(m_LastGlobalCSID), APColorScheme)
 				If Not IsNothing(myCS) Then
-					cboColorScheme.SelectedItem = CType(myCS, APColorScheme)
+					cboColorScheme.SelectedItem = myCS
 				End If
 			End If
 
-			ActiveGC = CType(myGC, APGanttContainer)
+			ActiveGC = myGC
 			ClearAllTabPages(False)
 			PopulateEntityLists(ActiveGC)
 
