@@ -107,7 +107,7 @@ Partial Public Class APGanttMain
             ' The scheme is validated against the loaded runs before it is stored and selected.
             APColorScheme.ValidateColorScheme(theColorScheme, myRunList)
             m_AllColorSchemes.Add(theColorScheme.ID, theColorScheme)
-            Dim theColorSchemeIndex As Integer = CInt(cboColorScheme.Items.Add(theColorScheme))
+            Dim theColorSchemeIndex As Integer = cboColorScheme.Items.Add(theColorScheme)
             ' Selecting the new scheme here makes the newest scheme the current one each time one
             ' is added.
             cboColorScheme.SelectedIndex = theColorSchemeIndex
