@@ -538,7 +538,7 @@ Public Class APColorSchemeEditor
             Me.mnuDelModeEntries.Enabled = False
         Else
             ' Only discrete modes have entries to delete.
-            Me.mnuDelModeEntries.Enabled = CBool(Me.myModeColors.IsDiscrete)
+            Me.mnuDelModeEntries.Enabled = Me.myModeColors.IsDiscrete
         End If
     End Sub
 
