@@ -306,7 +306,7 @@ Public Class APSchedMain
         ' With no item under the cursor, the dragged items are appended in their dragged order.
         If IsNothing(AfterEntity) Then
             For Each Entity In EntityList
-                lstSelected.Items.Add(DirectCast(Entity, ListViewItem))
+                lstSelected.Items.Add(Entity)
             Next
         Else
             ' Dragged items are inserted at the target's index, before it, in their dragged order.
@@ -316,7 +316,7 @@ Public Class APSchedMain
             For Each Entity In EntityList
                 If AfterEntity Is Entity Then
                 Else
-                    lstSelected.Items.Insert(AfterIndex, DirectCast(Entity, ListViewItem))
+                    lstSelected.Items.Insert(AfterIndex, Entity)
                     AfterIndex += 1
                 End If
             Next
