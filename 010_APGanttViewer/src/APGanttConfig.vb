@@ -382,9 +382,7 @@ Public Class APGanttConfig
     ''' </summary>
     Private Shared Function GetStringAttribute(ByVal theNode As XmlElement, ByVal theAttName As String, ByVal theDefault As String) As String
         Try
-            Dim theString As String
-            theString = theNode.Attributes(theAttName).Value
-            Return theString
+            Return theNode.Attributes(theAttName).Value
         Catch ex As Exception
             Return (theDefault)
         End Try
@@ -397,8 +395,7 @@ Public Class APGanttConfig
     ''' </summary>
     Private Shared Function GetBooleanAttribute(ByVal theNode As XmlElement, ByVal theAttName As String, ByVal theDefault As Boolean) As Boolean
         Try
-            Dim theBoolean As Boolean = CBool(theNode.Attributes(theAttName).Value)
-            Return theBoolean
+            Return CBool(theNode.Attributes(theAttName).Value)
         Catch ex As Exception
             Return (theDefault)
         End Try
@@ -410,8 +407,7 @@ Public Class APGanttConfig
     ''' </summary>
     Private Shared Function GetIntegerAttribute(ByVal theNode As XmlElement, ByVal theAttName As String, ByVal theDefault As Integer) As Integer
         Try
-            Dim theInt As Integer = CInt(theNode.Attributes(theAttName).Value)
-            Return theInt
+            Return CInt(theNode.Attributes(theAttName).Value)
         Catch ex As Exception
             Return (theDefault)
         End Try
