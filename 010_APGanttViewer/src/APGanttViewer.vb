@@ -441,13 +441,11 @@ Partial Public Class APGanttView
     End Sub
 
     Private Function GetXPositionForSeconds(ByVal theSeconds As Int64) As Int32
-        Dim xpos As Int32
         ' Subtracting tDouble Mod 1 truncates toward zero before the left margin is added. For
         ' example, 90 s at 2 s per pixel gives 45 plus GanttMargins(2). mySecondsPerPixel must
         ' be nonzero, or CInt overflows.
         Dim tDouble As Double = theSeconds / mySecondsPerPixel
-        xpos = CInt(tDouble - (tDouble Mod 1) + GanttEnvironment.GanttMargins(2))
-        Return xpos
+        Return CInt(tDouble - (tDouble Mod 1) + GanttEnvironment.GanttMargins(2))
     End Function
 
     Private Sub OnColorSchemeIndexChanged_Handler(ByVal theCS As ColorScheme)
