@@ -1009,7 +1009,7 @@ Public Class ACMainForm
         ' string; any other value skips straight to the blank directory compare at the end.
         If APControllerLaunchCode = "CPE-1704-TKS" Then
             mySplashScreen.Message = "Requesting Model Information from the Controller..."
-            Dim ZST As RemoteLib.APControllerInfo = Nothing
+            Dim theControllerInfo As RemoteLib.APControllerInfo = Nothing
             Try
                 Dim myChannelServer As New System.Runtime.Remoting.Channels.BinaryServerFormatterSinkProvider()
                 Dim myChannelClient As New System.Runtime.Remoting.Channels.BinaryClientFormatterSinkProvider()
@@ -1028,10 +1028,10 @@ Public Class ACMainForm
                 ' Activator.GetObject only builds a proxy and does not contact the controller, so
                 ' a wrong port or a missing controller usually fails at the first property read
                 ' below, not in this Try.
-                ZST = CType(Activator.GetObject(GetType(RemoteLib.APControllerInfo), RemoteLib.APRemoteConst.ServerURL(APControllerPortNumber)), RemoteLib.APControllerInfo)
+                theControllerInfo = CType(Activator.GetObject(GetType(RemoteLib.APControllerInfo), RemoteLib.APRemoteConst.ServerURL(APControllerPortNumber)), RemoteLib.APControllerInfo)
 
             Catch ex As Exception
-                ZST = Nothing
+                theControllerInfo = Nothing
                 ' On failure the controller is treated as absent and the blank directory compare
                 ' opens.
                 MsgBox(ex.Message)
@@ -1040,9 +1040,9 @@ Public Class ACMainForm
             ' Errors while reading from the controller are swallowed here; myDirCompareFlag then
             ' stays True unless it was already cleared, so a blank directory compare still opens.
             Try
-                If Not IsNothing(ZST) Then
-                    Dim SelectedLeftPath As String = ZST.SelectedLeftPath
-                    Dim SelectedRightPath As String = ZST.SelectedRightPath
+                If Not IsNothing(theControllerInfo) Then
+                    Dim SelectedLeftPath As String = theControllerInfo.SelectedLeftPath
+                    Dim SelectedRightPath As String = theControllerInfo.SelectedRightPath
                     ' Both paths must be non-empty to go straight to a directory compare;
                     ' otherwise the model chooser is offered only when the controller reports more
                     ' than one model.
@@ -1054,8 +1054,8 @@ Public Class ACMainForm
                         mySplashScreen.Hide()
                         Me.AddNewDirCompareTabPage(SelectedLeftPath, SelectedRightPath)
 
-                    ElseIf ZST.ModelCount > 1 Then
-                        Dim myForm As New ACSelectCompare(ZST)
+                    ElseIf theControllerInfo.ModelCount > 1 Then
+                        Dim myForm As New ACSelectCompare(theControllerInfo)
                         mySplashScreen.Hide()
                         ' Cancelling the model chooser closes the form.
                         If myForm.ShowDialog() = Windows.Forms.DialogResult.OK Then
