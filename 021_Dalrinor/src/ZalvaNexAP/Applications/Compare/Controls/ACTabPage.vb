@@ -224,15 +224,15 @@ Namespace ZalvaNexAP.Applications.Compare.Controls
                     TheType = MyFileInfos(1).FileType
                 End If
                 Dim Table As ACTable = Nothing
-                Dim A0 As String = String.Empty
-                Dim A1 As String = String.Empty
+                Dim LFileName As String = String.Empty
+                Dim RFileName As String = String.Empty
                 If MyFileInfos(0).FileExists Then
-                    A0 = MyFileInfos(0).FullFileName
+                    LFileName = MyFileInfos(0).FullFileName
                 End If
                 If MyFileInfos(1).FileExists Then
-                    A1 = MyFileInfos(1).FullFileName
+                    RFileName = MyFileInfos(1).FullFileName
                 End If
-                Table = New ACTable(A0, A1, TheType, ACEnvironment.GlobalOptions.NewFileViewNormalized, ProgressDisplay, True)
+                Table = New ACTable(LFileName, RFileName, TheType, ACEnvironment.GlobalOptions.NewFileViewNormalized, ProgressDisplay, True)
                 ' Locks on the page, as the Show methods do. Afterwards both slots are empty, so a
                 ' rerun needs fresh FileInfo calls.
                 SyncLock Me
