@@ -433,8 +433,8 @@ Public Class APSchedNode
     Public Sub New(ByVal theData As String, ByVal theSC As APSchedContainer)
         Dim theFld As String
         Dim theFlds() As String
-        Dim mlacEntity As APSchedEntity
-        Dim mlacType As String
+        Dim theEntity As APSchedEntity
+        Dim theEntityName As String
         Dim Keys() As SchedFields = {SchedFields.STN, SchedFields.STNFAM, SchedFields.STNGRP, _
                                      SchedFields.LOTPM, SchedFields.OPER, SchedFields.GENRES}
         Dim SubKeys() As String = {"Stn", "StnFam", "StnGrp", "Lot", "Oper", "GenRes"}
@@ -453,18 +453,18 @@ Public Class APSchedNode
             theFld = theSC.GetFieldEntry(theFlds, RawKey)
             ' A key field can name several entities separated by "|", such as "S1|S2", and names
             ' with no matching entity are skipped.
-            For Each mlacType In Split(theFld, "|", , False)
-                mlacEntity = theSC.FindEntity(mlacType, NewEntityType)
-                If Not IsNothing(mlacEntity) Then
-                    mlacEntity.AddNode(Me)
+            For Each theEntityName In Split(theFld, "|", , False)
+                theEntity = theSC.FindEntity(theEntityName, NewEntityType)
+                If Not IsNothing(theEntity) Then
+                    theEntity.AddNode(Me)
                     ' EVENT is compared without regard to case, and once a lot becomes PM it stays
                     ' PM even when later records are not PM.
                     If NewEntityType = "Lot" AndAlso _
                             theSC.GetFieldEntry(theFlds, SchedFields.EVENT).ToUpper = "PM" Then
-                        mlacEntity.SubType = "PM"
+                        theEntity.SubType = "PM"
                     End If
                 End If
-            Next mlacType
+            Next theEntityName
         Next ISub
     End Sub
 
