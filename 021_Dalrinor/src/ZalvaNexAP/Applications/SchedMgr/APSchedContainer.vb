@@ -37,11 +37,11 @@ Public Class APSchedContainer
     ''' </summary>
     Private myFieldIndexes(18) As Integer  ' Cursor pos of header fields, by Enum index
 
-    Public Sub New(ByVal n As String)
-        myFileName = n
+    Public Sub New(ByVal theFileName As String)
+        myFileName = theFileName
         ' The .shd path sits beside the schedule file, so "plan.sched" gives "plan.shd" in the
         ' same folder.
-        myFilePath = Path.Combine(Path.GetDirectoryName(n), Path.GetFileNameWithoutExtension(n) & ".shd")
+        myFilePath = Path.Combine(Path.GetDirectoryName(theFileName), Path.GetFileNameWithoutExtension(theFileName) & ".shd")
         ' Default fields indexes to -1
         For i As Integer = 0 To 18
             myFieldIndexes(i) = -1
