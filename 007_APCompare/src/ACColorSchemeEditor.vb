@@ -1173,14 +1173,14 @@ Public Class ACColorSchemeEditor
             Dim maxWidth As Integer = picCanvas.Width - 42
             Dim LastNT As NumericThreshold = CType(MyColorScheme.NumericThresholds(0), NumericThreshold)
             Dim aNT As NumericThreshold = CType(MyColorScheme.NumericThresholds(MyColorScheme.NumericThresholds.Count - 1), NumericThreshold)
-            Dim temp As Integer = CInt(aNT.Percent - LastNT.Percent)
+            Dim PercentSpan As Integer = CInt(aNT.Percent - LastNT.Percent)
 
             ' With one threshold, or all at the same percent, there is no span to scale, so the
             ' current value is kept.
-            If temp < 1 Then
+            If PercentSpan < 1 Then
                 Return Value
             End If
-            scale = CSng((maxWidth - LastPct) / temp)
+            scale = CSng((maxWidth - LastPct) / PercentSpan)
             offset = CInt(Math.Floor((MyMouseDownPt.X - 25) / scale + 0.5))
             Value = LastNT.Percent + offset
         End If
