@@ -1173,7 +1173,7 @@ Public Class ACColorSchemeEditor
             Dim maxWidth As Integer = picCanvas.Width - 42
             Dim LastNT As NumericThreshold = CType(MyColorScheme.NumericThresholds(0), NumericThreshold)
             Dim aNT As NumericThreshold = CType(MyColorScheme.NumericThresholds(MyColorScheme.NumericThresholds.Count - 1), NumericThreshold)
-            Dim PercentSpan As Integer = CInt(aNT.Percent - LastNT.Percent)
+            Dim PercentSpan As Integer = aNT.Percent - LastNT.Percent
 
             ' With one threshold, or all at the same percent, there is no span to scale, so the
             ' current value is kept.
