@@ -133,7 +133,7 @@ Partial Public Class APGanttView
         Dim currentBrush As LinearGradientBrush = Nothing
         Dim rowindex As Integer
         Dim displaylist As ArrayList, myentitylist As APGanttNodeList
-        Dim otherflag As Boolean, rowoffset As Integer
+        Dim stopLoop As Boolean, rowoffset As Integer
         Dim rectangleheight As Integer, rectangledistance As Integer
         Dim mynode As APGanttNode, leftmargin As Integer
         Dim maxhitflag As Boolean
@@ -170,14 +170,14 @@ Partial Public Class APGanttView
             myVisibleDueMarkers.Clear()
 
 
-            otherflag = False
+            stopLoop = False
 
             Me.TotalBuild = 0
 
             For Each myentitylist In displaylist
                 ' The flag is reset per row so that stopping early on one entity does not cut
                 ' short the next.
-                otherflag = False
+                stopLoop = False
                 theContainer = myentitylist.Entity.GanttContainer
                 theMode = theContainer.GetMode(Me.myCurrentMode)
 
@@ -199,7 +199,7 @@ Partial Public Class APGanttView
                     For Each mynode In myentitylist
                         'For each node we will build a bounding rectangle based on the start and end dates for that node
 
-                        If Me.BuildRectForNode(mynode, rowoffset, otherflag) Then
+                        If Me.BuildRectForNode(mynode, rowoffset, stopLoop) Then
 
 
                             ' This relies on BuildRectForNode appending the node's rectangle to
@@ -248,8 +248,8 @@ Partial Public Class APGanttView
                             If drawSeparators AndAlso theRect.Width > MinRectLengthForBar Then theGraphics.DrawLine(thePen, theRect.X, theRect.Y, theRect.X, theRect.Y + theRect.Height - 1)
 
 
-                        ElseIf otherflag Then
-                            'if the otherflag is set we are past the gantt, but not to the end of the list so break out and go to next record
+                        ElseIf stopLoop Then
+                            'if stopLoop is set we are past the gantt, but not to the end of the list so break out and go to next record
                             Exit For
                         End If
                     Next
@@ -418,7 +418,7 @@ Partial Public Class APGanttView
         Dim currentBrush As LinearGradientBrush = Nothing
         Dim rowindex As Integer, stateBrush As SolidBrush
         Dim displaylist As ArrayList, myentitylist As APGanttNodeList
-        Dim otherflag As Boolean, rowoffset As Integer
+        Dim stopLoop As Boolean, rowoffset As Integer
         Dim rectangleheight As Integer, rectangledistance As Integer
         Dim mynode As APGanttNode, leftmargin As Integer
         Dim maxhitflag As Boolean
@@ -454,14 +454,14 @@ Partial Public Class APGanttView
             myVisibleDueMarkers.Clear()
 
 
-            otherflag = False
+            stopLoop = False
 
             Me.TotalBuild = 0
             ' Without any selection, the per-node NodeSelected check is skipped entirely.
             If Me.mySelectedGanttNodes.Count = 0 Then
 
                 For Each myentitylist In displaylist
-                    otherflag = False
+                    stopLoop = False
 
                     rowoffset = rowindex * (rectangleheight + rectangledistance) + leftmargin + 3
                     rowindex += 1
@@ -469,7 +469,7 @@ Partial Public Class APGanttView
                     For Each mynode In myentitylist
                         'For each node we will build a bounding rectangle based on the start and end dates for that node
 
-                        If Me.BuildRectForNode(mynode, rowoffset, otherflag) Then
+                        If Me.BuildRectForNode(mynode, rowoffset, stopLoop) Then
 
 
                             theRect = CType(myVisibleRectangles.Item(myVisibleRectangles.Count - 1), APGanttRectangle).Rect
@@ -482,8 +482,8 @@ Partial Public Class APGanttView
                             If DrawSeparatorBars AndAlso theRect.Width > MinRectLengthForBar Then theGraphics.DrawLine(thePen, theRect.X, theRect.Y, theRect.X, theRect.Y + theRect.Height - 1)
 
 
-                        ElseIf otherflag Then
-                            'if the otherflag is set we are past the gantt, but not to the end of the list so break out and go to next record
+                        ElseIf stopLoop Then
+                            'if stopLoop is set we are past the gantt, but not to the end of the list so break out and go to next record
                             Exit For
                         End If
                     Next
@@ -499,7 +499,7 @@ Partial Public Class APGanttView
             Else
                 'we need to draw selected nodes
                 For Each myentitylist In displaylist
-                    otherflag = False
+                    stopLoop = False
 
                     rowoffset = rowindex * (rectangleheight + rectangledistance) + leftmargin + 3
                     rowindex += 1
@@ -507,7 +507,7 @@ Partial Public Class APGanttView
                     For Each mynode In myentitylist
                         'For each node we will build a bounding rectangle based on the start and end dates for that node
 
-                        If Me.BuildRectForNode(mynode, rowoffset, otherflag) Then
+                        If Me.BuildRectForNode(mynode, rowoffset, stopLoop) Then
 
                             myrect = CType(myVisibleRectangles.Item(myVisibleRectangles.Count - 1), APGanttRectangle)
                             theRect = myrect.Rect
@@ -540,8 +540,8 @@ Partial Public Class APGanttView
                             If DrawSeparatorBars AndAlso theRect.Width > MinRectLengthForBar Then theGraphics.DrawLine(thePen, theRect.X, theRect.Y, theRect.X, theRect.Y + theRect.Height - 1)
 
 
-                        ElseIf otherflag Then
-                            'if the otherflag is set we are past the gantt, but not to the end of the list so break out and go to next record
+                        ElseIf stopLoop Then
+                            'if stopLoop is set we are past the gantt, but not to the end of the list so break out and go to next record
                             Exit For
                         End If
                     Next
