@@ -35,7 +35,7 @@ Public Class APSchedContainer
     ''' Slots 0 to 18 are read by SchedFields value, and -1 means the field is absent from the
     ''' header.
     ''' </summary>
-    Private myFieldIndexes(18) As Integer  ' Cursor pos of header fields, by Enum index
+    Private myFieldIndexes(SchedFields.FIELDCOUNT) As Integer  ' Cursor pos of header fields, by Enum index
 
     Public Sub New(ByVal theFileName As String)
         myFileName = theFileName
@@ -43,7 +43,7 @@ Public Class APSchedContainer
         ' same folder.
         myFilePath = Path.Combine(Path.GetDirectoryName(theFileName), Path.GetFileNameWithoutExtension(theFileName) & ".shd")
         ' Default fields indexes to -1
-        For i As Integer = 0 To 18
+        For i As Integer = 0 To SchedFields.FIELDCOUNT
             myFieldIndexes(i) = -1
         Next i
     End Sub
@@ -242,43 +242,43 @@ Public Class APSchedContainer
         For aIndx = 0 To aHeadr.Length - 1
             Select Case aHeadr(aIndx)
                 Case SchedFields.CR.ToString
-                    myFieldIndexes(0) = aIndx
+                    myFieldIndexes(SchedFields.CR) = aIndx
                 Case SchedFields.DUEDATE.ToString
-                    myFieldIndexes(1) = aIndx
+                    myFieldIndexes(SchedFields.DUEDATE) = aIndx
                 Case SchedFields.EVENT.ToString
-                    myFieldIndexes(2) = aIndx
+                    myFieldIndexes(SchedFields.EVENT) = aIndx
                 ' These header names are literals because a space or slash cannot appear in an
                 ' enum member name.
                 Case "FINISH TIME"
-                    myFieldIndexes(3) = aIndx
+                    myFieldIndexes(SchedFields.FINISH) = aIndx
                 Case SchedFields.GENRES.ToString
-                    myFieldIndexes(4) = aIndx
+                    myFieldIndexes(SchedFields.GENRES) = aIndx
                 Case "LOT/PM"
-                    myFieldIndexes(5) = aIndx
+                    myFieldIndexes(SchedFields.LOTPM) = aIndx
                 Case SchedFields.OPER.ToString
-                    myFieldIndexes(6) = aIndx
+                    myFieldIndexes(SchedFields.OPER) = aIndx
                 Case SchedFields.PART.ToString
-                    myFieldIndexes(7) = aIndx
+                    myFieldIndexes(SchedFields.PART) = aIndx
                 Case SchedFields.PIECES.ToString
-                    myFieldIndexes(8) = aIndx
+                    myFieldIndexes(SchedFields.PIECES) = aIndx
                 Case SchedFields.PRIORITY.ToString
-                    myFieldIndexes(9) = aIndx
+                    myFieldIndexes(SchedFields.PRIORITY) = aIndx
                 Case SchedFields.SET.ToString
-                    myFieldIndexes(10) = aIndx
+                    myFieldIndexes(SchedFields.SET) = aIndx
                 Case SchedFields.SETUP.ToString
-                    myFieldIndexes(11) = aIndx
+                    myFieldIndexes(SchedFields.SETUP) = aIndx
                 Case SchedFields.SEQ.ToString
-                    myFieldIndexes(12) = aIndx
+                    myFieldIndexes(SchedFields.SEQ) = aIndx
                 Case "START TIME"
-                    myFieldIndexes(13) = aIndx
+                    myFieldIndexes(SchedFields.START) = aIndx
                 Case SchedFields.STEP.ToString
-                    myFieldIndexes(14) = aIndx
+                    myFieldIndexes(SchedFields.STEP) = aIndx
                 Case SchedFields.STN.ToString
-                    myFieldIndexes(15) = aIndx
+                    myFieldIndexes(SchedFields.STN) = aIndx
                 Case SchedFields.STNFAM.ToString
-                    myFieldIndexes(16) = aIndx
+                    myFieldIndexes(SchedFields.STNFAM) = aIndx
                 Case SchedFields.STNGRP.ToString
-                    myFieldIndexes(17) = aIndx
+                    myFieldIndexes(SchedFields.STNGRP) = aIndx
             End Select
         Next aIndx
     End Sub
