@@ -23,7 +23,7 @@ Public Class APSchedMain
     Private MySchedContainer As APSchedContainer = Nothing
     Private FoundEndHeader As Boolean
     Private SetHeaderFields As Boolean
-    Private CurReadType As ReadType = 0
+    Private CurReadType As ReadType = ReadType.ReadHeader
 
     Private mySplashScreen As Dalrinor.ZalvaNexAP.UI.SimGUISplash
     Private myInitializedFlag As Boolean = False
@@ -689,7 +689,7 @@ Public Class APSchedMain
         ' lot file is read first, and a missing .lts file aborts the whole open.
         FoundEndHeader = False
         SetHeaderFields = False
-        CurReadType = 0
+        CurReadType = ReadType.ReadHeader
 
         ProcessTheLTSFile(theSC)
 
