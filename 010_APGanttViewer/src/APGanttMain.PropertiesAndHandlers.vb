@@ -368,12 +368,12 @@ Partial Public Class APGanttMain
 		Dim clientPoint As Point = lstSelected.PointToClient(New Point(e.X, e.Y))
 		Dim dragToItem As ListViewItem = lstSelected.GetItemAt(clientPoint.X, clientPoint.Y)
 		If IsNothing(dragToItem) Then Exit Sub
-		Dim de As Integer = dragToItem.Index
+		Dim dragToIndex As Integer = dragToItem.Index
 		' Scrolls the neighbors of the hovered item into view so the list scrolls during a drag;
 		' the last item has no next neighbor.
-		If de >= lstSelected.Items.Count - 1 Then Exit Sub
-		If de > 0 Then lstSelected.Items.Item(de - 1).EnsureVisible()
-		lstSelected.Items.Item(de + 1).EnsureVisible()
+		If dragToIndex >= lstSelected.Items.Count - 1 Then Exit Sub
+		If dragToIndex > 0 Then lstSelected.Items.Item(dragToIndex - 1).EnsureVisible()
+		lstSelected.Items.Item(dragToIndex + 1).EnsureVisible()
 	End Sub
 
 	Private Sub mnuExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExit.Click
