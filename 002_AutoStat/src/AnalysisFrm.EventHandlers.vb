@@ -152,7 +152,7 @@ Partial Public Class AnalysisFrm
 #End Region
 
     Private Sub AnalysisFrm_Deactivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Deactivate
-        'Avoid bug:12224. If deactivate occurs after selecting value of varying
+        'If deactivate occurs after selecting value of varying
         'factor, and not press enter the Start button, there will be infinite loop
         'since SelectedIndexChanged handler raised again when deactivate the handler.
         If m_AnalysisType = AnalysisContainer.AnalysisType.OPTIMIZATION Then
