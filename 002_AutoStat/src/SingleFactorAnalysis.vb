@@ -901,7 +901,7 @@ Public Class SingleFactorAnalysis
       SyncLock _Analysis.SamplesMutex
         '
         ' Q. What if no one bothers to request samples at all?
-        ' A. A bug. #1154.  It is possible that users will stop asking for
+        ' A. A bug.  It is possible that users will stop asking for
         '    the runs that are being used in a specific analysis.  If they
         '    just ask for, say, the summary stats, then they won't get the
         '    run lists.  I think that this is a bug, but it is not likely
