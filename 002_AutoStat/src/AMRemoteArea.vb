@@ -214,7 +214,7 @@ Public Class AMRemoteArea
         sLine = r.ReadLine
       End While
       ' The two DLLs are added unless an identical, case-sensitive entry is already there.
-      DefectFix_AddMissingRunTimeFiles()
+      AddMissingRunTimeFiles()
       Return True
     Catch e As IO.IOException
       _LastError = "Can't read " & s & ": " & e.Message
@@ -231,7 +231,7 @@ Public Class AMRemoteArea
     End Try
   End Function
 
-  Private Sub DefectFix_AddMissingRunTimeFiles()
+  Private Sub AddMissingRunTimeFiles()
     Dim sFiles() As String = {"bin/DirectViz.dll", "bin/MeshViz.dll"}
 
     For Each sFile As String In sFiles
