@@ -217,7 +217,7 @@ Public Class DataFileCellValue
     Public Overrides ReadOnly Property ASValueToEditorData() As EditorData
         Get
             ' The cell text goes in the first slot and the type's full name in the last slot.
-            Return (New EditorData(CStr(m_Value), String.Empty, String.Empty, String.Empty, String.Empty, False, GetType(DataFileCellType).ToString))
+            Return (New EditorData(m_Value, String.Empty, String.Empty, String.Empty, String.Empty, False, GetType(DataFileCellType).ToString))
         End Get
     End Property
 
