@@ -117,7 +117,7 @@ Public Class IntegerValue
 
     Public Overrides Function GetHashCode() As Integer
         ' Equal numbers give equal hashes, matching Equals.
-        Return CInt(Value)
+        Return Value
     End Function
 
     Public Overrides Function Equals(ByVal obj As Object) As Boolean
