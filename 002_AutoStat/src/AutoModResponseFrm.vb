@@ -378,7 +378,7 @@ Public Class AutoModResponseFrm
                 ' other answer makes EditOK False and nothing is saved.
                 If DependentList.Count > 0 Then
                     'Present the user with a basic dependency report
-                    Dim DepReport As ConfirmDeleteFrm = DirectCast(New ConfirmDeleteFrm(DependentList), ConfirmDeleteFrm)
+                    Dim DepReport As ConfirmDeleteFrm = New ConfirmDeleteFrm(DependentList)
                     DependencyDeleted = (DepReport.ShowDialog() = System.Windows.Forms.DialogResult.Yes)
                     DepReport.Dispose()
                 End If
