@@ -181,18 +181,18 @@ Public Class BeginEndIncrementFactorEditor
 
     If TypeOf (theFactor.DataType) Is DistributionType Then
       ' A "Default" distribution in the Begin row skips the numeric and step checks entirely.
-      If CType(theData(0), EditorData).Value1 = "Default" Then Return True
-      StringResults(0) = CType(theData(0), EditorData).Value3
-      StringResults(1) = CType(theData(1), EditorData).Value3
-      StringResults(2) = CType(theData(2), EditorData).Value3
+      If theData(0).Value1 = "Default" Then Return True
+      StringResults(0) = theData(0).Value3
+      StringResults(1) = theData(1).Value3
+      StringResults(2) = theData(2).Value3
     ElseIf TypeOf (theFactor.DataType) Is NumbersAndUnitType Then
-      StringResults(0) = CType(theData(0), EditorData).Value2
-      StringResults(1) = CType(theData(1), EditorData).Value2
-      StringResults(2) = CType(theData(2), EditorData).Value2
+      StringResults(0) = theData(0).Value2
+      StringResults(1) = theData(1).Value2
+      StringResults(2) = theData(2).Value2
     Else
-      StringResults(0) = CType(theData(0), EditorData).Value1
-      StringResults(1) = CType(theData(1), EditorData).Value1
-      StringResults(2) = CType(theData(2), EditorData).Value1
+      StringResults(0) = theData(0).Value1
+      StringResults(1) = theData(1).Value1
+      StringResults(2) = theData(2).Value1
     End If
 
     If Not IsNumeric(StringResults(0)) OrElse
