@@ -60,7 +60,7 @@ Public Class CompareAllToAllTable
         Dim v As DoubleValue
         Dim dlevel As Double
         Try
-            dlevel = CDbl(_Args(0))
+            dlevel = _Args(0)
         Catch err As Exception
             ASConst.Messages.RaiseOnError(_Args(0) & " is not a Confidence level", ASConst.MsgType.eERROR)
         End Try
