@@ -31,7 +31,7 @@ Public Class DoubleValue
             ' Linear blend. Example: 10 and 20 at Ratio 0.3 gives 13. The result takes Val1's
             ' type. A non-DoubleValue argument makes the cast fail; the error is reported and
             ' Nothing is returned.
-            Dim Val As Double = CType(CType(Val1, DoubleValue).Value * (1.0 - Ratio) + CType(CType(Val2, DoubleValue).Value * Ratio, Double), Double)
+            Dim Val As Double = CType(Val1, DoubleValue).Value * (1.0 - Ratio) + CType(Val2, DoubleValue).Value * Ratio
 
             Return New DoubleValue(Val1.Type, Val)
 
