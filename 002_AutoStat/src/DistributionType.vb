@@ -414,7 +414,7 @@ Public Class DistributionType
             ' The EditorData slots are passed in the order Value1, Value3, Value4, Value5,
             ' Value2. Keep this order in step with the code that fills those slots.
             Return New DistributionValue(Me, theED.Value1, _
-                   CStr(theED.Value3), theED.Value4, theED.Value5, theED.Value2)
+                   theED.Value3, theED.Value4, theED.Value5, theED.Value2)
         End Get
     End Property
 
