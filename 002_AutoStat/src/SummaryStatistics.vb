@@ -233,7 +233,7 @@ Public Class SummaryStatistics
 
             'the selcall changes the list so we have to
             'create a new list for each call.
-            spot = CInt(m_NumberOfSamples \ 2 + 1)
+            spot = m_NumberOfSamples \ 2 + 1
             Dim temp8 As New List(Of Double)
             temp8.AddRange(m_Samples)
             med = Sort.select(spot, temp8, m_NumberOfSamples)
