@@ -54,11 +54,11 @@ Public Partial Class UserResponseFrm
     Public Sub SelectCell()
         If Not IsNothing(m_EditResponse) AndAlso dgvReport.Rows.Count > 0 Then
             Dim Row As Integer = SnapSeparatorRowIndex(m_EditResponse.DataFile.SnapSeparator, True)
-            If Row >= 0 AndAlso CInt(Row + m_EditResponse.Row) < dgvReport.RowCount AndAlso m_EditResponse.Col < dgvReport.Columns.Count Then
+            If Row >= 0 AndAlso Row + m_EditResponse.Row < dgvReport.RowCount AndAlso m_EditResponse.Col < dgvReport.Columns.Count Then
                 dgvReport.ClearSelection()
 
-                dgvReport.CurrentCell = dgvReport.Rows(CInt(Row + m_EditResponse.Row)).Cells(m_EditResponse.Col)
-                dgvReport.Rows(CInt(Row + m_EditResponse.Row)).Cells(m_EditResponse.Col).Selected = True
+                dgvReport.CurrentCell = dgvReport.Rows(Row + m_EditResponse.Row).Cells(m_EditResponse.Col)
+                dgvReport.Rows(Row + m_EditResponse.Row).Cells(m_EditResponse.Col).Selected = True
             End If
 
             ' The name was set before the grid had a selection. Re-evaluate it now that
