@@ -268,7 +268,7 @@ Partial Public Class AnalysisFrm
         Static tally As Integer = 0
         tally += 1
         If e.RowIndex >= 0 Then
-            Dim theObject As Object = CObj(dgvResponse.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)
+            Dim theObject As Object = dgvResponse.Rows(e.RowIndex).Cells(e.ColumnIndex).Value
             Dim theText As String
             If IsNothing(theObject) Then theText = "<Nothing>" Else theText = theObject.ToString()
             Debug.Print(tally.ToString + ": Row: " + e.RowIndex.ToString + _
@@ -290,7 +290,7 @@ Partial Public Class AnalysisFrm
             ElseIf e.ColumnIndex = ASConst.ComboCRNColConValIndex Then ' Constant col
                 '   Make sure the coefficient cell value is numerical and > 0.  If not reset the value to "1".
                 Dim theCellValue As Object = _
-                    CObj(dgvResponse.Rows(e.RowIndex).Cells(ASConst.ComboCRNColConValIndex).Value)
+                    dgvResponse.Rows(e.RowIndex).Cells(ASConst.ComboCRNColConValIndex).Value
                 Dim theCellText As String = String.Empty
                 If Not (IsNothing(theCellValue)) Then theCellText = theCellValue.ToString()
                 ' A value is accepted only if it is non-empty, numeric and strictly greater than
