@@ -158,9 +158,8 @@ Public Class MultFactorAnalysis
 
     Public Overrides ReadOnly Property SamplesList() As IList(Of Samples)
         Get
-            'IList of samples is always of type List<T>, easy to cast it
-            If Not IsNothing(m_SamplesList) Then Return CType(m_SamplesList, List(Of Samples)).AsReadOnly()
-            Return CType(EmptySamplesList, List(Of Samples)).AsReadOnly()
+            If Not IsNothing(m_SamplesList) Then Return m_SamplesList.AsReadOnly()
+            Return EmptySamplesList.AsReadOnly()
         End Get
     End Property
 
@@ -893,7 +892,7 @@ Public Class MultFactorAnalysis
         Public Function GetStats(ByVal index As Integer(), ByVal resp As Response) As SummaryStatistics Implements MultiDimSummaryStatsOutput.GetStats
             ' The per-axis indices go back to the flat combination number, which indexes the
             ' statistics list.
-            Return GetStats(CType(_Analysis._MultiLoop.IndexToIterNum(index), Integer), resp)
+            Return GetStats(_Analysis._MultiLoop.IndexToIterNum(index), resp)
         End Function
 
     End Class
