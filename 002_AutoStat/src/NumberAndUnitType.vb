@@ -342,8 +342,7 @@ Public Class NumberAndUnitType
                 DNum = Single.MaxValue
             End If
 
-            Dim aValue As NumberAndUnitValue = New NumberAndUnitValue(Me, DNum, UnitTypes(0), UnitTypes(1), UnitTypes(2))
-            Return aValue
+            Return New NumberAndUnitValue(Me, DNum, UnitTypes(0), UnitTypes(1), UnitTypes(2))
         End Get
     End Property
 
