@@ -234,19 +234,19 @@ Public Class SummaryStatistics
             'the selcall changes the list so we have to
             'create a new list for each call.
             spot = m_NumberOfSamples \ 2 + 1
-            Dim temp8 As New List(Of Double)
-            temp8.AddRange(m_Samples)
-            med = Sort.select(spot, temp8, m_NumberOfSamples)
+            Dim samplesCopy As New List(Of Double)
+            samplesCopy.AddRange(m_Samples)
+            med = Sort.select(spot, samplesCopy, m_NumberOfSamples)
 
             Dim temp As Double
             ' For an even count, the largest of the first spot - 1 entries of the reordered copy
             ' is averaged with med.
             If m_NumberOfSamples Mod 2 = 0 Then
                 ' calc median for even number of samples
-                temp = temp8.Item(0)
+                temp = samplesCopy.Item(0)
                 For i As Integer = 1 To spot - 2
-                    If temp8.Item(i) > temp Then
-                        temp = temp8.Item(i)
+                    If samplesCopy.Item(i) > temp Then
+                        temp = samplesCopy.Item(i)
                     End If
                 Next
                 m_Median = (med + temp) / 2
@@ -259,14 +259,14 @@ Public Class SummaryStatistics
             m_Maximum = med
             m_Minimum = med
             For i As Integer = 0 To spot - 2
-                If temp8(i) < m_Minimum Then
-                    m_Minimum = temp8(i)
+                If samplesCopy(i) < m_Minimum Then
+                    m_Minimum = samplesCopy(i)
                 End If
             Next
 
             For i As Integer = spot To m_NumberOfSamples - 1
-                If temp8(i) > m_Maximum Then
-                    m_Maximum = temp8(i)
+                If samplesCopy(i) > m_Maximum Then
+                    m_Maximum = samplesCopy(i)
                 End If
             Next
         ElseIf m_NumberOfSamples = 1 Then
