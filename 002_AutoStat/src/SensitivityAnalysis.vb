@@ -392,19 +392,19 @@ Public Class SensitivityAnalysis
 
             If t.IsAddable Then
                 Dim fvp1, fvp2 As FactorValuePair
-                Dim tmp1, tmp2 As ASValue
+                Dim upperValue, lowerValue As ASValue
 
 
                 '2 factors: lower and upper bounds
-                tmp2 = t.Subtract(fvr.StartFactor.Value, fvr.EndFactor.Value)
-                tmp1 = t.Add(fvr.StartFactor.Value, fvr.EndFactor.Value)
+                lowerValue = t.Subtract(fvr.StartFactor.Value, fvr.EndFactor.Value)
+                upperValue = t.Add(fvr.StartFactor.Value, fvr.EndFactor.Value)
 
                 ' Leaving here skips m_Doe.SetFactors, so m_Factors already holds the new list
                 ' while the DOE keeps the factors it had before.
-                If tmp2 Is Nothing OrElse tmp1 Is Nothing Then Exit Sub
+                If lowerValue Is Nothing OrElse upperValue Is Nothing Then Exit Sub
 
-                fvp1 = New FactorValuePair(fvr.Factor, tmp2)
-                fvp2 = New FactorValuePair(fvr.Factor, tmp1)
+                fvp1 = New FactorValuePair(fvr.Factor, lowerValue)
+                fvp2 = New FactorValuePair(fvr.Factor, upperValue)
                 localFvp.Add(New FactorValueRange(fvr.Factor, fvp1, fvp2, Nothing))
 
             Else
