@@ -120,7 +120,7 @@ Public Class RunControl
       Dim snapidx As Integer
       Dim sitem As Time
       Dim snapletter As String
-      Dim displayString2 As New List(Of String)
+      Dim snapLengthStrings As New List(Of String)
       Dim snapcnt As Integer
 
       snapcnt = 0
@@ -129,7 +129,7 @@ Public Class RunControl
         If sitem.AsDisplayString <> snapletter Then
           If snapcnt > 0 Then
             thelist.Add(snapcnt)
-            displayString2.Add(snapletter)
+            snapLengthStrings.Add(snapletter)
           End If
           snapcnt = 1
           snapletter = sitem.AsDisplayString
@@ -139,15 +139,15 @@ Public Class RunControl
       Next
       If snapcnt > 0 Then
         thelist.Add(snapcnt)
-        displayString2.Add(snapletter)
+        snapLengthStrings.Add(snapletter)
       End If
 
       For snapidx = 0 To thelist.Count - 1
         If DisplayString <> String.Empty Then DisplayString = DisplayString & ", "
         If thelist.Item(snapidx) = 1 Then
-          DisplayString = DisplayString + thelist.Item(snapidx).ToString & " snap of " & displayString2.Item(snapidx)
+          DisplayString = DisplayString + thelist.Item(snapidx).ToString & " snap of " & snapLengthStrings.Item(snapidx)
         Else
-          DisplayString = DisplayString + thelist.Item(snapidx).ToString & " snaps of " & displayString2.Item(snapidx)
+          DisplayString = DisplayString + thelist.Item(snapidx).ToString & " snaps of " & snapLengthStrings.Item(snapidx)
         End If
       Next
       Return DisplayString
