@@ -53,9 +53,9 @@ Partial Public Class AnalysisFrm
                 ' Only rows whose first cell reads "Factor" have a combo box in the second cell
                 ' listing factor names.
                 For Each dgvRow In dgvResponse.Rows
-                    If Not IsNothing(dgvRow.Cells(0).Value) Then
-                        If dgvRow.Cells(0).Value.ToString = "Factor" Then
-                            Dim dgvcmboColumn As DataGridViewComboBoxCell = CType(dgvRow.Cells(1), DataGridViewComboBoxCell)
+                    If Not IsNothing(dgvRow.Cells(ASConst.ComboCRNColGenTypeIndex).Value) Then
+                        If dgvRow.Cells(ASConst.ComboCRNColGenTypeIndex).Value.ToString = "Factor" Then
+                            Dim dgvcmboColumn As DataGridViewComboBoxCell = CType(dgvRow.Cells(ASConst.ComboCRNColNameIndex), DataGridViewComboBoxCell)
                             ' Clear the cell value before removing the name from its items, so the
                             ' combo cell never holds a value missing from its item list, which the
                             ' grid reports through DataError.
@@ -80,9 +80,9 @@ Partial Public Class AnalysisFrm
             'if changed factor listed in responses then change that factor also.
             Dim dgvRow As DataGridViewRow
             For Each dgvRow In dgvResponse.Rows
-                If Not IsNothing(dgvRow.Cells(0).Value) Then
-                    If dgvRow.Cells(0).Value.ToString = "Factor" Then
-                        Dim dgvcmboColumn As DataGridViewComboBoxCell = CType(dgvRow.Cells(1), DataGridViewComboBoxCell)
+                If Not IsNothing(dgvRow.Cells(ASConst.ComboCRNColGenTypeIndex).Value) Then
+                    If dgvRow.Cells(ASConst.ComboCRNColGenTypeIndex).Value.ToString = "Factor" Then
+                        Dim dgvcmboColumn As DataGridViewComboBoxCell = CType(dgvRow.Cells(ASConst.ComboCRNColNameIndex), DataGridViewComboBoxCell)
                         ' The new name is added first so a row that held the old name can move to
                         ' it while its value stays in the item list; the old name is then removed.
                         dgvcmboColumn.Items.Add(theFactor.Name)

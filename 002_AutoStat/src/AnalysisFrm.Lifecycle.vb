@@ -313,9 +313,9 @@ Partial Public Class AnalysisFrm
         If (m_AnalysisType = AnalysisContainer.AnalysisType.OPTIMIZATION) AndAlso (TypeOf theResponse IsNot CombinationResponse) Then
             For Each Row As DataGridViewRow In dgvResponse.Rows
                 'check only for response row
-                If Not IsNothing(Row.Cells(0).Value) AndAlso Row.Cells(0).Value.ToString = "Response" Then
+                If Not IsNothing(Row.Cells(ASConst.ComboCRNColGenTypeIndex).Value) AndAlso Row.Cells(ASConst.ComboCRNColGenTypeIndex).Value.ToString = "Response" Then
                     'need to update the combo box that is in the row for resp var
-                    Dim theComboCell As DataGridViewComboBoxCell = Row.Cells(1)
+                    Dim theComboCell As DataGridViewComboBoxCell = Row.Cells(ASConst.ComboCRNColNameIndex)
                     'add the Response to the ComboBoxCell with no modifications (same name)
                     theComboCell.Items.Add(theResponse.Name)
                 End If
@@ -333,9 +333,9 @@ Partial Public Class AnalysisFrm
                 If TypeOf theResponse IsNot CombinationResponse Then
                     For Each Row As DataGridViewRow In dgvResponse.Rows
                         'check only for response row
-                        If Not IsNothing(Row.Cells(0).Value) AndAlso Row.Cells(0).Value.ToString = "Response" Then
+                        If Not IsNothing(Row.Cells(ASConst.ComboCRNColGenTypeIndex).Value) AndAlso Row.Cells(ASConst.ComboCRNColGenTypeIndex).Value.ToString = "Response" Then
                             'need to update the combo box that is in the row for resp var
-                            Dim theComboCell As DataGridViewComboBoxCell = Row.Cells(1)
+                            Dim theComboCell As DataGridViewComboBoxCell = Row.Cells(ASConst.ComboCRNColNameIndex)
                             'remove the response from the ComboBoxCell with no modifications (same name)
                             If Not IsNothing(theComboCell.Value) AndAlso theComboCell.Value.ToString = theResponse.Name Then
                                 ' The selection is cleared before the item is removed, so the cell
@@ -354,9 +354,9 @@ Partial Public Class AnalysisFrm
         If (m_AnalysisType = AnalysisContainer.AnalysisType.OPTIMIZATION) AndAlso (TypeOf theResponse IsNot CombinationResponse) Then
             For Each Row As DataGridViewRow In dgvResponse.Rows
                 'check only for response row
-                If Not IsNothing(Row.Cells(0).Value) AndAlso Row.Cells(0).Value.ToString = "Response" Then
+                If Not IsNothing(Row.Cells(ASConst.ComboCRNColGenTypeIndex).Value) AndAlso Row.Cells(ASConst.ComboCRNColGenTypeIndex).Value.ToString = "Response" Then
                     'need to update the combo box that is in the row for resp var
-                    Dim theComboCell As DataGridViewComboBoxCell = Row.Cells(1)
+                    Dim theComboCell As DataGridViewComboBoxCell = Row.Cells(ASConst.ComboCRNColNameIndex)
                     'add the new response name to the combo box
                     theComboCell.Items.Add(theResponse.Name)
                     'move the selection to the new name if it holds the original name
@@ -383,9 +383,9 @@ Partial Public Class AnalysisFrm
         If (m_AnalysisType = AnalysisContainer.AnalysisType.OPTIMIZATION) AndAlso theFactor.DataType.IsAddable Then
             For Each Row As DataGridViewRow In dgvResponse.Rows
                 'check only for factor row
-                If Not IsNothing(Row.Cells(0).Value) AndAlso Row.Cells(0).Value.ToString = "Factor" Then
+                If Not IsNothing(Row.Cells(ASConst.ComboCRNColGenTypeIndex).Value) AndAlso Row.Cells(ASConst.ComboCRNColGenTypeIndex).Value.ToString = "Factor" Then
                     'need to update the combo box that is in the row for the factor
-                    Dim theComboCell As DataGridViewComboBoxCell = Row.Cells(1)
+                    Dim theComboCell As DataGridViewComboBoxCell = Row.Cells(ASConst.ComboCRNColNameIndex)
                     'add the factor to the ComboBoxCell with no modifications (same name)
                     theComboCell.Items.Add(theFactor.Name)
                 End If

@@ -244,12 +244,12 @@ Partial Public Class AnalysisFrm
                             ' Column order is Type, Name, Coefficient, Direction. DefinitionValid
                             ' reads the cells by these same indices, so the two places must change
                             ' together.
-                            Me.dgvResponse.Rows(Me.dgvResponse.Rows.Count - 1).Cells(0).Value = theRespRowDef.EntityType
-                            Me.dgvResponse.Rows(Me.dgvResponse.Rows.Count - 1).Cells(1).Value = theRespRowDef.EntityName
+                            Me.dgvResponse.Rows(Me.dgvResponse.Rows.Count - 1).Cells(ASConst.ComboCRNColGenTypeIndex).Value = theRespRowDef.EntityType
+                            Me.dgvResponse.Rows(Me.dgvResponse.Rows.Count - 1).Cells(ASConst.ComboCRNColNameIndex).Value = theRespRowDef.EntityName
                             ' The coefficient is stored as text. DefinitionValid converts it back
                             ' with IsNumeric and CDbl.
-                            Me.dgvResponse.Rows(Me.dgvResponse.Rows.Count - 1).Cells(2).Value = theRespRowDef.Coefficient.ToString
-                            Me.dgvResponse.Rows(Me.dgvResponse.Rows.Count - 1).Cells(3).Value = theRespRowDef.MinMaxValue
+                            Me.dgvResponse.Rows(Me.dgvResponse.Rows.Count - 1).Cells(ASConst.ComboCRNColConValIndex).Value = theRespRowDef.Coefficient.ToString
+                            Me.dgvResponse.Rows(Me.dgvResponse.Rows.Count - 1).Cells(ASConst.ComboCRNColOptDirIndex).Value = theRespRowDef.MinMaxValue
                         Next
                         Me.txtFFRName.Text = theOptAna.Response.Name
                         Me.cboHiLo.SelectedItem = theOptAna.Response.BetterFitnessScores
@@ -677,21 +677,21 @@ Partial Public Class AnalysisFrm
                     For Each theDataGridViewRow As DataGridViewRow In Me.dgvResponse.Rows
                         theRowCount += 1
                         'Make sure the type is selected
-                        If IsNothing(theDataGridViewRow.Cells(0).Value) Then
+                        If IsNothing(theDataGridViewRow.Cells(ASConst.ComboCRNColGenTypeIndex).Value) Then
                             'Invalid: A type needs to be selected. 
                             MsgBox(ASConst.Messages.EmptyCell("Type", theRowCount), MsgBoxStyle.Exclamation, _
                     "Invalid Selection")
                             Return False
                         End If
                         'Make sure the name is selected
-                        If IsNothing(theDataGridViewRow.Cells(1).Value) Then
+                        If IsNothing(theDataGridViewRow.Cells(ASConst.ComboCRNColNameIndex).Value) Then
                             'Invalid: A name needs to be selected. 
                             MsgBox(ASConst.Messages.EmptyCell("Name", theRowCount), MsgBoxStyle.Exclamation, _
                     "Invalid Selection")
                             Return False
                         End If
                         'Make sure the coefficient is selected
-                        If IsNothing(theDataGridViewRow.Cells(2).Value) Then
+                        If IsNothing(theDataGridViewRow.Cells(ASConst.ComboCRNColConValIndex).Value) Then
                             'Invalid: A coefficient needs to be entered. 
                             MsgBox(ASConst.Messages.EmptyCell("Coefficient", theRowCount), MsgBoxStyle.Exclamation, _
                     "Invalid Selection")
@@ -699,7 +699,7 @@ Partial Public Class AnalysisFrm
                         End If
 
                         'Make sure the Direction is selected
-                        If IsNothing(theDataGridViewRow.Cells(3).Value) Then
+                        If IsNothing(theDataGridViewRow.Cells(ASConst.ComboCRNColOptDirIndex).Value) Then
                             'Invalid: A Direction needs to be selected. 
                             MsgBox(ASConst.Messages.EmptyCell("Direction", theRowCount), MsgBoxStyle.Exclamation, _
                     "Invalid Selection")
@@ -712,10 +712,10 @@ Partial Public Class AnalysisFrm
                         Dim theCoeffValue As String
                         Dim theMinMax As String
 
-                        theType = theDataGridViewRow.Cells(0).Value.ToString
-                        theEntityName = theDataGridViewRow.Cells(1).Value.ToString
-                        theCoeffValue = theDataGridViewRow.Cells(2).Value.ToString
-                        theMinMax = theDataGridViewRow.Cells(3).Value.ToString
+                        theType = theDataGridViewRow.Cells(ASConst.ComboCRNColGenTypeIndex).Value.ToString
+                        theEntityName = theDataGridViewRow.Cells(ASConst.ComboCRNColNameIndex).Value.ToString
+                        theCoeffValue = theDataGridViewRow.Cells(ASConst.ComboCRNColConValIndex).Value.ToString
+                        theMinMax = theDataGridViewRow.Cells(ASConst.ComboCRNColOptDirIndex).Value.ToString
 
 
                         ' A cell can hold a value whose text is empty, so the same four checks

@@ -405,15 +405,15 @@ Partial Public Class AnalysisFrm
         ' A new row defaults to the Response type when responses exist, to Factor when only
         ' factors exist, and to Response when neither exists.
         If ResponseContainer.AllResponsesForComboResponseForm.Count > 0 Then
-            dgvResponse.Rows(dgvResponse.Rows.Count - 1).Cells(0).Value = "Response"
+            dgvResponse.Rows(dgvResponse.Rows.Count - 1).Cells(ASConst.ComboCRNColGenTypeIndex).Value = "Response"
         ElseIf FactorContainer.AllFactorsForComboResponseForm.Count > 0 Then
-            dgvResponse.Rows(dgvResponse.Rows.Count - 1).Cells(0).Value = "Factor"
+            dgvResponse.Rows(dgvResponse.Rows.Count - 1).Cells(ASConst.ComboCRNColGenTypeIndex).Value = "Factor"
         Else
-            dgvResponse.Rows(dgvResponse.Rows.Count - 1).Cells(0).Value = "Response"
+            dgvResponse.Rows(dgvResponse.Rows.Count - 1).Cells(ASConst.ComboCRNColGenTypeIndex).Value = "Response"
         End If
         ' Every new row starts with a coefficient of 1 and a direction of Minimum.
-        dgvResponse.Rows(dgvResponse.Rows.Count - 1).Cells(2).Value = "1"
-        dgvResponse.Rows(dgvResponse.Rows.Count - 1).Cells(3).Value = "Minimum"
+        dgvResponse.Rows(dgvResponse.Rows.Count - 1).Cells(ASConst.ComboCRNColConValIndex).Value = "1"
+        dgvResponse.Rows(dgvResponse.Rows.Count - 1).Cells(ASConst.ComboCRNColOptDirIndex).Value = "Minimum"
     End Sub
 
     Private Sub InsertNewRow()

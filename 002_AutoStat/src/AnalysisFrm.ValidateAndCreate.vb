@@ -233,10 +233,10 @@ Partial Public Class AnalysisFrm
                     For Each rowDef As OptRespRowDef In ED.Response.Definition
                         index += 1
                         'the name of the OResponse does not have to match because combobox values were equal and selected program proceeded
-                        If rowDef.EntityType = CStr(dgvResponse.Rows(index).Cells(0).Value) Then
-                            If rowDef.EntityName <> CStr(dgvResponse.Rows(index).Cells(1).Value) Then Return True
-                            If rowDef.Coefficient <> CDec(dgvResponse.Rows(index).Cells(2).Value) Then Return True
-                            If rowDef.MinMaxValue <> CStr(dgvResponse.Rows(index).Cells(3).Value) Then Return True
+                        If rowDef.EntityType = CStr(dgvResponse.Rows(index).Cells(ASConst.ComboCRNColGenTypeIndex).Value) Then
+                            If rowDef.EntityName <> CStr(dgvResponse.Rows(index).Cells(ASConst.ComboCRNColNameIndex).Value) Then Return True
+                            If rowDef.Coefficient <> CDec(dgvResponse.Rows(index).Cells(ASConst.ComboCRNColConValIndex).Value) Then Return True
+                            If rowDef.MinMaxValue <> CStr(dgvResponse.Rows(index).Cells(ASConst.ComboCRNColOptDirIndex).Value) Then Return True
                         Else
                             Return True
                         End If
