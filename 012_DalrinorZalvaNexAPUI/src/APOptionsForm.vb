@@ -25,7 +25,7 @@ Public Class APOptionsForm
         Next
         ' Every page is kept in MyHiddenTabPages and the control starts empty; SetVisibleTabs must
         ' run before showing or no tabs appear.
-        TabControl1.TabPages.Clear()  'After Resource changed bug 2001
+        TabControl1.TabPages.Clear()  'After Resource changed
 
     End Sub
 
