@@ -48,8 +48,7 @@ Public Class APOpenModelForm
 
     Public Property controlsEnabled() As Boolean
         Get
-            Dim b As Boolean = itsControlsEnabled
-            Return b
+            Return itsControlsEnabled
         End Get
         Set(ByVal value As Boolean)
             itsControlsEnabled = value
@@ -58,8 +57,7 @@ Public Class APOpenModelForm
 
     Public Property openDialog() As Boolean
         Get
-            Dim b As Boolean = itsOpenDialogFlag
-            Return b
+            Return itsOpenDialogFlag
         End Get
         Set(ByVal value As Boolean)
             itsOpenDialogFlag = value
