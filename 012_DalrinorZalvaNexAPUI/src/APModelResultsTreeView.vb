@@ -306,9 +306,7 @@ Public Class APModelResultsTreeView
 		End Function
 
 		Private Shared Function ContainsAMReports(ByVal path As String, ByVal model As SimModel) As Boolean
-			Dim result As New Boolean
-			result = System.IO.File.Exists(System.IO.Path.Combine(path, model.Name & ".report"))
-			Return result
+			Return System.IO.File.Exists(System.IO.Path.Combine(path, model.Name & ".report"))
 		End Function
 
 	End Class

@@ -139,8 +139,7 @@ Public Class APProjectNode
     ' text.
     If theProjectNodeName = String.Empty Then theProjectNodeName = theFileName
 
-    Dim theProjectNode As New APProjectNode(theProjectNodeName, theProject)
-    Return theProjectNode
+    Return New APProjectNode(theProjectNodeName, theProject)
 
   End Function
 

@@ -251,9 +251,7 @@ Module MiscGlobalConstAndMethods
             ' must therefore be passed without a trailing backslash. The comparison is
             ' case-sensitive.
             i = i + 1
-            Dim s As String
-            s = theFullPath.Substring(i, theFullPath.Length - i)
-            Return s
+            Return theFullPath.Substring(i, theFullPath.Length - i)
         End If
         Return String.Empty
     End Function
