@@ -150,7 +150,7 @@ Partial Public Class APMainForm
 
         ' Returns False for an AMModelNode only when its model is neither new nor found, and
         ' AlreadyWarned makes FixMissingModel run just once per node.
-        If Not EnableEditAndImport(CType(theModelNode, APTreeNode)) Then
+        If Not EnableEditAndImport(theModelNode) Then
             ' If the model has been removed, change its settings and give it the
             ' image for a missing model.
             If Not theModelNode.AlreadyWarned Then

@@ -433,7 +433,7 @@ Public Class APModelForm
             ' Empty text leaves the model's count as it is. The node is marked changed before
             ' conversion, so it stays marked even when the text cannot be converted and the model
             ' keeps its old count.
-            If Not CType(Trim(txtNumberOfRuns.Text), String) = "" Then
+            If Not Trim(txtNumberOfRuns.Text) = "" Then
                 modelNode.changed = True
                 Try
                     modelNode.model.numberOfRuns = Convert.ToInt32(Me.txtNumberOfRuns.Text)
@@ -458,7 +458,7 @@ Public Class APModelForm
 
     Private Sub txtSeedInc_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSeedInc.TextChanged
         If Not IsNothing(modelNode) Then
-            If Not CType(Trim(txtSeedInc.Text), String) = "" Then
+            If Not Trim(txtSeedInc.Text) = "" Then
                 modelNode.changed = True
                 Try
                     ' The seed increment is parsed as a 64-bit integer.

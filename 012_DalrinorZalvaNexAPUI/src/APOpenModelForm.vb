@@ -129,7 +129,7 @@ Public Class APOpenModelForm
             ' files already exist.
             Me.SaveFileDialog1.OverwritePrompt = False
 
-            If (CStr(Me.txtModelName.Text.Trim()) = "") Then
+            If (Me.txtModelName.Text.Trim() = "") Then
                 Me.SaveFileDialog1.FileName = "Model1"
             Else
                 Me.SaveFileDialog1.FileName = Me.txtModelName.Text

@@ -279,7 +279,7 @@ Public Class APSimulation
 		'  set up the asiSim with defualt values and the process to run
 		itsModel = themodel
 
-		If CBool(themodel.server = "None" OrElse themodel.server = "") Then 'no server can reduce to openfilelist
+		If themodel.server = "None" OrElse themodel.server = "" Then 'no server can reduce to openfilelist
 			itsLocalRunFlag = True
 		Else
 			itsLocalRunFlag = False

@@ -79,9 +79,9 @@ Public Class OpenFileList
             ' Matches either the short name or the full path, case-insensitively, and the first
             ' entry wins.
             If item.name.ToUpper = theName.ToUpper Then
-                Return CType(item, APFileStream).fileStream
+                Return item.fileStream
             ElseIf item.fullName.ToUpper = theName.ToUpper Then
-                Return CType(item, APFileStream).fileStream
+                Return item.fileStream
             End If
         Next
         Return Nothing

@@ -306,7 +306,7 @@ Module TreeNodeRelatedMethods
                     treeView.Nodes.Insert(destNode.Index + 1, moveNode)
                 Else
                     'Get the projectNode above the target and insert the project above this.
-                    treeView.Nodes.Insert(CType(APProjectNode.getProjectNodeForMe(destNode).Index + 1, Integer), moveNode)
+                    treeView.Nodes.Insert(APProjectNode.getProjectNodeForMe(destNode).Index + 1, moveNode)
                 End If
             End If
 
@@ -327,7 +327,7 @@ Module TreeNodeRelatedMethods
                 ' its child.
                 If ZalvaNexAP.ALTKeyDown Then
                     'Drop it in the same location as the destination if the ALT key is down
-                    destNode.Parent.Nodes.Insert(CInt(destNode.Index + 1), moveNode)
+                    destNode.Parent.Nodes.Insert(destNode.Index + 1, moveNode)
                 Else
                     'Drop the folder inside the destination 
                     destNode.Nodes.Insert(0, moveNode)
@@ -356,7 +356,7 @@ Module TreeNodeRelatedMethods
                     ' ByRef.
                     If ZalvaNexAP.ALTKeyDown Then
                         'Drop it in the same location as the destination if the ALT key is down
-                        destNode.Parent.Nodes.Insert(CInt(destNode.Index + 1), moveNode)
+                        destNode.Parent.Nodes.Insert(destNode.Index + 1, moveNode)
                     Else
                         'Drop the folder inside the destination 
                         'Insert this node at the beginning of the model nodes.
@@ -404,7 +404,7 @@ Module TreeNodeRelatedMethods
                 destNode.Nodes.Insert(insertIndex, moveNode)
             Else
                 ' A model dropped on a model becomes its next sibling.
-                destNode.Parent.Nodes.Insert(CInt(destNode.Index + 1), moveNode)
+                destNode.Parent.Nodes.Insert(destNode.Index + 1, moveNode)
             End If
         End If
 
