@@ -776,7 +776,6 @@ Public Class APSimulation
 		' Start the model in a separate thread
 		Dim processToRun As String = ""
 		Dim argString As String = ""
-		Dim thread2 As System.Threading.Thread = Nothing
 
 		' Fill in the path to asap.exe
 		If itsModel.runDebug Then
