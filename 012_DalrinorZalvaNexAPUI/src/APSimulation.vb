@@ -1034,7 +1034,7 @@ Public Class APSimulation
 		Dim tempHandle As Integer
 		Dim newFileName As String
 		Dim objStream As NetworkStream
-		Dim replaceMe As Integer
+		Dim ioHandle As Integer
 		Dim strlen As Integer
 		Dim err As Integer
 		Dim endIO As Boolean
@@ -1154,7 +1154,7 @@ Public Class APSimulation
 						End If
 
 					Case 1 ' output stream
-						replaceMe = Me.servDataIn.ReadInt() 'ioHandle - for now we know where to write both
+						ioHandle = Me.servDataIn.ReadInt() 'ioHandle - for now we know where to write both
 						err = Me.servDataIn.ReadInt() ' Command type.
 						If err = 1 Then 'output
 							strlen = Me.servDataIn.ReadInt()
@@ -1300,7 +1300,7 @@ Public Class APSimulation
 						Dim readlen As Integer
 						readlen = Me.servDataIn.ReadInt()
 						curHandle = Me.servDataIn.ReadByte()
-						Dim len3 As Integer = Me.servDataIn.ReadInt()
+						Dim bytesToRead As Integer = Me.servDataIn.ReadInt()
 						Dim inputFile As FileStream = openFileList.getFile(curHandle) ' gets the open file for the handle.
 
 						' notify SimController
@@ -1312,14 +1312,14 @@ Public Class APSimulation
 							'create what will be my byte array of data 
 							Try
 								'  read the data from the current position of the file
-								ba = New Byte(len3 - 1) {}
-								bytesRead = inputFile.Read(ba, 0, len3)
+								ba = New Byte(bytesToRead - 1) {}
+								bytesRead = inputFile.Read(ba, 0, bytesToRead)
 
 								If bytesRead < 0 Then
 									bytesRead = 0
 								End If
 
-								If bytesRead < len3 Then
+								If bytesRead < bytesToRead Then
 									ReDim Preserve ba(bytesRead - 1)
 								End If
 
@@ -1410,13 +1410,13 @@ Public Class APSimulation
 						APRun.updateUI(runWindow, "WARNING: Recieved Copy File Request" + Chr(13), APRun.Control.OutputAndWarning)
 						Dim temp2 As Integer = Me.servDataIn.ReadInt
 
-						Dim strLen2 As Integer = Me.servDataIn.ReadInt()
-						ba = New Byte(strLen2 - 1) {}
-						Dim InFileName As String = Me.servDataIn.ReadUTF8(ba, strLen2)
+						Dim inFileNameLen As Integer = Me.servDataIn.ReadInt()
+						ba = New Byte(inFileNameLen - 1) {}
+						Dim InFileName As String = Me.servDataIn.ReadUTF8(ba, inFileNameLen)
 
-						Dim strLen3 As Integer = Me.servDataIn.ReadInt()
-						ba = New Byte(strLen3 - 1) {}
-						Dim OutFileName As String = Me.servDataIn.ReadUTF8(ba, strLen3)
+						Dim outFileNameLen As Integer = Me.servDataIn.ReadInt()
+						ba = New Byte(outFileNameLen - 1) {}
+						Dim OutFileName As String = Me.servDataIn.ReadUTF8(ba, outFileNameLen)
 
 						'This command no longer supported
 
@@ -1529,14 +1529,14 @@ Public Class APSimulation
 		'if prompt to save is false then add the nrd
 		Dim cfdFilename As String
 		cfdFilename = ""
-		Dim end1 As Integer
+		Dim lastSlash As Integer
 		Dim path As String = model.PathName
-		end1 = convertForwardToBackSlashes(path).LastIndexOf("\")
+		lastSlash = convertForwardToBackSlashes(path).LastIndexOf("\")
 		'make the file path for simcontroller to write to.
 
-		If end1 > 0 AndAlso end1 < path.Length Then
+		If lastSlash > 0 AndAlso lastSlash < path.Length Then
 
-			cfdFilename = path.Substring(0, end1 + 1) 'File path model name
+			cfdFilename = path.Substring(0, lastSlash + 1) 'File path model name
 			cfdFilename += model.confRunName 'Model Name
 			cfdFilename += "_" 'numReps
 			cfdFilename += model.numberOfRuns.ToString()
