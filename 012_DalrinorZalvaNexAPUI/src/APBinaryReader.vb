@@ -8,8 +8,8 @@ Imports System.Text
 Public Class APBinaryReader
     Private reader As BinaryReader
     Private UTF8 As New UTF8Encoding(False)
-    Public Sub New(ByVal imput As Stream)
-        reader = New BinaryReader(imput)
+    Public Sub New(ByVal input As Stream)
+        reader = New BinaryReader(input)
     End Sub
 
     Public Function [Read]() As Integer
