@@ -353,8 +353,8 @@ Partial Public Class APMainForm
                 ' coordinates before GetNodeAt. MouseDown already gets client coordinates.
                 ' Dropping on empty space gives Nothing as the target. If moveAPTreeNode
                 ' returns False, the selection is restored below.
-                Dim sshot As APTreeNode = CType(MainTreeView.GetNodeAt(MainTreeView.PointToClient(New Point(e.X, e.Y))), APTreeNode)
-                If moveAPTreeNode(movingNode, sshot) Then InvalidDataDrop = False
+                Dim destNode As APTreeNode = CType(MainTreeView.GetNodeAt(MainTreeView.PointToClient(New Point(e.X, e.Y))), APTreeNode)
+                If moveAPTreeNode(movingNode, destNode) Then InvalidDataDrop = False
             Else
                 ' No known node format was found, so the drop is handled as a list of files.
                 dropTarget = False
