@@ -570,12 +570,12 @@ Public Class APModelForm
     Private Sub RuntimeGraphOptionsChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
     Handles radioRuntimeGraphsAsDefined.CheckedChanged, radioRuntimeGraphsAll.CheckedChanged, radioRuntimeGraphsNone.CheckedChanged
         If Not IsNothing(modelNode) Then
-            Dim ceb As RadioButton = DirectCast(sender, RadioButton)
+            Dim radio As RadioButton = DirectCast(sender, RadioButton)
 
             ' This runs for both the button being unchecked and the one being checked. Only the
             ' checked one writes its value.
-            If ceb.Checked Then
-                Dim option_value As RuntimeGraphs = DirectCast(ceb.Tag, RuntimeGraphs)
+            If radio.Checked Then
+                Dim option_value As RuntimeGraphs = DirectCast(radio.Tag, RuntimeGraphs)
                 modelNode.model.RuntimeGraphs = option_value
                 modelNode.changed = True
             End If
