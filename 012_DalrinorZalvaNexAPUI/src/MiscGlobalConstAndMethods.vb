@@ -300,8 +300,8 @@ Module MiscGlobalConstAndMethods
             If Not EncodingFormats.IsASCII(theFileName) Then Return False
             If File.Exists(theFileName) Then
 
-                Dim tmp As String = theFileName.ToLower
-                If tmp.EndsWith(".xmd") Or tmp.EndsWith(".xmdx") Or tmp.EndsWith("\options.def") Then Return True
+                Dim lowerName As String = theFileName.ToLower
+                If lowerName.EndsWith(".xmd") Or lowerName.EndsWith(".xmdx") Or lowerName.EndsWith("\options.def") Then Return True
             End If
         Catch e As Exception
             Return False
@@ -593,7 +593,7 @@ Module MiscGlobalConstAndMethods
         Dim port As Integer = 0
         Dim version As String = String.Empty
         Dim server As APServer = Nothing
-        Dim boo As Boolean
+        Dim maximized As Boolean
         If Not File.Exists(path) Then
             setDefaultConfiguration()
         Else
@@ -614,16 +614,16 @@ Module MiscGlobalConstAndMethods
                     ZalvaNexAP.mainFormHeight = CInt(getAttribute(top, AP_MAINFORM_HEIGHT, MAINHEIGHT))
                     ZalvaNexAP.mainFormWidth = CInt(getAttribute(top, AP_MAINFORM_WIDTH, MAINWIDTH))
                     ZalvaNexAP.TVWidth = CInt(getAttribute(top, AP_TREEVIEW_WIDTH, TVWIDTH))
-                    boo = GetBooleanAttribute(top, AP_MAINFORM_VIEW, False)
-                    If boo Then
+                    maximized = GetBooleanAttribute(top, AP_MAINFORM_VIEW, False)
+                    If maximized Then
                         ZalvaNexAP.mainWindowState = FormWindowState.Maximized
                     Else
                         ZalvaNexAP.mainWindowState = FormWindowState.Normal
                     End If
                     ZalvaNexAP.modelFormHeight = CInt(getAttribute(top, AP_MODELFORM_HEIGHT, MODELHEIGHT))
                     ZalvaNexAP.modelFormWidth = CInt(getAttribute(top, AP_MODELFORM_WIDTH, MODELWIDTH))
-                    boo = GetBooleanAttribute(top, AP_MDICHILD_VIEW, False)
-                    If boo Then
+                    maximized = GetBooleanAttribute(top, AP_MDICHILD_VIEW, False)
+                    If maximized Then
                         ZalvaNexAP.MDIChildWindowstate = FormWindowState.Maximized
                     Else
                         ZalvaNexAP.MDIChildWindowstate = FormWindowState.Normal
