@@ -71,8 +71,8 @@ Public Class APOptionsForm
     End Sub
 
 
-    Private Function selectPath(ByVal curPath As String, ByVal f As Boolean) As String
-        If f Then
+    Private Function selectPath(ByVal curPath As String, ByVal forProject As Boolean) As String
+        If forProject Then
             FolderBrowserDialog1.Description = "Select Default Project Directory"
         Else
             FolderBrowserDialog1.Description = "Select Default Model Directory"
