@@ -365,8 +365,8 @@ Public Class APSimulation
 
 	Public Sub killSimulation()
 		' Provides a thread to use for aborting the simulation
-		Dim s As New System.Threading.Thread(AddressOf abortSimulation)
-		s.Start()
+		Dim abortThread As New System.Threading.Thread(AddressOf abortSimulation)
+		abortThread.Start()
 		Thread.Sleep(0)
 
 	End Sub
