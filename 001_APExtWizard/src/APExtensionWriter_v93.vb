@@ -98,8 +98,8 @@ Public NotInheritable Class APExtensionWriter_v93
     ''' <summary>
     ''' 0 selects the Visual Studio project; any other value selects the Sun make file.
     ''' </summary>
-    Private Shared Function CreateProjectFile(ByVal I As Integer) As Boolean
-        If I = 0 Then
+    Private Shared Function CreateProjectFile(ByVal style As Integer) As Boolean
+        If style = 0 Then
             Return CreateVCProjectFile
         End If
         Return CreateSunMakeFile
