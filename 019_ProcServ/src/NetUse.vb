@@ -241,9 +241,9 @@ nextEndTry:
         End Try
     End Sub
 
-    Private Sub sleep(ByVal i As Integer)
+    Private Sub sleep(ByVal milliseconds As Integer)
         Try
-            Dim ts As New TimeSpan(10000L * i)
+            Dim ts As New TimeSpan(10000L * milliseconds)
             System.Threading.Thread.Sleep(ts)
         Catch e As System.Threading.ThreadInterruptedException
         End Try
@@ -430,9 +430,9 @@ Public Class FileSender
         End Try
     End Sub
 
-    Private Sub sleep(ByVal i As Integer)
+    Private Sub sleep(ByVal milliseconds As Integer)
         Try
-            Dim ts As New TimeSpan(10000L * i)
+            Dim ts As New TimeSpan(10000L * milliseconds)
             System.Threading.Thread.Sleep(ts)
         Catch e As System.Threading.ThreadInterruptedException
             dbgprint("POSSIBLE SLEEP ERROR - Investigate")
