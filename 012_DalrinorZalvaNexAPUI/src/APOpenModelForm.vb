@@ -368,7 +368,7 @@ Public Class APOpenModelForm
 
     Private Sub txtInfoOptions_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtInfoOptions.KeyPress, txtModelPath.KeyPress, txtModelName.KeyPress, txtModelID.KeyPress
         ' Swallow the Enter key.
-        If e.KeyChar = Chr(13) Then
+        If e.KeyChar = Chr(Keys.Enter) Then
             e.Handled = True
         End If
     End Sub
