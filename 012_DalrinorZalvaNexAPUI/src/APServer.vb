@@ -39,9 +39,9 @@ Public Class APServer : Implements IComparable
         End Get
     End Property
 
-    Public Sub New(ByVal n As String, ByVal p As Integer)
-        itsName = n
-        itsPort = p
+    Public Sub New(ByVal theName As String, ByVal thePort As Integer)
+        itsName = theName
+        itsPort = thePort
         itsVersion = ""
     End Sub
 
@@ -148,14 +148,14 @@ Public Class APServer : Implements IComparable
             Dim dataSize As Integer
             Dim buffer() As Byte = Nothing
             Dim checksum As Integer
-            Dim v As String
+            Dim reply As String
 
             dataSize = servDataIn.ReadInt
             ' The checksum is read so the payload that follows starts at the right byte.
             checksum = servDataIn.ReadInt
-            v = servDataIn.ReadUTF8(buffer, dataSize)
-            If v.Length > 5 AndAlso v.Substring(0, 5) = "CMD_A" Then
-                version = v.Substring(5).Trim
+            reply = servDataIn.ReadUTF8(buffer, dataSize)
+            If reply.Length > 5 AndAlso reply.Substring(0, 5) = "CMD_A" Then
+                version = reply.Substring(5).Trim
                 ' Returns the string "True" as a success marker, because callers only test the
                 ' result against "".
                 Return CStr(True)
