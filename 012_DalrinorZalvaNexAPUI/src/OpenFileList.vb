@@ -23,10 +23,10 @@ Public Class APFileStream
             Return itsName
         End Get
     End Property
-    Public Sub New(ByVal f As FileStream, ByVal fn As String, ByVal n As String)
-        itsName = n
-        itsFullName = fn
-        itsFileStream = f
+    Public Sub New(ByVal theStream As FileStream, ByVal theFullName As String, ByVal theName As String)
+        itsName = theName
+        itsFullName = theFullName
+        itsFileStream = theStream
     End Sub
 End Class
 
