@@ -345,8 +345,6 @@ Public Class GraphView
 	End Function
 
 	Private Sub OnGraphChartDirtyChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles itsChart.DirtyChanged
-		Dim chart As APChart = CType(sender, APChart)
-		Dim Dirty As Boolean = chart.Dirty
 		Me.UpdateTitle()
 	End Sub
 
