@@ -157,7 +157,6 @@ Public Class AMExeSearch
             Dim DirArray() As String = System.IO.Directory.GetDirectories(MySearchPath)
             Dim PathSearched As String = String.Empty
             Dim TheSubDir As String
-            Dim time As Date
             For Each TheSubDir In DirArray
                 ' The comparison ignores case, and it applies only to the first level below the
                 ' search root.

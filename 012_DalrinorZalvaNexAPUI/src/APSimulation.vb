@@ -1037,7 +1037,6 @@ Public Class APSimulation
 		Dim ioHandle As Integer
 		Dim strlen As Integer
 		Dim err As Integer
-		Dim endIO As Boolean
 		Dim fileWriteError As Boolean
 		Dim modelName As String
 
