@@ -1037,7 +1037,7 @@ Public Class APSimulation
 		Dim ioHandle As Integer
 		Dim strlen As Integer
 		Dim err As Integer
-		Dim fileWriteError As Boolean
+		Dim writeMessageFile As Boolean
 		Dim modelName As String
 
 		If IsNothing(Me.serverSocket) Then Exit Sub
@@ -1048,7 +1048,7 @@ Public Class APSimulation
 		strText = ""
 		curHandle = 0
 
-		fileWriteError = False
+		writeMessageFile = False
 		Try
 			If Not Directory.Exists(Me.outputDir) Then
 				Directory.CreateDirectory(Me.outputDir)
@@ -1059,7 +1059,7 @@ Public Class APSimulation
 
 			If Not localRun Then
 				messageFile = New StreamWriter(fileName & ".message", False, EncodingFormat)
-				fileWriteError = True
+				writeMessageFile = True
 			End If
 
 		Catch ex As Exception
@@ -1165,7 +1165,7 @@ Public Class APSimulation
 								APRun.updateUI(runWindow, strText, APRun.Control.Output)
 								Me.outputFile.Write(strText)
 							ElseIf curHandle = 2 Then
-								If fileWriteError Then
+								If writeMessageFile Then
 									Me.messageFile.Write(strText)
 								End If
 							ElseIf curHandle = 3 Then
@@ -1363,7 +1363,7 @@ Public Class APSimulation
 							Me.sendingData = False
 							Dim errMess As String = "Error attempting to write to file.  The file handle """ + curHandle.ToString + """ is invalid." + vbCr
 							APRun.updateUI(runWindow, errMess, APRun.Control.OutputAndWarning)
-							If fileWriteError Then
+							If writeMessageFile Then
 								Me.messageFile.Write(errMess)
 							End If
 						End Try
@@ -1388,7 +1388,7 @@ Public Class APSimulation
 							Me.sendingData = False
 							Dim errMess As String = "Error attempting to cloase a file.  The file handle """ + curHandle.ToString + """ is invalid." + vbCr
 							APRun.updateUI(runWindow, errMess, APRun.Control.OutputAndWarning)
-							If fileWriteError Then
+							If writeMessageFile Then
 								Me.messageFile.Write(errMess)
 							End If
 						End Try
