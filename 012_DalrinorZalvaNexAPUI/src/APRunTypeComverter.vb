@@ -9,7 +9,7 @@ Imports Dalrinor.ZalvaNexAP.Common
 
 Friend Module APRunTypeComverter
     ''' <summary>
-    ''' LineEquipmentUnprocessed gives 1, Network 2, and every other run type 0.
+    ''' NamedRun gives 1, ConfidenceRun 2, and every other run type 0.
     ''' </summary>
     Public Function ConvertAPRunTypeToIndex(ByVal theRunType As APRuntype) As Integer
 
@@ -23,7 +23,7 @@ Friend Module APRunTypeComverter
     End Function
 
     ''' <summary>
-    ''' Every index but 1 or 2 gives Analysis, so Analysis goes to 0 and back.
+    ''' Every index but 1 or 2 gives Standard, so Standard goes to 0 and back.
     ''' </summary>
     Public Function ConvertIndexToAPRunType(ByVal theIndex As Integer) As APRuntype
 
