@@ -179,7 +179,7 @@ Partial Public Class AMModelForm
 
        ' Event handler thgat makes it easier to handle the uoodate.
        Private Sub btnEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEdit.Click
-           If GUIDefect.SOLLETIA00341821(sender, Me.ActiveControl, txtDescription) Then
+           If GUIDefect.HandleUnfocusedClick(sender, Me.ActiveControl, txtDescription) Then
                Exit Sub
            End If
            AMModelNode.EditAutoModModel(ModelNode)
@@ -187,7 +187,7 @@ Partial Public Class AMModelForm
 
        ' Event handler thgat makes it easier to handle the uoodate.
        Private Sub btnImport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnImport.Click
-           If GUIDefect.SOLLETIA00341821(sender, Me.ActiveControl, txtDescription) Then
+           If GUIDefect.HandleUnfocusedClick(sender, Me.ActiveControl, txtDescription) Then
                Exit Sub
            End If
            AMModelNode.ImportAutoModModel(ModelNode)
@@ -195,7 +195,7 @@ Partial Public Class AMModelForm
 
        ' Event handler thgat makes it easier to handle the uoodate.
        Private Sub btnRun_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRun.Click
-           If GUIDefect.SOLLETIA00341821(sender, Me.ActiveControl, txtDescription) Then
+           If GUIDefect.HandleUnfocusedClick(sender, Me.ActiveControl, txtDescription) Then
                Exit Sub
            End If
            ModelNode.RunAutoModModel()
@@ -203,7 +203,7 @@ Partial Public Class AMModelForm
 
        ' Event handler thgat makes it easier to handle the uoodate.
        Private Sub btnBuild_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBuild.Click
-           If GUIDefect.SOLLETIA00341821(sender, Me.ActiveControl, txtDescription) Then
+           If GUIDefect.HandleUnfocusedClick(sender, Me.ActiveControl, txtDescription) Then
                Exit Sub
            End If
            ModelNode.BuildAutoModModel()

@@ -520,19 +520,19 @@ Public Class APModelForm
     End Sub
 
     Private Sub cmdEdit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdEdit.Click
-        If Not GUIDefect.SOLLETIA00341821(sender, Me.ActiveControl, Me.txtDescription) Then
+        If Not GUIDefect.HandleUnfocusedClick(sender, Me.ActiveControl, Me.txtDescription) Then
             APExcel.OpenModelEditor(modelNode, APAddIn.OLEAction.Edit)
         End If
     End Sub
 
     Private Sub cmdImport_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdImport.Click
-        If Not GUIDefect.SOLLETIA00341821(sender, Me.ActiveControl, Me.txtDescription) Then
+        If Not GUIDefect.HandleUnfocusedClick(sender, Me.ActiveControl, Me.txtDescription) Then
             APExcel.OpenModelEditor(modelNode, APAddIn.OLEAction.Import)
         End If
     End Sub
 
     Private Sub cmdRun_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdRun.Click
-        If Not GUIDefect.SOLLETIA00341821(sender, Me.ActiveControl, Me.txtDescription) Then
+        If Not GUIDefect.HandleUnfocusedClick(sender, Me.ActiveControl, Me.txtDescription) Then
             APSimulation.runAPModel(modelNode)
         End If
     End Sub

@@ -7,10 +7,10 @@ Namespace Dalrinor.ZalvaNexAP.Common
       ''' Returns True whenever the sender is not the focused control. Only when that focused
       ''' control is aTextBox is a CRLF put back in at the caret.
       ''' </summary>
-      Public Shared Function SOLLETIA00341821(ByVal Sender As Object, ByVal FocusedControl As Control, ByVal aTextBox As TextBox) As Boolean
+      Public Shared Function HandleUnfocusedClick(ByVal Sender As Object, ByVal FocusedControl As Control, ByVal aTextBox As TextBox) As Boolean
          Dim activeControl As Control = CType(Sender, Control)
-         SOLLETIA00341821 = activeControl IsNot FocusedControl
-         If SOLLETIA00341821 AndAlso FocusedControl Is aTextBox Then
+         HandleUnfocusedClick = activeControl IsNot FocusedControl
+         If HandleUnfocusedClick AndAlso FocusedControl Is aTextBox Then
             Dim iPos As Integer = aTextBox.SelectionStart
             aTextBox.Text = aTextBox.Text.Substring(0, iPos) & ControlChars.CrLf & aTextBox.Text.Substring(iPos)
             ' Adding 2 moves the caret past both the CR and the LF.
