@@ -373,7 +373,6 @@ Namespace Dalrinor.ZalvaNexAP.Graphs.UI
 				Return itsChart.LegendBox
 			End Get
 			Set(ByVal value As Boolean)
-				' Added 2013-01-23: TT1496
 				' value is legend box is visible/not visible
 				If (itsChart.LegendBox <> value) Then
 					itsChart.LegendBox = value
@@ -506,7 +505,6 @@ Namespace Dalrinor.ZalvaNexAP.Graphs.UI
         Dim itsFirstLabel As Integer = 0
         Public Sub BeginUpdate() Implements IChart.BeginUpdate
             itsChart.BeginUpdate()
-            ' Added 2013-01-23: TT1496
             ' Must turn off First label on X Axis so labels don't get cut off with legend box.
             ' the Legend property set will turn on again the EndUpdate() below.
             If Legend AndAlso AxisX.FirstLabel <> 0 Then
@@ -928,7 +926,6 @@ Namespace Dalrinor.ZalvaNexAP.Graphs.UI
 		Private Sub OnAfterChartUpdate(ByVal sender As Object, ByVal e As EventArgs)
 			Dim graph As APGraph = CType(sender, APGraph)
 
-			' Added 2013-01-23: TT1496
 			' Save first label here. It could of been set during Update under Legends.
 			itsFirstLabel = AxisX.FirstLabel
 			' Must turn off First label on X Axis so labels don't get cut off with legend box.
