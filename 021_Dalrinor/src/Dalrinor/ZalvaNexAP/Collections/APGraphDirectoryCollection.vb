@@ -558,12 +558,12 @@ Namespace Dalrinor.ZalvaNexAP.Collections
         ' Remove graphs from collection whose names do not match
         ' a graph file.
         For Each i In removals
-          MyBase.RemoveAt(MyBase.IndexOf(CStr(i)))
+          MyBase.RemoveAt(MyBase.IndexOf(i))
         Next
 
         ' Add names in directory
         For Each i In map.Keys
-          MyBase.Add(CStr(i), Nothing)
+          MyBase.Add(i, Nothing)
         Next
       End SyncLock
     End Sub

@@ -1010,7 +1010,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs.UI
 			Else
 				' If the time is unchanged, assigning ClockTime would not signal a change, so the
 				' date-view handler is called directly to refresh.
-				OnDateViewChanged(CType(itsChart, Object), e)
+				OnDateViewChanged(itsChart, e)
 			End If
 		End Sub
 

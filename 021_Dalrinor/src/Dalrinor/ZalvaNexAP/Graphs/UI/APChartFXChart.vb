@@ -241,7 +241,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs.UI
             End Get
 
             Set(ByVal Value As Boolean)
-                Dim oldState As Boolean = CBool(CBool(MyBase.ToolBar))
+                Dim oldState As Boolean = CBool(MyBase.ToolBar)
                 MyBase.ToolBar = Value AndAlso Not itsReadOnlyFlag
                 ' The comparison uses the getter after assignment, so the event fires only when
                 ' the visible state changed. A request for True while read-only raises nothing.
@@ -634,7 +634,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs.UI
             ' then the new gallery is in place. Painting is suppressed and the wait cursor stays
             ' up until OnCheckForChartTypeChange undoes both.
             If IsGalleryCommand(e.ID) Then
-                itsSettings.Item(Keys.ChartType) = CType((ChartType), Object)
+                itsSettings.Item(Keys.ChartType) = ChartType
                 Cursor = Cursors.WaitCursor
                 AddHandler PrePaint, AddressOf OnKillPaintLoop
                 ThreadPool.QueueUserWorkItem(New WaitCallback(AddressOf OnCheckForChartTypeChange))

@@ -319,7 +319,7 @@ Partial Public Class APGraphProperties
       With labelStepper
          ' An Amount of zero or below is shown as the localized auto text rather than a number.
          ' OnLabelStepAmountChange maps that text back to 0.
-         txtStepAmount.Text = IIf(.Amount > 0, CDbl(.Amount).ToString(), ResourceFactory.GetString("GraphStep.Auto")).ToString()
+         txtStepAmount.Text = IIf(.Amount > 0, .Amount.ToString(), ResourceFactory.GetString("GraphStep.Auto")).ToString()
          cbxStepUnit.SelectedUnit = .Unit
          lblStepUnit.Enabled = Not .Graph.Categorical
          cbxStepUnit.Enabled = Not .Graph.Categorical
