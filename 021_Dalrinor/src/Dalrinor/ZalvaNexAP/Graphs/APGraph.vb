@@ -1175,7 +1175,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
                 Get
                     ' Days to ticks at 864000000000 per day: 0.5 days gives 432000000000 ticks, 12
                     ' hours.
-                    Dim span As New TimeSpan(CLng(ClockTime * 864000000000))
+                    Dim span As New TimeSpan(CLng(ClockTime * TimeSpan.TicksPerDay))
                     Return span
                 End Get
                 Set(ByVal Value As TimeSpan)
@@ -1512,7 +1512,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
             ''' </summary>
             Public Function GetAsTimeSpan(ByVal index As Integer) As TimeSpan
                 Dim days As Double = Item(index)
-                Dim ticks As Long = CLng(days * 864000000000)
+                Dim ticks As Long = CLng(days * TimeSpan.TicksPerDay)
                 Dim span As New TimeSpan(ticks)
                 Return span
             End Function
@@ -2061,7 +2061,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
                             Do While lblStepper.HasNextTime()
                                 nextTime = lblStepper.GetNextTime()
                                 .Labels.Add(labeler.FormatLabel(nextTime))
-                                steps.Add(nextTime.Subtract(lastTime).Ticks / 864000000000)
+                                steps.Add(nextTime.Subtract(lastTime).Ticks / TimeSpan.TicksPerDay)
                                 lastTime = nextTime
                             Loop
                             If steps.Count = 0 Then
@@ -2091,7 +2091,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
                     lblStepper.Reset()
                     Do While lblStepper.HasNextTime()
                         Dim nextTime As TimeSpan = lblStepper.GetNextTime()
-                        steps.Add(nextTime.Subtract(lastTime).Ticks / 864000000000)
+                        steps.Add(nextTime.Subtract(lastTime).Ticks / TimeSpan.TicksPerDay)
                         lastTime = nextTime
                     Loop
                 End If

@@ -307,7 +307,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
 					If Not UseCustomSteps Then
 						' Constant units are expressed in days, at 864,000,000,000 ticks per day.
 						' An hour unit gives 1/24, about 0.0417.
-						Return ItsIncrementor.Ticks / 864000000000.0
+						Return ItsIncrementor.Ticks / TimeSpan.TicksPerDay
 					Else
 						' Variable units get approximate day lengths. The comparisons are by
 						' reference, so only the shared year and month instances match. Any other
