@@ -21,8 +21,7 @@ Public MustInherit Class APConfig
                                             ByVal theDefault As String) As String
 
     Try
-      Dim aResult As String = theNode.Attributes(theAttName).Value
-      Return aResult
+      Return theNode.Attributes(theAttName).Value
     Catch e As Exception
     End Try
 
@@ -66,8 +65,7 @@ Public MustInherit Class APConfig
                                             ByVal theDefault As Single) As Single
     Try
       ' Parsed with the current culture, so "1.5" and "1,5" read differently by locale.
-      Dim aResult As Single = Convert.ToSingle(theNode.Attributes(theAttName).Value)
-      Return aResult
+      Return Convert.ToSingle(theNode.Attributes(theAttName).Value)
     Catch e As Exception
     End Try
     Return theDefault
@@ -78,8 +76,7 @@ Public MustInherit Class APConfig
                                               ByVal theDefault As Date) As Date
 
     Try
-      Dim aResult As Date = Date.Parse(theNode.Attributes(theAttName).Value, ZalvaNexAP.Applications.Common.APConstants.APDateFormat)
-      Return aResult
+      Return Date.Parse(theNode.Attributes(theAttName).Value, ZalvaNexAP.Applications.Common.APConstants.APDateFormat)
     Catch e As Exception
     End Try
 
@@ -93,8 +90,7 @@ Public MustInherit Class APConfig
 
     Try
       ' The value is one packed ARGB integer: "-16777216" gives opaque black.
-      Dim aResult As System.Drawing.Color = System.Drawing.Color.FromArgb(theNode.Attributes(theAttName).Value)
-      Return aResult
+      Return System.Drawing.Color.FromArgb(theNode.Attributes(theAttName).Value)
     Catch e As Exception
     End Try
 
