@@ -80,8 +80,7 @@ Namespace Dalrinor.ZalvaNexAP.Common
     ''' The name keeps the case of the path ("C:\M\foo.dir\foo.mod" gives "foo").
     ''' </summary>
     Public Shared Function GetModelName(ByVal thePath As String) As String
-      Dim aName As String = Path.GetFileNameWithoutExtension(GetBasePath(thePath))
-      Return aName
+      Return Path.GetFileNameWithoutExtension(GetBasePath(thePath))
     End Function ' GetModelName
 
     Public Shared Function IsAMOInARC(ByVal thePath As String) As Boolean

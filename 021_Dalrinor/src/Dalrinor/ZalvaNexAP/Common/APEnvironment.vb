@@ -623,9 +623,7 @@ Namespace Dalrinor.ZalvaNexAP.Common
                 ' four characters. The short name is passed unquoted.
                 theFileName = theFileName.Substring(0, theFileName.Length - ".lts".Length)
             End If
-            Dim p As Process
-            p = APEnvironment.StartProcess(GetBinFile("apdt.exe"), theFileName)
-            Return p
+            Return APEnvironment.StartProcess(GetBinFile("apdt.exe"), theFileName)
         End Function
 
         Public Shared Function LaunchSimGanttViewer(ByVal fileName As String) As Process
@@ -649,18 +647,14 @@ Namespace Dalrinor.ZalvaNexAP.Common
                 End If
                 theFileName = Chr(34) & theFileName & Chr(34)
             End If
-            Dim p As Process
-            p = APEnvironment.StartProcess(APEnvironment.SimGanttViewer, theFileName)
-            Return p
+            Return APEnvironment.StartProcess(APEnvironment.SimGanttViewer, theFileName)
         End Function
 
 
         Public Shared Function OpenAPSchedMgr(ByVal fileName As String) As Process
             Dim theFileName As String
             theFileName = Chr(34) & fileName & Chr(34)
-            Dim p As Process
-            p = APEnvironment.StartProcess(GetBinFile(Global.ZalvaNexAP.Applications.Common.APConstants.SCHEDMGREXE), theFileName)
-            Return p
+            Return APEnvironment.StartProcess(GetBinFile(Global.ZalvaNexAP.Applications.Common.APConstants.SCHEDMGREXE), theFileName)
         End Function
 
         Public Shared Function OpenGraphViewer(ByVal fileName As String) As Process

@@ -51,8 +51,7 @@ Public Class APModel
         End Property
 
         Public Function Add(ByVal value As String) As Integer
-            Dim index As Integer = List.Add(value)
-            Return index
+            Return List.Add(value)
         End Function
 
         Public Function IndexOf(ByVal value As String) As Integer

@@ -1018,8 +1018,7 @@ Namespace Dalrinor.ZalvaNexAP.Common
                 ' entity kinds IsApplicableTo and GetAll(APEntityType) accept for that entry from
                 ' then on. Each NT_ field builds its own array literal, so such a change stays
                 ' with that one entry.
-                Dim aType As APEntityType() = itsApplicableEntityTypes
-                Return aType
+                Return itsApplicableEntityTypes
             End Get
         End Property
 
@@ -1066,8 +1065,7 @@ Namespace Dalrinor.ZalvaNexAP.Common
         ''' </summary>
         Public Shared ReadOnly Property Count() As Integer
             Get
-                Dim aCount As Integer = itsAllNotificationTypes.Count
-                Return aCount
+                Return itsAllNotificationTypes.Count
             End Get
         End Property
 
@@ -1093,8 +1091,7 @@ Namespace Dalrinor.ZalvaNexAP.Common
             ' The SortedList Item getter returns Nothing for a key with no entry instead of
             ' throwing, so callers must check the result. Because the constructor is private, only
             ' the NotificationType values used by the NT_ fields can be found.
-            Dim aType As APNotificationType = DirectCast(itsAllNotificationTypes.Item(type), APNotificationType)
-            Return aType
+            Return DirectCast(itsAllNotificationTypes.Item(type), APNotificationType)
         End Function
 
 

@@ -35,8 +35,7 @@ Namespace Dalrinor.ZalvaNexAP.Common
             End Property
 
             Public Overloads Function Add(ByVal value As APDataFile) As Integer
-                Dim index As Integer = List.Add(value)
-                Return index
+                Return List.Add(value)
             End Function
 
             Public Overloads Function IndexOf(ByVal value As APDataFile) As Integer

@@ -43,10 +43,9 @@ Namespace Dalrinor.ZalvaNexAP.Common
             End Property
 
             Public Function Add(ByVal value As APOptionsDef.ReportFile) As Integer
-                Dim index As Integer = List.Add(value)
                 ' OnInsertComplete is already called by methods within the abstract base list.
                 ' Do not call here.
-                Return index
+                Return List.Add(value)
             End Function
 
             Public Function IndexOf(ByVal value As APOptionsDef.ReportFile) As Integer

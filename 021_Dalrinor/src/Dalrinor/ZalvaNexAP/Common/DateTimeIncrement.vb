@@ -246,7 +246,6 @@ Public NotInheritable Class DateTimeIncrement
     Dim names As ICollection = itsAllDateTimeIncrements.Values
     Dim incrementor As DateTimeIncrement
     Dim filteredList As New ArrayList()
-    Dim API As Array
 
     Dim iter As System.Collections.IEnumerator = names.GetEnumerator()
     Do While iter.MoveNext()
@@ -255,9 +254,7 @@ Public NotInheritable Class DateTimeIncrement
         filteredList.Add(incrementor)
       End If
     Loop
-    API = filteredList.ToArray(GetType(DateTimeIncrement))
-
-    Return (API)
+    Return filteredList.ToArray(GetType(DateTimeIncrement))
 
   End Function
 
@@ -265,7 +262,6 @@ Public NotInheritable Class DateTimeIncrement
     Dim names As ICollection = itsAllDateTimeIncrements.Values
     Dim incrementor As DateTimeIncrement
     Dim filteredList As New ArrayList()
-    Dim API As Array
 
     Dim iter As System.Collections.IEnumerator = names.GetEnumerator()
     Do While iter.MoveNext()
@@ -274,9 +270,7 @@ Public NotInheritable Class DateTimeIncrement
         filteredList.Add(incrementor)
       End If
     Loop
-    API = filteredList.ToArray(GetType(DateTimeIncrement))
-
-    Return (API)
+    Return filteredList.ToArray(GetType(DateTimeIncrement))
 
   End Function
 
@@ -284,7 +278,6 @@ Public NotInheritable Class DateTimeIncrement
     Dim names As ICollection = itsAllDateTimeIncrements.Values
     Dim incrementor As DateTimeIncrement
     Dim filteredList As New ArrayList()
-    Dim API As Array
 
     Dim iter As System.Collections.IEnumerator = names.GetEnumerator()
     Do While iter.MoveNext()
@@ -293,9 +286,7 @@ Public NotInheritable Class DateTimeIncrement
         filteredList.Add(incrementor)
       End If
     Loop
-    API = filteredList.ToArray(GetType(DateTimeIncrement))
-
-    Return (API)
+    Return filteredList.ToArray(GetType(DateTimeIncrement))
 
   End Function
 

@@ -521,7 +521,6 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
         Private Function GetSampleTimesEndDate() As DateTime
             Dim sampleEndTime As Double
             Dim rlEndTime As Double = Me.ChartData.RunLength
-            Dim endDate As DateTime
 
             If (Me.SampleTimes.Count > 0) Then
                 sampleEndTime = Me.SampleTimes(Me.SampleTimes.Count - 1)
@@ -530,8 +529,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
                 If (sampleEndTime > rlEndTime) Then rlEndTime = sampleEndTime
             End If
 
-            endDate = Me.ChartData.Start.AddDays(rlEndTime)
-            Return endDate
+            Return Me.ChartData.Start.AddDays(rlEndTime)
         End Function
 
 #End Region

@@ -77,8 +77,7 @@ Public Class ListViewColumnSorter
         ''' Appends at index Count, which becomes the comparer for that column.
         ''' </summary>
         Public Function Add(ByVal value As IComparer) As Integer
-            Dim index As Integer = List.Add(value)
-            Return (index)
+            Return List.Add(value)
         End Function 'Add
 
         Public Function IndexOf(ByVal value As IComparer) As Integer

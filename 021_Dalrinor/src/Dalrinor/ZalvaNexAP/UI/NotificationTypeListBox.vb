@@ -103,9 +103,7 @@ Namespace Dalrinor.ZalvaNexAP.UI
         <Description("Name type that is used for data displayed in this control.")> _
         Public Property NameType() As NameType
             Get
-                Dim retVal As NameType = Me.itsNameType
-
-                Return retVal
+                Return Me.itsNameType
             End Get
             Set(ByVal value As NameType)
                 Me.itsNameType = value

@@ -577,9 +577,7 @@ Partial Public Class APGraphListView
         Public Overloads Function Find(ByVal name As String) As APGraphListViewItem
             ' The SortedList indexer returns Nothing for a name that is missing, and throws for a
             ' Nothing name.
-            Dim item As APGraphListViewItem = itsItemLookUp(name)
-
-            Return item
+            Return itsItemLookUp(name)
         End Function
 
         Public Overloads Sub Insert(ByVal index As Integer, ByVal item As APGraph)
