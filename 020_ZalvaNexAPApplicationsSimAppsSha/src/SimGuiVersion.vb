@@ -50,10 +50,10 @@ Public Class SimGuiVersion
             Exit Sub
         End If
 
-        Dim B As Integer = theAPVersion.LastIndexOf("."c)
-        If (B > 0) AndAlso (B < theAPVersion.Length) Then
-            theVersion = theAPVersion.Substring(0, B)
-            theBuild = theAPVersion.Substring(B + 1)
+        Dim lastDot As Integer = theAPVersion.LastIndexOf("."c)
+        If (lastDot > 0) AndAlso (lastDot < theAPVersion.Length) Then
+            theVersion = theAPVersion.Substring(0, lastDot)
+            theBuild = theAPVersion.Substring(lastDot + 1)
         End If
     End Sub
 
