@@ -45,12 +45,12 @@ Namespace Dalrinor.ZalvaNexAP.Common
                 If vers = String.Empty Then vers = V Else vers += ", " & V
             Next
 
-            Dim L As Integer = vers.LastIndexOf(",")
+            Dim lastComma As Integer = vers.LastIndexOf(",")
 
             ' Only the last comma becomes " or", giving "2000, XP, 2003, 2007, 2010 or 2013".
-            ' Substring(L + 1) keeps the leading space. A single entry has no comma and is
+            ' Substring(lastComma + 1) keeps the leading space. A single entry has no comma and is
             ' returned unchanged.
-            If L > 0 Then vers = vers.Substring(0, L) & " or" & vers.Substring(L + 1)
+            If lastComma > 0 Then vers = vers.Substring(0, lastComma) & " or" & vers.Substring(lastComma + 1)
 
             Return vers
         End Function
