@@ -108,12 +108,12 @@ Public Class ToolBarFunctionProvider
 
     Public Sub SetExtendToolBar(ByVal tBar As System.Windows.Forms.ToolBar, ByVal extend As Boolean)
 
-        Dim tmp As Boolean = GetExtendToolBar(tBar)
+        Dim isExtended As Boolean = GetExtendToolBar(tBar)
 
         ' Acts only on a real change. Adding the handler twice would make one click raise the menu
         ' item twice.
-        If tmp <> extend Then
-            If tmp = True Then
+        If isExtended <> extend Then
+            If isExtended = True Then
                 Me.Watch(tBar, False)
                 itsToolBars.Remove(tBar)
             Else
