@@ -585,8 +585,8 @@ Namespace Dalrinor.ZalvaNexAP.Common
         ''' InvalidCastException, and Nothing throws NullReferenceException.
         ''' </summary>
         Public Function CompareTo(ByVal obj As Object) As Integer Implements System.IComparable.CompareTo
-            Dim amexec1 As AMExecutable = CType(obj, AMExecutable)
-            CompareTo = CompareVersion(amexec1.Version, amexec1.IsX64, True) * -1
+            Dim other As AMExecutable = CType(obj, AMExecutable)
+            CompareTo = CompareVersion(other.Version, other.IsX64, True) * -1
         End Function
 
     End Class
