@@ -407,14 +407,14 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
         ''' </summary>
         Public Overridable Sub Open(ByVal reader As IO.TextReader)
             Dim graphDetails As GraphDetails = Me.Details
-            Dim details2 As GraphDetails
+            Dim loadedDetails As GraphDetails
             Dim XReader As XmlTextReader = New XmlTextReader(reader)
             ' With no resolver, DTD references and external entities in the file are not fetched.
             XReader.XmlResolver = Nothing
             Dim serializer As XmlSerializer = New XmlSerializer(graphDetails.GetType(), graphDetails.XmlSerializationOverrides)
-            details2 = DirectCast(serializer.Deserialize(XReader), GraphDetails)
+            loadedDetails = DirectCast(serializer.Deserialize(XReader), GraphDetails)
             XReader.Close()
-            graphDetails.Copy(details2)
+            graphDetails.Copy(loadedDetails)
         End Sub
 #End Region 'Load/Save Methods
 
