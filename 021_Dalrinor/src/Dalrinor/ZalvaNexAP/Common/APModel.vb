@@ -1367,7 +1367,7 @@ Public Class APModel
     End Function
 
     Public Function GetGraphsForModelRun() As APGraphCollection
-        Dim modELE As APContinuousReportGraphDef
+        Dim modelGraph As APContinuousReportGraphDef
         Dim graphName As String
         Dim modelruntimeEligible As APContinuousReportGraphDef
         Dim graphT As APContinuousReportGraphDef
@@ -1376,12 +1376,12 @@ Public Class APModel
         ' Build-list names with no graph are left out.
         Dim eligibleGraphsT As New APGraphCollection()
         For Each graphName In itsModelGraphBuildList
-            modELE = Graphs(graphName)
-            If Not IsNothing(modELE) Then
+            modelGraph = Graphs(graphName)
+            If Not IsNothing(modelGraph) Then
                 ' Each entry is a clone, so setting RuntimeGraph does not change the stored
                 ' definition. The folder is copied so the clone points where its source does.
-                modelruntimeEligible = modELE.CloneContinuousReportGraphDef
-                modelruntimeEligible.File.DirectoryName = modELE.File.DirectoryName
+                modelruntimeEligible = modelGraph.CloneContinuousReportGraphDef
+                modelruntimeEligible.File.DirectoryName = modelGraph.File.DirectoryName
                 modelruntimeEligible.RuntimeGraph = RuntimeGraph(modelruntimeEligible)
                 eligibleGraphsT.Add(modelruntimeEligible)
             End If
