@@ -547,12 +547,12 @@ Namespace Dalrinor.ZalvaNexAP.Graphs
 
 		Public Function FormatByModelSeconds(ByVal modelTime As TimeSpan, ByVal start As DateTime) As String
 			Dim ts As Double = modelTime.TotalSeconds
-			Dim n As NumberFormatInfo = Thread.CurrentThread.CurrentCulture.NumberFormat
+			Dim cultureFormat As NumberFormatInfo = Thread.CurrentThread.CurrentCulture.NumberFormat
 			' The clone is changed so the current culture's own format stays untouched. With
 			' precision 2, 3725 seconds reads 3,725.00 under an English culture.
-			Dim x As NumberFormatInfo = DirectCast(n.Clone(), NumberFormatInfo)
-			x.NumberDecimalDigits = itsModelSecondPrecision
-			Return ts.ToString("N", x)
+			Dim numberFormat As NumberFormatInfo = DirectCast(cultureFormat.Clone(), NumberFormatInfo)
+			numberFormat.NumberDecimalDigits = itsModelSecondPrecision
+			Return ts.ToString("N", numberFormat)
 		End Function 'FormatByModelSeconds
 
 		Public Function FormatByModelDuration(ByVal modelTime As TimeSpan, ByVal start As DateTime) As String
