@@ -334,8 +334,8 @@ Namespace Dalrinor.ZalvaNexAP.UI
         ''' and "&amp;2 B" are visible, and "&amp;3 " to "&amp;9 " are hidden.
         ''' </summary>
         Private Sub OnMdiListChanged(ByVal sender As Object, ByVal e As ListChangedEventArgs) Handles itsChildWindows.ListChanged
-            Dim temp As IBindingList = CType(sender, IBindingList)
-            Dim count As Integer = temp.Count
+            Dim childWindows As IBindingList = CType(sender, IBindingList)
+            Dim count As Integer = childWindows.Count
             Dim enable As Boolean = count > 0
             Dim form As Form
 
@@ -362,7 +362,7 @@ Namespace Dalrinor.ZalvaNexAP.UI
                                     item.Visible = windowIndex <= count
 
                                     If windowIndex <= count Then
-                                        form = CType(temp.Item(windowIndex - 1), Form)
+                                        form = CType(childWindows.Item(windowIndex - 1), Form)
                                         text = form.Text
                                     End If
                                     ' A hidden slot is reset to "&n " so that it keeps no stale
