@@ -537,33 +537,33 @@ Namespace Dalrinor.ZalvaNexAP.Collections
       SyncLock Me.SyncRoot
         itsLastSyncTime = itsLastUpdateTime
 
-        Dim i As String
+        Dim graphName As String
         Dim map As New SortedList(New CaseInsensitiveComparer, newNames.Length)
         Dim removals As New ArrayList
 
         ' Initialize sorted names for searching in map
-        For Each i In newNames
-          map(i) = Nothing
+        For Each graphName In newNames
+          map(graphName) = Nothing
         Next
 
         ' Prepare list of item to remove and remove any whose name does not
         ' match a item file name
-        For Each i In MyBase.Names
-          If Not map.Contains(i) Then
-            removals.Add(i)
+        For Each graphName In MyBase.Names
+          If Not map.Contains(graphName) Then
+            removals.Add(graphName)
           End If
-          map.Remove(i)
+          map.Remove(graphName)
         Next
 
         ' Remove graphs from collection whose names do not match
         ' a graph file.
-        For Each i In removals
-          MyBase.RemoveAt(MyBase.IndexOf(i))
+        For Each graphName In removals
+          MyBase.RemoveAt(MyBase.IndexOf(graphName))
         Next
 
         ' Add names in directory
-        For Each i In map.Keys
-          MyBase.Add(i, Nothing)
+        For Each graphName In map.Keys
+          MyBase.Add(graphName, Nothing)
         Next
       End SyncLock
     End Sub
