@@ -1161,23 +1161,23 @@ Namespace Dalrinor.ZalvaNexAP.Graphs.UI
 		End Sub
 
 		' Selects the create a view graph from its related item
-		Private Sub SetCurrentGraph(ByVal listView1 As APGraphListView, ByVal listView2 As APGraphListView)
+		Private Sub SetCurrentGraph(ByVal activeList As APGraphListView, ByVal inactiveList As APGraphListView)
 			Dim viewGraph As APGraphListViewItem = Nothing
 
 			' The selection handlers are detached while the other list's selection is cleared.
 			' That clearing then does not raise SelectedIndexChanged and re-enter here with the
 			' lists swapped.
-			Watch(listView1, False)
-			Watch(listView2, False)
+			Watch(activeList, False)
+			Watch(inactiveList, False)
 
-			If listView1.SelectedItems.Count > 0 Then
-				viewGraph = DirectCast(listView1.SelectedItems(0), APGraphListViewItem)
+			If activeList.SelectedItems.Count > 0 Then
+				viewGraph = DirectCast(activeList.SelectedItems(0), APGraphListViewItem)
 			End If
 
-			listView2.SelectedItems.Clear()
+			inactiveList.SelectedItems.Clear()
 			Me.CurrentGraphItem = viewGraph
-			Watch(listView1, True)
-			Watch(listView2, True)
+			Watch(activeList, True)
+			Watch(inactiveList, True)
 		End Sub
 
 		' Displays the specified graph
@@ -1728,9 +1728,9 @@ Namespace Dalrinor.ZalvaNexAP.Graphs.UI
 					samplingText = ResourceFactory.Format("GraphDetails.Sampling.Interval", _
 					interval.Amount, interval.UnitName)
 				ElseIf TypeOf sampling Is EventSampling Then
-					Dim event0 As EventSampling = DirectCast(sampling, EventSampling)
+					Dim eventSampling As EventSampling = DirectCast(sampling, EventSampling)
 					samplingText = ResourceFactory.Format("GraphDetails.Sampling.Event", _
-					event0.Notification.Name(Me.NotificationNameType))
+					eventSampling.Notification.Name(Me.NotificationNameType))
 				End If
 
 				.AppendText(samplingText & ControlChars.NewLine)
@@ -1754,18 +1754,18 @@ Namespace Dalrinor.ZalvaNexAP.Graphs.UI
 
 		'Handles changing the current graph items
 		Private Sub GraphListViewSelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
-			Dim listView1 As APGraphListView = DirectCast(sender, APGraphListView)
-			Dim listView2 As APGraphListView
+			Dim activeList As APGraphListView = DirectCast(sender, APGraphListView)
+			Dim inactiveList As APGraphListView
 
 			' The list that raised the event becomes the source of the current graph, and the
 			' other list's selection is cleared.
-			If listView1 Is lvGraphs Then
-				listView2 = lvGraphBackups
+			If activeList Is lvGraphs Then
+				inactiveList = lvGraphBackups
 			Else
-				listView2 = lvGraphs
+				inactiveList = lvGraphs
 			End If
 
-			SetCurrentGraph(listView1, listView2)
+			SetCurrentGraph(activeList, inactiveList)
 		End Sub
 
 		' Handles the double click
