@@ -184,7 +184,7 @@ Public NotInheritable Class DateTimeIncrement
 
     Dim incrementor As DateTimeIncrement
     Dim found As DateTimeIncrement
-    Dim names As System.Collections.IEnumerator
+    Dim iter As System.Collections.IEnumerator
 
     ' A missing trailing "s" is added, so singular input such as "hr", "day" or "Month" finds the
     ' plural name.
@@ -200,10 +200,10 @@ Public NotInheritable Class DateTimeIncrement
 
 
     found = Nothing
-    names = itsAllDateTimeIncrements.Values.GetEnumerator()
+    iter = itsAllDateTimeIncrements.Values.GetEnumerator()
 
-    Do While names.MoveNext()
-      incrementor = DirectCast(names.Current, DateTimeIncrement)
+    Do While iter.MoveNext()
+      incrementor = DirectCast(iter.Current, DateTimeIncrement)
       ' Long names compare ignoring case; the first match wins, and Nothing is returned if none
       ' matches.
       If (String.Compare(incrementor.LongName, name, True) = 0) Then
@@ -243,11 +243,11 @@ Public NotInheritable Class DateTimeIncrement
   End Sub
 
   Public Shared Function GetAllDateIncrementors() As DateTimeIncrement()
-    Dim names As ICollection = itsAllDateTimeIncrements.Values
+    Dim incrementors As ICollection = itsAllDateTimeIncrements.Values
     Dim incrementor As DateTimeIncrement
     Dim filteredList As New ArrayList()
 
-    Dim iter As System.Collections.IEnumerator = names.GetEnumerator()
+    Dim iter As System.Collections.IEnumerator = incrementors.GetEnumerator()
     Do While iter.MoveNext()
       incrementor = DirectCast(iter.Current, DateTimeIncrement)
       If incrementor.IsDateIncrementer Then
@@ -259,11 +259,11 @@ Public NotInheritable Class DateTimeIncrement
   End Function
 
   Public Shared Function GetAllTimeIncrementors() As DateTimeIncrement()
-    Dim names As ICollection = itsAllDateTimeIncrements.Values
+    Dim incrementors As ICollection = itsAllDateTimeIncrements.Values
     Dim incrementor As DateTimeIncrement
     Dim filteredList As New ArrayList()
 
-    Dim iter As System.Collections.IEnumerator = names.GetEnumerator()
+    Dim iter As System.Collections.IEnumerator = incrementors.GetEnumerator()
     Do While iter.MoveNext()
       incrementor = DirectCast(iter.Current, DateTimeIncrement)
       If incrementor.IsTimeIncrementer Then
@@ -275,11 +275,11 @@ Public NotInheritable Class DateTimeIncrement
   End Function
 
   Public Shared Function GetAllAPIncrementors() As DateTimeIncrement()
-    Dim names As ICollection = itsAllDateTimeIncrements.Values
+    Dim incrementors As ICollection = itsAllDateTimeIncrements.Values
     Dim incrementor As DateTimeIncrement
     Dim filteredList As New ArrayList()
 
-    Dim iter As System.Collections.IEnumerator = names.GetEnumerator()
+    Dim iter As System.Collections.IEnumerator = incrementors.GetEnumerator()
     Do While iter.MoveNext()
       incrementor = DirectCast(iter.Current, DateTimeIncrement)
       If incrementor.IsSupportedByAP Then
