@@ -43,7 +43,6 @@ Public Class APWriteGanttDetails
     End Sub
 
 #Region "Properties"
-    'Related to AP Ticket 822
     'If we exit the form very quickly then bad things will happen if we do not
     'abort thread before exiting Form_Closing
     Private Sub APWriteGanttDetails_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
