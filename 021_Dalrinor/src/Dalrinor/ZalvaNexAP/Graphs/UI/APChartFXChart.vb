@@ -225,7 +225,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs.UI
         <System.ComponentModel.Description("Controls whether the menubar is shown.")> _
         Public Shadows Property MenuBar() As Boolean
             Get
-                Return CBool(MyBase.MenuBar)
+                Return MyBase.MenuBar
             End Get
 
             Set(ByVal Value As Boolean)
@@ -237,11 +237,11 @@ Namespace Dalrinor.ZalvaNexAP.Graphs.UI
         <System.ComponentModel.Description("Controls whether the toolbar is shown.")> _
         Public Shadows Property ToolBar() As Boolean
             Get
-                Return CBool(MyBase.ToolBar)
+                Return MyBase.ToolBar
             End Get
 
             Set(ByVal Value As Boolean)
-                Dim oldState As Boolean = CBool(MyBase.ToolBar)
+                Dim oldState As Boolean = MyBase.ToolBar
                 MyBase.ToolBar = Value AndAlso Not itsReadOnlyFlag
                 ' The comparison uses the getter after assignment, so the event fires only when
                 ' the visible state changed. A request for True while read-only raises nothing.
@@ -254,7 +254,7 @@ Namespace Dalrinor.ZalvaNexAP.Graphs.UI
         <System.ComponentModel.Description("Controls whether context menus are provided to use.")> _
         Public Shadows Property ContextMenus() As Boolean
             Get
-                Return CBool(MyBase.ContextMenus)
+                Return MyBase.ContextMenus
             End Get
 
             Set(ByVal Value As Boolean)
