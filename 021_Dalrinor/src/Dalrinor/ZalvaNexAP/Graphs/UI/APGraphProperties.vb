@@ -508,7 +508,7 @@ Partial Public Class APGraphProperties
       Cursor = Cursors.WaitCursor
       If HasCRGraphDef() Then
          If CType(sender, RadioButton).Checked Then
-            GetCRGraphDef().Sampling = New IntervalSampling(CDbl(txtSamplingIntervalAmt.Text), CType(cbxSamplingIntervalUnit.SelectedItem, DateTimeIncrement))
+            GetCRGraphDef().Sampling = New IntervalSampling(CDbl(txtSamplingIntervalAmt.Text), cbxSamplingIntervalUnit.SelectedItem)
          End If
       End If
       Cursor = Cursors.Default
@@ -552,7 +552,7 @@ Partial Public Class APGraphProperties
          Dim unitComboBox As DateTimeUnitComboBox = CType(sender, DateTimeUnitComboBox)
          If TypeOf GetCRGraphDef().Sampling Is IntervalSampling Then
             Cursor = Cursors.WaitCursor
-            CType(GetCRGraphDef().Sampling, IntervalSampling).Unit = CType(unitComboBox.SelectedItem, DateTimeIncrement)
+            CType(GetCRGraphDef().Sampling, IntervalSampling).Unit = unitComboBox.SelectedItem
             Cursor = Cursors.Default
          End If
       End If
@@ -562,7 +562,7 @@ Partial Public Class APGraphProperties
       If HasCRGraphDef() Then
          If CType(sender, RadioButton).Checked Then
             Cursor = Cursors.WaitCursor
-            GetCRGraphDef().Sampling = New EventSampling(CType(lbxSamplingEventNotification.SelectedItem, APNotificationType))
+            GetCRGraphDef().Sampling = New EventSampling(lbxSamplingEventNotification.SelectedItem)
             Cursor = Cursors.Default
          End If
       End If
@@ -573,7 +573,7 @@ Partial Public Class APGraphProperties
          Dim notificationsListBox As NotificationTypeListBox = CType(sender, NotificationTypeListBox)
          If TypeOf GetCRGraphDef().Sampling Is EventSampling Then
             Cursor = Cursors.WaitCursor
-            CType(GetCRGraphDef().Sampling, EventSampling).Notification = CType(notificationsListBox.SelectedItem, APNotificationType)
+            CType(GetCRGraphDef().Sampling, EventSampling).Notification = notificationsListBox.SelectedItem
             RefreshSamplingDetails()
             Cursor = Cursors.Default
          End If
