@@ -48,9 +48,9 @@ Public Class FlatToolBar
                     g.DrawLine(SystemPens.ControlDark, X, oButtonRectangle.Y + 1, X, oButtonRectangle.Bottom - 3)
                 Else
                     ' A drop-down part exists only while DropDownArrows is on.
-                    Dim blnHasDropDown As Boolean = CBool(oButton.Style = ToolBarButtonStyle.DropDownButton And DropDownArrows)
-                    Dim blnToggleDown As Boolean = CBool(oButton.Style = ToolBarButtonStyle.ToggleButton And oButton.Pushed)
-                    Dim blnHot As Boolean = CBool(oButton.Enabled And oButtonRectangle.Contains(oPoint))
+                    Dim blnHasDropDown As Boolean = (oButton.Style = ToolBarButtonStyle.DropDownButton And DropDownArrows)
+                    Dim blnToggleDown As Boolean = (oButton.Style = ToolBarButtonStyle.ToggleButton And oButton.Pushed)
+                    Dim blnHot As Boolean = (oButton.Enabled And oButtonRectangle.Contains(oPoint))
                     Dim iCenter As Integer
                     Dim iMiddle As Integer
 
