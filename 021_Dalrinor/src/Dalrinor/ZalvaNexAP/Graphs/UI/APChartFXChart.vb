@@ -396,13 +396,13 @@ Namespace Dalrinor.ZalvaNexAP.Graphs.UI
 
         Public Property Title() As String Implements IChart.Title
             Get
-                Return CType(Titles()(0), Title).Text
+                Return Titles()(0).Text
             End Get
 
             Set(ByVal Value As String)
                 ' Title 0 must exist. Dirty is set only when the text actually changes.
-                If CType(Titles()(0), Title).Text <> Value Then
-                    CType(Titles()(0), Title).Text = Value
+                If Titles()(0).Text <> Value Then
+                    Titles()(0).Text = Value
                     Dirty = True
                 End If
             End Set
