@@ -561,7 +561,7 @@ Partial Public Class APGraphListView
         End Function
 
         Public Overloads Sub AddRange(ByVal items() As APGraphListViewItem)
-            ListItems.AddRange(CType(items, ListViewItem()))
+            ListItems.AddRange(items)
         End Sub
 
         Public Shadows Sub Remove(ByVal item As APGraphListViewItem)
