@@ -224,7 +224,7 @@ Partial Public Class APMainForm
                     mnuGraphsModel.Enabled = True
 
                     If Not IsNothing(theModelNode.modelForm) Then
-                        With CType(theModelNode.modelForm, APModelForm)
+                        With theModelNode.modelForm
                             .cmdEdit.Enabled = True
                             .cmdImport.Enabled = True
                             .cmdRun.Enabled = True
@@ -267,7 +267,7 @@ Partial Public Class APMainForm
                             mnuModelAutoStat.Enabled = APEnvironment.AutoStatForZalvaNexAPInstalled
                             mnuGraphsModel.Enabled = True
                             If Not IsNothing(theModelNode.modelForm) Then
-                                With CType(theModelNode.modelForm, APModelForm)
+                                With theModelNode.modelForm
                                     .cmdImport.Enabled = True
                                     .cmdRun.Enabled = True
 
@@ -284,7 +284,7 @@ Partial Public Class APMainForm
                             mnuModelAutoStat.Enabled = False
                             mnuGraphsModel.Enabled = False
                             If Not IsNothing(theModelNode.modelForm) Then
-                                With CType(theModelNode.modelForm, APModelForm)
+                                With theModelNode.modelForm
                                     .cmdImport.Enabled = False
                                     .cmdRun.Enabled = False
 
@@ -298,7 +298,7 @@ Partial Public Class APMainForm
                             mnuModelEdit.Enabled = True
                             mnuModelQuickEdit.Enabled = True
                             If Not IsNothing(theModelNode.modelForm) Then
-                                CType(theModelNode.modelForm, APModelForm).cmdEdit.Enabled = True
+                                theModelNode.modelForm.cmdEdit.Enabled = True
                             End If
 
                         Else
@@ -306,7 +306,7 @@ Partial Public Class APMainForm
                             mnuModelEdit.Enabled = False
                             mnuModelQuickEdit.Enabled = False
                             If Not IsNothing(theModelNode.modelForm) Then
-                                CType(theModelNode.modelForm, APModelForm).cmdEdit.Enabled = False
+                                theModelNode.modelForm.cmdEdit.Enabled = False
                             End If
 
                         End If
