@@ -927,7 +927,7 @@ Partial Public Class BuildS8
                                         AMODSYSProcess.AmodColors.NOCOLOR, True, Nothing)
 
             ElseIf ObjectType = "Work Complete" OrElse _
-                    ObjectType = "Arbeitsplatz" Then
+                    ObjectType = "Senke" Then
                 ' Limited Usage [ *or unlimited* ] 
                 'if limited usage is used, the count of loads is set from the capacity
 

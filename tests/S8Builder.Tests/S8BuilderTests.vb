@@ -106,6 +106,20 @@ Public Class S8BuilderTests
     End Sub
 
     <Fact>
+    Public Sub ConvertBuildsAGermanWorkComplete()
+        ' line.xml with the work complete's German type name
+        Dim doc As New XmlDocument()
+        doc.Load(m_Model)
+        doc.SelectSingleNode("//SimulationObject[@ID='5']/@Type").Value = "Senke"
+        Dim model As String = Path.Combine(m_Dir, "senke.xml")
+        doc.Save(model)
+        m_Form = New frmS8()
+        Assert.Equal(frmS8.Error.None, m_Form.Convert2Amod(model, Win(m_Dir), "senke", "sdxarc"))
+        AssertModelFolder(Path.Combine(m_Dir, "senke.sdxarc"))
+        Assert.Contains("set ViMaxConts(5) = BIGNUMBER", File.ReadAllText(Path.Combine(m_Dir, "senke.sdxarc", "SIMUL8.arc", "model~.asy")))
+    End Sub
+
+    <Fact>
     Public Sub DialogConvertsAndKeepsThePaths()
         ShowForm()
         Ctl(Of TextBox)("txtSimul8").Text = m_Model
