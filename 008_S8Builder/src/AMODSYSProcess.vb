@@ -1411,17 +1411,22 @@ Public Class AMODSYSProcess
 
                 Dim Item As ItemDisplay
                 Dim bFound As Boolean
+                Dim i As Integer
 
                 If Index <= miNumber And Index >= 1 Then
                     For Each Item In Displays
+                        i = i + 1
                         If Item.Index = Index Then
-                            Item = Value
+                            ' The given display takes the place of the one found.
+                            Value.Index = Index
+                            Displays.Add(Value, , , i)
+                            Displays.Remove(i)
                             bFound = True
                             Exit For
                         End If
                     Next
                     If (Not bFound) Then
-                        Item = New ItemDisplay
+                        Item = Value
                         Item.Index = Index
                         Displays.Add(Item)
                     End If
@@ -2350,17 +2355,22 @@ Public Class AMODSYSProcess
             Set(ByVal Value As ItemDisplay)
                 Dim Item As ItemDisplay
                 Dim bFound As Boolean
+                Dim i As Integer
 
                 If Index <= miNumber And Index >= 1 Then
                     For Each Item In Displays
+                        i = i + 1
                         If Item.Index = Index Then
-                            Item = Value
+                            ' The given display takes the place of the one found.
+                            Value.Index = Index
+                            Displays.Add(Value, , , i)
+                            Displays.Remove(i)
                             bFound = True
                             Exit For
                         End If
                     Next
                     If (Not bFound) Then
-                        Item = New ItemDisplay
+                        Item = Value
                         Item.Index = Index
                         Displays.Add(Item)
                     End If
@@ -2668,17 +2678,22 @@ Public Class AMODSYSProcess
             Set(ByVal Value As ItemDisplay)
                 Dim Item As ItemDisplay
                 Dim bFound As Boolean
+                Dim i As Integer
 
                 If Index <= miNumber And Index >= 0 Then
                     For Each Item In Displays
+                        i = i + 1
                         If Item.Index = Index Then
-                            Item = Value
+                            ' The given display takes the place of the one found.
+                            Value.Index = Index
+                            Displays.Add(Value, , , i)
+                            Displays.Remove(i)
                             bFound = True
                             Exit For
                         End If
                     Next
                     If (Not bFound) Then
-                        Item = New ItemDisplay
+                        Item = Value
                         Item.Index = Index
                         Displays.Add(Item)
                     End If

@@ -120,6 +120,25 @@ Public Class S8BuilderTests
     End Sub
 
     <Fact>
+    Public Sub DisplayPropertyStoresTheGivenDisplay()
+        ' display 1 replaced, display 2 added, on a resource, a queue and a label
+        Dim resource As New AMODSYSProcess.Resource With {.Number = 2}
+        Dim queue As New AMODSYSProcess.Queue With {.Number = 2}
+        Dim label As New AMODSYSProcess.Label With {.Number = 2}
+        resource.SetDisplay(1, Nothing, Nothing, Nothing)
+        queue.SetDisplay(1, Nothing, Nothing, Nothing)
+        label.SetDisplay(1, Nothing, Nothing, Nothing)
+        Dim shown(5) As AMODSYSProcess.ItemDisplay
+        For i As Integer = 0 To 5
+            shown(i) = New AMODSYSProcess.ItemDisplay With {.color = AMODSYSProcess.AmodColors.RED}
+        Next
+        resource(1) = shown(0) : resource(2) = shown(1)
+        queue.Display(1) = shown(2) : queue.Display(2) = shown(3)
+        label(1) = shown(4) : label(2) = shown(5)
+        Assert.Equal(shown, New AMODSYSProcess.ItemDisplay() {resource(1), resource(2), queue.Display(1), queue.Display(2), label(1), label(2)})
+    End Sub
+
+    <Fact>
     Public Sub DialogConvertsAndKeepsThePaths()
         ShowForm()
         Ctl(Of TextBox)("txtSimul8").Text = m_Model
