@@ -222,8 +222,8 @@ namespace PathEditor
             toReturn += _name;
             if (this.type != null)
                 toReturn += String.Format(" type {0}", type);
-            // int.Parse throws if cap holds non-numeric text, such as "Infinite".
-            if(capacity != null&&int.Parse(capacity) != 0)
+            // Only a numeric zero is left out; text such as "Infinite" is written as it is.
+            if(capacity != null&&!(int.TryParse(capacity, out int cap) && cap == 0))
                 toReturn += String.Format(" cap {0}", capacity);
             if (releaseRule != null)
             {

@@ -71,6 +71,7 @@ public class PathEditorTests : IDisposable
         Assert.Equal(20 * Math.PI / 2, ((GuidePath)mvt.gpathsHash["arc1"]).length(), 6);
         Assert.Equal(new[] { "cp2@2.5" }, Names(path2.existingPoints));
         Assert.True(CPointType.sCpointTypes.ContainsKey("Station"));
+        Assert.Contains("CPOINT name cp1 type Station cap Infinite at path1 50 color 1\n", mvt.ToString());
 
         UserSpec spec = new UserSpec("s") { distanceBetweenPoints = 3, distanceunits = "feet", squeezeDistance = 1, squeezeunits = "feet", prefix = "AP" };
         mvt.placeAddedPoints(path2, spec, path2.length());
