@@ -215,6 +215,9 @@ Public Class S8BuilderTests
         Assert.Equal(1, RunProgram("-s", Path.Combine(m_Dir, "missing.xml"), "-d", Win(Path.Combine(m_Dir, "a.x"))))
         Assert.Equal(3, RunProgram("-s", other, "-d", Win(Path.Combine(m_Dir, "b.x"))))
         Assert.False(Directory.Exists(Path.Combine(m_Dir, "b.sdxarc")))
+        ' a system file that can't be written (a folder holds its name)
+        Directory.CreateDirectory(Path.Combine(m_Dir, "c.sdxarc", "SIMUL8.arc", "model~.asy"))
+        Assert.Equal(4, RunProgram("-s", m_Model, "-d", Win(Path.Combine(m_Dir, "c.x"))))
     End Sub
 
     <Fact>
