@@ -78,8 +78,8 @@ Public Class UC_Control
         If bSkip1 = True Or bSkip2 = True Then Exit Sub
         bSkip2 = True
 
-        ' The spinner value is scaled by dtrUnits before it goes to the model.
-        v = sender.value * My.Settings.dtrUnits
+        ' The spinners show the model's values unscaled, so the value goes to the model as it is.
+        v = sender.value
 
         Dim textbox1 As New NumericUpDown
         Dim textbox2 As New NumericUpDown

@@ -159,6 +159,22 @@ Public Class TemplateEditorTests
     End Sub
 
     <Fact>
+    Public Sub SpinnerEditShowsAndStoresTheSameValueWhateverTheUnitSetting()
+        Open("conv.gtx", Template)
+        SelectRow(0)
+        My.MySettings.Default.dtrUnits = 2
+        Try
+            mycontrol.N3_1.Value = 2.5D
+            mycontrol.N3_2.Value = 3.5D
+
+            Assert.Equal(3.5, casted.m_template.bbox(0).m_offsetw)
+            Assert.Equal(3.5D, mycontrol.N3_1.Value)
+        Finally
+            My.MySettings.Default.dtrUnits = 1
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub WidthOfALegIsReadAsItsOwnWidthBesideTheLegWidth()
         ' write_gtx writes a set width as WIDTH next to LEG_WIDTH.
         Open("conv.gtx", Template.Replace("<SIDES value=""LEFT""/>", "<WIDTH value=""6"" unit=""Feet""/><SIDES value=""LEFT""/>"))
