@@ -262,21 +262,17 @@ Public Class SetupFrm
                 Catch
                 End Try
             End Try
-            ' Both explicit and inherited rules are read, with accounts translated to NTAccount
-            ' names.
+            ' Both explicit and inherited rules are read, with accounts as security identifiers.
             If GAS IsNot Nothing Then
-                For Each FSAR As FileSystemAccessRule In GAS.GetAccessRules(True, True, GetType(NTAccount))
-                    ' A rule counts only when its rights equal FullControl, ReadData or Write exactly.
+                Dim Account As WindowsIdentity = WindowsIdentity.GetCurrent()
+                For Each FSAR As FileSystemAccessRule In GAS.GetAccessRules(True, True, GetType(SecurityIdentifier))
+                    ' A rule counts only when it allows the user or one of the user's groups. Its rights
+                    ' are flags, so FullControl and Modify give both, ReadAndExecute gives reading.
                     ' Both read and write must be found among the Allow rules.
-                    If FSAR.FileSystemRights.CompareTo(FileSystemRights.FullControl) = 0 AndAlso _
-                            FSAR.AccessControlType.CompareTo(AccessControlType.Allow) = 0 Then
-                        CanRead = True : CanWrite = True
-                    ElseIf FSAR.FileSystemRights.CompareTo(FileSystemRights.ReadData) = 0 AndAlso _
-                            FSAR.AccessControlType.CompareTo(AccessControlType.Allow) = 0 Then
-                        CanRead = True
-                    ElseIf FSAR.FileSystemRights.CompareTo(FileSystemRights.Write) = 0 AndAlso _
-                      FSAR.AccessControlType.CompareTo(AccessControlType.Allow) = 0 Then
-                        CanWrite = True
+                    If FSAR.AccessControlType.CompareTo(AccessControlType.Allow) = 0 AndAlso _
+                            (FSAR.IdentityReference.Equals(Account.User) OrElse Account.Groups.Contains(FSAR.IdentityReference)) Then
+                        If (FSAR.FileSystemRights And FileSystemRights.ReadData) = FileSystemRights.ReadData Then CanRead = True
+                        If (FSAR.FileSystemRights And FileSystemRights.Write) = FileSystemRights.Write Then CanWrite = True
                     End If
                 Next
             End If
