@@ -587,9 +587,9 @@ Public Class SingleScenarioAnalysis
         Private Function AddNewResp(ByVal resp As Response) As SummaryStatistics
             Dim aStat As New SummaryStatistics
 
-            ' Precondition: m_Sample is not Nothing, since its Item is read directly.
+            ' Before CreateSample there is no sample, and the statistics stay without samples.
             SyncLock _Analysis.SamplesMutex
-                aStat.Samples = _Analysis.m_Sample.Values(resp)
+                If Not IsNothing(_Analysis.m_Sample) Then aStat.Samples = _Analysis.m_Sample.Values(resp)
                 _Stats.Add(resp, aStat)
             End SyncLock
             Return aStat

@@ -315,6 +315,19 @@ Public Class AutoStatTests
         End Try
     End Sub
 
+    ''' <summary>A single scenario asked for its statistics before it has a sample shows none.</summary>
+    <Fact>
+    Public Sub SingleScenarioStatisticsBeforeItsSampleAreEmpty()
+        Dim model As APModel = OpenModel()
+        Try
+            Dim analysis As New SingleScenarioAnalysis("Unsampled")
+            Assert.Equal(0.0, analysis.GetSummaryStatsOutput.GetStats(0, Throughput()).NumberOfSamples)
+            analysis.ClearAllRefs()
+        Finally
+            CloseModel(model)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub LicenceServiceRefuses()
         Dim engine As New ZalvaNex(Path.Combine(Path.GetTempPath(), "no_such_bin", "asap.exe"))
