@@ -132,6 +132,8 @@ Public Class SummaryStatistics
         Set(ByVal Value As List(Of Double))
             ' The values are copied into the existing list, so the caller's list is not kept.
             ' Nothing leaves the list empty and sets every statistic to NaN.
+            ' The getter's own list is copied first, so assigning it back keeps the samples.
+            If Value Is m_Samples Then Value = New List(Of Double)(Value)
             m_Samples.Clear()
             If Not IsNothing(Value) Then
                 m_Samples.AddRange(Value)

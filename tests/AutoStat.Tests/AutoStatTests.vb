@@ -328,6 +328,17 @@ Public Class AutoStatTests
         End Try
     End Sub
 
+    ''' <summary>The samples list handed back to the statistics is recalculated, not emptied.</summary>
+    <Fact>
+    Public Sub SamplesAssignedBackAreKept()
+        Dim st As New SummaryStatistics
+        st.Samples = New List(Of Double)(New Double() {2, 4})
+        st.Samples.Add(6)
+        st.Samples = st.Samples
+        Assert.Equal(3.0, st.NumberOfSamples)
+        Assert.Equal(4.0, st.Average, 9)
+    End Sub
+
     <Fact>
     Public Sub LicenceServiceRefuses()
         Dim engine As New ZalvaNex(Path.Combine(Path.GetTempPath(), "no_such_bin", "asap.exe"))
