@@ -368,8 +368,8 @@ Public Class DistributionType
         ' Check values.
         '-----
         For i As Integer = 0 To GetNumParameters(val2.DistType) - 1
-            ' Only NaN is rejected here; negative values and infinities pass.
-            If Double.IsNaN(val2.AllParms(i)) Then
+            ' NaN is rejected, and a negative value when IsPositive is set; infinities pass.
+            If Double.IsNaN(val2.AllParms(i)) OrElse (_IsPositive AndAlso val2.AllParms(i) < 0) Then
                 If WarnIfFalse Then _
                      ASEnvironment.Msg(ASConst.Messages.InvalidDistParm(getParameterNames(val2.DistType)(i)), MsgBoxStyle.OkOnly + MsgBoxStyle.Exclamation, "Invalid Value")
                 Return False

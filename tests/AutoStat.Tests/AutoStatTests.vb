@@ -339,6 +339,14 @@ Public Class AutoStatTests
         Assert.Equal(4.0, st.Average, 9)
     End Sub
 
+    ''' <summary>A positive-only distribution type refuses a negative parameter.</summary>
+    <Fact>
+    Public Sub PositiveDistributionRefusesNegativeParameters()
+        Dim normal As Integer = DistributionType.GetDistType("Normal")
+        Assert.False(New DistributionValue(New DistributionType(True, True), normal, 0, -5, 1, 0).Valid)
+        Assert.True(New DistributionValue(New DistributionType(True, False), normal, 0, -5, 1, 0).Valid)
+    End Sub
+
     <Fact>
     Public Sub LicenceServiceRefuses()
         Dim engine As New ZalvaNex(Path.Combine(Path.GetTempPath(), "no_such_bin", "asap.exe"))
