@@ -114,7 +114,7 @@ Public Class DataFileCellValue
                         NewVal = (1 - Ratio) * NewVal1.ValueAsDouble + Ratio * NewVal2.ValueAsDouble
 
                         ' Double.ToString uses the current culture, so the stored text may
-                        ' carry a comma as the decimal separator.
+                        ' carry a comma as the decimal separator; ToString_enUS gives a point.
                         Return New DataFileCellValue(Me.Type, NewVal.ToString)
                     Else
                         'Return null ~ we can never intrpolate 
@@ -279,6 +279,9 @@ Public Class DataFileCellValue
     End Function
 
     Public Overrides Function ToString_enUS() As String
+        ' A Real cell holds its number in the current culture, as ToString gives it; here with a point.
+        Dim CellType As DataFileCellType = TryCast(Type, DataFileCellType)
+        If Not IsNothing(CellType) AndAlso CellType.CellDataType = "Real" AndAlso IsNumeric(m_Value) Then Return ValueAsDouble.ToString(ASEnvironment.EnUSCI.NumberFormat)
         Return Value
     End Function
 

@@ -347,6 +347,20 @@ Public Class AutoStatTests
         Assert.True(New DistributionValue(New DistributionType(True, False), normal, 0, -5, 1, 0).Valid)
     End Sub
 
+    ''' <summary>A real cell interpolated under a comma culture gives its number with a point in en-US.</summary>
+    <Fact>
+    Public Sub InterpolatedRealCellIsEnUSInEnUSText()
+        Dim saved As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            Dim real As New DataFileCellType("Real")
+            Dim cell As ASValue = New DataFileCellValue(real, "0").Interpolate(New DataFileCellValue(real, "1"), New DataFileCellValue(real, "2"), 0.5)
+            Assert.Equal("1.5", cell.ToString_enUS)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = saved
+        End Try
+    End Sub
+
     <Fact>
     Public Sub LicenceServiceRefuses()
         Dim engine As New ZalvaNex(Path.Combine(Path.GetTempPath(), "no_such_bin", "asap.exe"))
