@@ -396,9 +396,6 @@ Public Class AuditContainer
             For Each theAudit As ResponseAuditDef In m_AllResponseAudits
                 If theAudit.ResponseName = aDelResponse.Name Then
                     theRemoveList.Add(theAudit)
-                    ' Only the first audit naming each deleted response is queued; a second audit
-                    ' for the same response stays in the list.
-                    Exit For
                 End If
             Next
         Next

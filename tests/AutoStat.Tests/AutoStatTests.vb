@@ -328,6 +328,25 @@ Public Class AutoStatTests
         End Try
     End Sub
 
+    ''' <summary>Deleting a response removes every audit on it, not only the first.</summary>
+    <Fact>
+    Public Sub DeletingAResponseRemovesAllItsAudits()
+        Dim model As APModel = OpenModel()
+        Try
+            Dim jobs As New UserResponse("Audited Jobs")
+            ASReportParser.AddParsingRequest(jobs)
+            Dim grid As New Windows.Forms.DataGridView With {.AllowUserToAddRows = False, .ColumnCount = 3}
+            grid.Rows.Add("Audited Jobs", "<", "5")
+            grid.Rows.Add("Audited Jobs", ">", "50")
+            AuditContainer.CreateResponseAuditList(grid)
+            Assert.Equal(2, AuditContainer.AllResponseAudits.Count)
+            ResponseContainer.Delete(jobs)
+            Assert.Empty(AuditContainer.AllResponseAudits)
+        Finally
+            CloseModel(model)
+        End Try
+    End Sub
+
     ''' <summary>The samples list handed back to the statistics is recalculated, not emptied.</summary>
     <Fact>
     Public Sub SamplesAssignedBackAreKept()
