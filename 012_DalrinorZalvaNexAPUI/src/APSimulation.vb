@@ -1240,7 +1240,7 @@ Public Class APSimulation
 						Me.servDataOut.Flush()
 						Me.sendingData = False
 
-					Case 22, 23 'create (22) or append to (23) a file for a cfd file or a report file, this assumes that the CFD already contains path 
+					Case 22, 23 'create (22) or append to (23) a file for a cfd file or a report file, in the run's output folder
 						While (paused) ' wait while the run is paused
 							Try
 								Thread.Sleep(1000)
@@ -1255,11 +1255,9 @@ Public Class APSimulation
 						modelName = convertForwardToBackSlashes(modelName)
 						newFileName = modelName
 
-						'don't change the name of confidence interval or named run reports (files in the nrd or cfd folder)
+						'any path is dropped: the file goes in the output folder (the nrd folder of a named or confidence run)
 						Dim lastSlash As Integer = newFileName.LastIndexOf("\")
-						If lastSlash < 1 Then
-							newFileName = outputDir + "\" + newFileName
-						End If
+						newFileName = outputDir + "\" + newFileName.Substring(lastSlash + 1)
 
 						If cmd = 22 Then
 							tempHandle = openFileList.add(newFileName, modelName, FileMode.Create)

@@ -102,6 +102,17 @@ Public Class RunTests
     End Sub
 
     <Fact>
+    Public Sub AReportNamedWithAPathIsWrittenInTheOutputFolder()
+        Dim model As APModel = NewModel("reportpath")
+        Dim models As String = Path.GetDirectoryName(model.PathName)
+        Directory.CreateDirectory(Path.Combine(models, "elsewhere"))
+        File.AppendAllText(Path.Combine(model.PathName, "options.def"), "STNREP_FILES" & vbTab & "file" & vbTab & "stnrep.txt" & vbTab & "outfile" & vbTab & Path.Combine(models, "elsewhere", "other.rep") & vbCrLf)
+        Run(model).runWindow.Dispose()
+        Assert.True(File.Exists(Path.Combine(models, "other.rep")))
+        Assert.False(File.Exists(Path.Combine(models, "elsewhere", "other.rep")))
+    End Sub
+
+    <Fact>
     Public Sub ConfidenceRunWritesAutostatDefAndEachReplication()
         Dim model As APModel = NewModel("confidence")
         model.RunType = APRuntype.ConfidenceRun
