@@ -371,6 +371,8 @@ Public Class AMModelNode
                 ' launched. Passing a different action would start a different script.
                 Call ThreadPool.QueueUserWorkItem(AddressOf StartAutoModRunThread, AMPath.GetCMDFileName(Model, theAction))
             End If
+        Else
+            RunThreadFinished()
         End If
     End Sub
 
@@ -390,6 +392,8 @@ Public Class AMModelNode
         If AMEnvironment.LaunchAutoMod(Model, AMEnvironment.AMAction.Build) Then
 
             Call ThreadPool.QueueUserWorkItem(AddressOf StartAutoModBuildThread, AMPath.GetCMDFileName(Model, AMEnvironment.AMAction.Build))
+        Else
+            BuildThreadFinished()
         End If
     End Sub
 
@@ -475,6 +479,11 @@ Public Class AMModelNode
         If AMEnvironment.LaunchAutoMod(Model, AMEnvironment.AMAction.NewModel) Then
 
             Call ThreadPool.QueueUserWorkItem(AddressOf StartAutoModCreateThread, AMPath.GetCMDFileName(Model, AMEnvironment.AMAction.NewModel))
+        Else
+            SyncLock Me
+                CreateInProgress = False
+            End SyncLock
+            ZalvaNexAP.mainForm.EnableEditAndImport(Me)
         End If
     End Sub
 

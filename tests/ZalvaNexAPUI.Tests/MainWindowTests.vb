@@ -245,6 +245,25 @@ Public Class MainWindowTests
     End Sub
 
     <Fact>
+    Public Sub AnAutoModLaunchThatFailsLeavesTheModelFree()
+        ' The model's folder is gone, so no command file can be written: each launch fails after its message.
+        Dim node As New AMModelNode("Gone", New AMModel("Gone", Path.Combine(Work, "gone", "Gone")))
+        node.Model.RunWithoutInteraction = True
+        Dim answer As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler answer.Tick, Sub()
+                                    For Each box As Form In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType.Name = "MessageBoxForm").ToArray()
+                                        box.DialogResult = DialogResult.OK
+                                    Next
+                                End Sub
+        answer.Start()
+        node.BuildAutoModModel()
+        node.CreateAutoModModel()
+        node.RunAutoModModel()
+        answer.Dispose()
+        Assert.False(node.BuildInProgress OrElse node.CreateInProgress OrElse node.RunInProgress)
+    End Sub
+
+    <Fact>
     Public Sub ModelWindowShowsTheModelsSettingsAndRunOptions()
         Dim model As APModelNode = Line(OpenProject())
         m_Form.ActivateSelectedZalvaNexAPModel(model)
