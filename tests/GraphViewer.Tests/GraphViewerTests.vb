@@ -204,6 +204,30 @@ Public Class GraphViewerTests
     End Sub
 
     <Fact>
+    Public Sub CancelWhenClosingKeepsTheViewerAndItsUnsavedWindow()
+        Dim viewer As New GraphViewer
+        m_Forms.Add(viewer)
+        viewer.Show()
+        viewer.Open(Path.Combine(m_Dir, "Queues.apg"))
+        viewer.Open(Path.Combine(m_Dir, "Utilization.apg"))
+        Dim until As Date = Now.AddSeconds(20)
+        While viewer.MdiChildren.Length < 2 AndAlso Now < until
+            Application.DoEvents()
+        End While
+        Dim dirty As GraphView = CType(viewer.MdiChildren(0), GraphView)
+        dirty.Show3D = True
+
+        ClickInNextDialog("Cancel")
+        viewer.Close()
+        Application.DoEvents()
+
+        Assert.False(viewer.IsDisposed)
+        Assert.True(viewer.Visible)
+        Assert.Equal(2, viewer.MdiChildren.Length)
+        Assert.True(dirty.Dirty)
+    End Sub
+
+    <Fact>
     Public Sub SaveAsTextAndBitmapWriteCopiesAndKeepTheWindowsFile()
         Dim view As GraphView = OpenView("Queues.apg")
         view.Smooth = Not view.Smooth

@@ -252,10 +252,10 @@ Namespace Dalrinor.ZalvaNexAP.UI
 
 #Region "MDI Child Form Events"
         ''' <summary>
-        ''' Clears any cancel set by Closing handlers that ran before this one.
+        ''' A cancel set by the child's own Closing handlers, or carried over from another child
+        ''' while the parent closes, stands.
         ''' </summary>
         Private Sub OnChildFormClosing(ByVal sender As Object, ByVal e As CancelEventArgs)
-            e.Cancel = False
         End Sub
 
         Private Sub OnChildFormClosed(ByVal sender As Object, ByVal e As EventArgs)
