@@ -39,6 +39,7 @@ Public Class APSchedMain
     Private Delegate Sub SetSchedContainerDelegate(ByVal theSC As APSchedContainer)
     Private Delegate Sub SetControlsEnabledDelegate(ByVal EnabledFlag As Boolean)
     Private Delegate Sub AddNewTabPageListDelegate(ByVal theForm As APSchedMain, ByVal theTabName As String)
+    Private Delegate Sub AddListItemDelegate(ByVal theBox As ListBox, ByVal theItem As APSchedEntity)
 
 
     '/ <summary>
@@ -572,6 +573,17 @@ Public Class APSchedMain
         End If
     End Sub
 
+    Private Sub AddListItem(ByVal theBox As ListBox, ByVal theItem As APSchedEntity)
+        If InvokeRequired Then
+            Static MyDelegate As AddListItemDelegate
+            If MyDelegate Is Nothing Then _
+                MyDelegate = AddressOf AddListItem
+            BeginInvoke(MyDelegate, New Object() {theBox, theItem})
+        Else
+            theBox.Items.Add(theItem)
+        End If
+    End Sub
+
 
 #Region " Tab pages management "
 
@@ -833,7 +845,7 @@ Public Class APSchedMain
                                     Sleep(250)
                                     theBox = getTabPageList(theFieldNames(x))
                                 Loop
-                                theBox.Items.Add(newEntities(x))
+                                AddListItem(theBox, newEntities(x))
                                 theSC.AddEntity(newEntities(x), _
                                                 theFieldNames(x))
                             End If
@@ -908,7 +920,7 @@ Public Class APSchedMain
                                 Sleep(250)
                                 bBox = getTabPageList("Order")
                             Loop
-                            bBox.Items.Add(theOrder)
+                            AddListItem(bBox, theOrder)
                             theSC.AddEntity(theOrder, "Order")
                         End If
                     End If
@@ -916,7 +928,7 @@ Public Class APSchedMain
                     If theFields(0).Length > 0 Then
                         theLot = New APSchedEntity( _
                                         theFields(0), "Lot", theOrder, Nothing)
-                        theBox.Items.Add(theLot)
+                        AddListItem(theBox, theLot)
                         theSC.AddEntity(theLot, "Lot")
                     End If
                 Catch ex As Exception
