@@ -193,6 +193,22 @@ Public Class DalrinorTests
     End Sub
 
     <Fact>
+    Public Sub AGraphDeletedFromTheBoundFolderLeavesTheList()
+        Dim graphs As New Dalrinor.ZalvaNexAP.Collections.APGraphDirectoryCollection(Path.Combine(m_Dir, "graphs"))
+        graphs.Add(graphs.NewGraph("Flow"))
+        Using view As New Dalrinor.ZalvaNexAP.Graphs.UI.APGraphListView With {.CheckBoxes = True}
+            view.Graphs = graphs
+            view.ToBeCheckedList = New ArrayList From {"Flow"}
+
+            graphs.Remove("Flow")
+
+            Assert.Equal(0, view.Items.Count)
+            Assert.Null(view.Items.Find("Flow"))
+            Assert.Empty(view.ToBeCheckedList)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FindsFilesUnderTheInstallFolder()
         APEnvironment.ASIEnvVar = m_Dir
         Assert.Equal(Path.Combine(m_Dir, "lib", "apcompare.cfg"), APEnvironment.GetLibFile("apcompare.cfg"))

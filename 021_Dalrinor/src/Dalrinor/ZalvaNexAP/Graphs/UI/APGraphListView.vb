@@ -547,7 +547,7 @@ Partial Public Class APGraphListView
         End Function
 
         Public Shadows Sub RemoveAt(ByVal index As Integer)
-            ListItems.RemoveAt(index)
+            Remove(Item(index))
         End Sub
 
         Public Shadows Function Add(ByVal graph As APGraph) As APGraphListViewItem
