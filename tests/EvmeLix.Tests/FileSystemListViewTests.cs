@@ -86,6 +86,20 @@ namespace EvmeLix.Tests {
 			Assert.Equal(new[] {Path.Combine(_model, "data.txt"), Path.Combine(_model, "run1.nrd"), _model}, activated);
 		}
 
+		[Fact]
+		public void AColumnShownAgainStandsOverItsOwnSubitems() {
+			FileSystemListView view = new FileSystemListView();
+			String[] headers = view.Columns.Cast<ColumnHeader>().Select(c => c.Text).ToArray();
+
+			view.DisplaySizeColumn = false;
+			view.DisplaySizeColumn = true;
+			Assert.Equal(headers, view.Columns.Cast<ColumnHeader>().Select(c => c.Text));
+
+			view.DisplayTypeColumn = false;
+			view.DisplayTypeColumn = true;
+			Assert.Equal(headers, view.Columns.Cast<ColumnHeader>().Select(c => c.Text));
+		}
+
 		public void Dispose() {
 			_form.Dispose();
 			if(Directory.Exists(_root)) {

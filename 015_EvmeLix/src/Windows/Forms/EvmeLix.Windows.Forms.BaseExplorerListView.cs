@@ -121,10 +121,10 @@ namespace EvmeLix.Windows.Forms {
 					Columns.Remove(columnHeaderSize);
 				} else {
 					if(Columns.Contains(columnHeaderSize) == false) {
-						// The header goes back in at position 2 only when at least three columns
-						// remain. Otherwise it is appended at the end.
-						if(Columns.Count > 2) {
-							Columns.Insert(2, columnHeaderSize);
+						// The header goes back in at position 1, over subitem 1, only when at least two
+						// columns remain. Otherwise it is appended at the end.
+						if(Columns.Count > 1) {
+							Columns.Insert(1, columnHeaderSize);
 						} else {
 							Columns.Add(columnHeaderSize);
 						}
@@ -143,10 +143,10 @@ namespace EvmeLix.Windows.Forms {
 					Columns.Remove(columnHeaderType);
 				} else {
 					if(Columns.Contains(columnHeaderType) == false) {
-						// The header goes back in at position 1 only when at least two columns
-						// remain. Otherwise it is appended at the end.
-						if(Columns.Count > 1) {
-							Columns.Insert(1, columnHeaderType);
+						// The header goes back in at position 2, over subitem 2, only when at least three
+						// columns remain. Otherwise it is appended at the end.
+						if(Columns.Count > 2) {
+							Columns.Insert(2, columnHeaderType);
 						} else {
 							Columns.Add(columnHeaderType);
 						}
