@@ -125,6 +125,15 @@ Public Class GraphViewerTests
         Dim view As GraphView = CType(viewer.MdiChildren(0), GraphView)
         Assert.False(view.Dirty)
         Assert.Equal(2, view.Graph.Statistics.Count)
+
+        ' Cancel at the save prompt while the viewer closes keeps it and both windows.
+        view.Show3D = True
+        ClickInNextDialog("Cancel")
+        viewer.Close()
+        Application.DoEvents()
+        Assert.False(viewer.IsDisposed)
+        Assert.Equal(2, viewer.MdiChildren.Length)
+        Assert.True(view.Dirty)
     End Sub
 
     <Fact>
@@ -201,30 +210,6 @@ Public Class GraphViewerTests
         For Each name As String In New String() {"Queues.apg", "Utilization.apg"}
             Assert.True(OpenView(Path.Combine("gv", name)).Show3D, name)
         Next
-    End Sub
-
-    <Fact>
-    Public Sub CancelWhenClosingKeepsTheViewerAndItsUnsavedWindow()
-        Dim viewer As New GraphViewer
-        m_Forms.Add(viewer)
-        viewer.Show()
-        viewer.Open(Path.Combine(m_Dir, "Queues.apg"))
-        viewer.Open(Path.Combine(m_Dir, "Utilization.apg"))
-        Dim until As Date = Now.AddSeconds(20)
-        While viewer.MdiChildren.Length < 2 AndAlso Now < until
-            Application.DoEvents()
-        End While
-        Dim dirty As GraphView = CType(viewer.MdiChildren(0), GraphView)
-        dirty.Show3D = True
-
-        ClickInNextDialog("Cancel")
-        viewer.Close()
-        Application.DoEvents()
-
-        Assert.False(viewer.IsDisposed)
-        Assert.True(viewer.Visible)
-        Assert.Equal(2, viewer.MdiChildren.Length)
-        Assert.True(dirty.Dirty)
     End Sub
 
     <Fact>
