@@ -909,7 +909,8 @@ Public Class APSchedMain
                     theFields = Split(theLTSLine, ControlChars.Tab)
 
                     ' Field 1 names the lot's order. Each order is created once and becomes the
-                    ' parent of the lot in field 0.
+                    ' parent of the lot in field 0; a line without one gives a lot with no order.
+                    theOrder = Nothing
                     If theFields.Length > 1 AndAlso theFields(1).Length > 0 Then
                         theOrder = theSC.FindEntity(theFields(1), "Order")
                         If IsNothing(theOrder) Then

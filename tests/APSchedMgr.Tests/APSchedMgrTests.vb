@@ -146,6 +146,15 @@ Public Class APSchedMgrTests
     End Sub
 
     <Fact>
+    Public Sub LotLineWithoutAnOrderJoinsNoOrder()
+        File.WriteAllText(Path.Combine(m_Dir, "plant.lts"), "L1" & vbTab & "O100" & vbCrLf & "PM1" & vbCrLf & "L2" & vbTab & "O100" & vbCrLf)
+
+        Assert.Equal(0, RunBatch("plant.schedule"))
+
+        Assert.Equal(New String() {"1", "2", "3"}, Lines("plant.shd/ORDER_O100.sched").Skip(1).Select(Function(l) l.Split(ControlChars.Tab)(0)).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub ErrorFileNamesTheFileOfEachBadRecord()
         File.AppendAllText(Path.Combine(m_Dir, "plant.lts"), "L2" & vbTab & "O100" & vbCrLf)
 
