@@ -60,6 +60,11 @@ namespace EvmeLix.Tests {
 			Assert.Equal(ShellItemType.File, data.ShellItemType);
 			Assert.Equal("2 KB", data.SubItemSize);
 			Assert.Equal("TXT File", data.SubItemTypeName);
+
+			// A folder deleted on disk lists as no folder, as an empty path does.
+			view.Path = Path.Combine(_root, "gone.asd");
+			Assert.Equal(String.Empty, view.Path);
+			Assert.Empty(view.Items);
 		}
 
 		[Fact]

@@ -293,14 +293,19 @@ namespace EvmeLix.Windows.Forms {
 				return returnPath;
 			}
 			set {
-				// An empty string clears the list and forgets the current folder. If no item
-				// matches the folder, the previous current item is kept.
+				// An empty string, or a folder the shell cannot open, clears the list and forgets
+				// the current folder. If no item matches the folder, the previous current item is
+				// kept.
 				if(value.Length > 0) {
 					SystemImageListHelper.SetListViewImageList(this, _largeImageList, false);
 					SystemImageListHelper.SetListViewImageList(this, _smallImageList, false);
 
 					Shell shell = new Shell32.ShellClass();
 					Folder folder = shell.NameSpace(value);
+					if(folder == null) {
+						Path = String.Empty;
+						return;
+					}
 
 					FolderItem item = GetFolderItem(folder);
 
