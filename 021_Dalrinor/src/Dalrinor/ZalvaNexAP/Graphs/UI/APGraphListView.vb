@@ -80,7 +80,7 @@ Partial Public Class APGraphListView
                 Case System.ComponentModel.ListChangedType.ItemChanged
                     If itsCheckList.Contains(item.Text) Then _
                              itsCheckList.Remove(item.Text)
-                    item = Items(e.NewIndex)
+                    item = itsCheckedItemList(e.NewIndex)
                     If Not itsCheckList.Contains(item.Text) Then _
                         itsCheckList.Add(item.Text)
 
