@@ -1562,6 +1562,7 @@ Public Class AMODSYSProcess
                         i = i + 1
                         If item.Index > Value Then
                             Capacities.Remove(i)
+                            i = i - 1
                         End If
                     Next
                 Else
@@ -2150,6 +2151,7 @@ Public Class AMODSYSProcess
                         i = i + 1
                         If Current.Index > Value Then
                             Capacities.Remove(i)
+                            i = i - 1
                         End If
                     Next
                 Else
@@ -2454,6 +2456,7 @@ Public Class AMODSYSProcess
                         i = i + 1
                         If item.Index > Value Then
                             Capacities.Remove(i)
+                            i = i - 1
                         End If
                     Next
                     i = 0
@@ -2461,6 +2464,7 @@ Public Class AMODSYSProcess
                         i = i + 1
                         If item2.Index > Value Then
                             Displays.Remove(i)
+                            i = i - 1
                         End If
                     Next
                 Else
@@ -2644,6 +2648,7 @@ Public Class AMODSYSProcess
                         i = i + 1
                         If Item.Index > Value Then
                             Displays.Remove(i)
+                            i = i - 1
                         End If
                     Next
 

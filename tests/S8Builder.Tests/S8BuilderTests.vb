@@ -139,6 +139,27 @@ Public Class S8BuilderTests
     End Sub
 
     <Fact>
+    Public Sub LoweringNumberDropsWhatLiesAboveIt()
+        ' capacities and displays at units 1 to 4, lowered to 2 units, then the system file written
+        Dim amod As New AMODSYSProcess("lowered")
+        Dim resource As AMODSYSProcess.Resource = amod.Resources.Add("R", 4)
+        Dim counter As New AMODSYSProcess.Counter With {.Name = "C", .Number = 4}
+        amod.Counters.Add(counter)
+        Dim queue As AMODSYSProcess.Queue = amod.Queues.Add("Q", 4)
+        Dim label As AMODSYSProcess.Label = amod.Labels.Add("L", 4)
+        For i As Integer = 1 To 4
+            resource.Capacity(i) = 10 + i : counter(i) = 10 + i : queue(i) = 10 + i
+            queue.SetDisplay(i, Nothing, Nothing, Nothing) : label.SetDisplay(i, Nothing, Nothing, Nothing)
+        Next
+        resource.Number = 2 : counter.Number = 2 : queue.Number = 2 : label.Number = 2
+        amod.WriteSystem("lowered", Win(m_Dir))
+        Dim text As String = File.ReadAllText(Path.Combine(m_Dir, "lowered.asy"))
+        Assert.Equal(6, System.Text.RegularExpressions.Regex.Matches(text, "cap ([12]) 1\1\r?\n").Count)
+        Assert.Equal(4, System.Text.RegularExpressions.Regex.Matches(text, "dis [12] ").Count)
+        Assert.Equal(0, System.Text.RegularExpressions.Regex.Matches(text, "(cap|dis) [34] ").Count)
+    End Sub
+
+    <Fact>
     Public Sub DialogConvertsAndKeepsThePaths()
         ShowForm()
         Ctl(Of TextBox)("txtSimul8").Text = m_Model
