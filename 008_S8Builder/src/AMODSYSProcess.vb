@@ -1388,7 +1388,7 @@ Public Class AMODSYSProcess
         ''' </summary>
         Default Property Display(ByVal Index As Integer) As ItemDisplay
             Get
-                If Index < 1 Or Index > Displays.Count Then
+                If Index < 1 Or Index > miNumber Then
                     Err.Raise(mINVALID_INDEX)
                 End If
 
@@ -1515,8 +1515,15 @@ Public Class AMODSYSProcess
 
         Property Capacity(ByVal Index As Integer) As Integer
             Get
-                If Index <= Capacities.Count And Index >= 1 Then
-                    Capacity = Capacities.Item(Index)
+                Dim Current As ItemCapacity
+
+                If Index <= miNumber And Index >= 1 Then
+                    For Each Current In Capacities
+                        If Current.Index = Index Then
+                            Return Current.Capacity
+                        End If
+                    Next
+                    Err.Raise(mINVALID_NOTDEFINED)
                 Else
                     Err.Raise(mINVALID_INDEX)
                 End If
@@ -2104,8 +2111,15 @@ Public Class AMODSYSProcess
         End Property
         Default Property Capacity(ByVal Index As Integer) As Integer
             Get
-                If Index <= Capacities.Count And Index >= 1 Then
-                    Capacity = Capacities.Item(Index)
+                Dim Current As ItemCapacity
+
+                If Index <= miNumber And Index >= 1 Then
+                    For Each Current In Capacities
+                        If Current.Index = Index Then
+                            Return Current.Capacity
+                        End If
+                    Next
+                    Err.Raise(mINVALID_NOTDEFINED)
                 Else
                     Err.Raise(mINVALID_INDEX)
                 End If
@@ -2300,8 +2314,15 @@ Public Class AMODSYSProcess
         End Property
         Default Property Capacity(ByVal Index As Integer) As Integer
             Get
-                If Index <= Capacities.Count And Index >= 1 Then
-                    Capacity = Capacities.Item(Index)
+                Dim Current As ItemCapacity
+
+                If Index <= miNumber And Index >= 1 Then
+                    For Each Current In Capacities
+                        If Current.Index = Index Then
+                            Return Current.Capacity
+                        End If
+                    Next
+                    Err.Raise(mINVALID_NOTDEFINED)
                 Else
                     Err.Raise(mINVALID_INDEX)
                 End If
@@ -2335,7 +2356,7 @@ Public Class AMODSYSProcess
 
         Property Display(ByVal Index As Integer) As ItemDisplay
             Get
-                If Index <= 0 Or Index > Displays.Count Then
+                If Index <= 0 Or Index > miNumber Then
                     Err.Raise(mINVALID_INDEX)
                 End If
 
@@ -2661,7 +2682,7 @@ Public Class AMODSYSProcess
         Default Property Display(ByVal Index As Integer) As ItemDisplay
             Get
 
-                If Index < 1 Or Index > Displays.Count Then
+                If Index < 1 Or Index > miNumber Then
                     Err.Raise(mINVALID_INDEX)
                 End If
 

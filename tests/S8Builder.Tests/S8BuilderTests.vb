@@ -139,6 +139,20 @@ Public Class S8BuilderTests
     End Sub
 
     <Fact>
+    Public Sub CapacityAndDisplayAreReadByUnitIndex()
+        ' five units, only unit 3 set
+        Dim resource As New AMODSYSProcess.Resource With {.Number = 5}
+        Dim counter As New AMODSYSProcess.Counter With {.Number = 5}
+        Dim queue As New AMODSYSProcess.Queue With {.Number = 5}
+        Dim label As New AMODSYSProcess.Label With {.Number = 5}
+        resource.Capacity(3) = 7 : counter(3) = 8 : queue(3) = 9
+        resource.SetDisplay(3, Nothing, Nothing, Nothing)
+        queue.SetDisplay(3, Nothing, Nothing, Nothing)
+        label.SetDisplay(3, Nothing, Nothing, Nothing)
+        Assert.Equal(New Integer() {7, 8, 9, 3, 3, 3}, New Integer() {resource.Capacity(3), counter(3), queue(3), resource(3).Index, queue.Display(3).Index, label(3).Index})
+    End Sub
+
+    <Fact>
     Public Sub LoweringNumberDropsWhatLiesAboveIt()
         ' capacities and displays at units 1 to 4, lowered to 2 units, then the system file written
         Dim amod As New AMODSYSProcess("lowered")
