@@ -552,7 +552,7 @@ Partial Public Class APGanttView
         If printDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
             'Set the default page settings
             theDoc.PrinterSettings = printDialog.PrinterSettings
-            theDoc.DefaultPageSettings = printDialog.PrinterSettings.DefaultPageSettings
+            theDoc.DefaultPageSettings.PrinterSettings = printDialog.PrinterSettings
             'Print the document
             theDoc.Print()
         End If

@@ -258,6 +258,26 @@ Public Class GanttViewerTests
             Next
         Next
         Assert.True(coloured, "the chart is drawn on the page")
+
+        ' Print through the dialog's OK: the page stays landscape, as in the preview.
+        Dim printed As New Printing.PreviewPrintController
+        Dim doc As Func(Of Printing.PrintDocument) = Function() CType(view.GetType().GetProperty("theDoc", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(view), Printing.PrintDocument)
+        Dim answer As New Timer()
+        answer.Interval = 200
+        AddHandler answer.Tick, Sub()
+                                    For Each f As Form In Application.OpenForms
+                                        If f.Visible AndAlso f.Text = "Print" Then
+                                            answer.Stop()
+                                            doc().PrintController = printed
+                                            f.AcceptButton.PerformClick()
+                                            Exit Sub
+                                        End If
+                                    Next
+                                End Sub
+        answer.Start()
+        CallPrivate(view, "mnuPrint_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(1, printed.GetPreviewPageInfo().Length)
+        Assert.True(doc().DefaultPageSettings.Landscape, "the printed page is landscape")
         view.Close()
     End Sub
 
