@@ -1080,6 +1080,7 @@ Public Class AMODSYSProcess
             Dim Current As OrderList
             Dim NewName As String
             Dim item As OrderList
+            NewName = name
 
             For Each Current In mcol
                 If (name.Equals(Current.Name)) Then
@@ -1289,6 +1290,7 @@ Public Class AMODSYSProcess
             Dim Current As Variable
             Dim NewName As String
             Dim NewVariable As Variable
+            NewName = Name
 
             For Each Current In mcol
                 If (Name.Equals(Current.Name)) Then
@@ -1323,6 +1325,7 @@ Public Class AMODSYSProcess
             Dim Current As Variable
             Dim NewName As String
             Dim NewVariable As Variable
+            NewName = Name
 
             For Each Current In mcol
                 If (Name.Equals(Current.Name)) Then
@@ -1719,6 +1722,7 @@ Public Class AMODSYSProcess
             Dim Item As Resource
             Dim Current As Resource
             Dim NewName As String
+            NewName = Name
 
             For Each Current In mcol
                 If (Name.Equals(Current.Name)) Then
@@ -2232,6 +2236,7 @@ Public Class AMODSYSProcess
             Dim Current As Counter
             Dim NewName As String
             Dim newItem As Counter
+            NewName = Name
 
             For Each Current In mcol
                 If (Name.Equals(Current.Name)) Then
@@ -3343,6 +3348,7 @@ Public Class AMODSYSProcess
             Dim Current As [Function]
             Dim NewName As String
             Dim NewFunction As [Function]
+            NewName = Name
 
             For Each Current In mcol
                 If (Name.Equals(Current.Name)) Then
@@ -3419,6 +3425,7 @@ Public Class AMODSYSProcess
             Dim Current As SourceFile
             Dim NewName As String
             Dim NewSourceFile As SourceFile
+            NewName = Name
 
             For Each Current In mcol
                 If (Name.Equals(Current.Name)) Then
@@ -3705,6 +3712,7 @@ Public Class AMODSYSProcess
             Dim Current As StateSet
             Dim NewName As String
             Dim NewStateSet As StateSet
+            NewName = Name
 
             For Each Current In mcol
                 If (Name.Equals(Current.Name)) Then
@@ -3991,6 +3999,7 @@ Public Class AMODSYSProcess
             Dim Current As Table
             Dim NewName As String
             Dim NewTable As Table
+            NewName = Name
 
             For Each Current In mcol
                 If (Name.Equals(Current.Name)) Then
