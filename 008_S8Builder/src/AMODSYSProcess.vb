@@ -4034,14 +4034,14 @@ Public Class AMODSYSProcess
             mcol.Remove(key)
         End Sub
 
-        Default ReadOnly Property Item(ByVal Index As Integer) As Counter
+        Default ReadOnly Property Item(ByVal Index As Integer) As Table
             Get
                 Item = mcol.Item(Index)
             End Get
 
         End Property
 
-        Default ReadOnly Property Item(ByVal [object] As Counter) As Counter
+        Default ReadOnly Property Item(ByVal [object] As Table) As Table
             Get
                 Item = mcol.Item([object])
             End Get
