@@ -154,9 +154,10 @@ Public Class AMODSYSProcess
             Err.Raise(mINVALID_PATH)
         End If
 
-        ' The SystemName here is the parameter, which hides the property of the same name, so
-        ' msSystemName is not used for the file name. Example: Path "C:\models" and SystemName
-        ' "line1" give "C:\models\line1.asy".
+        ' The SystemName here is the parameter, which hides the property of the same name. Left
+        ' out, it falls back to msSystemName. Example: Path "C:\models" and SystemName "line1"
+        ' give "C:\models\line1.asy".
+        If SystemName Is Nothing Then SystemName = msSystemName
         FILE_NAME = Path & "\" & SystemName & ".asy"
 
         ' With Overwrite True an existing file is replaced. The writer below is opened with append
