@@ -256,6 +256,28 @@ Public Class S8BuilderTests
     End Sub
 
     <Fact>
+    Public Sub WriteSystemLeavesOutItemsRemovedByNameAndTakesTheSystemName()
+        ' each part added by name and removed by name; written without a name, as "line1"
+        Dim system As New AMODSYSProcess("line1")
+        system.Resources.Add("R1") : system.Resources.Remove("R1")
+        system.OrderLists.Add("OL1") : system.OrderLists.Remove("OL1")
+        system.Variables.Add("V1") : system.Variables.Remove("V1")
+        system.Variables.Add("V2", "IntegerList") : system.Variables.Remove("V2")
+        system.Counters.Add("C1") : system.Counters.Remove("C1")
+        system.Functions.Add("F1") : system.Functions.Remove("F1")
+        system.SourceFiles.Add("S1") : system.SourceFiles.Remove("S1")
+        system.StateSets.Add("St1") : system.StateSets.Remove("St1")
+        system.Tables.Add("T1") : system.Tables.Remove("T1")
+        system.Tables.Add("T2")
+        Assert.Equal("T2", system.Tables(1).Name)
+        system.WriteSystem(Path:=Win(m_Dir))
+        Dim plain As New AMODSYSProcess("plain")
+        plain.Tables.Add("T2")
+        plain.WriteSystem("plain", Win(m_Dir))
+        Assert.Equal(File.ReadAllText(Path.Combine(m_Dir, "plain.asy")), File.ReadAllText(Path.Combine(m_Dir, "line1.asy")))
+    End Sub
+
+    <Fact>
     Public Sub RoutingNamedAtBothEndsBecomesPassive()
         ' the work entry point pushes to the work center, which also pulls from it
         Dim doc As New XmlDocument()
