@@ -1221,8 +1221,9 @@ Public Class AMODSYSConveyor
 
         'check if path exist if it doesn't throw an error
         If System.IO.Directory.Exists(Path) = False Then Err.Raise(mINVALID_PATH, Me)
-        ' The file name is Path\SystemName.asy, built from the parameter, not the SystemName
-        ' property. Example: "C:\Models" and "Line1" give "C:\Models\Line1.asy".
+        ' The file name is Path\SystemName.asy, built from the parameter; left out, it falls
+        ' back to the SystemName property. Example: "C:\Models" and "Line1" give "C:\Models\Line1.asy".
+        If SystemName Is Nothing Then SystemName = msSystemName
         fullPath = Path & "\" & SystemName & ".asy"
 
         'check if overwrite is false and if so make sure file doesn't exist

@@ -275,6 +275,8 @@ Public Class S8BuilderTests
         plain.Tables.Add("T2")
         plain.WriteSystem("plain", Win(m_Dir))
         Assert.Equal(File.ReadAllText(Path.Combine(m_Dir, "plain.asy")), File.ReadAllText(Path.Combine(m_Dir, "line1.asy")))
+        Call New AMODSYSConveyor("conv1").WriteSystem(Path:=Win(m_Dir))
+        Assert.True(File.Exists(Path.Combine(m_Dir, "conv1.asy")), "the conveyor system takes its own name")
     End Sub
 
     <Fact>
