@@ -390,8 +390,8 @@ Partial Public Class BuildS8
 
                 sTemp = "false"
                 'Storage Area Queue Type:  [FIFO, LIFO]
-                If Not mXmlS8Document.SelectSingleNode("descendant::LIFO") Is Nothing Then
-                    If IsTrue(mXmlS8Document.SelectSingleNode("descendant::LIFO").InnerXml) Then
+                If Not XMLObject.SelectSingleNode("descendant::LIFO") Is Nothing Then
+                    If IsTrue(XMLObject.SelectSingleNode("descendant::LIFO").InnerXml) Then
                         sTemp = "true"
                     End If
 
@@ -932,8 +932,8 @@ Partial Public Class BuildS8
                 'if limited usage is used, the count of loads is set from the capacity
 
                 iTemp = -1
-                If Not mXmlS8Document.SelectSingleNode("descendant::Uselimit") Is Nothing AndAlso _
-                    IsTrue(mXmlS8Document.SelectSingleNode("descendant::Uselimit").InnerXml) Then
+                If Not XMLObject.SelectSingleNode("descendant::Uselimit") Is Nothing AndAlso _
+                    IsTrue(XMLObject.SelectSingleNode("descendant::Uselimit").InnerXml) Then
                     iTemp = GetXMLNumber(XMLObject, "MaxConts")
                 End If
                 ' A negative limit writes BIGNUMBER, which is 2147483647. The termination test

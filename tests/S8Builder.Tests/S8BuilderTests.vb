@@ -120,6 +120,34 @@ Public Class S8BuilderTests
     End Sub
 
     <Fact>
+    Public Sub ConvertTakesEachObjectsLifoAndUseLimit()
+        ' a second storage area that is LIFO where the first is not, and a second work
+        ' complete with a use limit where the first has none
+        Dim doc As New XmlDocument()
+        doc.Load(m_Model)
+        Dim area As XmlElement = doc.SelectSingleNode("//SimulationObject[@ID='2']")
+        Dim sink As XmlElement = doc.SelectSingleNode("//SimulationObject[@ID='5']")
+        area.InnerXml &= "<LIFO>0</LIFO>"
+        sink.InnerXml &= "<Uselimit>0</Uselimit>"
+        Dim stack As XmlElement = area.CloneNode(True)
+        stack.SetAttribute("ID", "7") : stack.SetAttribute("Name", "Stack")
+        stack.SelectSingleNode("LIFO").InnerText = "1"
+        Dim counted As XmlElement = sink.CloneNode(True)
+        counted.SetAttribute("ID", "8") : counted.SetAttribute("Name", "Counted")
+        counted.SelectSingleNode("Uselimit").InnerText = "1" : counted.SelectSingleNode("MaxConts").InnerText = "50"
+        area.ParentNode.AppendChild(stack) : area.ParentNode.AppendChild(counted)
+        Dim model As String = Path.Combine(m_Dir, "each.xml")
+        doc.Save(model)
+        m_Form = New frmS8()
+        Assert.Equal(frmS8.Error.None, m_Form.Convert2Amod(model, Win(m_Dir), "each", "sdxarc"))
+        Dim logic As String = File.ReadAllText(Path.Combine(m_Dir, "each.sdxarc", "SIMUL8.arc", "model~.asy"))
+        Assert.Contains("set ViLifo(2) = false", logic)
+        Assert.Contains("set ViLifo(7) = true", logic)
+        Assert.Contains("set ViMaxConts(5) = BIGNUMBER", logic)
+        Assert.Contains("set ViMaxConts(8) = 50", logic)
+    End Sub
+
+    <Fact>
     Public Sub DisplayPropertyStoresTheGivenDisplay()
         ' display 1 replaced, display 2 added, on a resource, a queue and a label
         Dim resource As New AMODSYSProcess.Resource With {.Number = 2}
