@@ -1063,16 +1063,17 @@ Partial Public Class BuildS8
                 ' is +X. Xinc 0, Yinc 10 gives π, mapped to 3π/2, which is -Y. Xinc 0, Yinc
                 ' -10 gives 0, mapped to π/2, which is +Y. Xinc -10, Yinc 0 gives -π/2, mapped
                 ' to -π, which is -X. Diagonals land the same way: Xinc 10, Yinc 10 gives
-                ' 3π/4, mapped to 7π/4, which is down-right. A zero increment gives Atan2(0,
-                ' 0) = 0, mapped to π/2, so the conveyor points straight up.
+                ' 3π/4, mapped to -π/4, which is down-right. A zero increment gives Atan2(0,
+                ' 0) = 0, mapped to π/2, so the conveyor points straight up. Between them the
+                ' heading is π/2 less the angle: Xinc 10, Yinc -5 gives 1.107, mapped to 0.464.
                 If dAngle > 0 And dAngle < Math.PI / 2 Then
-                    dAngle = dAngle
+                    dAngle = Math.PI / 2 - dAngle
                 ElseIf dAngle < 0 And dAngle > -Math.PI / 2 Then
-                    dAngle = dAngle - Math.PI
+                    dAngle = Math.PI / 2 - dAngle
                 ElseIf dAngle > Math.PI / 2 And dAngle < Math.PI Then
-                    dAngle = dAngle + Math.PI
+                    dAngle = Math.PI / 2 - dAngle
                 ElseIf dAngle < -Math.PI / 2 And dAngle > -Math.PI Then
-                    dAngle = dAngle
+                    dAngle = Math.PI / 2 - dAngle
                 ElseIf dAngle = 0 Then
                     dAngle = dAngle + Math.PI / 2
                 ElseIf dAngle = Math.PI / 2 Then
