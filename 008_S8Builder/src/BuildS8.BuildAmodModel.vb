@@ -117,6 +117,13 @@ Partial Public Class BuildS8
                 mAMODSysProc.TimeUnit = AMODSYSProcess.AmodTime.Seconds
                 mAMODSysProcMain.TimeUnit = AMODSYSProcess.AmodTime.Seconds
         End Select
+        ' The distance unit is set this early too, as conveyors read mAMODSysProc.DistanceUnit;
+        ' it is shared, so it would otherwise hold the previous build's unit.
+        If GetXMLNumber(mXmlS8Document.SelectSingleNode("descendant::SimulationParameters/Units"), "Distance") = 0 Then
+            mAMODSysProc.DistanceUnit = AMODSYSProcess.AmodDistance.Meters
+        Else
+            mAMODSysProc.DistanceUnit = AMODSYSProcess.AmodDistance.Feet
+        End If
 
         ' Three source files are added: logic holds the generated procedures, IO holds
         ' Soverride, and dist is for distributions. IO is excluded from model initialisation.

@@ -148,6 +148,27 @@ Public Class S8BuilderTests
     End Sub
 
     <Fact>
+    Public Sub ConvertBuildsAnAngledConveyorInTheModelsDistanceUnit()
+        ' line.xml in feet with its conveyor drawn up and to the right, then line.xml in meters
+        Dim doc As New XmlDocument()
+        doc.Load(m_Model)
+        doc.SelectSingleNode("//Units/Distance").InnerText = "1"
+        doc.SelectSingleNode("//SimulationObject[@ID='4']/DisplayData/Yinc").InnerText = "-5"
+        Dim model As String = Path.Combine(m_Dir, "feet.xml")
+        doc.Save(model)
+        m_Form = New frmS8()
+        Assert.Equal(frmS8.Error.None, m_Form.Convert2Amod(model, Win(m_Dir), "feet", "sdxarc"))
+        Assert.Equal(frmS8.Error.None, m_Form.Convert2Amod(m_Model, Win(m_Dir), "line", "sdxarc"))
+        Dim arc As String = Path.Combine(m_Dir, "feet.sdxarc", "SIMUL8.arc")
+        ' the end point lies 12 along (10, 5) from (50, -20)
+        Dim logic As String = File.ReadAllText(Path.Combine(arc, "model~.asy"))
+        Assert.Contains("set VrObjectPos(4, 1) = 60.733", logic)
+        Assert.Contains("set VrObjectPos(4, 2) = -14.633", logic)
+        Assert.Contains("vel 0.5 Feet Minutes", File.ReadAllText(Path.Combine(arc, "conv.asy")))
+        Assert.Contains("vel 0.5 Meters Minutes", File.ReadAllText(Path.Combine(m_Dir, "line.sdxarc", "SIMUL8.arc", "conv.asy")))
+    End Sub
+
+    <Fact>
     Public Sub DisplayPropertyStoresTheGivenDisplay()
         ' display 1 replaced, display 2 added, on a resource, a queue and a label
         Dim resource As New AMODSYSProcess.Resource With {.Number = 2}
