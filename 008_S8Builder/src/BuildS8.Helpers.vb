@@ -471,9 +471,9 @@ Partial Public Class BuildS8
         For Each xmlNodeLoop In xmlNodeList
             blnWorkCenter = False
             blnWorkEntryPoint = False
-            If xmlNodeLoop.GetAttribute("Type") = "Work Center" Then
+            If xmlNodeLoop.GetAttribute("Type") = "Work Center" OrElse xmlNodeLoop.GetAttribute("Type") = "Arbeitsplatz" Then
                 blnWorkCenter = True
-            ElseIf xmlNodeLoop.GetAttribute("Type") = "Work Entry Point" Then
+            ElseIf xmlNodeLoop.GetAttribute("Type") = "Work Entry Point" OrElse xmlNodeLoop.GetAttribute("Type") = "Quelle" Then
                 blnWorkEntryPoint = True
             End If
             If blnWorkEntryPoint Then
@@ -502,9 +502,9 @@ Partial Public Class BuildS8
         For Each xmlNodeLoop In xmlNodeList
             blnWorkCenter = False
             blnWorkEntryPoint = False
-            If xmlNodeLoop.GetAttribute("Type") = "Work Center" Then
+            If xmlNodeLoop.GetAttribute("Type") = "Work Center" OrElse xmlNodeLoop.GetAttribute("Type") = "Arbeitsplatz" Then
                 blnWorkCenter = True
-            ElseIf xmlNodeLoop.GetAttribute("Type") = "Work Entry Point" Then
+            ElseIf xmlNodeLoop.GetAttribute("Type") = "Work Entry Point" OrElse xmlNodeLoop.GetAttribute("Type") = "Quelle" Then
                 blnWorkEntryPoint = True
             End If
             intSenderOutrouteMode = GetXMLNumber(xmlNodeLoop, "Routemode")
@@ -514,8 +514,8 @@ Partial Public Class BuildS8
                 If xmlNodeLoop IsNot xmlNodeTrim Then
                     ' Only work centers act as receivers here; a work entry point can only be the
                     ' sender.
-                    If (blnWorkCenter And xmlNodeTrim.GetAttribute("Type") = "Work Center") Or
-                    (blnWorkEntryPoint And xmlNodeTrim.GetAttribute("Type") = "Work Center") Then
+                    If (blnWorkCenter And (xmlNodeTrim.GetAttribute("Type") = "Work Center" OrElse xmlNodeTrim.GetAttribute("Type") = "Arbeitsplatz")) Or
+                    (blnWorkEntryPoint And (xmlNodeTrim.GetAttribute("Type") = "Work Center" OrElse xmlNodeTrim.GetAttribute("Type") = "Arbeitsplatz")) Then
                         xmlNodeLinkList = xmlNodeLoop.SelectNodes("descendant::OutputList/Link")
                         xmlNodeReceiverList = xmlNodeTrim.SelectNodes("descendant::InputList/Link")
                         intSenderIndex = GetXMLNumber(xmlNodeLoop, "Index")

@@ -32,7 +32,7 @@ Partial Public Class BuildS8
             ' Resource position lists are only built when at least one travel link exists, since
             ' this loop sits inside that test.
             For Each xmlElement In xmlNodeList
-                If xmlElement.GetAttribute("Type") = "Resource" Then 'or tool or pallet
+                If xmlElement.GetAttribute("Type") = "Resource" OrElse xmlElement.GetAttribute("Type") = "Ressource" Then 'or tool or pallet
 
                     iID = CInt(xmlElement.GetAttribute("ID"))
                     'be careful with fixed tools that are not ava
@@ -307,7 +307,7 @@ Partial Public Class BuildS8
         Dim sLoadRef As String
         ' Storage areas act on the labels of the current load; other objects reach the load
         ' through AloadPtrRelease.
-        If xmlElement.GetAttribute("Type") = "Storage Area" Then
+        If xmlElement.GetAttribute("Type") = "Storage Area" OrElse xmlElement.GetAttribute("Type") = "Lagerbereich" Then
             sLoadRef = ""
         Else
             sLoadRef = "AloadPtrRelease "
@@ -450,7 +450,7 @@ Partial Public Class BuildS8
 
                 xmlResourceList = Me.mXmlS8Document.GetElementsByTagName("SimulationObject")
                 For Each xmlElement In xmlResourceList
-                    If xmlElement.GetAttribute("Type") = "Resource" Then 'or tool or pallet
+                    If xmlElement.GetAttribute("Type") = "Resource" OrElse xmlElement.GetAttribute("Type") = "Ressource" Then 'or tool or pallet
 
                         'get the name and id
                         xmlNodeL = xmlElement.SelectNodes("Shift")

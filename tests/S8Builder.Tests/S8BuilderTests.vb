@@ -120,6 +120,33 @@ Public Class S8BuilderTests
     End Sub
 
     <Fact>
+    Public Sub ConvertBuildsAGermanModelAsTheEnglishOne()
+        ' line.xml with a work center in-mode to be made passive and a storage area that starts
+        ' full and sets a label, once with English and once with German type names
+        Dim german As String() = {"Quelle", "Lagerbereich", "Arbeitsplatz", "Fördertechnik", "Senke", "Ressource"}
+        Dim logic(1) As String
+        For pass As Integer = 0 To 1
+            Dim doc As New XmlDocument()
+            doc.Load(m_Model)
+            doc.SelectSingleNode("//SimulationObject[@ID='3']/InRoutemode").InnerText = "14"
+            Dim area As XmlNode = doc.SelectSingleNode("//SimulationObject[@ID='2']")
+            area.SelectSingleNode("InitialConts").InnerText = "2"
+            area.AppendChild(doc.SelectSingleNode("//LabelActions").CloneNode(True))
+            If pass = 1 Then
+                For Each obj As XmlElement In doc.SelectNodes("//SimulationObject")
+                    obj.SetAttribute("Type", german(CInt(obj.GetAttribute("ID")) - 1))
+                Next
+            End If
+            Dim model As String = Path.Combine(m_Dir, "lang" & pass & ".xml")
+            doc.Save(model)
+            m_Form = New frmS8()
+            Assert.Equal(frmS8.Error.Converting, m_Form.Convert2Amod(model, Win(m_Dir), "lang" & pass, "sdxarc"))
+            logic(pass) = File.ReadAllText(Path.Combine(m_Dir, "lang" & pass & ".sdxarc", "SIMUL8.arc", "model~.asy"))
+        Next
+        Assert.Equal(logic(0), logic(1))
+    End Sub
+
+    <Fact>
     Public Sub ConvertTakesEachObjectsLifoAndUseLimit()
         ' a second storage area that is LIFO where the first is not, and a second work
         ' complete with a use limit where the first has none
